@@ -1,0 +1,775 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmDetailEntite
+    Inherits DirectPlanning.WinLayer.frmAdvDetailRoot
+
+    'Form remplace la méthode Dispose pour nettoyer la liste des composants.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmDetailEntite))
+        Me.txt_Couleur = New CalreVo.Controls.VSTextBox
+        Me.txt_Cod = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib = New CalreVo.Controls.VSTextBox
+        Me.grp_Liaison = New System.Windows.Forms.GroupBox
+        Me.txt_Lib_Liaison_9 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_9 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_8 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_8 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_7 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_7 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_6 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_6 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_5 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_5 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_4 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_4 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_3 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_3 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_2 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_2 = New CalreVo.Controls.VSTextBox
+        Me.txt_Lib_Liaison_1 = New CalreVo.Controls.VSTextBox
+        Me.txt_Code_Liaison_1 = New CalreVo.Controls.VSTextBox
+        Me.grp_Detail = New System.Windows.Forms.GroupBox
+        Me.tabpan_Param = New System.Windows.Forms.TableLayoutPanel
+        Me.pan_CodeLib = New System.Windows.Forms.Panel
+        Me.pan_Milieu_Vide = New System.Windows.Forms.Panel
+        Me.ctl_Zp_10 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_9 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_8 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_7 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_6 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_5 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_4 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_3 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_2 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ctl_Zp_1 = New DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+        Me.ongr_Ressource = New CalreVo.Controls.VSCustomTabControl
+        Me.ong_General = New CalreVo.Controls.VSCustomTabPage(Me.components)
+        Me.ong_Memo = New CalreVo.Controls.VSCustomTabPage(Me.components)
+        Me.pan_Notes = New System.Windows.Forms.Panel
+        Me.txt_Note = New CalreVo.Controls.VSNotePad
+        Me.pan_Bas.SuspendLayout()
+        Me.grp_Liaison.SuspendLayout()
+        Me.grp_Detail.SuspendLayout()
+        Me.pan_CodeLib.SuspendLayout()
+        Me.pan_Milieu_Vide.SuspendLayout()
+        Me.ongr_Ressource.SuspendLayout()
+        Me.ong_General.SuspendLayout()
+        Me.ong_Memo.SuspendLayout()
+        Me.pan_Notes.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'btn_Annuler
+        '
+        Me.btn_Annuler.Location = New System.Drawing.Point(475, 6)
+        Me.btn_Annuler.TabIndex = 2
+        '
+        'btn_OK
+        '
+        Me.btn_OK.Location = New System.Drawing.Point(342, 6)
+        Me.btn_OK.TabIndex = 1
+        '
+        'btn_Suivant
+        '
+        Me.btn_Suivant.Location = New System.Drawing.Point(209, 6)
+        Me.btn_Suivant.TabIndex = 0
+        '
+        'pan_Bas
+        '
+        Me.pan_Bas.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.pan_Bas.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.pan_Bas.Location = New System.Drawing.Point(3, 667)
+        Me.pan_Bas.Size = New System.Drawing.Size(553, 36)
+        Me.pan_Bas.TabIndex = 1
+        '
+        'txt_Couleur
+        '
+        Me.txt_Couleur.Autoscaling = True
+        Me.txt_Couleur.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Couleur.LabelText = "xxx"
+        Me.txt_Couleur.Location = New System.Drawing.Point(4, 60)
+        Me.txt_Couleur.MinValue = -2147483648
+        Me.txt_Couleur.Name = "txt_Couleur"
+        Me.txt_Couleur.Rbtn2Image = My.Resources.Images.Change_Couleur
+        Me.txt_Couleur.Rbtn2Visible = True
+        Me.txt_Couleur.RbtnImage = CType(resources.GetObject("txt_Couleur.RbtnImage"), System.Drawing.Image)
+        Me.txt_Couleur.RbtnVisible = True
+        Me.txt_Couleur.ReadOnly = True
+        Me.txt_Couleur.Size = New System.Drawing.Size(382, 20)
+        Me.txt_Couleur.TabIndex = 2
+        '
+        'txt_Cod
+        '
+        Me.txt_Cod.Autoscaling = True
+        Me.txt_Cod.BoxWidth = 271
+        Me.txt_Cod.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Cod.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Cod.LabelText = "xxx"
+        Me.txt_Cod.Location = New System.Drawing.Point(3, 8)
+        Me.txt_Cod.MaxLength = 50
+        Me.txt_Cod.MinValue = -2147483648
+        Me.txt_Cod.Name = "txt_Cod"
+        Me.txt_Cod.Size = New System.Drawing.Size(513, 20)
+        Me.txt_Cod.TabIndex = 0
+        '
+        'txt_Lib
+        '
+        Me.txt_Lib.Autoscaling = True
+        Me.txt_Lib.BoxWidth = 271
+        Me.txt_Lib.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib.LabelText = "xxx"
+        Me.txt_Lib.Location = New System.Drawing.Point(3, 34)
+        Me.txt_Lib.MaxLength = 200
+        Me.txt_Lib.MinValue = -2147483648
+        Me.txt_Lib.Name = "txt_Lib"
+        Me.txt_Lib.Size = New System.Drawing.Size(513, 20)
+        Me.txt_Lib.TabIndex = 1
+        '
+        'grp_Liaison
+        '
+        Me.grp_Liaison.AutoSize = True
+        Me.grp_Liaison.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.grp_Liaison.BackColor = System.Drawing.SystemColors.Control
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_9)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_9)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_8)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_8)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_7)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_7)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_6)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_6)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_5)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_5)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_4)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_4)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_3)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_3)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_2)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_2)
+        Me.grp_Liaison.Controls.Add(Me.txt_Lib_Liaison_1)
+        Me.grp_Liaison.Controls.Add(Me.txt_Code_Liaison_1)
+        Me.grp_Liaison.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.grp_Liaison.Location = New System.Drawing.Point(3, 369)
+        Me.grp_Liaison.Name = "grp_Liaison"
+        Me.grp_Liaison.Size = New System.Drawing.Size(539, 266)
+        Me.grp_Liaison.TabIndex = 2
+        Me.grp_Liaison.TabStop = False
+        Me.grp_Liaison.Text = "Liaisons"
+        '
+        'txt_Lib_Liaison_9
+        '
+        Me.txt_Lib_Liaison_9.Autoscaling = True
+        Me.txt_Lib_Liaison_9.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_9.BoxWidth = 158
+        Me.txt_Lib_Liaison_9.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_9.Location = New System.Drawing.Point(357, 227)
+        Me.txt_Lib_Liaison_9.MinValue = -2147483648
+        Me.txt_Lib_Liaison_9.Name = "txt_Lib_Liaison_9"
+        Me.txt_Lib_Liaison_9.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_9.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_9.RbtnVisible = True
+        Me.txt_Lib_Liaison_9.ReadOnly = True
+        Me.txt_Lib_Liaison_9.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_9.TabIndex = 17
+        '
+        'txt_Code_Liaison_9
+        '
+        Me.txt_Code_Liaison_9.Autoscaling = True
+        Me.txt_Code_Liaison_9.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_9.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_9.LabelText = "xxx9"
+        Me.txt_Code_Liaison_9.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_9.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_9.LbtnVisible = True
+        Me.txt_Code_Liaison_9.Location = New System.Drawing.Point(6, 227)
+        Me.txt_Code_Liaison_9.MaxLength = 50
+        Me.txt_Code_Liaison_9.MinValue = -2147483648
+        Me.txt_Code_Liaison_9.Name = "txt_Code_Liaison_9"
+        Me.txt_Code_Liaison_9.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_9.TabIndex = 16
+        '
+        'txt_Lib_Liaison_8
+        '
+        Me.txt_Lib_Liaison_8.Autoscaling = True
+        Me.txt_Lib_Liaison_8.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_8.BoxWidth = 158
+        Me.txt_Lib_Liaison_8.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_8.Location = New System.Drawing.Point(357, 201)
+        Me.txt_Lib_Liaison_8.MinValue = -2147483648
+        Me.txt_Lib_Liaison_8.Name = "txt_Lib_Liaison_8"
+        Me.txt_Lib_Liaison_8.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_8.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_8.RbtnVisible = True
+        Me.txt_Lib_Liaison_8.ReadOnly = True
+        Me.txt_Lib_Liaison_8.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_8.TabIndex = 15
+        '
+        'txt_Code_Liaison_8
+        '
+        Me.txt_Code_Liaison_8.Autoscaling = True
+        Me.txt_Code_Liaison_8.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_8.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_8.LabelText = "xxx8"
+        Me.txt_Code_Liaison_8.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_8.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_8.LbtnVisible = True
+        Me.txt_Code_Liaison_8.Location = New System.Drawing.Point(6, 201)
+        Me.txt_Code_Liaison_8.MaxLength = 50
+        Me.txt_Code_Liaison_8.MinValue = -2147483648
+        Me.txt_Code_Liaison_8.Name = "txt_Code_Liaison_8"
+        Me.txt_Code_Liaison_8.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_8.TabIndex = 14
+        '
+        'txt_Lib_Liaison_7
+        '
+        Me.txt_Lib_Liaison_7.Autoscaling = True
+        Me.txt_Lib_Liaison_7.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_7.BoxWidth = 158
+        Me.txt_Lib_Liaison_7.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_7.Location = New System.Drawing.Point(357, 175)
+        Me.txt_Lib_Liaison_7.MinValue = -2147483648
+        Me.txt_Lib_Liaison_7.Name = "txt_Lib_Liaison_7"
+        Me.txt_Lib_Liaison_7.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_7.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_7.RbtnVisible = True
+        Me.txt_Lib_Liaison_7.ReadOnly = True
+        Me.txt_Lib_Liaison_7.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_7.TabIndex = 13
+        '
+        'txt_Code_Liaison_7
+        '
+        Me.txt_Code_Liaison_7.Autoscaling = True
+        Me.txt_Code_Liaison_7.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_7.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_7.LabelText = "xxx7"
+        Me.txt_Code_Liaison_7.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_7.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_7.LbtnVisible = True
+        Me.txt_Code_Liaison_7.Location = New System.Drawing.Point(6, 175)
+        Me.txt_Code_Liaison_7.MaxLength = 50
+        Me.txt_Code_Liaison_7.MinValue = -2147483648
+        Me.txt_Code_Liaison_7.Name = "txt_Code_Liaison_7"
+        Me.txt_Code_Liaison_7.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_7.TabIndex = 12
+        '
+        'txt_Lib_Liaison_6
+        '
+        Me.txt_Lib_Liaison_6.Autoscaling = True
+        Me.txt_Lib_Liaison_6.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_6.BoxWidth = 158
+        Me.txt_Lib_Liaison_6.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_6.Location = New System.Drawing.Point(357, 149)
+        Me.txt_Lib_Liaison_6.MinValue = -2147483648
+        Me.txt_Lib_Liaison_6.Name = "txt_Lib_Liaison_6"
+        Me.txt_Lib_Liaison_6.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_6.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_6.RbtnVisible = True
+        Me.txt_Lib_Liaison_6.ReadOnly = True
+        Me.txt_Lib_Liaison_6.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_6.TabIndex = 11
+        '
+        'txt_Code_Liaison_6
+        '
+        Me.txt_Code_Liaison_6.Autoscaling = True
+        Me.txt_Code_Liaison_6.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_6.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_6.LabelText = "xxx6"
+        Me.txt_Code_Liaison_6.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_6.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_6.LbtnVisible = True
+        Me.txt_Code_Liaison_6.Location = New System.Drawing.Point(6, 149)
+        Me.txt_Code_Liaison_6.MaxLength = 50
+        Me.txt_Code_Liaison_6.MinValue = -2147483648
+        Me.txt_Code_Liaison_6.Name = "txt_Code_Liaison_6"
+        Me.txt_Code_Liaison_6.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_6.TabIndex = 10
+        '
+        'txt_Lib_Liaison_5
+        '
+        Me.txt_Lib_Liaison_5.Autoscaling = True
+        Me.txt_Lib_Liaison_5.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_5.BoxWidth = 158
+        Me.txt_Lib_Liaison_5.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_5.Location = New System.Drawing.Point(358, 123)
+        Me.txt_Lib_Liaison_5.MinValue = -2147483648
+        Me.txt_Lib_Liaison_5.Name = "txt_Lib_Liaison_5"
+        Me.txt_Lib_Liaison_5.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_5.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_5.RbtnVisible = True
+        Me.txt_Lib_Liaison_5.ReadOnly = True
+        Me.txt_Lib_Liaison_5.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_5.TabIndex = 9
+        '
+        'txt_Code_Liaison_5
+        '
+        Me.txt_Code_Liaison_5.Autoscaling = True
+        Me.txt_Code_Liaison_5.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_5.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_5.LabelText = "xxx5"
+        Me.txt_Code_Liaison_5.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_5.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_5.LbtnVisible = True
+        Me.txt_Code_Liaison_5.Location = New System.Drawing.Point(7, 123)
+        Me.txt_Code_Liaison_5.MaxLength = 50
+        Me.txt_Code_Liaison_5.MinValue = -2147483648
+        Me.txt_Code_Liaison_5.Name = "txt_Code_Liaison_5"
+        Me.txt_Code_Liaison_5.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_5.TabIndex = 8
+        '
+        'txt_Lib_Liaison_4
+        '
+        Me.txt_Lib_Liaison_4.Autoscaling = True
+        Me.txt_Lib_Liaison_4.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_4.BoxWidth = 158
+        Me.txt_Lib_Liaison_4.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_4.Location = New System.Drawing.Point(358, 97)
+        Me.txt_Lib_Liaison_4.MinValue = -2147483648
+        Me.txt_Lib_Liaison_4.Name = "txt_Lib_Liaison_4"
+        Me.txt_Lib_Liaison_4.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_4.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_4.RbtnVisible = True
+        Me.txt_Lib_Liaison_4.ReadOnly = True
+        Me.txt_Lib_Liaison_4.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_4.TabIndex = 7
+        '
+        'txt_Code_Liaison_4
+        '
+        Me.txt_Code_Liaison_4.Autoscaling = True
+        Me.txt_Code_Liaison_4.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_4.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_4.LabelText = "xxx4"
+        Me.txt_Code_Liaison_4.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_4.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_4.LbtnVisible = True
+        Me.txt_Code_Liaison_4.Location = New System.Drawing.Point(7, 97)
+        Me.txt_Code_Liaison_4.MaxLength = 50
+        Me.txt_Code_Liaison_4.MinValue = -2147483648
+        Me.txt_Code_Liaison_4.Name = "txt_Code_Liaison_4"
+        Me.txt_Code_Liaison_4.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_4.TabIndex = 6
+        '
+        'txt_Lib_Liaison_3
+        '
+        Me.txt_Lib_Liaison_3.Autoscaling = True
+        Me.txt_Lib_Liaison_3.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_3.BoxWidth = 158
+        Me.txt_Lib_Liaison_3.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_3.Location = New System.Drawing.Point(358, 71)
+        Me.txt_Lib_Liaison_3.MinValue = -2147483648
+        Me.txt_Lib_Liaison_3.Name = "txt_Lib_Liaison_3"
+        Me.txt_Lib_Liaison_3.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_3.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_3.RbtnVisible = True
+        Me.txt_Lib_Liaison_3.ReadOnly = True
+        Me.txt_Lib_Liaison_3.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_3.TabIndex = 5
+        '
+        'txt_Code_Liaison_3
+        '
+        Me.txt_Code_Liaison_3.Autoscaling = True
+        Me.txt_Code_Liaison_3.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_3.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_3.LabelText = "xxx3"
+        Me.txt_Code_Liaison_3.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_3.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_3.LbtnVisible = True
+        Me.txt_Code_Liaison_3.Location = New System.Drawing.Point(7, 71)
+        Me.txt_Code_Liaison_3.MaxLength = 50
+        Me.txt_Code_Liaison_3.MinValue = -2147483648
+        Me.txt_Code_Liaison_3.Name = "txt_Code_Liaison_3"
+        Me.txt_Code_Liaison_3.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_3.TabIndex = 4
+        '
+        'txt_Lib_Liaison_2
+        '
+        Me.txt_Lib_Liaison_2.Autoscaling = True
+        Me.txt_Lib_Liaison_2.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_2.BoxWidth = 158
+        Me.txt_Lib_Liaison_2.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_2.Location = New System.Drawing.Point(358, 45)
+        Me.txt_Lib_Liaison_2.MinValue = -2147483648
+        Me.txt_Lib_Liaison_2.Name = "txt_Lib_Liaison_2"
+        Me.txt_Lib_Liaison_2.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_2.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_2.RbtnVisible = True
+        Me.txt_Lib_Liaison_2.ReadOnly = True
+        Me.txt_Lib_Liaison_2.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_2.TabIndex = 3
+        '
+        'txt_Code_Liaison_2
+        '
+        Me.txt_Code_Liaison_2.Autoscaling = True
+        Me.txt_Code_Liaison_2.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_2.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_2.LabelText = "xxx2"
+        Me.txt_Code_Liaison_2.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_2.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_2.LbtnVisible = True
+        Me.txt_Code_Liaison_2.Location = New System.Drawing.Point(7, 45)
+        Me.txt_Code_Liaison_2.MaxLength = 50
+        Me.txt_Code_Liaison_2.MinValue = -2147483648
+        Me.txt_Code_Liaison_2.Name = "txt_Code_Liaison_2"
+        Me.txt_Code_Liaison_2.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_2.TabIndex = 2
+        '
+        'txt_Lib_Liaison_1
+        '
+        Me.txt_Lib_Liaison_1.Autoscaling = True
+        Me.txt_Lib_Liaison_1.AutoValidate = System.Windows.Forms.AutoValidate.EnablePreventFocusChange
+        Me.txt_Lib_Liaison_1.BoxWidth = 158
+        Me.txt_Lib_Liaison_1.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Lib_Liaison_1.Location = New System.Drawing.Point(357, 19)
+        Me.txt_Lib_Liaison_1.MinValue = -2147483648
+        Me.txt_Lib_Liaison_1.Name = "txt_Lib_Liaison_1"
+        Me.txt_Lib_Liaison_1.RbtnImage = CType(resources.GetObject("txt_Lib_Liaison_1.RbtnImage"), System.Drawing.Image)
+        Me.txt_Lib_Liaison_1.RbtnVisible = True
+        Me.txt_Lib_Liaison_1.ReadOnly = True
+        Me.txt_Lib_Liaison_1.Size = New System.Drawing.Size(180, 20)
+        Me.txt_Lib_Liaison_1.TabIndex = 1
+        '
+        'txt_Code_Liaison_1
+        '
+        Me.txt_Code_Liaison_1.Autoscaling = True
+        Me.txt_Code_Liaison_1.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txt_Code_Liaison_1.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Code_Liaison_1.LabelText = "xxx1"
+        Me.txt_Code_Liaison_1.LbtnImage = CType(resources.GetObject("txt_Code_Liaison_1.LbtnImage"), System.Drawing.Image)
+        Me.txt_Code_Liaison_1.LbtnVisible = True
+        Me.txt_Code_Liaison_1.Location = New System.Drawing.Point(6, 19)
+        Me.txt_Code_Liaison_1.MaxLength = 50
+        Me.txt_Code_Liaison_1.MinValue = -2147483648
+        Me.txt_Code_Liaison_1.Name = "txt_Code_Liaison_1"
+        Me.txt_Code_Liaison_1.Size = New System.Drawing.Size(345, 20)
+        Me.txt_Code_Liaison_1.TabIndex = 0
+        '
+        'grp_Detail
+        '
+        Me.grp_Detail.AutoSize = True
+        Me.grp_Detail.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.grp_Detail.Controls.Add(Me.tabpan_Param)
+        Me.grp_Detail.Controls.Add(Me.pan_CodeLib)
+        Me.grp_Detail.Dock = System.Windows.Forms.DockStyle.Top
+        Me.grp_Detail.Location = New System.Drawing.Point(3, 3)
+        Me.grp_Detail.Name = "grp_Detail"
+        Me.grp_Detail.Size = New System.Drawing.Size(539, 102)
+        Me.grp_Detail.TabIndex = 0
+        Me.grp_Detail.TabStop = False
+        Me.grp_Detail.Text = "Détail"
+        '
+        'tabpan_Param
+        '
+        Me.tabpan_Param.AutoSize = True
+        Me.tabpan_Param.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.tabpan_Param.ColumnCount = 1
+        Me.tabpan_Param.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
+        Me.tabpan_Param.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabpan_Param.Location = New System.Drawing.Point(3, 99)
+        Me.tabpan_Param.Name = "tabpan_Param"
+        Me.tabpan_Param.RowCount = 1
+        Me.tabpan_Param.RowStyles.Add(New System.Windows.Forms.RowStyle)
+        Me.tabpan_Param.Size = New System.Drawing.Size(533, 0)
+        Me.tabpan_Param.TabIndex = 0
+        '
+        'pan_CodeLib
+        '
+        Me.pan_CodeLib.Controls.Add(Me.txt_Cod)
+        Me.pan_CodeLib.Controls.Add(Me.txt_Couleur)
+        Me.pan_CodeLib.Controls.Add(Me.txt_Lib)
+        Me.pan_CodeLib.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pan_CodeLib.Location = New System.Drawing.Point(3, 16)
+        Me.pan_CodeLib.Name = "pan_CodeLib"
+        Me.pan_CodeLib.Size = New System.Drawing.Size(533, 83)
+        Me.pan_CodeLib.TabIndex = 1
+        '
+        'pan_Milieu_Vide
+        '
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_10)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_9)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_8)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_7)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_6)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_5)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_4)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_3)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_2)
+        Me.pan_Milieu_Vide.Controls.Add(Me.ctl_Zp_1)
+        Me.pan_Milieu_Vide.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pan_Milieu_Vide.Location = New System.Drawing.Point(3, 105)
+        Me.pan_Milieu_Vide.Name = "pan_Milieu_Vide"
+        Me.pan_Milieu_Vide.Size = New System.Drawing.Size(539, 265)
+        Me.pan_Milieu_Vide.TabIndex = 2
+        '
+        'ctl_Zp_10
+        '
+        Me.ctl_Zp_10.Label = Nothing
+        Me.ctl_Zp_10.LectureSeule = False
+        Me.ctl_Zp_10.Location = New System.Drawing.Point(6, 240)
+        Me.ctl_Zp_10.Name = "ctl_Zp_10"
+        Me.ctl_Zp_10.Numero_Zone = Nothing
+        Me.ctl_Zp_10.PaysTelephone = "FR"
+        Me.ctl_Zp_10.PositionGauche = Nothing
+        Me.ctl_Zp_10.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_10.TabIndex = 9
+        Me.ctl_Zp_10.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_10.Valeur = ""
+        '
+        'ctl_Zp_9
+        '
+        Me.ctl_Zp_9.Label = Nothing
+        Me.ctl_Zp_9.LectureSeule = False
+        Me.ctl_Zp_9.Location = New System.Drawing.Point(6, 214)
+        Me.ctl_Zp_9.Name = "ctl_Zp_9"
+        Me.ctl_Zp_9.Numero_Zone = Nothing
+        Me.ctl_Zp_9.PaysTelephone = "FR"
+        Me.ctl_Zp_9.PositionGauche = Nothing
+        Me.ctl_Zp_9.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_9.TabIndex = 8
+        Me.ctl_Zp_9.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_9.Valeur = ""
+        '
+        'ctl_Zp_8
+        '
+        Me.ctl_Zp_8.Label = Nothing
+        Me.ctl_Zp_8.LectureSeule = False
+        Me.ctl_Zp_8.Location = New System.Drawing.Point(6, 188)
+        Me.ctl_Zp_8.Name = "ctl_Zp_8"
+        Me.ctl_Zp_8.Numero_Zone = Nothing
+        Me.ctl_Zp_8.PaysTelephone = "FR"
+        Me.ctl_Zp_8.PositionGauche = Nothing
+        Me.ctl_Zp_8.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_8.TabIndex = 7
+        Me.ctl_Zp_8.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_8.Valeur = ""
+        '
+        'ctl_Zp_7
+        '
+        Me.ctl_Zp_7.Label = Nothing
+        Me.ctl_Zp_7.LectureSeule = False
+        Me.ctl_Zp_7.Location = New System.Drawing.Point(6, 162)
+        Me.ctl_Zp_7.Name = "ctl_Zp_7"
+        Me.ctl_Zp_7.Numero_Zone = Nothing
+        Me.ctl_Zp_7.PaysTelephone = "FR"
+        Me.ctl_Zp_7.PositionGauche = Nothing
+        Me.ctl_Zp_7.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_7.TabIndex = 6
+        Me.ctl_Zp_7.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_7.Valeur = ""
+        '
+        'ctl_Zp_6
+        '
+        Me.ctl_Zp_6.Label = Nothing
+        Me.ctl_Zp_6.LectureSeule = False
+        Me.ctl_Zp_6.Location = New System.Drawing.Point(6, 136)
+        Me.ctl_Zp_6.Name = "ctl_Zp_6"
+        Me.ctl_Zp_6.Numero_Zone = Nothing
+        Me.ctl_Zp_6.PaysTelephone = "FR"
+        Me.ctl_Zp_6.PositionGauche = Nothing
+        Me.ctl_Zp_6.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_6.TabIndex = 5
+        Me.ctl_Zp_6.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_6.Valeur = ""
+        '
+        'ctl_Zp_5
+        '
+        Me.ctl_Zp_5.Label = Nothing
+        Me.ctl_Zp_5.LectureSeule = False
+        Me.ctl_Zp_5.Location = New System.Drawing.Point(6, 110)
+        Me.ctl_Zp_5.Name = "ctl_Zp_5"
+        Me.ctl_Zp_5.Numero_Zone = Nothing
+        Me.ctl_Zp_5.PaysTelephone = "FR"
+        Me.ctl_Zp_5.PositionGauche = Nothing
+        Me.ctl_Zp_5.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_5.TabIndex = 4
+        Me.ctl_Zp_5.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_5.Valeur = ""
+        '
+        'ctl_Zp_4
+        '
+        Me.ctl_Zp_4.Label = Nothing
+        Me.ctl_Zp_4.LectureSeule = False
+        Me.ctl_Zp_4.Location = New System.Drawing.Point(6, 84)
+        Me.ctl_Zp_4.Name = "ctl_Zp_4"
+        Me.ctl_Zp_4.Numero_Zone = Nothing
+        Me.ctl_Zp_4.PaysTelephone = "FR"
+        Me.ctl_Zp_4.PositionGauche = Nothing
+        Me.ctl_Zp_4.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_4.TabIndex = 3
+        Me.ctl_Zp_4.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_4.Valeur = ""
+        '
+        'ctl_Zp_3
+        '
+        Me.ctl_Zp_3.Label = Nothing
+        Me.ctl_Zp_3.LectureSeule = False
+        Me.ctl_Zp_3.Location = New System.Drawing.Point(6, 58)
+        Me.ctl_Zp_3.Name = "ctl_Zp_3"
+        Me.ctl_Zp_3.Numero_Zone = Nothing
+        Me.ctl_Zp_3.PaysTelephone = "FR"
+        Me.ctl_Zp_3.PositionGauche = Nothing
+        Me.ctl_Zp_3.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_3.TabIndex = 2
+        Me.ctl_Zp_3.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_3.Valeur = ""
+        '
+        'ctl_Zp_2
+        '
+        Me.ctl_Zp_2.Label = Nothing
+        Me.ctl_Zp_2.LectureSeule = False
+        Me.ctl_Zp_2.Location = New System.Drawing.Point(6, 32)
+        Me.ctl_Zp_2.Name = "ctl_Zp_2"
+        Me.ctl_Zp_2.Numero_Zone = Nothing
+        Me.ctl_Zp_2.PaysTelephone = "FR"
+        Me.ctl_Zp_2.PositionGauche = Nothing
+        Me.ctl_Zp_2.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_2.TabIndex = 1
+        Me.ctl_Zp_2.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_2.Valeur = ""
+        '
+        'ctl_Zp_1
+        '
+        Me.ctl_Zp_1.Label = Nothing
+        Me.ctl_Zp_1.LectureSeule = False
+        Me.ctl_Zp_1.Location = New System.Drawing.Point(6, 6)
+        Me.ctl_Zp_1.Name = "ctl_Zp_1"
+        Me.ctl_Zp_1.Numero_Zone = Nothing
+        Me.ctl_Zp_1.PaysTelephone = "FR"
+        Me.ctl_Zp_1.PositionGauche = Nothing
+        Me.ctl_Zp_1.Size = New System.Drawing.Size(488, 20)
+        Me.ctl_Zp_1.TabIndex = 0
+        Me.ctl_Zp_1.Type = DirectPlanning.eNumTypeZone.TEXTE
+        Me.ctl_Zp_1.Valeur = ""
+        '
+        'ongr_Ressource
+        '
+        Me.ongr_Ressource.ColorTabManager = CalreVo.Controls.VSCustomTabControl.eTabColorManager.TimeLine
+        Me.ongr_Ressource.Controls.Add(Me.ong_General)
+        Me.ongr_Ressource.Controls.Add(Me.ong_Memo)
+        Me.ongr_Ressource.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ongr_Ressource.HotTrack = True
+        Me.ongr_Ressource.ItemSize = New System.Drawing.Size(62, 18)
+        Me.ongr_Ressource.Location = New System.Drawing.Point(3, 3)
+        Me.ongr_Ressource.Name = "ongr_Ressource"
+        Me.ongr_Ressource.Padding = New System.Drawing.Point(25, 0)
+        Me.ongr_Ressource.SelectedIndex = 0
+        Me.ongr_Ressource.Size = New System.Drawing.Size(553, 664)
+        Me.ongr_Ressource.TabIndex = 0
+        Me.ongr_Ressource.TabStyle = CalreVo.Controls.VSCustomTabControl.eTabStyle.XP
+        '
+        'ong_General
+        '
+        Me.ong_General.Controls.Add(Me.pan_Milieu_Vide)
+        Me.ong_General.Controls.Add(Me.grp_Liaison)
+        Me.ong_General.Controls.Add(Me.grp_Detail)
+        Me.ong_General.Location = New System.Drawing.Point(4, 22)
+        Me.ong_General.Name = "ong_General"
+        Me.ong_General.Padding = New System.Windows.Forms.Padding(3)
+        Me.ong_General.Size = New System.Drawing.Size(545, 638)
+        Me.ong_General.TabIndex = 0
+        Me.ong_General.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Normal
+        Me.ong_General.Text = "TabPage1"
+        '
+        'ong_Memo
+        '
+        Me.ong_Memo.Controls.Add(Me.pan_Notes)
+        Me.ong_Memo.Location = New System.Drawing.Point(4, 22)
+        Me.ong_Memo.Name = "ong_Memo"
+        Me.ong_Memo.Padding = New System.Windows.Forms.Padding(3)
+        Me.ong_Memo.Size = New System.Drawing.Size(545, 612)
+        Me.ong_Memo.TabIndex = 1
+        Me.ong_Memo.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Normal
+        Me.ong_Memo.Text = "TabPage2"
+        '
+        'pan_Notes
+        '
+        Me.pan_Notes.BackColor = System.Drawing.SystemColors.Control
+        Me.pan_Notes.Controls.Add(Me.txt_Note)
+        Me.pan_Notes.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pan_Notes.Location = New System.Drawing.Point(3, 3)
+        Me.pan_Notes.Name = "pan_Notes"
+        Me.pan_Notes.Size = New System.Drawing.Size(539, 606)
+        Me.pan_Notes.TabIndex = 2
+        '
+        'txt_Note
+        '
+        Me.txt_Note.Autoscaling = True
+        Me.txt_Note.BoxLeft = 0
+        Me.txt_Note.BoxRtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1036{\fonttbl{\f0\fnil\fcharset0 Microsoft Sa" & _
+            "ns Serif;}}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "\viewkind4\uc1\pard\f0\fs17\par" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        Me.txt_Note.BoxWidth = 800
+        Me.txt_Note.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.txt_Note.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txt_Note.Location = New System.Drawing.Point(0, 0)
+        Me.txt_Note.Name = "txt_Note"
+        Me.txt_Note.Size = New System.Drawing.Size(539, 606)
+        Me.txt_Note.TabIndex = 8
+        '
+        'frmDetailEntite
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoSize = True
+        Me.ClientSize = New System.Drawing.Size(559, 706)
+        Me.Controls.Add(Me.ongr_Ressource)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Name = "frmDetailEntite"
+        Me.Padding = New System.Windows.Forms.Padding(3)
+        Me.Text = "xxx"
+        Me.Controls.SetChildIndex(Me.pan_Bas, 0)
+        Me.Controls.SetChildIndex(Me.ongr_Ressource, 0)
+        Me.pan_Bas.ResumeLayout(False)
+        Me.grp_Liaison.ResumeLayout(False)
+        Me.grp_Detail.ResumeLayout(False)
+        Me.grp_Detail.PerformLayout()
+        Me.pan_CodeLib.ResumeLayout(False)
+        Me.pan_Milieu_Vide.ResumeLayout(False)
+        Me.ongr_Ressource.ResumeLayout(False)
+        Me.ong_General.ResumeLayout(False)
+        Me.ong_General.PerformLayout()
+        Me.ong_Memo.ResumeLayout(False)
+        Me.pan_Notes.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents txt_Couleur As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Cod As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib As CalreVo.Controls.VSTextBox
+    Friend WithEvents grp_Liaison As System.Windows.Forms.GroupBox
+    Friend WithEvents grp_Detail As System.Windows.Forms.GroupBox
+    Friend WithEvents tabpan_Param As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents pan_CodeLib As System.Windows.Forms.Panel
+    Friend WithEvents pan_Milieu_Vide As System.Windows.Forms.Panel
+    Friend WithEvents ctl_Zp_10 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_9 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_8 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_7 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_6 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_5 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_4 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_3 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_2 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents ctl_Zp_1 As DirectPlanning.WinLayer.ctlSaisieZoneParametrable
+    Friend WithEvents txt_Lib_Liaison_9 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_9 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_8 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_8 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_7 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_7 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_6 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_6 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_5 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_5 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_4 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_4 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_3 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_3 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_2 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_2 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Lib_Liaison_1 As CalreVo.Controls.VSTextBox
+    Friend WithEvents txt_Code_Liaison_1 As CalreVo.Controls.VSTextBox
+    Friend WithEvents ongr_Ressource As CalreVo.Controls.VSCustomTabControl
+    Friend WithEvents ong_General As CalreVo.Controls.VSCustomTabPage
+    Friend WithEvents ong_Memo As CalreVo.Controls.VSCustomTabPage
+    Friend WithEvents pan_Notes As System.Windows.Forms.Panel
+    Friend WithEvents txt_Note As CalreVo.Controls.VSNotePad
+End Class

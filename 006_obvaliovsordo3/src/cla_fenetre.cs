@@ -1,0 +1,12 @@
+namespace obvalio.vsordo3
+{
+    /// <summary>
+    /// All three values start at zero until another part sets them.
+    /// </summary>
+    public class cla_fenetre
+    {
+        internal int valeur1;
+        internal int valeur2;
+        internal int valeur3;
+    }
+}
