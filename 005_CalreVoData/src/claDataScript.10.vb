@@ -63,7 +63,7 @@ Partial Public MustInherit Class claDataScript
 
 					If strTable <> String.Empty Then
 						strSql = BuildTypeColumnQuery(strType, strTable)
-						If Not ႨႣ(strSql) Then
+						If Not ExecuteScalarScript(strSql) Then
 							Return False
 						End If
 					End If
@@ -158,7 +158,7 @@ Partial Public MustInherit Class claDataScript
 
 					If strScale <> String.Empty AndAlso strPrecision <> String.Empty Then
 						strSql = BuildLengthColumnQuery(strType, strPrecision, strScale)
-						If Not ႨႣ(strSql) Then
+						If Not ExecuteScalarScript(strSql) Then
 							Return False
 						End If
 					End If
@@ -253,7 +253,7 @@ Partial Public MustInherit Class claDataScript
 
 					If strColumn <> String.Empty Then
 						strSql = BuildSourceColumnQuery(strOwner, strTable, strColumn)
-						If Not ႨႣ(strSql) Then
+						If Not ExecuteScalarScript(strSql) Then
 							Return False
 						End If
 					End If

@@ -65,7 +65,7 @@ Partial Public MustInherit Class claDataScript
 
                     If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_code_Column, String.Empty, False, 640, ChrW(&H2B6)) <> 0 Then
                         _schema_column = fct_Script_Column(_type_attrib, _code, _code_Column)
-                        If Not ႨႣ(_schema_column) Then
+                        If Not ExecuteScalarScript(_schema_column) Then
                             Return False
                         End If
                     End If
@@ -102,7 +102,7 @@ Partial Public MustInherit Class claDataScript
 
                     If _code_Column <> String.Empty Then
                         _schema_column = fct_Script_Column_Default(_type_attrib, _code, _code_Column, _value_script_column)
-                        If Not ႨႣ(_schema_column) Then
+                        If Not ExecuteScalarScript(_schema_column) Then
                             Return False
                         End If
                     End If
@@ -151,7 +151,7 @@ Partial Public MustInherit Class claDataScript
         _value_complete_script_column = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 9, 987052693, ChrW(&H8F)), code_column, 25, ChrW(4))
 
         _value_complete_script_column = claDataCommand.Ⴄ(Of String, String)(_value_complete_script_column, _
-                        ႰႠ(Of String)(claSQLReader.Ⴐ(12, 871970778, 0), New Object() {code_schema, code_table, code_column _
+                        FormatOf(Of String)(claSQLReader.Ⴐ(12, 871970778, 0), New Object() {code_schema, code_table, code_column _
                                 , value_script_column}, 472, 509), 370, 301)
 
         _value_complete_script_column = _value_complete_script_column & My.MyApplication.Ⴀ(8, 18, 987052115, ChrW(&H86))
@@ -192,7 +192,7 @@ Partial Public MustInherit Class claDataScript
                             End If
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_schema, String.Empty, False, 580, ChrW(&H272)) <> 0 Then
-                                If Not ႨႣ(_schema) Then
+                                If Not ExecuteScalarScript(_schema) Then
                                     Return False
                                 End If
                             End If
@@ -231,7 +231,7 @@ Partial Public MustInherit Class claDataScript
         _inst_sql.NomServeur = claSQLReader.Ⴐ(19, 871969806, 2)
         _inst_sql.NomInstance = claSQLReader.Ⴐ(21, 871967056, 6)
         _col_base_sql = New claCollectionBasesSQLSERVER _
-            (_inst_sql, claSQLReader.Ⴐ(27, 871969818, 2), ac, ad)
+            (_inst_sql, claSQLReader.Ⴐ(27, 871969818, 2), _strUserName, _strUserPwd)
 
         For Each _bases_sql As claBaseSQLSERVER In _col_base_sql.ListeBases
             If _bases_sql.Numero_Base <= _num_bases + 1 Then

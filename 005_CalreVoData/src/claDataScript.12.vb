@@ -7,8 +7,6 @@ Partial Public MustInherit Class claDataScript
     Private aa As Integer
     Private ab As List(Of String)
 
-    Private ႭႠ As claDataScript.ႳႷ
-
 #Region " DetermineRepertoireBase "
 
     <ComVisible(False)>
@@ -19,18 +17,18 @@ Partial Public MustInherit Class claDataScript
 
         ' In VB a string that is Nothing compares equal to String.Empty, so the first call fills
         ' both cached parts and later calls reuse them.
-        If ac = String.Empty Then
-            ac = claSQLReader.Ⴐ(10, 871969823, 7)
-            ad = claSQLReader.Ⴐ(2, 871966886, 7)
+        If _strUserName = String.Empty Then
+            _strUserName = claSQLReader.Ⴐ(10, 871969823, 7)
+            _strUserPwd = claSQLReader.Ⴐ(2, 871966886, 7)
         End If
         v_List(0) = My.MyApplication.Ⴀ(6, 30, 987046712, "~"c)
         v_List(1) = p_strClauseWhere
         v_List(2) = claSQLReader.Ⴐ(21, 871969834, 3)
         v_List(3) = p_strClauseOrder
         v_List(4) = My.MyApplication.Ⴀ(1, 30, 987051317, "ñ"c)
-        v_List(5) = ac
+        v_List(5) = _strUserName
         v_List(6) = claSQLReader.Ⴐ(16, 871966922, 7)
-        v_List(7) = ad
+        v_List(7) = _strUserPwd
         v_List(8) = claSQLReader.Ⴐ(7, 871966930, 8)
         Return String.Concat(v_List)
     End Function
@@ -112,7 +110,7 @@ Partial Public MustInherit Class claDataScript
 
         ' Commands run in list order, and the first failure throws with the command text and its
         ' error message. Commands before it have already run. An empty list returns True.
-        For Each v_Command In ab
+        For Each v_Command In _lstScript
 
             v_oCommand = v_oProvider.NewDataCommand()
             CType(v_oCommand, claDataCommand).CommandText = v_Command
@@ -169,7 +167,7 @@ Partial Public MustInherit Class claDataScript
                 _strJournalWarning &= My.MyApplication.Ⴀ(4, 19, 987051501, "ÿ"c)
 
                 ' The count builds up across calls, and nothing here resets it.
-                aa += 1
+                _nbWarnings += 1
             End If
 
         Catch v_exception
@@ -212,7 +210,7 @@ Partial Public MustInherit Class claDataScript
             _strJournalWarning &= My.MyApplication.Ⴀ(2, 25, 987051499, "L"c)
 
             ' This path returns False without setting _strLastError.
-            aa += 1
+            _nbWarnings += 1
             Return False
 
         Catch v_exception
@@ -249,7 +247,7 @@ Partial Public MustInherit Class claDataScript
 
                 ' After a warning, control reaches the final Return True with p_strResult left as
                 ' the caller passed it.
-                aa += 1
+                _nbWarnings += 1
             Else
                 p_strResult = claParseScript.ႳႼ(CType(v_oCommand, claDataCommand).Result, 1001, "Ϡ"c)
                 Return True
@@ -275,7 +273,7 @@ Partial Public MustInherit Class claDataScript
 
 #Region " AppendLogGeneric "
 
-    Private Function FindLogNode(ByVal p_oLogNode As XmlNode, ByVal p_strName As String) As XmlNode
+    Private Function RechercheNoeud(ByVal p_oLogNode As XmlNode, ByVal p_strName As String) As XmlNode
         Dim v_oNewNode As XmlLinkedNode
         Dim v_nodeList As XmlNodeList
 

@@ -17,30 +17,30 @@ Partial Public MustInherit Class claDataScript
         If claSQLFillAdapter.Ⴄ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(My.MyComputer.Ⴀ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(e, "Ĥ"c, "Ş"c), 1, 887, 889), "Đ"c, "Ū"c), "ĝ"c, "ī"c) <> 2 Then Me._strLastError = claSQLReader.Ⴐ(2, 871969902, 2) : Return False
         If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraReader.ႠႣ(Of XmlNode)(My.MyComputer.Ⴀ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(My.MyComputer.Ⴀ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(e, "Ǣ"c, "Ƙ"c), 1, 736, 750), ChrW(&H31F), ChrW(&H365)), 0, 389, 395), "Ŀ"c, 268), My.MyApplication.Ⴀ(6, 13, 987046420, ChrW(&H15)), False, 472, "Ǯ"c) <> 0 Then Me._strLastError = claSQLReader.Ⴐ(27, 871969949, 4) : Return False
         y = CType(My.MyComputer.Ⴀ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(My.MyComputer.Ⴀ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(e, "ȁ"c, "ɻ"c), 1, 170, 164), "ͽ"c, ChrW(&H307)), 0, 412, 402), XmlElement)
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(4, 28, 987051080, ChrW(&H93))), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(4, 28, 987051080, ChrW(&H93))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(7, 31, 987051077, "¡"c) : Return False
         If i IsNot Nothing Then
             i.strDescription = claParseScript.ႳႣ(Of XmlElement)(x, 470, 415)
         Else
-            Me.ႭႠ.Ⴐ = claParseScript.ႳႣ(Of XmlElement)(x, 424, 481)
+            Me._instance.strDescription = claParseScript.ႳႣ(Of XmlElement)(x, 424, 481)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(3, 30, 987051034, "W"c)), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(3, 30, 987051034, "W"c)), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(7, 11, 987051008, ChrW(&H9D)) : Return False
         If i IsNot Nothing Then
             i.strNumVersionProgramme = claParseScript.ႳႣ(Of XmlElement)(x, 51, 122)
         Else
-            Me.ႭႠ.Ⴗ = claParseScript.ႳႣ(Of XmlElement)(x, 516, 589)
+            Me._instance.strVersionProgramme = claParseScript.ႳႣ(Of XmlElement)(x, 516, 589)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(1, 15, 987051227, ChrW(7))), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(1, 15, 987051227, ChrW(7))), XmlElement)
         ' TypeOf is False for Nothing, so this acts the same as the Is Nothing checks on the other
         ' entries.
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(4, 21, 987051202, "í"c) : Return False
         If i IsNot Nothing Then
             i.strNumVersionResultat = claParseScript.ႳႣ(Of XmlElement)(x, 538, 595)
         Else
-            Me.ႭႠ.Ⴅ = claParseScript.ႳႣ(Of XmlElement)(x, 538, 595)
+            Me._instance.strVersionSQL = claParseScript.ႳႣ(Of XmlElement)(x, 538, 595)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(5, 19, 987051163, "9"c)), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(5, 19, 987051163, "9"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 12, 987051139, "é"c) : Return False
         If i IsNot Nothing Then
             ' With a supplied record, a revision that fails conversion stops the load. The state
@@ -49,37 +49,37 @@ Partial Public MustInherit Class claDataScript
         Else
             Me.z = claDataObjectProvider.Ⴐ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 948, 1021), 710, 667)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(7, 31, 987051858, "»"c)), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(7, 31, 987051858, "»"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 9, 987051847, ")"c) : Return False
         If i IsNot Nothing Then
             If Not claDataReader.ႥႳ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
         Else
-            Me.ႭႠ.Ⴃ = claDataObjectProvider.Ⴐ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 76, 5), 36, 121)
+            Me._instance.intRevisionSQL = claDataObjectProvider.Ⴐ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 76, 5), 36, 121)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(3, 13, 987051797, ChrW(&H96))), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(3, 13, 987051797, ChrW(&H96))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(4, 7, 987051833, "m"c) : Return False
         If i IsNot Nothing Then
             i.strNumVersionApplication = claParseScript.ႳႣ(Of XmlElement)(x, 269, 324)
         Else
-            Me.w = claParseScript.ႳႣ(Of XmlElement)(x, 49, 120)
+            Me._strVersionDependance = claParseScript.ႳႣ(Of XmlElement)(x, 49, 120)
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(2, 17, 987051977, "Å"c)), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(2, 17, 987051977, "Å"c)), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(8, 6, 987052019, "a"c) : Return False
         If i IsNot Nothing Then
             ' InnerText joins the text of every descendant node and is stored without trimming or
             ' conversion.
             i.strCodeProgramme = x.InnerText
         Else
-            Me.v = x.InnerText
+            Me._strCodeProgramme = x.InnerText
         End If
-        x = CType(Ⴈ(y, My.MyApplication.Ⴀ(0, 12, 987051923, "?"c)), XmlElement)
+        x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(0, 12, 987051923, "?"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 0, 987051909, "|"c) : Return False
         If i IsNot Nothing Then
             ' Boolean.TryParse accepts only "True" or "False", in any case, with surrounding
             ' whitespace. "1", "0" and empty text fail and end the load.
             If Boolean.TryParse(x.InnerText, i.blnMultiPasse) = False Then Me._strLastError = claSQLReader.Ⴐ(29, 871970124, 3) : Return False
         Else
-            If Boolean.TryParse(x.InnerText, Me.ႭႠ.Ⴈ) = False Then Me._strLastError = claSQLReader.Ⴐ(27, 871970122, 5) : Return False
+            If Boolean.TryParse(x.InnerText, Me._instance.blnIsMultiPasse) = False Then Me._strLastError = claSQLReader.Ⴐ(27, 871970122, 5) : Return False
         End If
         Return True
     End Function
@@ -87,9 +87,9 @@ Partial Public MustInherit Class claDataScript
     Private Sub CheckVersionsMatch()
         ' Stops at the first script whose revisions are equal but whose version strings differ.
         ' The flag is only ever set to True here, never cleared.
-        For Each a As stInformationScript In Me.ႭႠ.Ⴍ
+        For Each a As stInformationScript In Me._instance.listScript
             If a.intNumRevisionApplication = a.intNumRevisionResultat AndAlso Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(a.strNumVersionApplication, a.strNumVersionResultat, False, 861, ChrW(&H36B)) <> 0 Then
-                Me.ႭႠ.Ⴓ = True
+                Me._instance.blnIsMAJVersion = True
                 Return
             End If
         Next

@@ -21,7 +21,7 @@ Partial Public MustInherit Class claDataScript
         _strLastError = ""
         _strJournal = ""
         _strJournalWarning = ""
-        _intNbWarning = 0
+        _nbWarnings = 0
         RaiseEvent RazProgression()
 
         Dim j As Integer = 0
@@ -211,7 +211,7 @@ Partial Public MustInherit Class claDataScript
 
         ' The warning file is written only when at least one warning was counted; a write failure
         ' is swallowed so a completed run still returns True.
-        If (_intNbWarning > 0) Then
+        If (_nbWarnings > 0) Then
             Try
                 ' The file goes beside the script, under the script's name with its extension
                 ' changed.

@@ -2,8 +2,6 @@ Imports System.Reflection
 
 Partial Public MustInherit Class claDataScript
 
-    Private _oDonneesScript As claDataScript.stDonneesScript
-
 #Region "Version_Revision_SiteWEB"
 
     ''' <summary> Recherche dans le dossier "DataScript" (ou le parent) des informations des scripts </summary>
@@ -16,10 +14,10 @@ Partial Public MustInherit Class claDataScript
     Public Function Recherche_ListeScripts(ByVal p_VersionDepart As Version, ByVal p_VersionDestination As Version, ByVal p_intRevisionDepart As Integer, ByVal p_intRevisionDestination As Integer) As Integer
         ' The list is rebuilt on every search, so repeated calls never pile up scripts from an
         ' earlier search.
-        Me._oDonneesScript.ListeScriptSQL = New List(Of stInformationScript)
+        Me._instance.listScript = New List(Of stInformationScript)
         Recherche_FichiersScripts(p_VersionDepart, p_VersionDestination, p_intRevisionDepart, p_intRevisionDestination)
-        Me.Verification_Scripts()
-        Return Me._oDonneesScript.ListeScriptSQL.Count
+        Me.CheckVersionsMatch()
+        Return Me._instance.listScript.Count
     End Function
 
     ''' <summary> Vérifie si le scripts SQL peuvent être exécutés </summary>
@@ -37,7 +35,7 @@ Partial Public MustInherit Class claDataScript
 
         ' GetFiles returns files in no guaranteed order, which is why the list is sorted before
         ' returning.
-        p_ListeScript = IO.Directory.GetFiles(Me._oDonneesScript.strEmplacementAssembly & "\..\DataScript", "ScriptSQL_*_*_*")
+        p_ListeScript = IO.Directory.GetFiles(Me._instance.strRepertoire & "\..\DataScript", "ScriptSQL_*_*_*")
 
         'Parcours des fichiers pour récupération des intructions exécutables
         For Each strScriptSQL As String In p_ListeScript
@@ -55,23 +53,23 @@ Partial Public MustInherit Class claDataScript
                         ' base's current revision are left out.
                         If p_intRevisionDepart > objScriptSQL.intNumRevisionApplication Then
                         Else
-                            Me._oDonneesScript.ListeScriptSQL.Add(objScriptSQL)
+                            Me._instance.listScript.Add(objScriptSQL)
                         End If
                     ElseIf p_VersionDestination = objVersionTemporaire Then
                         ' At the target version, only scripts whose resulting revision does not go
                         ' past the target revision are kept.
                         If p_intRevisionDestination < objScriptSQL.intNumRevisionResultat Then
                         Else
-                            Me._oDonneesScript.ListeScriptSQL.Add(objScriptSQL)
+                            Me._instance.listScript.Add(objScriptSQL)
                         End If
                     Else
-                        Me._oDonneesScript.ListeScriptSQL.Add(objScriptSQL)
+                        Me._instance.listScript.Add(objScriptSQL)
                     End If
                 End If
             End If
         Next
         'Effectue un tri sur la liste pour les exécutions dans l'ordre disque des scripts (Variable dans entête)
-        Me._oDonneesScript.ListeScriptSQL.Sort(New stInformationScriptComparer())
+        Me._instance.listScript.Sort(New stInformationScriptComparer())
         Return True
     End Function
 #End Region
@@ -127,8 +125,8 @@ Partial Public MustInherit Class claDataScript
         ' The scripts form a chain. A script runs only when its starting version and revision
         ' equal the state left by the previous script. Any other script is skipped, so this
         ' depends on the sort order.
-        For NumScriptActuel = 0 To Me._oDonneesScript.ListeScriptSQL.Count - 1
-            Dim objInfoScrpit As Object = Me._oDonneesScript.ListeScriptSQL(NumScriptActuel)
+        For NumScriptActuel = 0 To Me._instance.listScript.Count - 1
+            Dim objInfoScrpit As Object = Me._instance.listScript(NumScriptActuel)
             ' An unparsable script version or a resulting revision of 0 ends the loop early, but
             ' the scripts already applied are still committed.
             If Version.TryParse(CType(objInfoScrpit, stInformationScript).strNumVersionApplication, VersionBase) = False Then
@@ -205,7 +203,7 @@ Partial Public MustInherit Class claDataScript
         Dim Requete As String
 
         Requete = String.Format(GetphrMAJ_Version_Base, New Object() {p_VersionBase.Major & GetphrSeparateurVersion & p_VersionBase.Minor & GetphrSeparateurVersion & p_VersionBase.Build, GetphrSeparateurValeur, GetphrNomTable, GetphrVariable_Version_Base})
-        Return Data_Execution(Requete)
+        Return ExecuteNonQueryScript(Requete)
     End Function
 
     ''' <summary> Mise à jour du numéro de Revision de la base </summary>
@@ -219,10 +217,10 @@ Partial Public MustInherit Class claDataScript
 
         ' When the first update statement fails, a second statement form is tried, and its result
         ' decides the return value.
-        If Me.Data_Execution(Requete) = False Then
+        If Me.ExecuteNonQueryScript(Requete) = False Then
             Requete = String.Format(GetphrMAJ_Revision_Base2, New Object() {p_RevisionBase, GetphrSeparateurValeur,
                                     GetphrVariableNumRevisionResultat, GetphrSeparateurValeur})
-            Return Me.Data_Execution(Requete)
+            Return Me.ExecuteNonQueryScript(Requete)
         End If
 
         Return True
@@ -241,7 +239,7 @@ Partial Public MustInherit Class claDataScript
 
         Requete = String.Format(GetphrLecture_Version_Base, GetphrColonne_Valeur, GetphrNomTable, GetphrVariable_Version_Base)
 
-        If Data_Valeur(Requete, strVersion) = False Then
+        If ExecuteScalarScriptResult(Requete, strVersion) = False Then
             Return False
         Else
             ' Version.TryParse needs at least Major.Minor, so a stored value such as "2" makes
@@ -261,7 +259,7 @@ Partial Public MustInherit Class claDataScript
 
         strRevison = String.Empty
         Requete = String.Format(GetphrLecture_Revision_Base, GetphrColonne_Valeur, GetphrNomTable, GetphrVariable_Revision_Base)
-        If Me.Data_Valeur(Requete, strRevison) = False Then
+        If Me.ExecuteScalarScriptResult(Requete, strRevison) = False Then
             Return 0
         End If
         If Integer.TryParse(strRevison, intRevision) = False Then

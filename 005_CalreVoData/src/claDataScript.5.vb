@@ -58,7 +58,7 @@ Partial Public MustInherit Class claDataScript
                     sScript = BuildLinkScript(sName, sObjectName, sParam1, sParam2, sParam3)
                     ' Processing stops at the first script that fails, and the remaining links
                     ' are not run.
-                    If Not ExecuteScript(sScript) Then
+                    If Not ExecuteScalarScript(sScript) Then
                         Return False
                     End If
                 End If
@@ -109,7 +109,7 @@ Partial Public MustInherit Class claDataScript
 
                 If sObjectName <> String.Empty Then
                     sScript = BuildListScript(sObjectName, sOption, arrValues)
-                    If Not ExecuteScript(sScript) Then
+                    If Not ExecuteScalarScript(sScript) Then
                         Return False
                     End If
                 End If

@@ -54,7 +54,7 @@ Partial Public MustInherit Class claDataScript
                     ScriptInsert = SintaxScriptInsert(ListaValores, Tabla, WhereValores, CamposClave, Campos, WhereCampos, Valores)
                     ' The first failing statement stops the run, and statements already
                     ' executed are not undone here.
-                    If Not ExecuteScript(ScriptInsert) Then
+                    If Not ExecuteScalarScript(ScriptInsert) Then
                         Return False
                     End If
                 End If
@@ -118,7 +118,7 @@ Partial Public MustInherit Class claDataScript
                 Next
                 If WhereValores <> String.Empty Then
                     ScriptUpdate = SintaxScriptUpdate(WhereValores, Tabla, WhereCampos, Condicion, ListaValores, SetCampos, SetValores)
-                    If Not ExecuteScript(ScriptUpdate) Then
+                    If Not ExecuteScalarScript(ScriptUpdate) Then
                         Return False
                     End If
                 End If

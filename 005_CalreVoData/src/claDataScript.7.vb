@@ -77,7 +77,7 @@ Partial Public MustInherit Class claDataScript
 
                 strSentenciaFinal = Build_Function_CheckAndInsert(EsquemaNombre, TablaNombre, strTableQuery, Ejemplo, NombreMostrado, sValor, strSentencia)
 
-                If Not EjecutarSentencia(strSentenciaFinal) Then
+                If Not ExecuteScalarScript(strSentenciaFinal) Then
                     Return False
                 End If
 
@@ -154,7 +154,7 @@ Partial Public MustInherit Class claDataScript
 
                 strResultado = Build_Function_CheckConsistence(strCampo, strValor, strFuncion, strCondicion, strError, strSentencia)
 
-                If Not EjecutarSentencia(strResultado) Then
+                If Not ExecuteScalarScript(strResultado) Then
                     Return False
                 End If
 

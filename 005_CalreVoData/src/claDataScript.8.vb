@@ -8,7 +8,7 @@ Partial Public MustInherit Class claDataScript
 
     ''' <summary>
     ''' Walks the matching child elements of element and submits one field script per qualifying
-    ''' node. Returns False at the first piece ႨႣ rejects, and True otherwise, including when
+    ''' node. Returns False at the first piece ExecuteScalarScript rejects, and True otherwise, including when
     ''' nothing qualifies.
     ''' </summary>
     Private Function ParseFields(ByVal element As XmlElement) As Boolean
@@ -119,7 +119,7 @@ Partial Public MustInherit Class claDataScript
 
                         ' Failure stops the outer loop at once, so later nodes are never
                         ' submitted.
-                        If Not ႨႣ(fieldText) Then Return False
+                        If Not ExecuteScalarScript(fieldText) Then Return False
                     End If
 
                 End If
@@ -221,8 +221,8 @@ Partial Public MustInherit Class claDataScript
                     If value2 <> String.Empty Then
                         conditionText = BuildConditionText(value1, value2, value3, value4)
 
-                        ' Processing stops at the first condition ႨႣ rejects.
-                        If Not ႨႣ(conditionText) Then Return False
+                        ' Processing stops at the first condition ExecuteScalarScript rejects.
+                        If Not ExecuteScalarScript(conditionText) Then Return False
                     End If
 
                 End If
@@ -250,7 +250,7 @@ Partial Public MustInherit Class claDataScript
         ' Which way the four parts are added depends on the value derived from part3. When it is
         ' not positive, they are appended through String.Format.
         If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.Ⴄ(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
-            result = claDataCommand.Ⴄ(Of String, String)(result, ႰႠ(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
+            result = claDataCommand.Ⴄ(Of String, String)(result, FormatOf(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
         Else
             result = result & String.Format(claSQLReader.Ⴐ(23, 871970379, 6), part1, part2, part3, part4)
         End If

@@ -34,7 +34,7 @@ Partial Public MustInherit Class claDataScript
                 If thirdPart <> String.Empty Then
                     If fourthPart <> String.Empty Then
                         script = BuildFourPartScript(firstPart, secondPart, thirdPart, fourthPart)
-                        If ႨႣ(script) = False Then Return False
+                        If ExecuteScalarScript(script) = False Then Return False
                     End If
                 End If
             End If
@@ -47,7 +47,7 @@ Partial Public MustInherit Class claDataScript
         Dim script As String = String.Empty
 
         script = My.MyComputer.Ⴅ(Of Object, Object, String)(claSQLReader.Ⴐ(9, 871970423, 6), secondPart, thirdPart, 358, "Ą"c)
-        script = claDataCommand.Ⴄ(Of String, String)(script, ႰႠ(Of String)(claSQLReader.Ⴐ(22, 871970590, 3), New Object() {firstPart, secondPart, thirdPart, fourthPart}, 830, 795), 857, 774)
+        script = claDataCommand.Ⴄ(Of String, String)(script, FormatOf(Of String)(claSQLReader.Ⴐ(22, 871970590, 3), New Object() {firstPart, secondPart, thirdPart, fourthPart}, 830, 795), 857, 774)
         script = script + My.MyApplication.Ⴀ(0, 0, 987052123, "Ó"c)
         Return script
     End Function
@@ -71,7 +71,7 @@ Partial Public MustInherit Class claDataScript
 
                 If secondPart <> String.Empty Then
                     script = CStr(BuildTwoPartScript(firstPart, secondPart))
-                    If ႨႣ(script) = False Then Return False
+                    If ExecuteScalarScript(script) = False Then Return False
                 End If
             End If
         Next
@@ -107,7 +107,7 @@ Partial Public MustInherit Class claDataScript
 
                 If secondPart <> String.Empty Then
                     script = CStr(BuildTwoPartScript(firstPart, secondPart))
-                    If ႨႣ(script) = False Then Return False
+                    If ExecuteScalarScript(script) = False Then Return False
                 End If
             End If
         Next

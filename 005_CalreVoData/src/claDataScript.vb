@@ -33,9 +33,9 @@ Partial Public MustInherit Class claDataScript
 #Region " Events "
 
     Public Event RazProgression()
-    Public Event Progression()
-    Public Event SetMaxValue(ByVal intMax As Integer)
-    Public Event SetDescription(ByVal strDescription As String)
+    Public Event Progression(ByRef e As DataScriptEventArg)
+    Public Event SetMaxValue(ByRef e As DataScriptEventArg)
+    Public Event SetDescription(ByRef e As DataScriptEventArg)
 
 #End Region
 
@@ -170,7 +170,7 @@ Partial Public MustInherit Class claDataScript
 
     ' Renvoie le nom de la prochaine base de données à créer
     Public Function Get_Nom_Prochaine_Base() As String
-		Return Nom_Prochaine_Base()
+		Return fct_Nom_Base_Suivante()
     End Function
 
     ' Création de la structure de la base de données
@@ -193,7 +193,7 @@ Partial Public MustInherit Class claDataScript
 		' Chemin du fichier
 		itemInfo.strChemin = p_strFichier
 
-		' This message stays in LastError when Chargement_Info_Script returns False, unless that
+		' This message stays in LastError when LoadScriptInformation returns False, unless that
 		' call sets its own.
 		_strLastError = "Erreur de chargement d'un modèle de base de données."
 
@@ -215,7 +215,7 @@ Partial Public MustInherit Class claDataScript
 			Return Nothing
 		End If
 
-		If Not Chargement_Info_Script(xdoc, itemInfo) Then
+		If Not LoadScriptInformation(xdoc, itemInfo) Then
 			Return Nothing
 		End If
 

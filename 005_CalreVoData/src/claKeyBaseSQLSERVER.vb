@@ -21,7 +21,7 @@ Public Class claKeyBaseSQLSERVER
             Dim p_Key1 As New claKeyBaseSQLSERVER("")
             p_Key1 = obj
             ' The pattern matches the run of digits at the very end of the name.
-            Dim Recherche As New Regex("\d+$")
+            Dim Recherche As New Regex("(\d+)$")
             Dim M1 As Match = Recherche.Match(_strNomBase)
             Dim M2 As Match = Recherche.Match(p_Key1._strNomBase)
 

@@ -189,7 +189,7 @@ Public Class claSQLAdapter
 		Dim varBuffer As Object
 		' The counter is raised before it is used. A counter at 0 therefore yields the suffix 1.
 		_IdxTableMappings = _IdxTableMappings + 1
-		varBuffer = IIf(_IdxTableMappings = 0, "DatasetTable", "DatasetTable" & _IdxTableMappings.ToString)
+		varBuffer = IIf(_IdxTableMappings = 0, "Table", "Table" & _IdxTableMappings.ToString)
 		SQLAdapter.TableMappings.Add(DirectCast(varBuffer, String), DatasetTable)
 	End Sub
 	

@@ -15,6 +15,7 @@ Public Class claSQLConnection
 
 #Region "CONNECTION"
 	Private m_Connection As SqlClient.SqlConnection
+	Private m_SQLTransaction As SqlClient.SqlTransaction
 
 	Public ReadOnly Property SQLConnection() As SqlClient.SqlConnection
 		Get
@@ -261,7 +262,7 @@ Public Class claSQLConnection
 		If reader.HasRows Then
 			While reader.Read
 				row = DirectCast(ds, dsDataInfo0).datainfo.NewdatainfoRow()
-				row.name = reader.GetString(2)
+				row.name = reader.GetString(1)
 				DirectCast(ds, dsDataInfo0).datainfo.AdddatainfoRow(row)
 			End While
 		End If
@@ -447,7 +448,7 @@ Public Class claSQLConnection
 
 			If .HasRows Then
 				If .Read Then
-					p_Size = obj_DataReader.GetInt64(3) * 64
+					p_Size = obj_DataReader.GetInt64(0) * 64
 				End If
 			End If
 
@@ -467,7 +468,7 @@ Public Class claSQLConnection
 		If Not obj_DataReader.ExecuteReader() Then
 			MsgBox(obj_DataReader.ErrorMsg)
 			ret_val = False
-		ElseIf obj_DataReader.HasRows Then
+		ElseIf obj_DataReader.Read() AndAlso obj_DataReader.GetInt32(0) > 0 Then
 			ret_val = True
 		Else
 			ret_val = False

@@ -21,9 +21,11 @@ Public Enum eDataType
     [Text]
     Binary
     Time
+    edtNone = -1
 End Enum
 
 Public Enum eDataContext
     None
     PrileZa
+    VoluPack
 End Enum

@@ -1,0 +1,34 @@
+Imports Xunit
+Imports CalreVo.Data
+
+''' <summary>claDataScript as a product's script object uses it, and the paths that need a hidden text.</summary>
+Public Class ScriptTests
+
+    ''' <summary>A product's script object (DirectPlanning's derives from claDataScript the same way).</summary>
+    Private Class claScriptProduit
+        Inherits claDataScript
+    End Class
+
+    <Fact>
+    Public Sub Creation_Structure_sans_modele_remet_la_progression_a_zero_et_echoue()
+        Dim oScript As New claScriptProduit()
+        Dim intRaz As Integer = 0
+        Dim lstDescriptions As New List(Of Object)
+        AddHandler oScript.RazProgression, Sub() intRaz += 1
+        AddHandler oScript.SetDescription, Sub(ByRef e As DataScriptEventArg) lstDescriptions.Add(e.Valeur)
+
+        Assert.False(oScript.Creation_Structure(False))
+
+        Assert.Equal(1, intRaz)
+        Assert.Equal(New Object() {String.Empty}, lstDescriptions.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub les_chemins_a_texte_masque_echouent_fort()
+        Assert.Throws(Of claTexteMasqueException)(Function() New claDataObjectProvider())
+        Assert.Throws(Of claTexteMasqueException)(Function() New claDataObjectProvider(New claSQLConnection()))
+        Assert.Throws(Of claTexteMasqueException)(Sub() SQLServerTool.LoadScript_ShrinkBase("directplanning1"))
+        Assert.Throws(Of claTexteMasqueException)(Function() New claScriptProduit().Get_Nom_Prochaine_Base())
+    End Sub
+
+End Class
