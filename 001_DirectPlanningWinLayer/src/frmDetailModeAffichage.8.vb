@@ -246,9 +246,9 @@ Partial Public Class frmDetailModeAffichage
       ' Scope is Groupe only when groups are selected and no single resource is. Any other
       ' combination, including nothing selected, uses Ressource.
       If tvw_Ressource.Groupe_SelectedList.Count > 0 AndAlso tvw_Ressource.Ressource_SelectedList.Count = 0 Then
-        tvw_Ressource.PorteeRessource = CalreVo.Kernel.ePorteeRessource.Groupe
+        tvw_Ressource.PorteeRessource = ePorteeRessource.Groupe
       Else
-        tvw_Ressource.PorteeRessource = CalreVo.Kernel.ePorteeRessource.Ressource
+        tvw_Ressource.PorteeRessource = ePorteeRessource.Ressource
       End If
     Else
       ' There is no load guard here, so the loaded tick state also sets the scope and enabled

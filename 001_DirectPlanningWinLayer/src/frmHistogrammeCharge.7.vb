@@ -262,14 +262,10 @@ Partial Public Class frmHistogrammeCharge
                     oWriter.AddValue(listeDates(N))
                     ' The first figure is the sum of the two lists from the capacity pass, and the
                     ' next two figures carry each part separately.
-                    oWriter.AddValue(listeNonDispo(N) + listeCapacites(N))
-                    oWriter.AddValue(strFormat)
-                    oWriter.AddValue(listeCapacites(N))
-                    oWriter.AddValue(strFormat)
-                    oWriter.AddValue(listeNonDispo(N))
-                    oWriter.AddValue(strFormat)
-                    oWriter.AddValue(listeCharge(N))
-                    oWriter.AddValue(strFormat)
+                    oWriter.AddValue(listeNonDispo(N) + listeCapacites(N), strFormat)
+                    oWriter.AddValue(listeCapacites(N), strFormat)
+                    oWriter.AddValue(listeNonDispo(N), strFormat)
+                    oWriter.AddValue(listeCharge(N), strFormat)
                     oWriter.NewLine()
 
                 Next

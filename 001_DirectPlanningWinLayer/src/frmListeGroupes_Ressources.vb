@@ -448,7 +448,7 @@ Partial Public Class frmListeGroupes_Ressources
     ''' --gestion des couleurs
     ''' </summary>
     ''' <remarks></remarks>
-    Protected Overrides Sub Action_Gestion_Couleur(ByVal eTypeActionCouleur As CalreVo.Kernel.eTypeActionCouleur)
+    Protected Overrides Sub Action_Gestion_Couleur(ByVal eTypeActionCouleur As CalreVo.Controls.VSDBListeCouleur.eTypeActionCouleur)
 
         ' On failure an error is shown and nothing is marked as saved. On success the list
         ' records that the colours were saved.

@@ -148,7 +148,7 @@ Public Class frmPickerCodeLib
         If Me.Top + Me.Height > Screen.PrimaryScreen.WorkingArea.Height Then Me.Top = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
     End Sub
 
-    Public Sub Formulaire_Configurer()
+    Public Sub Formulaire_Configurer() Implements IfrmPickerCodeLib.Formulaire_Configurer
         ' Localisation must run before the grid is built, because the column titles are read
         ' there.
         Formulaire_Localiser()
@@ -968,7 +968,7 @@ Public Class frmPickerCodeLib
         End Set
     End Property
 
-    Public Function Nouvel_Element(ByVal p_strCode As String, ByVal p_strLabel As String) As Boolean Implements IfrmPickerCodeLib.AddNew_Item
+    Public Function Nouvel_Element(ByVal p_strCode As String, ByVal p_strLabel As String) As Boolean Implements IfrmPickerCodeLib.Nouvel_Element
         ' This lets an Ajoute_Element handler return the new entry as a single choice, just as OK
         ' does.
         _Code_Choisi = New String() {p_strCode}

@@ -560,7 +560,7 @@ Public Class frmPickerRessource
     ''' p_intCode is the key in _tabFiltreOption and the Tag of the radio button, so a repeated code
     ''' makes Add throw. Only an option added as checked turns on _blnGestionFiltreSupplementaire.
     ''' </summary>
-    Public Function Ajoute_Option(p_intCode As Integer, p_strLabel As String, p_blnEtat As Boolean, Optional p_strFiltre As String = "", Optional p_strRelationFiltreLier As String = "", Optional p_strColonneLier As String = "", Optional p_strFiltreLier As String = "") As Boolean
+    Public Function Ajoute_Option(p_intCode As Integer, p_strLabel As String, p_blnEtat As Boolean, Optional p_strFiltre As String = "", Optional p_strRelationFiltreLier As String = "", Optional p_strColonneLier As String = "", Optional p_strFiltreLier As String = "") As Boolean Implements IfrmPickerCodeLib.Ajoute_Option
         Dim newOption As Control
         Dim sOptionCourante As sOptionFiltre = New sOptionFiltre()
 
@@ -595,7 +595,7 @@ Public Class frmPickerRessource
         Return True
     End Function
 
-    Public Function Ajoute_Label(p_strLabel As String) As Boolean
+    Public Function Ajoute_Label(p_strLabel As String) As Boolean Implements IfrmPickerCodeLib.Ajoute_Label
         Dim newOption As Control
         'Créer un nouveau contrôle radio
         newOption = New System.Windows.Forms.Label()
@@ -615,7 +615,7 @@ Public Class frmPickerRessource
     Public Function Ajoute_Filtre_Code_Libelle(p_intCode As Integer, p_strLabel As String, p_strNomChampCodeFiltrage As String, _
                                                 p_strNomChampLibFiltrage As String, p_strLibelleChampCode As String, _
                                                 p_strLibelleChampLibelle As String, Optional p_strFiltreCodeDefaut As String = "", _
-                                                Optional p_strFiltreLibelleDefaut As String = "", Optional p_strFiltreOptionnel As String = "") As Boolean
+                                                Optional p_strFiltreLibelleDefaut As String = "", Optional p_strFiltreOptionnel As String = "") As Boolean Implements IfrmPickerCodeLib.Ajoute_Filtre_Code_Libelle
         Dim ctlFiltre As ctlFiltreCodeLibelle
         ctlFiltre = New ctlFiltreCodeLibelle(p_intCode, p_strLabel, p_strNomChampCodeFiltrage, p_strNomChampLibFiltrage)
         ctlFiltre.Dock = DockStyle.Top
