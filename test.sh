@@ -14,7 +14,7 @@ rc=${PIPESTATUS[0]}
 total=0; failed=0; skipped=0; errors=0
 while read -r t e f s; do
   total=$((total + t)); errors=$((errors + e)); failed=$((failed + f)); skipped=$((skipped + s))
-done < <(sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log")
+done < <(sed -n 's/.*Total: *\([0-9]*\), Errors: *\([0-9]*\), Failed: *\([0-9]*\), Skipped: *\([0-9]*\).*/\1 \2 \3 \4/p' "$log")
 rm -f "$log"
 echo "$((total - failed - skipped)) passed, $((failed + errors)) failed"
 [ "$rc" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$errors" -eq 0 ]
