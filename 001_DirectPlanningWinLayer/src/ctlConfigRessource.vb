@@ -426,7 +426,7 @@ Public Class ctlConfigRessource
 
         If _eChapitreSauvegarde IsNot Nothing AndAlso _eSousChapitreSauvegarde IsNot Nothing AndAlso _eCleSauvegarde IsNot Nothing Then
             ' DirectCast throws if the stored value is not a Boolean array.
-            pRes = DirectCast(p_oPlanning.SysRegistre.Get_Valeur_Registre(CType(_eChapitreSauvegarde, AppLayer.eChapitreSysRegistre), _eSousChapitreSauvegarde, _eCleSauvegarde), Boolean())
+            pRes = DirectCast(p_oPlanning.SysRegistre.Get_Valeur_Registre(CType(_eChapitreSauvegarde, SysRegistre.eChapitreSysRegistre), _eSousChapitreSauvegarde, _eCleSauvegarde), Boolean())
         End If
 
         Return pRes
@@ -439,7 +439,7 @@ Public Class ctlConfigRessource
     Protected Sub f_Sauvegarde_Colonne_Registre(ByRef p_oPlanning As AppLayer.ClaAppPlanning, ByRef p_tab() As Boolean)
         If _eChapitreSauvegarde IsNot Nothing AndAlso _eSousChapitreSauvegarde IsNot Nothing AndAlso _eCleSauvegarde IsNot Nothing Then
             ' Nothing is written unless all three keys are set.
-            p_oPlanning.SysRegistre.Set_Valeur_Registre(CType(_eChapitreSauvegarde, AppLayer.eChapitreSysRegistre), _eSousChapitreSauvegarde, _eCleSauvegarde, p_tab)
+            p_oPlanning.SysRegistre.Set_Valeur_Registre(CType(_eChapitreSauvegarde, SysRegistre.eChapitreSysRegistre), _eSousChapitreSauvegarde, _eCleSauvegarde, p_tab)
         End If
     End Sub
 

@@ -306,7 +306,7 @@ Public Class ctlConfigTaches
                     ' slot n of DONNEE_PARAM is emptied on every task row picked up before the
                     ' loop.
                     If ZP_1.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_1), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(1) = String.Empty
                         Next
@@ -316,7 +316,7 @@ Public Class ctlConfigTaches
                     '*** 2 ***'
                 Case 2
                     If ZP_2.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_2), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(2) = String.Empty
                         Next
@@ -326,7 +326,7 @@ Public Class ctlConfigTaches
                     '*** 3 ***'
                 Case 3
                     If ZP_3.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_3), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(3) = String.Empty
                         Next
@@ -336,7 +336,7 @@ Public Class ctlConfigTaches
                     '*** 4 ***'
                 Case 4
                     If ZP_4.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_4), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(4) = String.Empty
                         Next
@@ -346,7 +346,7 @@ Public Class ctlConfigTaches
                     '*** 5 ***'
                 Case 5
                     If ZP_5.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_5), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(5) = String.Empty
                         Next
@@ -356,7 +356,7 @@ Public Class ctlConfigTaches
                     '*** 6 ***'
                 Case 6
                     If ZP_6.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_6), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(6) = String.Empty
                         Next
@@ -366,7 +366,7 @@ Public Class ctlConfigTaches
                     '*** 7 ***'
                 Case 7
                     If ZP_7.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_7), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(7) = String.Empty
                         Next
@@ -376,7 +376,7 @@ Public Class ctlConfigTaches
                     '*** 8 ***'
                 Case 8
                     If ZP_8.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_8), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(8) = String.Empty
                         Next
@@ -386,7 +386,7 @@ Public Class ctlConfigTaches
                     '*** 9 ***'
                 Case 9
                     If ZP_9.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_9), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(9) = String.Empty
                         Next
@@ -396,7 +396,7 @@ Public Class ctlConfigTaches
                     '*** 10 ***'
                 Case 10
                     If ZP_10.RAZZoneParametrable(CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Type_Zone_Paramerable_10), eNumTypeZone)) Then
-                        Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                        Dim l_oTache As DirectPlanning.dsTache.TACHERow
                         For Each l_oTache In l_lstTaches_Zone
                             l_oTache.DONNEE_PARAM(10) = String.Empty
                         Next
@@ -454,7 +454,7 @@ Public Class ctlConfigTaches
                     ' Each task start is moved back to its transition start, the
                     ' imposed-transition flag is cleared and the transition duration is set to 0.
                     ' BeginEdit/EndEdit group the three changes on each row into one edit.
-                    Dim l_oTache As DirectPlanning.dsTache1.TACHERow
+                    Dim l_oTache As DirectPlanning.dsTache.TACHERow
                     For Each l_oTache In l_lstTache
                         l_oTache.BeginEdit()
                         l_oTache.DATE_DEBUT_TACHE = l_oTache.DATE_DEBUT_TRANSITION

@@ -1187,9 +1187,9 @@ Public Class ctlDetailTacheIndustrie
             End If
 
             'Actualisation des informations de base 'Affectation / A Planifier / verrouillée
-            If CType(eType, Short) And AppLayer.eTypeActualisation.eTypeActu_GenerationInit + AppLayer.eTypeActualisation.eTypeActu_Activite + _
-                                       AppLayer.eTypeActualisation.eTypeActu_Affectation + AppLayer.eTypeActualisation.eTypeActu_ChargerTout + _
-                                       AppLayer.eTypeActualisation.eTypeActu_Ressource Then
+            If CType(eType, Short) And eTypeActualisation.eTypeActu_GenerationInit + eTypeActualisation.eTypeActu_Activite + _
+                                       eTypeActualisation.eTypeActu_Affectation + eTypeActualisation.eTypeActu_ChargerTout + _
+                                       eTypeActualisation.eTypeActu_Ressource Then
 
 
                 ' The mask above is built with +, which acts as Or only while the five members are

@@ -389,7 +389,7 @@ Partial Public Class frmDetailCalendrier
             txt_Semaines_Type_RightButtonClick(Nothing, Nothing)
         Else
             '*** Vérification des semaines types actives ***'
-            For Each enr As CALENDRIER_SEMAINERow In ClasseGestion.Semaines.Enregistrements
+            For Each enr As dsCalendrier.CALENDRIER_SEMAINERow In ClasseGestion.Semaines.Enregistrements
                 ' A week counts for the shown year when it starts in that year or when its start
                 ' plus 7 days falls in it. For example, a week starting on 28 December counts for
                 ' both years, because 7 days later is in January.

@@ -77,7 +77,7 @@ Public Partial Class frmDetailGroupe_Ressource
         ' In service mode the window title comes from the registry section name instead of the
         ' localised "Section" text. Formulaire_Localiser follows the same rule for the labels.
         If _oPlanning.Mode_Service Then
-            _strTitreFenetre = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(CalreVo.eChapitreSysRegistre.eChapitreSysRegistre_Planning, CalreVo.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Section_Unique))
+            _strTitreFenetre = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.eChapitreSysRegistre_Planning, SysRegistre.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Section_Unique))
         Else
             _strTitreFenetre = _oLocal.GetText(CInt(My.Resources.ID_RES), "_#0196", "Section")
         End If
@@ -94,9 +94,9 @@ Public Partial Class frmDetailGroupe_Ressource
             Me.txt_Cod.LabelText = _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#0197", "Code section")
             Me.txt_Lib.LabelText = _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#0198", "Libellé section")
         Else
-            Me.Text = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(CalreVo.eChapitreSysRegistre.eChapitreSysRegistre_Planning, CalreVo.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Section_Unique))
-            Me.txt_Cod.LabelText = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(CalreVo.eChapitreSysRegistre.eChapitreSysRegistre_Planning, CalreVo.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Court_Section_Unique))
-            Me.txt_Lib.LabelText = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(CalreVo.eChapitreSysRegistre.eChapitreSysRegistre_Planning, CalreVo.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Long_Section_Unique))
+            Me.Text = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.eChapitreSysRegistre_Planning, SysRegistre.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Section_Unique))
+            Me.txt_Cod.LabelText = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.eChapitreSysRegistre_Planning, SysRegistre.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Court_Section_Unique))
+            Me.txt_Lib.LabelText = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.eChapitreSysRegistre_Planning, SysRegistre.eSousChapitreSysRegistre_General.eSousChapitre_Administration, eCleSysRegistre_Ressource.eCleSysRegistre_Nom_Long_Section_Unique))
         End If
 
         Me.txt_Couleur.LabelText = _oLocal.GetText(CInt(My.Resources.ID_RES), "_#0677", "Couleur")

@@ -687,7 +687,7 @@ Partial Public Class frmDetailListeParametrable
         _oXML_Recherche = New claXMLListeParamTache
 
         ' Charge le XML de recherche
-        strXML = CType(_oPlanning.Utilisateur_Courant.GetPreference(Base.eChapitreSysRegistreUtilisateur.Recherche, eSousChapitreSysRegistreUtilisateur.ListeParametrable, eCleSysRegistreUtilisateur_Preferences.Recherche), String)
+        strXML = CType(_oPlanning.Utilisateur_Courant.GetPreference(eChapitreSysRegistreUtilisateur.Recherche, eSousChapitreSysRegistreUtilisateur.ListeParametrable, eCleSysRegistreUtilisateur_Preferences.Recherche), String)
         ' With no stored search (null or empty), the form starts as a blank new list.
         If String.IsNullOrEmpty(strXML) Then
             Formulaire_Saisie_Initialiser()
@@ -717,7 +717,7 @@ Partial Public Class frmDetailListeParametrable
         _Serialize_Origine = Formulaire_Saisie_Serialiser(False)
 
         ' Sauvegarder en mémoire
-        _oPlanning.Utilisateur_Courant.SetPreference(Base.eChapitreSysRegistreUtilisateur.Recherche, eSousChapitreSysRegistreUtilisateur.ListeParametrable, eCleSysRegistreUtilisateur_Preferences.Recherche, strXML)
+        _oPlanning.Utilisateur_Courant.SetPreference(eChapitreSysRegistreUtilisateur.Recherche, eSousChapitreSysRegistreUtilisateur.ListeParametrable, eCleSysRegistreUtilisateur_Preferences.Recherche, strXML)
     End Sub
 
 #End Region

@@ -498,10 +498,10 @@ Partial Public Class frmDetailListeParametrable
                 Dim Cr_Groupe As String = Me._oPlanning.dsRessource.RESSOURCE.COD_GROUPE_RESSOURCEColumn.ColumnName _
                  & " = " & SqlTools.PrepareString(Me._Code_Force)
                 ' Récupération des ressources du   groupe Force
-                Dim Liste_Ress As DPAppData.dsRessource0.RESSOURCERow() _
+                Dim Liste_Ress As dsRessource.RESSOURCERow() _
                     = CType(Me._oPlanning.dsRessource.RESSOURCE.Select(Cr_Groupe, "", DataViewRowState.CurrentRows),  _
-                    DPAppData.dsRessource0.RESSOURCERow())
-                For Each Ress As DPAppData.dsRessource0.RESSOURCERow In Liste_Ress
+                    dsRessource.RESSOURCERow())
+                For Each Ress As dsRessource.RESSOURCERow In Liste_Ress
                     Me.tvw_Ressources.Ressource_SelectedList.Add(Ress.COD_RESSOURCE)
                 Next
 

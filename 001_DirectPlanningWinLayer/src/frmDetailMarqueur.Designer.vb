@@ -280,7 +280,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_10.PositionGauche = CType(0, Short)
         Me.ctl_Zp_10.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_10.TabIndex = 19
-        Me.ctl_Zp_10.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_10.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_10.Valeur = ""
         '
         'ctl_Zp_9
@@ -294,7 +294,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_9.PositionGauche = CType(0, Short)
         Me.ctl_Zp_9.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_9.TabIndex = 18
-        Me.ctl_Zp_9.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_9.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_9.Valeur = ""
         '
         'ctl_Zp_8
@@ -308,7 +308,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_8.PositionGauche = CType(0, Short)
         Me.ctl_Zp_8.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_8.TabIndex = 17
-        Me.ctl_Zp_8.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_8.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_8.Valeur = ""
         '
         'ctl_Zp_7
@@ -322,7 +322,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_7.PositionGauche = CType(0, Short)
         Me.ctl_Zp_7.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_7.TabIndex = 16
-        Me.ctl_Zp_7.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_7.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_7.Valeur = ""
         '
         'ctl_Zp_6
@@ -336,7 +336,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_6.PositionGauche = CType(0, Short)
         Me.ctl_Zp_6.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_6.TabIndex = 15
-        Me.ctl_Zp_6.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_6.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_6.Valeur = ""
         '
         'ctl_Zp_5
@@ -350,7 +350,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_5.PositionGauche = CType(0, Short)
         Me.ctl_Zp_5.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_5.TabIndex = 14
-        Me.ctl_Zp_5.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_5.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_5.Valeur = ""
         '
         'ctl_Zp_4
@@ -364,7 +364,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_4.PositionGauche = CType(0, Short)
         Me.ctl_Zp_4.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_4.TabIndex = 13
-        Me.ctl_Zp_4.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_4.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_4.Valeur = ""
         '
         'ctl_Zp_3
@@ -378,7 +378,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_3.PositionGauche = CType(0, Short)
         Me.ctl_Zp_3.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_3.TabIndex = 12
-        Me.ctl_Zp_3.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_3.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_3.Valeur = ""
         '
         'ctl_Zp_2
@@ -392,7 +392,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_2.PositionGauche = CType(0, Short)
         Me.ctl_Zp_2.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_2.TabIndex = 11
-        Me.ctl_Zp_2.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_2.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_2.Valeur = ""
         '
         'ctl_Zp_1
@@ -406,7 +406,7 @@ Partial Class frmDetailMarqueur
         Me.ctl_Zp_1.PositionGauche = CType(0, Short)
         Me.ctl_Zp_1.Size = New System.Drawing.Size(483, 20)
         Me.ctl_Zp_1.TabIndex = 10
-        Me.ctl_Zp_1.Type = DirectPlanning.WinLayer.eNumTypeZone.Saisie_Texte
+        Me.ctl_Zp_1.Type = DirectPlanning.eNumTypeZone.Saisie_Texte
         Me.ctl_Zp_1.Valeur = ""
         '
         'pad_Memo

@@ -793,7 +793,7 @@ Public Class frmDetailRessource
             strWhere = ""
             ' Task durations are reworked only in a forecast planning. Otherwise saving goes
             ' straight to the default-operation link.
-            If _oPlanning.Type_Planning = AppLayer.eTypePlanning.Previsionnel Then
+            If _oPlanning.Type_Planning = eTypePlanning.Previsionnel Then
                 strWhere = "COD_RESSOURCE = " & SqlTools.PrepareString(ClasseGestion.Enregistrement.COD_RESSOURCE)
                 ' CurrentRows leaves deleted task rows out of the loop.
                 Dim row_tache_previ() As dsTache.TACHERow = CType(_oPlanning.dsTache.TACHE.Select(strWhere, "", DataViewRowState.CurrentRows), dsTache.TACHERow())

@@ -45,11 +45,11 @@ Partial Public Class frmDetailTache
         If frmMain.DefInstance.AffichageActif.Type_Restriction = 1 Then
             ' Type_Restriction 1 fills the group list and 2 fills the resource list. Any other
             ' value leaves both lists untouched, so no group or resource limit is added.
-            For Each OModeAfficGroupe As DirectPlanning.dsModeAffichageRessource0.MODE_AFFICHAGE_RESSOURCERow In frmMain.DefInstance.AffichageActif.GetSectionsVisible
+            For Each OModeAfficGroupe As DirectPlanning.dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow In frmMain.DefInstance.AffichageActif.GetSectionsVisible
                 ClasseGestion.Restrictions.ListGroupes.Add(OModeAfficGroupe.COD_GROUPE_OU_RESSOURCE)
             Next
         ElseIf frmMain.DefInstance.AffichageActif.Type_Restriction = 2 Then
-            For Each OModeAfficRessource As DirectPlanning.dsModeAffichageRessource0.MODE_AFFICHAGE_RESSOURCERow In frmMain.DefInstance.AffichageActif.GetRessourcesVisible()
+            For Each OModeAfficRessource As DirectPlanning.dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow In frmMain.DefInstance.AffichageActif.GetRessourcesVisible()
                 ClasseGestion.Restrictions.ListRessources.Add(OModeAfficRessource.COD_GROUPE_OU_RESSOURCE)
             Next
         End If

@@ -508,7 +508,7 @@ Public Class frmDialogAssistantCreation
         ' This is written after the import, so a value loaded from the template does not override
         ' the name typed in step 3. The name is stored untrimmed even though step 3 checked its
         ' trimmed length.
-        _oPlanning.SysRegistre.Set_Valeur_Registre(AppLayer.eChapitreSysRegistre.INFORMATION, AppLayer.eSousChapitreSysRegistre_Information.BASE, AppLayer.eCleSysRegistre_Information_Base.NOM_DESCRIPTION, txt_Nom_Planning.BoxText)
+        _oPlanning.SysRegistre.Set_Valeur_Registre(SysRegistre.eChapitreSysRegistre.INFORMATION, SysRegistre.eSousChapitreSysRegistre_Information.BASE, SysRegistre.eCleSysRegistre_Information_Base.NOM_DESCRIPTION, txt_Nom_Planning.BoxText)
         _oPlanning.Recopie_Datasets()
 
 

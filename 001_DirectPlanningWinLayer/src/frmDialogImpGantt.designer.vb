@@ -136,7 +136,7 @@ Partial Class frmDialogImpGantt
         Me.tvw_Ressource.Libelle_Option_Ressource = ""
         Me.tvw_Ressource.Location = New System.Drawing.Point(18, 93)
         Me.tvw_Ressource.Name = "tvw_Ressource"
-        Me.tvw_Ressource.PorteeRessource = DirectPlanning.WinLayer.ePorteeRessource.GlobalGroupe
+        Me.tvw_Ressource.PorteeRessource = DirectPlanning.ePorteeRessource.GlobalGroupe
         Me.tvw_Ressource.Ressource_ReducedList = CType(resources.GetObject("tvw_Ressource.Ressource_ReducedList"), System.Collections.ArrayList)
         Me.tvw_Ressource.Ressource_SelectedList = CType(resources.GetObject("tvw_Ressource.Ressource_SelectedList"), System.Collections.ArrayList)
         Me.tvw_Ressource.Size = New System.Drawing.Size(402, 341)

@@ -161,7 +161,7 @@ Partial Public Class frmGantt
 
     End Function
 
-    Protected Sub Node_SetDates(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetDates(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As dsTache.TACHERow)
         p_Node.DataField(eVCHierarchyCol.StartTime) = p_rowTache.DATE_DEBUT_TRANSITION
         p_Node.DataField(eVCHierarchyCol.StartTimeConstraint) = p_rowTache.DATE_DEBUT_TACHE
         'Si la date de la tache s'affiche avant le debut de l'echelle de temps, on elargi l'echelle
@@ -182,7 +182,7 @@ Partial Public Class frmGantt
 
     '   Ajouté le 21/12/09
 
-    Protected Sub Node_SetDates(ByRef p_tab_Node() As Object, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetDates(ByRef p_tab_Node() As Object, ByRef p_rowTache As dsTache.TACHERow)
         p_tab_Node(eVCHierarchyCol.StartTime) = p_rowTache.DATE_DEBUT_TRANSITION
         p_tab_Node(eVCHierarchyCol.StartTimeConstraint) = p_rowTache.DATE_DEBUT_TACHE
         'Si la date de la tache s'affiche avant le debut de l'echelle de temps, on elargi l'echelle
@@ -198,7 +198,7 @@ Partial Public Class frmGantt
         End If
     End Sub
 
-    Protected Sub Node_SetTailleMarqueurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetTailleMarqueurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As dsTache.TACHERow)
 
         Dim LongeurMinimaleTacheNonCoupee As Integer
         Dim DureeMarqueursH As Integer = 0
@@ -246,7 +246,7 @@ Partial Public Class frmGantt
 
     '  Ajouté le 21/12/09
 
-    Protected Sub Node_SetTailleMarqueurs(ByRef p_tab_Node() As Object, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetTailleMarqueurs(ByRef p_tab_Node() As Object, ByRef p_rowTache As dsTache.TACHERow)
 
         Dim LongeurMinimaleTacheNonCoupee As Integer
         Dim DureeMarqueursH As Integer = 0
@@ -276,7 +276,7 @@ Partial Public Class frmGantt
         p_tab_Node(eVCHierarchyCol.DurationSecondMarker) = DureeMarqueursH
     End Sub
 
-    Public Sub Node_SetMarqueurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Public Sub Node_SetMarqueurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As dsTache.TACHERow)
 
         ' The 10 x 2 table holds, per marker, a colour in column 0 and an image in column 1.
         ' The returned array replaces this one.
@@ -304,7 +304,7 @@ Partial Public Class frmGantt
 
     '  Ajouté le 21/12/09
 
-    Protected Sub Node_SetMarqueurs(ByRef p_tab_Node() As Object, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetMarqueurs(ByRef p_tab_Node() As Object, ByRef p_rowTache As dsTache.TACHERow)
 
         Dim Marqueurs_Couleurs(9, 1) As String
         Marqueurs_Couleurs = _oPlanning.GetCouleursMotifsMarqueurs_ByIdTache(p_rowTache.ID_TACHE)
@@ -318,7 +318,7 @@ Partial Public Class frmGantt
         Next idx
     End Sub
 
-    Protected Sub Node_SetProjection(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetProjection(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As dsTache.TACHERow)
 
         Dim _donnee As New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_GROUPEMENT_TRI)
         ' For ENTITE labels (LIB prefix), the entity code is added in brackets, but only when
@@ -462,7 +462,7 @@ Partial Public Class frmGantt
 
     ''-----------------------remplir les array au lieu de colonnes node ---------------------
 
-    Protected Sub Node_SetProjection(ByRef p_tab_Node() As Object, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetProjection(ByRef p_tab_Node() As Object, ByRef p_rowTache As dsTache.TACHERow)
         '   initialiser _donnee une seule fois
         If _donneeTri Is Nothing Then
             _donneeTri = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_GROUPEMENT_TRI)
@@ -546,7 +546,7 @@ Partial Public Class frmGantt
 
     ''-----------------------remplir les array au lieu de colonnes node ---------------------
 
-    Protected Sub Node_SetLignesEtCouleurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As AppLayer.dsTache1.TACHERow)
+    Protected Sub Node_SetLignesEtCouleurs(ByRef p_Node As NETRONIC.XGantt.VcNode, ByRef p_rowTache As dsTache.TACHERow)
 
         Dim _donCouleur As claStrDonnee
         Dim strCouleurBarre As String

@@ -180,7 +180,7 @@ Partial Public Class frmGantt
                     _oPlanning.ColModifLiens.Add(New claModifLien(element.ID_TACHE_SOURCE, _
                                                                    element.ID_TACHE_DESTINATION, _
                                                                    element.TYPE_LIEN, _
-                                                                   Classes.eTypeActionModification.Suppression))
+                                                                   eTypeActionModification.Suppression))
                     element.Delete()
 
                 Next
@@ -196,7 +196,7 @@ Partial Public Class frmGantt
                     _oPlanning.ColModifLiens.Add(New claModifLien(element.ID_TACHE_SOURCE, _
                                                                    element.ID_TACHE_DESTINATION, _
                                                                    element.TYPE_LIEN, _
-                                                                   Classes.eTypeActionModification.Suppression))
+                                                                   eTypeActionModification.Suppression))
                     element.Delete()
 
                 Next

@@ -237,7 +237,7 @@ Partial Public Class frmMain
         If p_FileInfo.Est_Fichier And Not Me._oPlanning.ModeSaisie = Constantes.eModeSaisie.Ecriture Then
             ' Applied before the success test, so a file planning is forced to read-only even on a
             ' failed open, unless it is already in write mode.
-            Me._oPlanning.ModeSaisie = AppLayer.Constantes.eModeSaisie.LectureSeule
+            Me._oPlanning.ModeSaisie = Constantes.eModeSaisie.LectureSeule
         End If
 
         ' Echec de l'ouverture : refermer le planning
@@ -363,7 +363,7 @@ Partial Public Class frmMain
         If Not Me._oPlanning.FileInfo.Est_Fichier AndAlso _
         Me._oPlanning.Type_Planning <> eTypePlanning.ApplicationDefaut AndAlso _
         Me._oPlanning.ModeSaisie = Constantes.eModeSaisie.Indetermine AndAlso _
-        CBool(Me._oPlanning.SysRegistre.Get_Valeur_Registre(AppLayer.eChapitreSysRegistre.ImportationUtilisateurs, AppLayer.eSousChapitreSysRegistre_General.Parametres, AppLayer.eCleSysRegistre_Import.ImportInitial)) Then
+        CBool(Me._oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.ImportationUtilisateurs, SysRegistre.eSousChapitreSysRegistre_General.Parametres, SysRegistre.eCleSysRegistre_Import.ImportInitial)) Then
             ' Import
             If Not Me._oPlanning.OuvrirSansImport Then
                 ' The initial import runs only for a database planning of a non-default type whose

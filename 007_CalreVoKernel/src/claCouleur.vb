@@ -51,12 +51,12 @@ Namespace CalreVo.Kernel
 #Region " Méthodes "
 
         ''' <summary>
-        ''' Pinceau de la couleur : aplat pour eMotifCouleur.Aucun (ou une valeur hors des
-        ''' HatchStyle), hachures noires sur la couleur sinon.
+        ''' Pinceau de la couleur pour le motif p_intMotif (un eMotifCouleur) : aplat pour
+        ''' eMotifCouleur.Aucun (ou une valeur hors des HatchStyle), hachures noires sinon.
         ''' </summary>
-        Public Function GetBrush(ByVal p_Motif As eMotifCouleur) As Brush
-            If p_Motif < HatchStyle.Horizontal OrElse p_Motif > HatchStyle.SolidDiamond Then Return New SolidBrush(Me.Color)
-            Return New HatchBrush(CType(p_Motif, HatchStyle), Drawing.Color.Black, Me.Color)
+        Public Function GetBrush(ByVal p_intMotif As Integer) As Brush
+            If p_intMotif < HatchStyle.Horizontal OrElse p_intMotif > HatchStyle.SolidDiamond Then Return New SolidBrush(Me.Color)
+            Return New HatchBrush(CType(p_intMotif, HatchStyle), Drawing.Color.Black, Me.Color)
         End Function
 
 #End Region

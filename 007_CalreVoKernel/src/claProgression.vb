@@ -73,8 +73,6 @@ Namespace CalreVo.Kernel
         ''' </summary>
         Public ReadOnly Property ArretDemande() As Boolean
             Get
-                ' Laisse passer le clic en attente
-                If Me.Visible Then Application.DoEvents()
                 Return _blnArretDemande
             End Get
         End Property
@@ -108,7 +106,8 @@ Namespace CalreVo.Kernel
         End Sub
 
         ''' <summary>
-        ''' Passe la barre à p_intPourcent (borné à 0..100) et affiche le texte de l'étape.
+        ''' Passe la barre à p_intPourcent (borné à 0..100) et affiche le texte de l'étape ; le
+        ''' clic sur Annuler en attente est traité.
         ''' </summary>
         Public Sub ModifierProgression1(ByVal p_intPourcent As Integer, ByVal p_strTexte As String)
             _intValeur = Math.Max(0, Math.Min(100, p_intPourcent))

@@ -95,7 +95,7 @@ Namespace CalreVo.Kernel
             Dim l_picCase As PictureBox = CType(sender, PictureBox)
             Dim l_Motif As HatchStyle = CType(l_picCase.Tag, HatchStyle)
 
-            Using l_oPinceau As Brush = New claCouleur(Color.White.ToArgb).GetBrush(CType(l_Motif, eMotifCouleur))
+            Using l_oPinceau As Brush = New claCouleur(Color.White.ToArgb).GetBrush(l_Motif)
                 e.Graphics.FillRectangle(l_oPinceau, l_picCase.ClientRectangle)
             End Using
             ' Le motif choisi est encadré
