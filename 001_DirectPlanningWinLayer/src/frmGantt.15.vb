@@ -146,7 +146,7 @@ Partial Public Class frmGantt
 
         ' MINUTES_24H00 is turned into "00:00" instead of being formatted as hours and
         ' minutes.
-        If p_intMinutes = DirectPlanning.AppLayer.claAppConstantes.MINUTES_24H00 Then
+        If p_intMinutes = Constantes.MINUTES_24H00 Then
             Return "00:00"
         End If
 

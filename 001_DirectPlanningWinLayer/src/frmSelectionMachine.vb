@@ -287,13 +287,13 @@ Public Class frmSelectionMachine
     Private Sub Remplit_TreeView_Machine()
         Dim nodGroupeMachine As TreeNode
         Dim nodMachine As TreeNode
-        Dim drwGroupe As DirectPlanning.dsRessource0.GROUPE_RESSOURCERow
-        Dim drwMachine As DirectPlanning.dsRessource0.RESSOURCERow
+        Dim drwGroupe As DirectPlanning.dsRessource.GROUPE_RESSOURCERow
+        Dim drwMachine As DirectPlanning.dsRessource.RESSOURCERow
 
         trv_List.Nodes.Clear()
 
         For Each drw As DataRow In _oPlanning.dsRessource.GROUPE_RESSOURCE.Select(String.Empty, "ORDRE ASC", DataViewRowState.CurrentRows)
-            drwGroupe = CType(drw, DirectPlanning.dsRessource0.GROUPE_RESSOURCERow)
+            drwGroupe = CType(drw, DirectPlanning.dsRessource.GROUPE_RESSOURCERow)
 
             nodGroupeMachine = New TreeNode(drwGroupe.LIB_GROUPE_RESSOURCE)
             ' A Nothing tag marks a group node. f_Force_Selection_Machines and f_ParcoursNode act
@@ -305,7 +305,7 @@ Public Class frmSelectionMachine
             ' The group code goes through SqlTools.PrepareString because it is joined into a
             ' DataTable filter expression.
             For Each drwMc As DataRow In _oPlanning.dsRessource.RESSOURCE.Select("COD_GROUPE_RESSOURCE = " & SqlTools.PrepareString(drwGroupe.COD_GROUPE_RESSOURCE), "ORDRE ASC", DataViewRowState.CurrentRows)
-                drwMachine = CType(drwMc, DirectPlanning.dsRessource0.RESSOURCERow)
+                drwMachine = CType(drwMc, DirectPlanning.dsRessource.RESSOURCERow)
 
                 If Not _lstCodeExclues.Contains(drwMachine.COD_RESSOURCE) Then
                     ' For example, name "Tour" with code "T1" shows as "Tour   [T1]", and only the

@@ -350,10 +350,10 @@ Public Class frm_Visualisator
             Else
                 p_dpFile.Type_Fichier = (1).ToString
             End If
-            p_dpFile.Titre_Document = _oPlanning.SysRegistre.Get_Valeur_Registre(DirectPlanning.eChapitreSysRegistre.Information, DirectPlanning.eSousChapitreSysRegistre_Information.Base, DirectPlanning.eCleSysRegistre_Information_Base.Titre).ToString
+            p_dpFile.Titre_Document = _oPlanning.SysRegistre.Get_Valeur_Registre(DirectPlanning.SysRegistre.eChapitreSysRegistre.Information, DirectPlanning.SysRegistre.eSousChapitreSysRegistre_Information.Base, DirectPlanning.SysRegistre.eCleSysRegistre_Information_Base.Titre).ToString
             p_dpFile.Base_Origine = _oPlanning.FileInfo.DataBaseName
             p_dpFile.Machine_Origine = _oPlanning.FileInfo.HostName
-            p_dpFile.Version_Base = _oPlanning.SysRegistre.Get_Valeur_Registre(DirectPlanning.eChapitreSysRegistre.Information, DirectPlanning.eSousChapitreSysRegistre_Information.Base, DirectPlanning.eCleSysRegistre_Information_Base.ClasseIdent).ToString
+            p_dpFile.Version_Base = _oPlanning.SysRegistre.Get_Valeur_Registre(DirectPlanning.SysRegistre.eChapitreSysRegistre.Information, DirectPlanning.SysRegistre.eSousChapitreSysRegistre_Information.Base, DirectPlanning.SysRegistre.eCleSysRegistre_Information_Base.ClasseIdent).ToString
             p_dpFile.Version_Logicielle = Application.ProductVersion
             p_dpFile.Description = _oPlanning.FileInfo.Nom_Courant
             ' Day-first, 24-hour format to the minute.

@@ -1,0 +1,8 @@
+Public Class ctlConfigBase
+    Inherits UserControl
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

@@ -1,0 +1,8 @@
+Public Class ctlSaisieZoneParametrable
+    Inherits UserControl
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

@@ -1,0 +1,8 @@
+Public Class ctlZoneParametrable
+    Inherits UserControl
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

@@ -1,0 +1,8 @@
+Public Class frmAdvDetailRoot
+    Inherits frmDetailRoot
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

@@ -1,0 +1,8 @@
+Public Class frmDetailRoot
+    Inherits Form
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

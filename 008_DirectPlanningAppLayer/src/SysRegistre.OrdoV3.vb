@@ -1,0 +1,93 @@
+Imports System.Globalization
+Imports DirectPlanning.VSOrdo3
+
+Namespace DirectPlanning
+
+    ''' <summary>
+    ''' Jeux de coefficients (Cmax, Lmax, ETi, EUi) de l'ordonnancement V3, un jeu par ligne,
+    ''' rangés par niveau de qualité de la recherche (sous-chapitre du niveau, clés COEFF_1,
+    ''' COEFF_2... dans l'ordre de la liste).
+    ''' </summary>
+    Partial Public Class SysRegistre
+
+#Region "Coefficients de l'ordonnancement V3"
+
+        Private Const PREFIXE_CLE_COEFF As String = "COEFF_"
+        Private Const SEPARATEUR_COEFF As Char = ";"c
+
+        ''' <summary>
+        ''' Tous les jeux de coefficients du niveau de qualité p_intNiveau (1 à 5), dans l'ordre où
+        ''' ils ont été rangés ; une liste vide si le niveau n'en a aucun.
+        ''' </summary>
+        Public Function Get_Tous_Coefficient_Ordo_V3(ByVal p_intNiveau As Integer) As COL_COEFF_ORDO_V3
+            Dim l_oListe As New COL_COEFF_ORDO_V3
+            Dim l_intPosition As Integer = 1
+            Do
+                Dim l_oLigne As dsSYS_REGISTRE.SYS_REGISTRERow = f_Ligne(eChapitreSysRegistre.Ordonnancement, f_SousChapitre_Niveau(p_intNiveau), PREFIXE_CLE_COEFF & l_intPosition.ToString, False)
+                If l_oLigne Is Nothing OrElse l_oLigne.IsVALEURNull Then Exit Do
+                l_oListe.Add(f_Lire_Coefficient(l_oLigne.VALEUR))
+                l_intPosition += 1
+            Loop
+            Return l_oListe
+        End Function
+
+        ''' <summary>
+        ''' Remplace les jeux de coefficients du niveau p_intNiveau par ceux de p_oListe, dans son
+        ''' ordre.
+        ''' </summary>
+        Public Sub Set_Tous_Coefficient_Ordo_V3(ByVal p_intNiveau As Integer, ByVal p_oListe As COL_COEFF_ORDO_V3)
+            Dim l_eSousChapitre As eSousChapitreSysRegistre_Ordonnancement = f_SousChapitre_Niveau(p_intNiveau)
+            ' Les jeux rangés au-delà de la nouvelle liste sont effacés.
+            Dim l_intPosition As Integer = If(p_oListe Is Nothing, 0, p_oListe.Count) + 1
+            While f_Ligne(eChapitreSysRegistre.Ordonnancement, l_eSousChapitre, PREFIXE_CLE_COEFF & l_intPosition.ToString, False) IsNot Nothing
+                f_Set(eChapitreSysRegistre.Ordonnancement, l_eSousChapitre, PREFIXE_CLE_COEFF & l_intPosition.ToString, Nothing)
+                l_intPosition += 1
+            End While
+            If p_oListe Is Nothing Then Return
+            l_intPosition = 1
+            For Each l_oCoeff As COEFF_ORDO_V3 In p_oListe
+                f_Set(eChapitreSysRegistre.Ordonnancement, l_eSousChapitre, PREFIXE_CLE_COEFF & l_intPosition.ToString, f_Ecrire_Coefficient(l_oCoeff))
+                l_intPosition += 1
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Jeu de coefficients n° p_intPosition (à partir de 1) du niveau p_intNiveau, ou Nothing.
+        ''' </summary>
+        Public Function Get_Coefficient_Ordo_V3(ByVal p_intNiveau As Integer, ByVal p_intPosition As Integer) As COEFF_ORDO_V3
+            Dim l_oLigne As dsSYS_REGISTRE.SYS_REGISTRERow = f_Ligne(eChapitreSysRegistre.Ordonnancement, f_SousChapitre_Niveau(p_intNiveau), PREFIXE_CLE_COEFF & p_intPosition.ToString, False)
+            If l_oLigne Is Nothing OrElse l_oLigne.IsVALEURNull Then Return Nothing
+            Return f_Lire_Coefficient(l_oLigne.VALEUR)
+        End Function
+
+        ' Sous-chapitre du niveau de qualité 1 à 5 (les sous-chapitres Faible à TresEleve).
+        Private Shared Function f_SousChapitre_Niveau(ByVal p_intNiveau As Integer) As eSousChapitreSysRegistre_Ordonnancement
+            Return CType(p_intNiveau, eSousChapitreSysRegistre_Ordonnancement)
+        End Function
+
+        ' "ID_LIGNE;CMAX;LMAX;ETI;EUI" en texte invariant.
+        Private Shared Function f_Ecrire_Coefficient(ByVal p_oCoeff As COEFF_ORDO_V3) As String
+            Return String.Join(SEPARATEUR_COEFF, New String() { _
+                Convert.ToString(p_oCoeff.ID_LIGNE, CultureInfo.InvariantCulture), _
+                Convert.ToString(p_oCoeff.COEFF_CMAX, CultureInfo.InvariantCulture), _
+                Convert.ToString(p_oCoeff.COEFF_LMAX, CultureInfo.InvariantCulture), _
+                Convert.ToString(p_oCoeff.COEFF_ETI, CultureInfo.InvariantCulture), _
+                Convert.ToString(p_oCoeff.COEFF_EUI, CultureInfo.InvariantCulture)})
+        End Function
+
+        Private Shared Function f_Lire_Coefficient(ByVal p_strValeur As String) As COEFF_ORDO_V3
+            Dim l_tab As String() = p_strValeur.Split(SEPARATEUR_COEFF)
+            Dim l_oCoeff As New COEFF_ORDO_V3
+            l_oCoeff.ID_LIGNE = Integer.Parse(l_tab(0), CultureInfo.InvariantCulture)
+            l_oCoeff.COEFF_CMAX = Decimal.Parse(l_tab(1), NumberStyles.Float, CultureInfo.InvariantCulture)
+            l_oCoeff.COEFF_LMAX = Decimal.Parse(l_tab(2), NumberStyles.Float, CultureInfo.InvariantCulture)
+            l_oCoeff.COEFF_ETI = Decimal.Parse(l_tab(3), NumberStyles.Float, CultureInfo.InvariantCulture)
+            l_oCoeff.COEFF_EUI = Decimal.Parse(l_tab(4), NumberStyles.Float, CultureInfo.InvariantCulture)
+            Return l_oCoeff
+        End Function
+
+#End Region
+
+    End Class
+
+End Namespace
