@@ -37,7 +37,7 @@ Namespace System.Windows.Forms
         Private _rctAide As Rectangle
         Private _rctMasquer As Rectangle
         Private _oItemSurvole As RibbonItem
-        Private _oBulle As New ToolTip()
+        Private WithEvents _oBulle As New ToolTip()
 
 #End Region
 
@@ -530,7 +530,31 @@ Namespace System.Windows.Forms
             If String.IsNullOrEmpty(p_oItem.ToolTip) Then Exit Sub
             If TypeOf p_oItem Is RibbonButton AndAlso Not DirectCast(p_oItem, RibbonButton).ToolTipVisible Then Exit Sub
             _oBulle.ToolTipTitle = If(p_oItem.ToolTipTitle, String.Empty)
+            _oBulle.OwnerDraw = p_oItem.ToolTipImage IsNot Nothing
             _oBulle.Show(p_oItem.ToolTip, Me, p_oItem.Bounds.Left, p_oItem.Bounds.Bottom + 2, 5000)
+        End Sub
+
+        ''' <summary>A tooltip with a ToolTipImage: room for the image on the left.</summary>
+        Private Sub _oBulle_Popup(ByVal sender As Object, ByVal e As PopupEventArgs) Handles _oBulle.Popup
+            If _oItemSurvole Is Nothing OrElse _oItemSurvole.ToolTipImage Is Nothing Then Exit Sub
+            Dim l_oImage As Image = _oItemSurvole.ToolTipImage
+            Dim l_oTexte As Size = TextRenderer.MeasureText(_oBulle.ToolTipTitle & Environment.NewLine & _oItemSurvole.ToolTip, Font)
+            e.ToolTipSize = New Size(l_oImage.Width + l_oTexte.Width + 16, Math.Max(l_oImage.Height, l_oTexte.Height) + 8)
+        End Sub
+
+        ''' <summary>Draws the image, then the title in bold and the text.</summary>
+        Private Sub _oBulle_Draw(ByVal sender As Object, ByVal e As DrawToolTipEventArgs) Handles _oBulle.Draw
+            e.DrawBackground()
+            e.DrawBorder()
+            Dim l_intX As Integer = e.Bounds.X + 4
+            If _oItemSurvole IsNot Nothing AndAlso _oItemSurvole.ToolTipImage IsNot Nothing Then
+                e.Graphics.DrawImage(_oItemSurvole.ToolTipImage, l_intX, e.Bounds.Y + 4)
+                l_intX += _oItemSurvole.ToolTipImage.Width + 6
+            End If
+            Using l_oGras As New Font(Font, FontStyle.Bold)
+                TextRenderer.DrawText(e.Graphics, _oBulle.ToolTipTitle, l_oGras, New Point(l_intX, e.Bounds.Y + 4), SystemColors.InfoText)
+                TextRenderer.DrawText(e.Graphics, e.ToolTipText, Font, New Point(l_intX, e.Bounds.Y + 6 + l_oGras.Height), SystemColors.InfoText)
+            End Using
         End Sub
 
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)

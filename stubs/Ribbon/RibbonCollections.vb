@@ -5,8 +5,46 @@ Imports System.Collections.ObjectModel
 
 Namespace System.Windows.Forms
 
+    Public MustInherit Class RibbonCollectionBase(Of T As Class)
+        Inherits Collection(Of T)
+
+        ''' <summary>p_oElement joins (True) or leaves (False) the collection.</summary>
+        Friend MustOverride Sub f_Attacher(ByVal p_oElement As T, ByVal p_blnAttacher As Boolean)
+
+        ''' <summary>Called after each change.</summary>
+        Friend MustOverride Sub f_Actualiser()
+
+        Protected Overrides Sub InsertItem(ByVal p_intIndex As Integer, ByVal p_oElement As T)
+            MyBase.InsertItem(p_intIndex, p_oElement)
+            f_Attacher(p_oElement, True)
+            f_Actualiser()
+        End Sub
+
+        Protected Overrides Sub SetItem(ByVal p_intIndex As Integer, ByVal p_oElement As T)
+            f_Attacher(Me(p_intIndex), False)
+            MyBase.SetItem(p_intIndex, p_oElement)
+            f_Attacher(p_oElement, True)
+            f_Actualiser()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal p_intIndex As Integer)
+            f_Attacher(Me(p_intIndex), False)
+            MyBase.RemoveItem(p_intIndex)
+            f_Actualiser()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For Each l_oElement As T In Me
+                f_Attacher(l_oElement, False)
+            Next
+            MyBase.ClearItems()
+            f_Actualiser()
+        End Sub
+
+    End Class
+
     Public Class RibbonItemCollection
-        Inherits Collection(Of RibbonItem)
+        Inherits RibbonCollectionBase(Of RibbonItem)
 
         Private _oProprietaire As IRibbonParent
 
@@ -14,34 +52,16 @@ Namespace System.Windows.Forms
             _oProprietaire = p_oProprietaire
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal p_intIndex As Integer, ByVal p_oItem As RibbonItem)
-            MyBase.InsertItem(p_intIndex, p_oItem)
-            p_oItem.Proprietaire = _oProprietaire
-            f_Actualiser()
+        ''' <summary>An item leaving keeps another holder it was given since.</summary>
+        Friend Overrides Sub f_Attacher(ByVal p_oItem As RibbonItem, ByVal p_blnAttacher As Boolean)
+            If p_blnAttacher Then
+                p_oItem.Proprietaire = _oProprietaire
+            ElseIf p_oItem.Proprietaire Is _oProprietaire Then
+                p_oItem.Proprietaire = Nothing
+            End If
         End Sub
 
-        Protected Overrides Sub SetItem(ByVal p_intIndex As Integer, ByVal p_oItem As RibbonItem)
-            Me(p_intIndex).Proprietaire = Nothing
-            MyBase.SetItem(p_intIndex, p_oItem)
-            p_oItem.Proprietaire = _oProprietaire
-            f_Actualiser()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal p_intIndex As Integer)
-            If Me(p_intIndex).Proprietaire Is _oProprietaire Then Me(p_intIndex).Proprietaire = Nothing
-            MyBase.RemoveItem(p_intIndex)
-            f_Actualiser()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each l_oItem As RibbonItem In Me
-                If l_oItem.Proprietaire Is _oProprietaire Then l_oItem.Proprietaire = Nothing
-            Next
-            MyBase.ClearItems()
-            f_Actualiser()
-        End Sub
-
-        Private Sub f_Actualiser()
+        Friend Overrides Sub f_Actualiser()
             Dim l_oRibbon As Ribbon = _oProprietaire.f_Ribbon()
             If l_oRibbon IsNot Nothing Then l_oRibbon.f_Actualiser(True)
         End Sub
@@ -49,7 +69,7 @@ Namespace System.Windows.Forms
     End Class
 
     Public Class RibbonPanelCollection
-        Inherits Collection(Of RibbonPanel)
+        Inherits RibbonCollectionBase(Of RibbonPanel)
 
         Private _oTab As RibbonTab
 
@@ -57,35 +77,18 @@ Namespace System.Windows.Forms
             _oTab = p_oTab
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal p_intIndex As Integer, ByVal p_oPanel As RibbonPanel)
-            MyBase.InsertItem(p_intIndex, p_oPanel)
-            p_oPanel.Tab = _oTab
-            f_Actualiser()
+        Friend Overrides Sub f_Attacher(ByVal p_oPanel As RibbonPanel, ByVal p_blnAttacher As Boolean)
+            p_oPanel.Tab = If(p_blnAttacher, _oTab, Nothing)
         End Sub
 
-        Protected Overrides Sub RemoveItem(ByVal p_intIndex As Integer)
-            Me(p_intIndex).Tab = Nothing
-            MyBase.RemoveItem(p_intIndex)
-            f_Actualiser()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each l_oPanel As RibbonPanel In Me
-                l_oPanel.Tab = Nothing
-            Next
-            MyBase.ClearItems()
-            f_Actualiser()
-        End Sub
-
-        Private Sub f_Actualiser()
-            Dim l_oRibbon As Ribbon = _oTab.f_Ribbon()
-            If l_oRibbon IsNot Nothing Then l_oRibbon.f_Actualiser(True)
+        Friend Overrides Sub f_Actualiser()
+            _oTab.f_Redessiner(True)
         End Sub
 
     End Class
 
     Public Class RibbonTabCollection
-        Inherits Collection(Of RibbonTab)
+        Inherits RibbonCollectionBase(Of RibbonTab)
 
         Private _oRibbon As Ribbon
 
@@ -93,27 +96,13 @@ Namespace System.Windows.Forms
             _oRibbon = p_oRibbon
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal p_intIndex As Integer, ByVal p_oTab As RibbonTab)
-            MyBase.InsertItem(p_intIndex, p_oTab)
-            p_oTab.Ribbon = _oRibbon
-            If _oRibbon.ActiveTab Is Nothing Then _oRibbon.ActiveTab = p_oTab
-            _oRibbon.f_Actualiser(True)
+        Friend Overrides Sub f_Attacher(ByVal p_oTab As RibbonTab, ByVal p_blnAttacher As Boolean)
+            p_oTab.Ribbon = If(p_blnAttacher, _oRibbon, Nothing)
         End Sub
 
-        Protected Overrides Sub RemoveItem(ByVal p_intIndex As Integer)
-            Dim l_oTab As RibbonTab = Me(p_intIndex)
-            l_oTab.Ribbon = Nothing
-            MyBase.RemoveItem(p_intIndex)
-            If _oRibbon.ActiveTab Is l_oTab Then _oRibbon.ActiveTab = If(Count > 0, Me(0), Nothing)
-            _oRibbon.f_Actualiser(True)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each l_oTab As RibbonTab In Me
-                l_oTab.Ribbon = Nothing
-            Next
-            MyBase.ClearItems()
-            _oRibbon.ActiveTab = Nothing
+        ''' <summary>The active tab stays one of the collection: the first one otherwise.</summary>
+        Friend Overrides Sub f_Actualiser()
+            If _oRibbon.ActiveTab Is Nothing OrElse Not Contains(_oRibbon.ActiveTab) Then _oRibbon.ActiveTab = If(Count > 0, Me(0), Nothing)
             _oRibbon.f_Actualiser(True)
         End Sub
 

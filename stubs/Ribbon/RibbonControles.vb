@@ -425,11 +425,7 @@ Namespace System.Windows.Forms
 
         Friend Overrides Function f_ItemA(ByVal p_oPoint As Point) As RibbonItem
             If Not Visible OrElse Not Bounds.Contains(p_oPoint) Then Return Nothing
-            For Each l_oItem As RibbonItem In _colItems
-                Dim l_oTrouve As RibbonItem = l_oItem.f_ItemA(p_oPoint)
-                If l_oTrouve IsNot Nothing Then Return l_oTrouve
-            Next
-            Return Nothing
+            Return f_ItemDans(_colItems, p_oPoint)
         End Function
 
     End Class
@@ -495,11 +491,7 @@ Namespace System.Windows.Forms
         Friend Overrides Function f_ItemA(ByVal p_oPoint As Point) As RibbonItem
             If Not Visible Then Return Nothing
             If BoundsFleche.Contains(p_oPoint) Then Return Me
-            For Each l_oItem As RibbonItem In _colItems
-                Dim l_oTrouve As RibbonItem = l_oItem.f_ItemA(p_oPoint)
-                If l_oTrouve IsNot Nothing Then Return l_oTrouve
-            Next
-            Return Nothing
+            Return f_ItemDans(_colItems, p_oPoint)
         End Function
 
         ''' <summary>The arrow lists the toolbar's buttons in a menu.</summary>

@@ -1,31 +1,14 @@
 ' Stand-in for the base item of the third-party Ribbon control: what every button, check box,
 ' combo, text box, group, separator and orb menu entry shares (texts, localisation codes,
 ' images, state, Click), plus the layout, drawing and click hooks the Ribbon calls.
-Imports System.ComponentModel
-
 Namespace System.Windows.Forms
 
-    ''' <summary>
-    ''' Anything that holds ribbon elements and can tell which Ribbon shows them.
-    ''' </summary>
-    Friend Interface IRibbonParent
-        Function f_Ribbon() As Ribbon
-    End Interface
-
     Public Class RibbonItem
-        Inherits Component
-        Implements IRibbonElement, IRibbonParent
+        Inherits RibbonElement
 
 #Region "Déclarations"
 
-        Private _strTexte As String
-        Private _strTexteDefaut As String
-        Private _strToolTip As String
-        Private _strToolTipDefaut As String
         Private _strValue As String
-        Private _oTag As Object
-        Private _strCode_Localisation As String = String.Empty
-        Private _strCode_Localisation_ToolTip As String = String.Empty
         Private _oImage As Image
         Private _intPositionSectionMenu As Integer
         Private _oToolTipImage As Image
@@ -64,24 +47,12 @@ Namespace System.Windows.Forms
 
 #Region "Propriétés"
 
-        Public Overridable Property Text As String
-            Get
-                Return _strTexte
-            End Get
-            Set(ByVal p_value As String)
-                _strTexte = p_value
-                _strTexteDefaut = p_value
-                f_Redessiner(True)
-            End Set
-        End Property
-
         Public Property ToolTip As String
             Get
-                Return _strToolTip
+                Return Bulle
             End Get
             Set(ByVal p_value As String)
-                _strToolTip = p_value
-                _strToolTipDefaut = p_value
+                Bulle = p_value
             End Set
         End Property
 
@@ -110,45 +81,6 @@ Namespace System.Windows.Forms
             Set(ByVal p_value As String)
                 _strValue = p_value
             End Set
-        End Property
-
-        Public Property Tag As Object
-            Get
-                Return _oTag
-            End Get
-            Set(ByVal p_value As Object)
-                _oTag = p_value
-            End Set
-        End Property
-
-        Public Property Code_Localisation As String Implements IRibbonElement.Code_Localisation
-            Get
-                Return _strCode_Localisation
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public Property Code_Localisation_ToolTip As String Implements IRibbonElement.Code_Localisation_ToolTip
-            Get
-                Return _strCode_Localisation_ToolTip
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation_ToolTip = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public ReadOnly Property Default_Localisation As String Implements IRibbonElement.Default_Localisation
-            Get
-                Return _strTexteDefaut
-            End Get
-        End Property
-
-        Public ReadOnly Property Default_Localisation_ToolTip As String Implements IRibbonElement.Default_Localisation_ToolTip
-            Get
-                Return _strToolTipDefaut
-            End Get
         End Property
 
         ''' <summary>Large image (32 x 32), drawn in Large mode.</summary>
@@ -261,16 +193,7 @@ Namespace System.Windows.Forms
 
 #Region "Localisation"
 
-        Public Sub Set_Localisation(ByVal p_strTexte As String, ByVal p_blnToolTip As Boolean) Implements IRibbonElement.Set_Localisation
-            If p_blnToolTip Then
-                _strToolTip = p_strTexte
-            Else
-                _strTexte = p_strTexte
-                f_Redessiner(True)
-            End If
-        End Sub
-
-        ''' <summary>The elements this item holds, for localisation and Alt keys.</summary>
+        ''' <summary>The elements this item holds, for localisation and grouped buttons.</summary>
         Friend Overridable Function f_Enfants() As IEnumerable(Of RibbonItem)
             Return New RibbonItem() {}
         End Function
@@ -279,16 +202,10 @@ Namespace System.Windows.Forms
 
 #Region "Ribbon"
 
-        Friend Function f_Ribbon() As Ribbon Implements IRibbonParent.f_Ribbon
+        Friend Overrides Function f_Ribbon() As Ribbon
             If Proprietaire Is Nothing Then Return Nothing
             Return Proprietaire.f_Ribbon()
         End Function
-
-        ''' <summary>Asks the ribbon to draw again, and to lay out again when p_blnMiseEnPage.</summary>
-        Friend Sub f_Redessiner(ByVal p_blnMiseEnPage As Boolean)
-            Dim l_oRibbon As Ribbon = f_Ribbon()
-            If l_oRibbon IsNot Nothing Then l_oRibbon.f_Actualiser(p_blnMiseEnPage)
-        End Sub
 
         ''' <summary>Raises Click.</summary>
         Protected Overridable Sub OnClick(ByVal e As EventArgs)
@@ -328,7 +245,7 @@ Namespace System.Windows.Forms
 
         ''' <summary>Size of the item drawn in mode p_eMode.</summary>
         Friend Overridable Function f_Taille(ByVal p_oGraphics As Graphics, ByVal p_oFont As Font, ByVal p_eMode As RibbonElementSizeMode) As Size
-            Return RibbonRendu.f_TailleBouton(p_oGraphics, p_oFont, _strTexte, p_eMode, False)
+            Return RibbonRendu.f_TailleBouton(p_oGraphics, p_oFont, Text, p_eMode, False)
         End Function
 
         ''' <summary>Places the item (and what it holds) in p_rctZone.</summary>
@@ -343,6 +260,15 @@ Namespace System.Windows.Forms
         ''' <summary>The item (itself or one it holds) under p_oPoint, or Nothing.</summary>
         Friend Overridable Function f_ItemA(ByVal p_oPoint As Point) As RibbonItem
             If _blnVisible AndAlso Bounds.Contains(p_oPoint) Then Return Me
+            Return Nothing
+        End Function
+
+        ''' <summary>The item of p_colItems (or one they hold) under p_oPoint, or Nothing.</summary>
+        Friend Shared Function f_ItemDans(ByVal p_colItems As IEnumerable(Of RibbonItem), ByVal p_oPoint As Point) As RibbonItem
+            For Each l_oItem As RibbonItem In p_colItems
+                Dim l_oTrouve As RibbonItem = l_oItem.f_ItemA(p_oPoint)
+                If l_oTrouve IsNot Nothing Then Return l_oTrouve
+            Next
             Return Nothing
         End Function
 

@@ -3,17 +3,10 @@
 Namespace System.Windows.Forms
 
     Public Class RibbonTab
-        Implements IRibbonElement, IRibbonParent
+        Inherits RibbonElement
 
 #Region "Déclarations"
 
-        Private _strTexte As String
-        Private _strTexteDefaut As String
-        Private _strToolTipText As String
-        Private _strToolTipDefaut As String
-        Private _oTag As Object
-        Private _strCode_Localisation As String = String.Empty
-        Private _strCode_Localisation_ToolTip As String = String.Empty
         Private _eEtat As eTabEtat = eTabEtat.Normal
         Private _blnVisible As Boolean = True
         Private _colPanels As RibbonPanelCollection
@@ -39,64 +32,13 @@ Namespace System.Windows.Forms
             End Get
         End Property
 
-        Public Property Text As String
-            Get
-                Return _strTexte
-            End Get
-            Set(ByVal p_value As String)
-                _strTexte = p_value
-                _strTexteDefaut = p_value
-                f_Actualiser(True)
-            End Set
-        End Property
-
         Public Property ToolTipText As String
             Get
-                Return _strToolTipText
+                Return Bulle
             End Get
             Set(ByVal p_value As String)
-                _strToolTipText = p_value
-                _strToolTipDefaut = p_value
+                Bulle = p_value
             End Set
-        End Property
-
-        Public Property Tag As Object
-            Get
-                Return _oTag
-            End Get
-            Set(ByVal p_value As Object)
-                _oTag = p_value
-            End Set
-        End Property
-
-        Public Property Code_Localisation As String Implements IRibbonElement.Code_Localisation
-            Get
-                Return _strCode_Localisation
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public Property Code_Localisation_ToolTip As String Implements IRibbonElement.Code_Localisation_ToolTip
-            Get
-                Return _strCode_Localisation_ToolTip
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation_ToolTip = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public ReadOnly Property Default_Localisation As String Implements IRibbonElement.Default_Localisation
-            Get
-                Return _strTexteDefaut
-            End Get
-        End Property
-
-        Public ReadOnly Property Default_Localisation_ToolTip As String Implements IRibbonElement.Default_Localisation_ToolTip
-            Get
-                Return _strToolTipDefaut
-            End Get
         End Property
 
         ''' <summary>State shown by the colour of the tab's header.</summary>
@@ -107,7 +49,7 @@ Namespace System.Windows.Forms
             Set(ByVal p_value As eTabEtat)
                 If _eEtat <> p_value Then
                     _eEtat = p_value
-                    f_Actualiser(False)
+                    f_Redessiner(False)
                 End If
             End Set
         End Property
@@ -122,7 +64,7 @@ Namespace System.Windows.Forms
                     If Not p_value AndAlso Ribbon IsNot Nothing AndAlso Ribbon.ActiveTab Is Me Then
                         Ribbon.ActiveTab = Ribbon.Tabs.FirstOrDefault(Function(t) t.Visible)
                     End If
-                    f_Actualiser(True)
+                    f_Redessiner(True)
                 End If
             End Set
         End Property
@@ -131,22 +73,9 @@ Namespace System.Windows.Forms
 
 #Region "Méthodes"
 
-        Public Sub Set_Localisation(ByVal p_strTexte As String, ByVal p_blnToolTip As Boolean) Implements IRibbonElement.Set_Localisation
-            If p_blnToolTip Then
-                _strToolTipText = p_strTexte
-            Else
-                _strTexte = p_strTexte
-                f_Actualiser(True)
-            End If
-        End Sub
-
-        Friend Function f_Ribbon() As Ribbon Implements IRibbonParent.f_Ribbon
+        Friend Overrides Function f_Ribbon() As Ribbon
             Return Ribbon
         End Function
-
-        Private Sub f_Actualiser(ByVal p_blnMiseEnPage As Boolean)
-            If Ribbon IsNot Nothing Then Ribbon.f_Actualiser(p_blnMiseEnPage)
-        End Sub
 
         ''' <summary>Colour of the header for the tab's state (Empty: the ordinary colour).</summary>
         Friend Function f_CouleurEtat() As Color
@@ -169,17 +98,10 @@ Namespace System.Windows.Forms
     End Class
 
     Public Class RibbonPanel
-        Implements IRibbonElement, IRibbonParent
+        Inherits RibbonElement
 
 #Region "Déclarations"
 
-        Private _strTexte As String
-        Private _strTexteDefaut As String
-        Private _strToolTip As String
-        Private _strToolTipDefaut As String
-        Private _oTag As Object
-        Private _strCode_Localisation As String = String.Empty
-        Private _strCode_Localisation_ToolTip As String = String.Empty
         Private _blnEnabled As Boolean = True
         Private _blnVisible As Boolean = True
         Private _blnButtonMoreVisible As Boolean = True
@@ -209,56 +131,6 @@ Namespace System.Windows.Forms
             End Get
         End Property
 
-        Public Property Text As String
-            Get
-                Return _strTexte
-            End Get
-            Set(ByVal p_value As String)
-                _strTexte = p_value
-                _strTexteDefaut = p_value
-                f_Actualiser(True)
-            End Set
-        End Property
-
-        Public Property Tag As Object
-            Get
-                Return _oTag
-            End Get
-            Set(ByVal p_value As Object)
-                _oTag = p_value
-            End Set
-        End Property
-
-        Public Property Code_Localisation As String Implements IRibbonElement.Code_Localisation
-            Get
-                Return _strCode_Localisation
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public Property Code_Localisation_ToolTip As String Implements IRibbonElement.Code_Localisation_ToolTip
-            Get
-                Return _strCode_Localisation_ToolTip
-            End Get
-            Set(ByVal p_value As String)
-                _strCode_Localisation_ToolTip = If(p_value, String.Empty)
-            End Set
-        End Property
-
-        Public ReadOnly Property Default_Localisation As String Implements IRibbonElement.Default_Localisation
-            Get
-                Return _strTexteDefaut
-            End Get
-        End Property
-
-        Public ReadOnly Property Default_Localisation_ToolTip As String Implements IRibbonElement.Default_Localisation_ToolTip
-            Get
-                Return _strToolTipDefaut
-            End Get
-        End Property
-
         ''' <summary>A disabled panel draws its items greyed and ignores clicks on them.</summary>
         Public Property Enabled As Boolean
             Get
@@ -267,7 +139,7 @@ Namespace System.Windows.Forms
             Set(ByVal p_value As Boolean)
                 If _blnEnabled <> p_value Then
                     _blnEnabled = p_value
-                    f_Actualiser(False)
+                    f_Redessiner(False)
                 End If
             End Set
         End Property
@@ -279,7 +151,7 @@ Namespace System.Windows.Forms
             Set(ByVal p_value As Boolean)
                 If _blnVisible <> p_value Then
                     _blnVisible = p_value
-                    f_Actualiser(True)
+                    f_Redessiner(True)
                 End If
             End Set
         End Property
@@ -291,7 +163,7 @@ Namespace System.Windows.Forms
             End Get
             Set(ByVal p_value As Boolean)
                 _blnButtonMoreVisible = p_value
-                f_Actualiser(False)
+                f_Redessiner(False)
             End Set
         End Property
 
@@ -302,7 +174,7 @@ Namespace System.Windows.Forms
             End Get
             Set(ByVal p_value As Boolean)
                 _blnDoNotChangeOrder = p_value
-                f_Actualiser(True)
+                f_Redessiner(True)
             End Set
         End Property
 
@@ -312,7 +184,7 @@ Namespace System.Windows.Forms
             End Get
             Set(ByVal p_value As RibbonPanelFlowDirection)
                 _eFlowsTo = p_value
-                f_Actualiser(True)
+                f_Redessiner(True)
             End Set
         End Property
 
@@ -323,7 +195,7 @@ Namespace System.Windows.Forms
             End Get
             Set(ByVal p_value As RibbonElementSizeMode)
                 _eSizeModeForce = p_value
-                f_Actualiser(True)
+                f_Redessiner(True)
             End Set
         End Property
 
@@ -331,24 +203,10 @@ Namespace System.Windows.Forms
 
 #Region "Méthodes"
 
-        Public Sub Set_Localisation(ByVal p_strTexte As String, ByVal p_blnToolTip As Boolean) Implements IRibbonElement.Set_Localisation
-            If p_blnToolTip Then
-                _strToolTip = p_strTexte
-            Else
-                _strTexte = p_strTexte
-                f_Actualiser(True)
-            End If
-        End Sub
-
-        Friend Function f_Ribbon() As Ribbon Implements IRibbonParent.f_Ribbon
+        Friend Overrides Function f_Ribbon() As Ribbon
             If Tab Is Nothing Then Return Nothing
             Return Tab.Ribbon
         End Function
-
-        Private Sub f_Actualiser(ByVal p_blnMiseEnPage As Boolean)
-            Dim l_oRibbon As Ribbon = f_Ribbon()
-            If l_oRibbon IsNot Nothing Then l_oRibbon.f_Actualiser(p_blnMiseEnPage)
-        End Sub
 
         ''' <summary>
         ''' Lays the visible items out from p_intX, p_intY within p_intHauteur, and returns the
@@ -415,16 +273,12 @@ Namespace System.Windows.Forms
         End Function
 
         Private Function f_LargeurTitre(ByVal p_oGraphics As Graphics, ByVal p_oFont As Font) As Integer
-            Return RibbonRendu.f_LargeurTexte(p_oGraphics, p_oFont, _strTexte) + If(_blnButtonMoreVisible, 24, 10)
+            Return RibbonRendu.f_LargeurTexte(p_oGraphics, p_oFont, Text) + If(_blnButtonMoreVisible, 24, 10)
         End Function
 
         Friend Function f_ItemA(ByVal p_oPoint As Point) As RibbonItem
             If Not _blnVisible OrElse Not Bounds.Contains(p_oPoint) Then Return Nothing
-            For Each l_oItem As RibbonItem In _colItems
-                Dim l_oTrouve As RibbonItem = l_oItem.f_ItemA(p_oPoint)
-                If l_oTrouve IsNot Nothing Then Return l_oTrouve
-            Next
-            Return Nothing
+            Return RibbonItem.f_ItemDans(_colItems, p_oPoint)
         End Function
 
 #End Region
