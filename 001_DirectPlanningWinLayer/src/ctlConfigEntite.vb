@@ -698,7 +698,7 @@ Public Class ctlConfigEntite
             Return False
         End If
     End Function
-    Private Sub _oclaGestionEntite_Message(ByVal p_strMessage As String, ByVal p_strTitre As String, ByVal p_Boutons As System.Windows.Forms.MessageBoxButtons, ByVal p_Options As System.Windows.Forms.MessageBoxOptions, ByVal p_BouttonDefaut As System.Windows.Forms.MessageBoxDefaultButton, ByVal p_Icon As System.Windows.Forms.MessageBoxIcon, ByRef p_Args As DirectPlanning.WinLayer.AppGestionArg) Handles _oclaGestionEntite.Message
+    Private Sub _oclaGestionEntite_Message(ByVal p_strMessage As String, ByVal p_strTitre As String, ByVal p_Boutons As System.Windows.Forms.MessageBoxButtons, ByVal p_Options As System.Windows.Forms.MessageBoxOptions, ByVal p_BouttonDefaut As System.Windows.Forms.MessageBoxDefaultButton, ByVal p_Icon As System.Windows.Forms.MessageBoxIcon, ByRef p_Args As DirectPlanning.AppLayer.AppGestionArg) Handles _oclaGestionEntite.Message
 
         ' Without a containing form no box is shown, and p_Args.Retour keeps whatever value it
         ' had.
@@ -706,7 +706,7 @@ Public Class ctlConfigEntite
             p_Args.Retour = MessageBox.Show(Formulaire_Conteneur, p_strMessage, p_strTitre, p_Boutons, p_Icon, p_BouttonDefaut, p_Options)
         End If
     End Sub
-    Private Sub _oclaGestionEntite_Message_Court(ByVal p_strMessage As String, ByVal p_strTitre As String, ByVal p_Boutons As System.Windows.Forms.MessageBoxButtons, ByVal p_Icon As System.Windows.Forms.MessageBoxIcon, ByRef p_Args As DirectPlanning.WinLayer.AppGestionArg) Handles _oclaGestionEntite.Message_Court
+    Private Sub _oclaGestionEntite_Message_Court(ByVal p_strMessage As String, ByVal p_strTitre As String, ByVal p_Boutons As System.Windows.Forms.MessageBoxButtons, ByVal p_Icon As System.Windows.Forms.MessageBoxIcon, ByRef p_Args As DirectPlanning.AppLayer.AppGestionArg) Handles _oclaGestionEntite.Message_Court
         If Not Formulaire_Conteneur Is Nothing Then
             p_Args.Retour = MessageBox.Show(Formulaire_Conteneur, p_strMessage, p_strTitre, p_Boutons, p_Icon)
         End If

@@ -18,7 +18,7 @@ Public Class ctlConfigGeneral
     Dim _oTypeplanning As eTypePlanning
 
 #Region "Initialisation du contrôle"
-    Sub New(ByRef p_oBag As CalreVo.Kernel.claBag)
+    Sub New(ByRef p_oBag As DirectPlanning.claBag)
 
         MyBase.New(p_oBag)
 

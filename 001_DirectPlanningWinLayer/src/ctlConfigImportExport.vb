@@ -16,7 +16,7 @@ Public Class ctlConfigImportExport
     ''' </summary>
     Private _blnModificationEnCours As Boolean
 
-    Public Sub New(ByRef p_oBag As Kernel.ClaBag)
+    Public Sub New(ByRef p_oBag As DirectPlanning.claBag)
         MyBase.New(p_oBag)
         ' Cet appel est requis par le concepteur.
         InitializeComponent()

@@ -32,7 +32,7 @@ Public Class ctlConfigTaches
     ''' <summary>
     ''' The base class receives the Bag before the designer builds the controls.
     ''' </summary>
-    Public Sub New(ByVal p_oBag As AppLayer.claBag)
+    Public Sub New(ByVal p_oBag As DirectPlanning.claBag)
         MyBase.New(p_oBag)
 
         ' Cet appel est requis par le concepteur.

@@ -221,7 +221,7 @@ Public Class ctlDetailTacheQuantiteIndustrie
     ''' <summary>
     ''' Texts come from the bag given to the constructor; p_oBag is not read.
     ''' </summary>
-    Public Sub Localiser(ByRef p_oBag As DirectPlanning.WinLayer.claBag) Implements IDetailTacheBase.Localiser
+    Public Sub Localiser(ByRef p_oBag As DirectPlanning.claBag) Implements IDetailTacheBase.Localiser
         ' MODULE : "Onglet 1-Quantité"
         Me.lbl_Quantite_Top_Gauche.Text = Me._obag.Local.GetText(My.Resources.ID_RES, "_#1342", "Planification initiale prévue")
         Me.lin_Quantite_Top_Gauche.Text = Me._obag.Local.GetText(My.Resources.ID_RES, "_#1330", "Quantité engagée prévue")

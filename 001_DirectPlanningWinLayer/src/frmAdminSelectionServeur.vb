@@ -5,7 +5,7 @@ Public Class frmAdminSelectionServeur
     Private _strServeur As String = CStr(False)
     Private _blnDistantUniquement As Boolean = False
     Private _oServeur As claBaseSQLSERVER
-    Private _obag As DPAppData.claBag
+    Private _obag As DirectPlanning.claBag
     Private _blnListeChargee As Boolean
 
     Public ReadOnly Property Selection_Local() As Boolean
@@ -30,7 +30,7 @@ Public Class frmAdminSelectionServeur
         _oServeur = New claBaseSQLSERVER
     End Sub
 
-    Public Sub New(ByRef p_oBag As DPAppData.claBag)
+    Public Sub New(ByRef p_oBag As DirectPlanning.claBag)
 
         ' créer ressources
 

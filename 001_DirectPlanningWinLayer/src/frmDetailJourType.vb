@@ -27,7 +27,7 @@ Public Class frmDetailJourType
 #End Region
 
 #Region "Constructeurs"
-    Sub New(ByRef p_oBag As DirectPlanning.AppLayer.claBag, _
+    Sub New(ByRef p_oBag As DirectPlanning.claBag, _
             ByRef p_oPlanning As DirectPlanning.AppLayer.ClaAppPlanning, _
             ByRef p_frmListParent As WinLayer.frmAdvListeRoot)
         MyBase.New(p_oBag, p_oPlanning, p_frmListParent)

@@ -28,7 +28,7 @@ Public Class frmDetailLien2
     ''' <param name="p_oBag">Objet technique</param>
     ''' <param name="p_oPlanning">Planning actif</param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal p_oBag As AppData.claBag, ByVal p_oPlanning As AppLayer.ClaAppPlanning, ByVal p_frmListeParent As frmAdvListeRoot)
+    Public Sub New(ByVal p_oBag As DirectPlanning.claBag, ByVal p_oPlanning As AppLayer.ClaAppPlanning, ByVal p_frmListeParent As frmAdvListeRoot)
 
         MyBase.New(p_oBag, p_oPlanning, p_frmListeParent)
 

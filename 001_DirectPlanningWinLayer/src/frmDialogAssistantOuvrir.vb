@@ -1072,18 +1072,18 @@ Public Class frmDialogAssistantOuvrir
 
     End Sub
 
-    Private Sub _oPlanning_Import_DataSetSuivant(ByVal e As DirectPlanning.DataLayer.DataScriptEventArg) Handles _oPlanning.Import_DataSetSuivant
+    Private Sub _oPlanning_Import_DataSetSuivant(ByVal e As CalreVo.Data.DataScriptEventArg) Handles _oPlanning.Import_DataSetSuivant
         Me.prg_Database.Value += 1
     End Sub
 
-    Private Sub _oPlanning_Import_Max_Datasets(ByVal e As DirectPlanning.DataLayer.DataScriptEventArg) Handles _oPlanning.Import_Max_Datasets
+    Private Sub _oPlanning_Import_Max_Datasets(ByVal e As CalreVo.Data.DataScriptEventArg) Handles _oPlanning.Import_Max_Datasets
         ' The maximum is three above the announced dataset count; for example, 10 datasets
         ' give 13. Import_DataSetSuivant adds through Value, which throws
         ' ArgumentOutOfRangeException past Maximum.
         Me.prg_Database.Maximum = e.Valeur + 3
     End Sub
 
-    Private Sub _oPlanning_Import_RAZ(ByVal e As DirectPlanning.DataLayer.DataScriptEventArg) Handles _oPlanning.Import_RAZ
+    Private Sub _oPlanning_Import_RAZ(ByVal e As CalreVo.Data.DataScriptEventArg) Handles _oPlanning.Import_RAZ
         Me.prg_Database.Value = 0
     End Sub
 
