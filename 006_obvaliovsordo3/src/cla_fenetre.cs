@@ -5,8 +5,8 @@ namespace obvalio.vsordo3
     /// </summary>
     public class cla_fenetre
     {
-        internal int valeur1;
-        internal int valeur2;
+        internal int start;
+        internal int end;
         internal int valeur3;
     }
 }

@@ -93,7 +93,7 @@ namespace obvalio.vsordo3
                 clone.ListeMachines[i] = ListeMachines[i].clone();
 
 
-            // Each cloned operation replaces its original in the cloned machine's enCours array at
+            // Each cloned operation replaces its original in the cloned machine's operations array at
             // the same slot, keeping the machine sequence order identical.
             for (i = 0; i < ListeOperations.Length; i++)
             {
@@ -102,18 +102,18 @@ namespace obvalio.vsordo3
                 cla_machine machine = clone.ListeOperations[i].affecte;
                 cla_machine machineInterne = ope.affecte;
 
-                for (j = 0; j < machineInterne.enCours.Length; j++)
+                for (j = 0; j < machineInterne.operations.Length; j++)
                 {
-                    if (machineInterne.enCours[j] == ope)
+                    if (machineInterne.operations[j] == ope)
                     {
-                        machine.enCours[j] = clone.ListeOperations[i];
+                        machine.operations[j] = clone.ListeOperations[i];
                         break;
                     }
                 }
 
                 // The loop ran to the end without a break, meaning the operation is missing from
                 // its own machine's list; the solution is inconsistent, so the copy is abandoned.
-                if (j == machineInterne.enCours.Length)
+                if (j == machineInterne.operations.Length)
                 {
                     throw new cla_ordoException(-2);
                 }
@@ -147,13 +147,13 @@ namespace obvalio.vsordo3
                 }
                 for (j = 0; j < ope.getNbPredecesseur(); j++)
                 {
-                    ope.listePred[j] = clone.ListeOperations[ope.predecesseurs[j]];
+                    ope.predecesseurs[j] = clone.ListeOperations[ope.arc[j]];
                 }
 
 
                 for (j = 0; j < ope.getNbSuccesseur(); j++)
                 {
-                    ope.listeSucc[j] = clone.ListeOperations[ope.successeurs[j]];
+                    ope.successeurs[j] = clone.ListeOperations[ope.succ[j]];
                 }
 
             }
@@ -171,14 +171,14 @@ namespace obvalio.vsordo3
                     {
                         if (clone.ListeOperations[k].numero == jobClone.numOperations[j])
                         {
-                            jobClone.affecteOperations[j] = clone.ListeOperations[k];
+                            jobClone.operations[j] = clone.ListeOperations[k];
                             break;
                         }
                     }
 
                     // Back-reference to the job; if no numero matched, the slot keeps whatever
                     // job.clone() put there.
-                    jobClone.affecteOperations[j].job = jobClone;
+                    jobClone.operations[j].job = jobClone;
                 }
 
             }
@@ -270,8 +270,8 @@ namespace obvalio.vsordo3
                 ope.fin = ope.debut + ope.duree;
                 for (k = 0; k < ope.getNbSuccesseur(); k++)
                 {
-                    int numSucc = ope.successeurs[k];
-                    cla_operation succ = ope.listeSucc[k];
+                    int numSucc = ope.succ[k];
+                    cla_operation succ = ope.successeurs[k];
                     int tempsArc = ope.tempsArcsSucc[k];
 
                     // An operation can start only once every predecessor has ended plus its arc
@@ -303,20 +303,20 @@ namespace obvalio.vsordo3
                 // the instance infeasible; the exception carries its code for reporting.
                 if (ope.aDateLimite)
                 {
-                    int fin = machine.Fin(ope.debutAuPlusTot, ope.duree);
+                    int fin = machine.GetEndTime(ope.debutAuPlusTot, ope.duree);
                     if (fin > ope.dateLimite)
                     {
                         cla_ordoException erreur = new cla_ordoException(-7);
-                        erreur.code_ope = ope.code;
+                        erreur.code_ope = ope.identifiant;
                         throw erreur;
                     }
                     // debutAuPlusTard keeps its value between iterations, so it is only meaningful
                     // inside the aDateLimite branches that just set it.
-                    debutAuPlusTard = machine.Debut(ope.dateLimite, ope.duree);
+                    debutAuPlusTard = machine.GetStartTime(ope.dateLimite, ope.duree);
                 }
                 for (k = 0; k < ope.getNbPredecesseur(); k++)
                 {
-                    pred = ope.listePred[k];
+                    pred = ope.predecesseurs[k];
                     cla_machine machinePred = pred.affecte;
                     int tempsArc = ope.tempsArcsPred[k];
 
@@ -325,7 +325,7 @@ namespace obvalio.vsordo3
                         // The predecessor must end lag units before the latest start, measured in
                         // the predecessor machine's calendar; only a tighter (smaller) deadline
                         // replaces an existing one.
-                        int finAuPlusTard = machinePred.Fin(debutAuPlusTard, -tempsArc);
+                        int finAuPlusTard = machinePred.GetEndTime(debutAuPlusTard, -tempsArc);
                         if (!pred.aDateLimite || finAuPlusTard < pred.dateLimite)
                         {
                             pred.dateLimite = finAuPlusTard;
@@ -381,13 +381,13 @@ namespace obvalio.vsordo3
             {
                 ope = ListeOperations[ordre[nbArcsTestes]];
                 // The machine is looked up through idMachines/numMachine rather than affecte.
-                int idMachine = ope.idMachines[ope.numMachine];
+                int idMachine = ope.identifiant_machine[ope.numMachine];
                 cla_machine machine = ListeMachines[idMachine];
-                ope.debutAuPlusTard = machine.Debut(ope.dateLimite, ope.duree);
+                ope.debutAuPlusTard = machine.GetStartTime(ope.dateLimite, ope.duree);
                 int k;
                 for (k = 0; k < ope.getNbPredecesseur(); k++)
                 {
-                    int numPred = ope.predecesseurs[k];
+                    int numPred = ope.arc[k];
 
                     arcs[numPred]--;
                     if (arcs[numPred] == 0)
@@ -461,12 +461,12 @@ namespace obvalio.vsordo3
                 // Fin.
                 cla_machine machine = operationCourante.affecte;
                 if (operationCourante.precedentMachine != null)
-                    operationCourante.tempsReglage = machine.reglage(machine.etat, operationCourante.attributs);
+                    operationCourante.tempsReglage = machine.GetSetupTime(machine.etat, operationCourante.attributs);
                 else
                     operationCourante.tempsReglage = 0;
 
-                operationCourante.debutReglage = machine.prochainDebut(machine.dateDispo);
-                debutMachine = machine.Fin(operationCourante.debutReglage, operationCourante.tempsReglage);
+                operationCourante.debutReglage = machine.GetEarliestStart(machine.dateDispo);
+                debutMachine = machine.GetEndTime(operationCourante.debutReglage, operationCourante.tempsReglage);
                 operationCourante.debutAuPlusTot = divers.max(operationCourante.dateDisponibilite, debutMachine);
                 operationCourante.debutReglage = 0;
                 operationCourante.queue = 0;
@@ -483,15 +483,15 @@ namespace obvalio.vsordo3
                 operationCourante = ListeOperations[ListeTriee[indice]];
                 cla_machine machine = operationCourante.affecte;
                 // Snapped to the machine's next working instant before scheduling.
-                operationCourante.debutAuPlusTot = machine.prochainDebut(operationCourante.debutAuPlusTot);
+                operationCourante.debutAuPlusTot = machine.GetEarliestStart(operationCourante.debutAuPlusTot);
                 if (operationCourante.precedentMachine != null)
-                    operationCourante.tempsReglage = machine.reglage(machine.etat, operationCourante.attributs);
+                    operationCourante.tempsReglage = machine.GetSetupTime(machine.etat, operationCourante.attributs);
                 else
                     operationCourante.tempsReglage = 0;
 
-                operationCourante.debutReglage = machine.Debut(operationCourante.debutAuPlusTot, operationCourante.tempsReglage);
+                operationCourante.debutReglage = machine.GetStartTime(operationCourante.debutAuPlusTot, operationCourante.tempsReglage);
                 operationCourante.debut = operationCourante.debutAuPlusTot;
-                operationCourante.fin = machine.Fin(operationCourante.debut, operationCourante.duree);
+                operationCourante.fin = machine.GetEndTime(operationCourante.debut, operationCourante.duree);
 
                 // Returns immediately, leaving dates partly computed and the criteria and bounds
                 // untouched.
@@ -508,8 +508,8 @@ namespace obvalio.vsordo3
                 int nbSucc = operationCourante.getNbSuccesseur();
                 for (i = 0; i < nbSucc; i++)
                 {
-                    int numSucc = operationCourante.successeurs[i];
-                    cla_operation succ = operationCourante.listeSucc[i];
+                    int numSucc = operationCourante.succ[i];
+                    cla_operation succ = operationCourante.successeurs[i];
                     int tempsArc = operationCourante.tempsArcsSucc[i];
                     // Non-negative lag: successor starts at least lag after this end. Negative
                     // lag: the successor may start before this end, counted back through the
@@ -522,8 +522,8 @@ namespace obvalio.vsordo3
                     }
                     else
                     {
-                        int temp = machine.Debut(operationCourante.fin, -tempsArc);
-                        temp = succ.affecte.ajusterDate(temp);
+                        int temp = machine.GetStartTime(operationCourante.fin, -tempsArc);
+                        temp = succ.affecte.GetLatestEnd(temp);
                         if (succ.debutAuPlusTot < temp)
                             succ.debutAuPlusTot = temp;
                     }
@@ -541,9 +541,9 @@ namespace obvalio.vsordo3
                 {
                     int numSuivant = operationCourante.numSuivantMachine;
                     cla_operation suivant = operationCourante.suivantMachine;
-                    suivant.tempsReglage = machine.reglage(operationCourante.attributs, suivant.attributs);
-                    suivant.debutReglage = machine.prochainDebut(operationCourante.fin);
-                    debutMachine = machine.Fin(suivant.debutReglage, suivant.tempsReglage);
+                    suivant.tempsReglage = machine.GetSetupTime(operationCourante.attributs, suivant.attributs);
+                    suivant.debutReglage = machine.GetEarliestStart(operationCourante.fin);
+                    debutMachine = machine.GetEndTime(suivant.debutReglage, suivant.tempsReglage);
                     if (suivant.debutAuPlusTot < debutMachine)
                         suivant.debutAuPlusTot = debutMachine;
 
@@ -586,7 +586,7 @@ namespace obvalio.vsordo3
 
                     for (i = 0; i < nbPred; i++)
                     {
-                        cla_operation predecesseur = operationCourante.listePred[i];
+                        cla_operation predecesseur = operationCourante.predecesseurs[i];
 
                         // Uses fin minus debutAuPlusTot, so calendar gaps inside the operation are
                         // included in its length.
@@ -683,9 +683,9 @@ namespace obvalio.vsordo3
 
                 // Setup is computed from the machine's initial state for every operation, not only
                 // those with a previous machine operation.
-                operationCourante.tempsReglage = machine.reglage(machine.etat, operationCourante.attributs);
-                operationCourante.debutReglage = machine.prochainDebut(machine.dateDispo);
-                temp = machine.Fin(operationCourante.debutReglage, operationCourante.tempsReglage);
+                operationCourante.tempsReglage = machine.GetSetupTime(machine.etat, operationCourante.attributs);
+                operationCourante.debutReglage = machine.GetEarliestStart(machine.dateDispo);
+                temp = machine.GetEndTime(operationCourante.debutReglage, operationCourante.tempsReglage);
                 operationCourante.debutAuPlusTot = divers.max(operationCourante.dateDisponibilite, temp);
                 operationCourante.debutReglage = 0;
                 operationCourante.queue = 0;
@@ -695,7 +695,7 @@ namespace obvalio.vsordo3
                 operationCourante.dateEcheance = operationCourante.dateEcheanceInitiale;
                 operationCourante.aDateLimite = operationCourante.aDateLimiteInitiale;
                 operationCourante.dateLimite = operationCourante.dateLimiteInitiale;
-                operationCourante.fin = machine.Fin(operationCourante.debut, operationCourante.duree);
+                operationCourante.fin = machine.GetEndTime(operationCourante.debut, operationCourante.duree);
                 operationCourante.job.retard = 0;
             }
 
@@ -716,7 +716,7 @@ namespace obvalio.vsordo3
                     nbPredecesseur = operationCourante.getNbPredecesseur();
                     for (k = 0; k < nbPredecesseur; k++)
                     {
-                        predecesseur = operationCourante.listePred[k];
+                        predecesseur = operationCourante.predecesseurs[k];
 
                         int tempsArc = operationCourante.tempsArcsPred[k];
 
@@ -728,8 +728,8 @@ namespace obvalio.vsordo3
                         }
                         else
                         {
-                            temp = machine.Debut(predecesseur.fin, -tempsArc);
-                            temp = machine.ajusterDate(temp);
+                            temp = machine.GetStartTime(predecesseur.fin, -tempsArc);
+                            temp = machine.GetLatestEnd(temp);
 
                             if (dateAuPlusTot < temp)
                                 dateAuPlusTot = temp;
@@ -741,8 +741,8 @@ namespace obvalio.vsordo3
                     if (operationCourante.precedentMachine != null)
                     {
                         predecesseur = operationCourante.precedentMachine;
-                        operationCourante.tempsReglage = machine.reglage(predecesseur.attributs, operationCourante.attributs);
-                        temp = machine.Fin(predecesseur.fin, operationCourante.tempsReglage);
+                        operationCourante.tempsReglage = machine.GetSetupTime(predecesseur.attributs, operationCourante.attributs);
+                        temp = machine.GetEndTime(predecesseur.fin, operationCourante.tempsReglage);
                         if (dateAuPlusTot < temp)
                             dateAuPlusTot = temp;
                     }
@@ -751,11 +751,11 @@ namespace obvalio.vsordo3
                     // once the schedule is stable.
                     if (operationCourante.debutAuPlusTot < dateAuPlusTot)
                     {
-                        operationCourante.debutAuPlusTot = machine.prochainDebut(dateAuPlusTot);
-                        operationCourante.tempsReglage = machine.reglage(machine.etat, operationCourante.attributs);
-                        operationCourante.debutReglage = machine.Debut(operationCourante.debutAuPlusTot, operationCourante.tempsReglage);
+                        operationCourante.debutAuPlusTot = machine.GetEarliestStart(dateAuPlusTot);
+                        operationCourante.tempsReglage = machine.GetSetupTime(machine.etat, operationCourante.attributs);
+                        operationCourante.debutReglage = machine.GetStartTime(operationCourante.debutAuPlusTot, operationCourante.tempsReglage);
                         operationCourante.debut = operationCourante.debutAuPlusTot;
-                        operationCourante.fin = machine.Fin(operationCourante.debut, operationCourante.duree);
+                        operationCourante.fin = machine.GetEndTime(operationCourante.debut, operationCourante.duree);
 
                         if (operationCourante.aDateLimite && operationCourante.fin > operationCourante.dateLimite)
                             return -7;
@@ -904,7 +904,7 @@ namespace obvalio.vsordo3
             ope = ListeOperations[p_numOpe];
             for (int i = 0; i < ope.getNbSuccesseur(); i++)
             {
-                toutesOpeSucc[k] = ope.successeurs[i];
+                toutesOpeSucc[k] = ope.succ[i];
                 k++;
             }
 
@@ -924,11 +924,11 @@ namespace obvalio.vsordo3
 
                 for (int i = 0; i < opeCourante.getNbSuccesseur(); i++)
                 {
-                    if (opeVisite[opeCourante.successeurs[i]])
+                    if (opeVisite[opeCourante.succ[i]])
                         continue;
-                    toutesOpeSucc[k] = opeCourante.successeurs[i];
+                    toutesOpeSucc[k] = opeCourante.succ[i];
                     k++;
-                    opeVisite[opeCourante.successeurs[i]] = true;
+                    opeVisite[opeCourante.succ[i]] = true;
                 }
 
                 if (opeCourante.numSuivantMachine != -1)
@@ -985,7 +985,7 @@ namespace obvalio.vsordo3
             }
 
             machine = operation1.affecte;
-            machine.retirer(operation1);
+            machine.RemoveOperation(operation1);
 
             operation1.numSuivantMachine = id_ope_apres;
             operation1.suivantMachine = operationApres;
@@ -1005,9 +1005,9 @@ namespace obvalio.vsordo3
             }
 
             if (id_ope2 != -1)
-                idMachine = operation2.idMachines[operation2.numMachine];
+                idMachine = operation2.identifiant_machine[operation2.numMachine];
             else
-                idMachine = operationApres.idMachines[operationApres.numMachine];
+                idMachine = operationApres.identifiant_machine[operationApres.numMachine];
 
             machine = ListeMachines[idMachine];
 
@@ -1015,7 +1015,7 @@ namespace obvalio.vsordo3
             // is rejected.
             for (i = 0; i < operation1.machinesPossibles.Length; i++)
             {
-                if (idMachine == operation1.idMachines[i])
+                if (idMachine == operation1.identifiant_machine[i])
                     break;
             }
 
@@ -1030,9 +1030,9 @@ namespace obvalio.vsordo3
             operation1.duree = operation1.tempsOperations[i];
 
             if (id_ope2 != -1)
-                machine.insererApres(operation1, operation2);
+                machine.InsertOperationAfter(operation1, operation2);
             else
-                machine.inserer(operation1, 0);
+                machine.InsertOperation(operation1, 0);
 
             return true;
         }

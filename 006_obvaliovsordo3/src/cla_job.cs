@@ -10,17 +10,19 @@ namespace obvalio.vsordo3
     public class cla_job
     {
         internal Int32 xjob;
-        internal Int32[] opera;
+        internal Int32[] numOperations;
         internal cla_operation[] operations;
         internal Int32 nbop;
+        internal Int32 retard;          // retard du job dans la solution evaluee
 
         // Constructeur
         public cla_job()
         {
             xjob = -1;
-            opera = null;
+            numOperations = null;
             operations = null;
             nbop = 0;
+            retard = 0;
         }
 
         // Clônage du job
@@ -31,11 +33,12 @@ namespace obvalio.vsordo3
             job.xjob = this.xjob;
             // The id array is shared with the source job, not copied, so writing through either
             // job changes both.
-            job.opera = this.opera;
+            job.numOperations = this.numOperations;
             // The copy gets an array of the same length but every slot is null, and it throws if
             // the source has no operations yet.
             job.operations = new cla_operation[this.operations.Length];
             job.nbop = this.nbop;
+            job.retard = this.retard;
 
             return job;
         }
@@ -56,9 +59,9 @@ namespace obvalio.vsordo3
             if (this.operations == null)
             {
                 this.operations = new cla_operation[1];
-                this.opera = new Int32[1];
+                this.numOperations = new Int32[1];
                 this.operations[0] = opera;
-                this.opera[0] = opera.xoper;
+                this.numOperations[0] = opera.numero;
             }
             else
             {
@@ -69,14 +72,14 @@ namespace obvalio.vsordo3
                 for (i = 0; i < this.operations.Length; i++)
                 {
                     operationst[i] = this.operations[i];
-                    operast[i] = this.opera[i];
+                    operast[i] = this.numOperations[i];
                 }
                 this.operations = operationst;
                 this.operations[this.operations.Length - 1] = opera;
-                this.opera = operast;
-                // opera and operations stay aligned: slot i of opera always holds the xoper of
-                // operations[i].
-                this.opera[this.opera.Length - 1] = opera.xoper;
+                this.numOperations = operast;
+                // numOperations and operations stay aligned: slot i of numOperations always holds
+                // the numero of operations[i].
+                this.numOperations[this.numOperations.Length - 1] = opera.numero;
             }
             // Back link set last; an operation added to a second job is pointed at that job
             // instead.

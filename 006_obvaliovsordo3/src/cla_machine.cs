@@ -14,13 +14,13 @@ namespace obvalio.vsordo3
 
         internal int[] setupTimes;
 
-        internal int[] attributeStates;
+        internal int[] etatInitial;
 
-        internal int availableFrom;
+        internal int dateDispoInitiale;
 
         internal int capacity;
 
-        internal int currentIndex;
+        internal int dateDispo;
 
         internal cla_operation[] initialOperations;
 
@@ -28,9 +28,9 @@ namespace obvalio.vsordo3
 
         internal cla_operation[] operations;
 
-        internal int[] attributeCounts;
+        internal int[] etat;
 
-        internal int kind;
+        internal int charge;
 
         internal int nbOperations;
 
@@ -41,19 +41,21 @@ namespace obvalio.vsordo3
             this.setupTimes = new int[20];
             // -1 means "no value set" for that attribute; GetSetupTime treats -1 as absent rather
             // than as a matrix index.
-            this.attributeStates = new int[20];
-            this.attributeCounts = new int[20];
+            this.etatInitial = new int[20];
+            this.etat = new int[20];
             for (int i = 0; i < 20; i++)
             {
-                this.attributeStates[i] = -1;
+                this.etatInitial[i] = -1;
                 this.setupMatrices[i] = null;
                 this.setupTimes[i] = 0;
             }
 
-            this.availableFrom = 0;
+            this.dateDispoInitiale = 0;
             this.capacity = 0;
             this.nbOperations = 0;
-            this.currentIndex = -1;
+            this.dateDispo = -1;
+            // -1 : pas encore de sous-probleme (cla_workshopFlexible.decomposer)
+            this.group = -1;
         }
 
         /// <summary>
@@ -65,11 +67,11 @@ namespace obvalio.vsordo3
         public cla_machine clone()
         {
             cla_machine copy = new cla_machine();
-            copy.kind = this.kind;
-            copy.availableFrom = this.availableFrom;
+            copy.charge = this.charge;
+            copy.dateDispoInitiale = this.dateDispoInitiale;
             copy.group = this.group;
             copy.windows = this.windows;
-            copy.attributeStates = this.attributeStates;
+            copy.etatInitial = this.etatInitial;
             copy.id = this.id;
             copy.name = this.name;
             copy.attributeValues = this.attributeValues;
@@ -79,7 +81,7 @@ namespace obvalio.vsordo3
             copy.operations = new cla_operation[this.capacity];
             copy.setupMatrices = this.setupMatrices;
             copy.setupTimes = this.setupTimes;
-            copy.currentIndex = this.currentIndex;
+            copy.dateDispo = this.dateDispo;
             copy.nbOperations = this.nbOperations;
             return copy;
         }

@@ -5,7 +5,7 @@ namespace obvalio.vsordo3
     public class cla_operation
     {
         internal int identifiant;
-        internal int job;
+        internal cla_job job;
         internal int ordonancement;
         internal int[] num_machine;
         internal Double temps_operationnel;
@@ -15,30 +15,29 @@ namespace obvalio.vsordo3
         internal int ope_debut_fixe;
         internal bool visited;
         internal int rang;
-        internal cla_job ref_job;
         internal int[] identifiant_machine;
-        internal cla_machine[] machine;
+        internal cla_machine[] machinesPossibles;
         internal String[] identifiant_machine_string;
         internal int machine_assignee;
         internal int[] succ;
         internal cla_operation[] successeurs;
-        internal int[] pred;
+        internal int[] tempsArcsSucc;
         internal int[] arc;
         internal cla_operation[] predecesseurs;
-        internal int[] position;
+        internal int[] tempsArcsPred;
         internal String[] arccode;
-        internal int[] arcprecedence;
+        internal int[] attributs;
         internal int machinesetupplanning;
         internal int etatsetupplanning;
-        internal cla_operation sucsetupoperation;
+        internal cla_operation suivantMachine;
         internal int etatoperation;
-        internal cla_operation precsetupoperation;
-        internal int etatsetupmachine;
-        internal cla_machine machmachinesetup;
+        internal cla_operation precedentMachine;
+        internal int numMachine;
+        internal cla_machine affecte;
         internal int numero_etat;
         internal int starttimefixed;
-        internal int tmpstarttime;
-        internal int tmpfinishtime;
+        internal int debut;
+        internal int fin;
         internal int status;
         internal bool consommation;
         internal int numinstance;
@@ -50,43 +49,65 @@ namespace obvalio.vsordo3
         internal int consopar;
         internal int consoperiode;
         //---------------------------------------------
+        // Chargement (cla_workshopFlexible) et evaluation (cla_fjssp)
+        internal int numero;                    // indice dans la liste globale des operations
+        internal int indice;                    // indice dans le probleme (sous-probleme) courant
+        internal int[] tempsOperations;         // duree sur chaque machine candidate
+        internal int duree;                     // duree sur la machine affectee
+        internal int dateDisponibilite;
+        internal bool aDateEcheanceInitiale;
+        internal int dateEcheanceInitiale;
+        internal bool aDateLimiteInitiale;
+        internal int dateLimiteInitiale;
+        internal bool aDateEcheance;
+        internal int dateEcheance;
+        internal bool aDateLimite;
+        internal int dateLimite;
+        internal int numPrecedentMachine;       // -1 : premiere sur sa machine
+        internal int numSuivantMachine;         // -1 : derniere sur sa machine
+        internal int debutReglage;
+        internal int tempsReglage;
+        internal int debutAuPlusTot;
+        internal int debutAuPlusTard;
+        internal int queue;
 
         public cla_operation()
         {
             identifiant = -1;
-            job = -1;
+            job = null;
             ordonancement = -1;
             num_machine = null;
             rang = -1;
-            ref_job = null;
             identifiant_machine = null;
-            machine = null;
+            machinesPossibles = null;
             succ = null;
             successeurs = null;
             arc = null;
             predecesseurs = null;
             machinesetupplanning = -1;
-            sucsetupoperation = null;
-            precsetupoperation = null;
+            suivantMachine = null;
+            precedentMachine = null;
             etatsetupplanning = -1;
-            machmachinesetup = null;
-            etatsetupmachine = -1;
+            affecte = null;
+            numMachine = -1;
             etatoperation = -1;
             status = -1;
             // int.MaxValue marks a start time not yet computed, so any real start compares lower.
-            tmpstarttime = int.MaxValue;
-            tmpfinishtime = -1;
+            debut = int.MaxValue;
+            fin = -1;
             starttimefixed = -1;
             tmpmachaffect = -1;
             tmpstarttime2 = -1;
+            numPrecedentMachine = -1;
+            numSuivantMachine = -1;
             // Fixed size of 20; nothing in this class grows these arrays.
             arccode = new String[20];
-            arcprecedence = new int[20];
+            attributs = new int[20];
         }
 
         /// <summary>
         /// Builds a copy for a separate optimisation run. Machines are looked up again by
-        /// identifier in p_fjssp.machine_hash, so the copy points at that problem's machine
+        /// identifier in p_fjssp.ListeMachines, so the copy points at that problem's machine
         /// objects. The int and string arrays are shared with the source, not copied.
         /// </summary>
         public cla_operation clone(cla_fjssp p_fjssp)
@@ -96,16 +117,17 @@ namespace obvalio.vsordo3
             ope.job = job;
             ope.identifiant_machine = identifiant_machine;
             ope.identifiant_machine_string = identifiant_machine_string;
-            ope.etatsetupmachine = etatsetupmachine;
-            // Throws if machine is null, so the source must already have its machines attached.
-            ope.machine = new cla_machine[machine.Length];
-            for (int i = 0; i < machine.Length; i++)
+            ope.numMachine = numMachine;
+            // Throws if machinesPossibles is null, so the source must already have its machines
+            // attached.
+            ope.machinesPossibles = new cla_machine[machinesPossibles.Length];
+            for (int i = 0; i < machinesPossibles.Length; i++)
             {
-                ope.machine[i] = p_fjssp.machine_hash[ope.identifiant_machine[i]];
-                // etatsetupmachine is used as an index into the machine list here;
-                // machmachinesetup stays null when it matches no index, for example at -1.
-                if (i == ope.etatsetupmachine)
-                    ope.machmachinesetup = ope.machine[i];
+                ope.machinesPossibles[i] = p_fjssp.ListeMachines[ope.identifiant_machine[i]];
+                // numMachine is used as an index into the machine list here;
+                // affecte stays null when it matches no index, for example at -1.
+                if (i == ope.numMachine)
+                    ope.affecte = ope.machinesPossibles[i];
             }
             ope.temps_operationnel = temps_operationnel;
             ope.num_machine = num_machine;
@@ -113,10 +135,10 @@ namespace obvalio.vsordo3
             // The link arrays are created empty, sized to the source's counts; the caller has to
             // fill them with operations from the copy.
             ope.successeurs = new cla_operation[getNbSuccesseur()];
-            ope.pred = pred;
+            ope.tempsArcsSucc = tempsArcsSucc;
             ope.arc = arc;
             ope.predecesseurs = new cla_operation[getNbPredecesseur()];
-            ope.position = position;
+            ope.tempsArcsPred = tempsArcsPred;
             ope.ordonancement = ordonancement;
             ope.visited = visited;
             ope.rang = rang;
@@ -125,14 +147,14 @@ namespace obvalio.vsordo3
             ope.ope_position_fixe = ope_position_fixe;
             ope.ope_debut_fixe = ope_debut_fixe;
             ope.arccode = arccode;
-            ope.arcprecedence = arcprecedence;
+            ope.attributs = attributs;
             ope.machine_assignee = machine_assignee;
             ope.etatsetupplanning = etatsetupplanning;
             ope.etatoperation = etatoperation;
             ope.machinesetupplanning = machinesetupplanning;
             ope.starttimefixed = starttimefixed;
-            ope.tmpstarttime = tmpstarttime;
-            ope.tmpfinishtime = tmpfinishtime;
+            ope.debut = debut;
+            ope.fin = fin;
             ope.status = status;
             ope.consommation = consommation;
             ope.numinstance = numinstance;
@@ -142,6 +164,26 @@ namespace obvalio.vsordo3
             ope.tmpfinishtime2 = tmpfinishtime2;
             ope.consopar = consopar;
             // tmpfinishtime2 and consopar are copied, but consoperiode is not and stays 0.
+            ope.numero = numero;
+            ope.indice = indice;
+            ope.tempsOperations = tempsOperations;
+            ope.duree = duree;
+            ope.dateDisponibilite = dateDisponibilite;
+            ope.aDateEcheanceInitiale = aDateEcheanceInitiale;
+            ope.dateEcheanceInitiale = dateEcheanceInitiale;
+            ope.aDateLimiteInitiale = aDateLimiteInitiale;
+            ope.dateLimiteInitiale = dateLimiteInitiale;
+            ope.aDateEcheance = aDateEcheance;
+            ope.dateEcheance = dateEcheance;
+            ope.aDateLimite = aDateLimite;
+            ope.dateLimite = dateLimite;
+            ope.numPrecedentMachine = numPrecedentMachine;
+            ope.numSuivantMachine = numSuivantMachine;
+            ope.debutReglage = debutReglage;
+            ope.tempsReglage = tempsReglage;
+            ope.debutAuPlusTot = debutAuPlusTot;
+            ope.debutAuPlusTard = debutAuPlusTard;
+            ope.queue = queue;
             return ope;
         }
 
@@ -162,8 +204,8 @@ namespace obvalio.vsordo3
         }
 
         /// <summary>
-        /// Appends a successor and returns its index. successeurs, succ and pred stay parallel:
-        /// entry i holds the operation, its arc value and sucsetupplanning. Each call reallocates
+        /// Appends a successor and returns its index. successeurs, succ and tempsArcsSucc stay
+        /// parallel: entry i holds the operation, its arc value and sucsetupplanning. Each call reallocates
         /// and copies all three, so n additions cost O(n²) copying.
         /// </summary>
         internal int add2succ(int p_arc, cla_operation p_succ, int sucsetupplanning)
@@ -172,38 +214,38 @@ namespace obvalio.vsordo3
             {
                 successeurs = new cla_operation[1];
                 succ = new int[1];
-                pred = new int[1];
+                tempsArcsSucc = new int[1];
                 successeurs[0] = p_succ;
                 succ[0] = p_arc;
-                pred[0] = sucsetupplanning;
+                tempsArcsSucc[0] = sucsetupplanning;
             }
             else
             {
                 cla_operation[] new_successeurs = new cla_operation[successeurs.Length + 1];
                 int[] new_succ = new int[succ.Length + 1];
-                // Sized from succ rather than pred, so pred has to stay as long as succ. The
-                // shared arrays that clone hands over are replaced here, not changed in place.
+                // Sized from succ rather than tempsArcsSucc, so tempsArcsSucc has to stay as long as
+                // succ. The shared arrays that clone hands over are replaced here, not changed in place.
                 int[] new_pred = new int[succ.Length + 1];
                 for (int i = 0; i < successeurs.Length; i++)
                 {
                     new_successeurs[i] = successeurs[i];
                     new_succ[i] = succ[i];
-                    new_pred[i] = pred[i];
+                    new_pred[i] = tempsArcsSucc[i];
                 }
                 successeurs = new_successeurs;
                 succ = new_succ;
-                pred = new_pred;
+                tempsArcsSucc = new_pred;
                 successeurs[successeurs.Length - 1] = p_succ;
                 succ[succ.Length - 1] = p_arc;
                 // Uses succ.Length as the index, which is equal to successeurs.Length after the
                 // resize.
-                pred[succ.Length - 1] = sucsetupplanning;
+                tempsArcsSucc[succ.Length - 1] = sucsetupplanning;
             }
             return successeurs.Length - 1;
         }
 
         /// <summary>
-        /// Appends a predecessor and returns its index. predecesseurs, arc and position stay
+        /// Appends a predecessor and returns its index. predecesseurs, arc and tempsArcsPred stay
         /// parallel: entry i holds the operation, its arc value and predsetupplanning.
         /// </summary>
         internal int add2pred(int p_arc, cla_operation p_pred, int predsetupplanning)
@@ -212,29 +254,29 @@ namespace obvalio.vsordo3
             {
                 predecesseurs = new cla_operation[1];
                 arc = new int[1];
-                position = new int[1];
+                tempsArcsPred = new int[1];
                 predecesseurs[0] = p_pred;
                 arc[0] = p_arc;
-                position[0] = predsetupplanning;
+                tempsArcsPred[0] = predsetupplanning;
             }
             else
             {
                 cla_operation[] new_predecesseurs = new cla_operation[predecesseurs.Length + 1];
                 int[] new_arc = new int[arc.Length + 1];
-                // Sized from arc, so arc and position must have matching lengths.
+                // Sized from arc, so arc and tempsArcsPred must have matching lengths.
                 int[] new_position = new int[arc.Length + 1];
                 for (int i = 0; i < predecesseurs.Length; i++)
                 {
                     new_predecesseurs[i] = predecesseurs[i];
                     new_arc[i] = arc[i];
-                    new_position[i] = position[i];
+                    new_position[i] = tempsArcsPred[i];
                 }
                 predecesseurs = new_predecesseurs;
                 arc = new_arc;
-                position = new_position;
+                tempsArcsPred = new_position;
                 predecesseurs[predecesseurs.Length - 1] = p_pred;
                 arc[arc.Length - 1] = p_arc;
-                position[arc.Length - 1] = predsetupplanning;
+                tempsArcsPred[arc.Length - 1] = predsetupplanning;
             }
             return predecesseurs.Length - 1;
         }

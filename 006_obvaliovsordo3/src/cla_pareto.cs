@@ -123,19 +123,19 @@ namespace obvalio.vsordo3
                 somEUi += p_fjssp[j].getEUi();
             }
 
-            // Sum over every machine of every sub-problem of the largest ႷႰ among its non-null
-            // entries in an. For example, machines reaching 10 and 7 in one sub-problem and 12 in
+            // Sum over every machine of every sub-problem of the largest fin among its non-null
+            // entries in operations. For example, machines reaching 10 and 7 in one sub-problem and 12 in
             // another give somCmax = 29.
             for (j = 0; j < p_fjssp.Length; j++)//on regarde tous les sous problemes
             {
-                for (numMachine = 0; numMachine < p_fjssp[j].Ⴍ.Length; numMachine++)//on regarde toutes les machines
+                for (numMachine = 0; numMachine < p_fjssp[j].ListeMachines.Length; numMachine++)//on regarde toutes les machines
                 {
                     // A machine with no non-null entry adds 0 to the sum.
                     cmaxMachine = 0;
-                    for (numOperation = 0; numOperation < p_fjssp[j].Ⴍ[numMachine].an.Length; numOperation++)//on regardre toutes les operations
+                    for (numOperation = 0; numOperation < p_fjssp[j].ListeMachines[numMachine].operations.Length; numOperation++)//on regardre toutes les operations
                     {
-                        if (p_fjssp[j].Ⴍ[numMachine].an[numOperation] != null && cmaxMachine < p_fjssp[j].Ⴍ[numMachine].an[numOperation].ႷႰ)
-                            cmaxMachine = p_fjssp[j].Ⴍ[numMachine].an[numOperation].ႷႰ;
+                        if (p_fjssp[j].ListeMachines[numMachine].operations[numOperation] != null && cmaxMachine < p_fjssp[j].ListeMachines[numMachine].operations[numOperation].fin)
+                            cmaxMachine = p_fjssp[j].ListeMachines[numMachine].operations[numOperation].fin;
 
                     }
                     somCmax += cmaxMachine;
@@ -263,13 +263,13 @@ namespace obvalio.vsordo3
 
             for (j = 0; j < p_fjssp.Length; j++)//on regarde tous les sous problemes
             {
-                for (numMachine = 0; numMachine < p_fjssp[j].Ⴍ.Length; numMachine++)//on regarde toutes les machines
+                for (numMachine = 0; numMachine < p_fjssp[j].ListeMachines.Length; numMachine++)//on regarde toutes les machines
                 {
                     cmaxMachine = 0;
-                    for (numOperation = 0; numOperation < p_fjssp[j].Ⴍ[numMachine].an.Length; numOperation++)//on regardre toutes les operations
+                    for (numOperation = 0; numOperation < p_fjssp[j].ListeMachines[numMachine].operations.Length; numOperation++)//on regardre toutes les operations
                     {
-                        if (p_fjssp[j].Ⴍ[numMachine].an[numOperation] != null && cmaxMachine < p_fjssp[j].Ⴍ[numMachine].an[numOperation].ႷႰ)
-                            cmaxMachine = p_fjssp[j].Ⴍ[numMachine].an[numOperation].ႷႰ;
+                        if (p_fjssp[j].ListeMachines[numMachine].operations[numOperation] != null && cmaxMachine < p_fjssp[j].ListeMachines[numMachine].operations[numOperation].fin)
+                            cmaxMachine = p_fjssp[j].ListeMachines[numMachine].operations[numOperation].fin;
 
                     }
                     somCmax += cmaxMachine;
@@ -409,7 +409,7 @@ namespace obvalio.vsordo3
         public cla_operation[] getListeOperations(int p_numSolution, int p_sousPb)
         {
 
-            return ((cla_fjssp)listesSousPb[p_sousPb][p_numSolution]).v;
+            return ((cla_fjssp)listesSousPb[p_sousPb][p_numSolution]).ListeOperations;
 
         }
 
@@ -445,7 +445,7 @@ namespace obvalio.vsordo3
             int j, i;
 
             // The inner break only ends the search within one sub-problem. If a later sub-problem
-            // has a machine with the same Ⴅ, that later machine is the one used.
+            // has a machine with the same name, that later machine is the one used.
             for (i = 0; i < listesSousPb.Length; i++)
             {
 
@@ -453,11 +453,11 @@ namespace obvalio.vsordo3
                 // throws.
                 fjsp = (cla_fjssp)listesSousPb[i][p_numSolution]; //on recupère la bonne solution pour le sous problem courant
 
-                for (j = 0; j < fjsp.Ⴍ.Length; j++)
+                for (j = 0; j < fjsp.ListeMachines.Length; j++)
                 {
-                    if (fjsp.Ⴍ[j].Ⴅ == p_nomMachine)
+                    if (fjsp.ListeMachines[j].name == p_nomMachine)
                     {
-                        machine = fjsp.Ⴍ[j];
+                        machine = fjsp.ListeMachines[j];
                         nonTrouvee = false;
                         break;
 
@@ -467,14 +467,14 @@ namespace obvalio.vsordo3
 
             }
 
-            // Returns null when no sub-problem has a machine with the requested Ⴅ.
+            // Returns null when no sub-problem has a machine with the requested name.
             if (!nonTrouvee)
             {
-                // The sequence length is aq, so only the first aq entries of an are read.
-                sequence = new int[machine.aq];
-                for (i = 0; i < machine.aq; i++)
+                // The sequence length is nbOperations, so only the first nbOperations entries of operations are read.
+                sequence = new int[machine.nbOperations];
+                for (i = 0; i < machine.nbOperations; i++)
                 {
-                    (sequence as int[])[i] = machine.an[i].Ⴍ;
+                    (sequence as int[])[i] = machine.operations[i].numero;
                 }
             }
             else

@@ -51,11 +51,11 @@ namespace obvalio.vsordo3
             cla_machine ma;
             cla_ordoException erreur;
 
-            int[] ordreOpe = new int[solOrigine.v.Length];
-            int[] posDansListe = new int[solOrigine.v.Length];      //position de l'operation dans la liste, -1 si absente
-            int[] nbPredRestants = new int[solOrigine.v.Length];
-            int nbMachines = solOrigine.Ⴍ.Length;
-            int[] listeOpe = new int[solOrigine.v.Length];
+            int[] ordreOpe = new int[solOrigine.ListeOperations.Length];
+            int[] posDansListe = new int[solOrigine.ListeOperations.Length];      //position de l'operation dans la liste, -1 si absente
+            int[] nbPredRestants = new int[solOrigine.ListeOperations.Length];
+            int nbMachines = solOrigine.ListeMachines.Length;
+            int[] listeOpe = new int[solOrigine.ListeOperations.Length];
             nbListe = 0;
             int[] dispoMachine = new int[nbMachines];
             int[][] etatMachine = new int[nbMachines][];
@@ -67,20 +67,20 @@ namespace obvalio.vsordo3
 
             for (i = 0; i < nbMachines; i++)
             {
-                dispoMachine[i] = solOrigine.Ⴍ[i].ai;
-                etatMachine[i] = solOrigine.Ⴍ[i].ah;
-                solOrigine.Ⴍ[i].ap = 0;
-                debutsFixes[i] = new int[solOrigine.v.Length];
-                datesFixes[i] = new int[solOrigine.v.Length];
-                opesFixes[i] = new int[solOrigine.v.Length];
+                dispoMachine[i] = solOrigine.ListeMachines[i].dateDispoInitiale;
+                etatMachine[i] = solOrigine.ListeMachines[i].etatInitial;
+                solOrigine.ListeMachines[i].charge = 0;
+                debutsFixes[i] = new int[solOrigine.ListeOperations.Length];
+                datesFixes[i] = new int[solOrigine.ListeOperations.Length];
+                opesFixes[i] = new int[solOrigine.ListeOperations.Length];
                 nbFixes[i] = 0;
                 prochainFixe[i] = 0;
-                solOrigine.Ⴍ[i].aq = 0;
-                // Exactly 20 entries are copied from ah into ao, so both arrays must hold at least
+                solOrigine.ListeMachines[i].nbOperations = 0;
+                // Exactly 20 entries are copied from etatInitial into etat, so both arrays must hold at least
                 // 20.
                 for (j = 0; j < 20; j++)
                 {
-                    solOrigine.Ⴍ[i].ao[j] = solOrigine.Ⴍ[i].ah[j];
+                    solOrigine.ListeMachines[i].etat[j] = solOrigine.ListeMachines[i].etatInitial[j];
                 }
             }
 
@@ -88,9 +88,9 @@ namespace obvalio.vsordo3
             nbOrdre = 0;
             // Operations without candidate machines are never assigned. They are only excluded
             // from ordering here.
-            for (i = 0; i < solOrigine.v.Length; i++)
+            for (i = 0; i < solOrigine.ListeOperations.Length; i++)
             {
-                if (solOrigine.v[i].ba.Length > 0)
+                if (solOrigine.ListeOperations[i].machinesPossibles.Length > 0)
                 {
                     ordreOpe[nbOrdre] = i;
                     nbOrdre++;
@@ -101,20 +101,20 @@ namespace obvalio.vsordo3
             //tri selon le nombre de machines candidates puis par ordre decroissant
             for (i = 0; i < nbOrdre; i++)
             {
-                ope = solOrigine.v[ordreOpe[i]];
+                ope = solOrigine.ListeOperations[ordreOpe[i]];
                 for (j = i + 1; j < nbOrdre; j++)
                 {
-                    ope2 = solOrigine.v[ordreOpe[j]];
+                    ope2 = solOrigine.ListeOperations[ordreOpe[j]];
                     // This is a selection-style sort. Operations with fewer candidate machines
-                    // come first, and ties put the larger Ⴓ first. This fixes the order in which
+                    // come first, and ties put the larger temps_operationnel first. This fixes the order in which
                     // fixed operations are recorded per machine.
-                    if (ope.ba.Length > ope2.ba.Length || (ope.ba.Length == ope2.ba.Length && ope.Ⴓ < ope2.Ⴓ))
+                    if (ope.machinesPossibles.Length > ope2.machinesPossibles.Length || (ope.machinesPossibles.Length == ope2.machinesPossibles.Length && ope.temps_operationnel < ope2.temps_operationnel))
                     {
                         temp = ordreOpe[i];
                         ordreOpe[i] = ordreOpe[j];
                         ordreOpe[j] = temp;
-                        ope = solOrigine.v[ordreOpe[i]];
-                        ope2 = solOrigine.v[ordreOpe[j]];
+                        ope = solOrigine.ListeOperations[ordreOpe[i]];
+                        ope2 = solOrigine.ListeOperations[ordreOpe[j]];
                     }
                 }
             }
@@ -122,33 +122,33 @@ namespace obvalio.vsordo3
             //affectation des machines, les operations fixees sont memorisees par machine
             for (i = 0; i < nbOrdre; i++)
             {
-                ope = solOrigine.v[ordreOpe[i]];
-                // Each operation starts on its preselected candidate index Ⴜ. Machine changes are
+                ope = solOrigine.ListeOperations[ordreOpe[i]];
+                // Each operation starts on its preselected candidate index machine_assignee. Machine changes are
                 // left to the tabu search.
-                choix = ope.Ⴜ;
-                ope.ႭႠ = choix;
-                ope.bm = ope.ba[ope.ႭႠ];
-                ope.ႭႰ = ope.ar[ope.ႭႠ];
-                ma = ope.bm;
+                choix = ope.machine_assignee;
+                ope.numMachine = choix;
+                ope.affecte = ope.machinesPossibles[ope.numMachine];
+                ope.duree = ope.tempsOperations[ope.numMachine];
+                ma = ope.affecte;
                 // The machine load accumulates the duration on the chosen candidate.
-                ma.ap += ope.ar[choix];
-                ope.ႭႨ = -1;
-                if (ope.aw)
+                ma.charge += ope.tempsOperations[choix];
+                ope.rang = -1;
+                if (ope.aDateLimiteInitiale)
                 {
-                    ma_num = ope.az[choix];
+                    ma_num = ope.identifiant_machine[choix];
                     // Fixed operations are recorded per machine together with their date and a
                     // start derived from that date and the duration, so they can be inserted
                     // before they get delayed.
-                    datesFixes[ma_num][nbFixes[ma_num]] = ope.Ⴅ;
-                    debutsFixes[ma_num][nbFixes[ma_num]] = ma.Ⴄ(ope.Ⴅ, ope.ႭႰ);
+                    datesFixes[ma_num][nbFixes[ma_num]] = ope.dateLimiteInitiale;
+                    debutsFixes[ma_num][nbFixes[ma_num]] = ma.GetStartTime(ope.dateLimiteInitiale, ope.duree);
                     opesFixes[ma_num][nbFixes[ma_num]] = ordreOpe[i];
                     nbFixes[ma_num]++;
                 }
-                ope.ႭႳ = int.MaxValue;
-                ope.ႭႷ = -1;
-                ope.bl = null;
-                ope.ႭႭ = -1;
-                ope.bk = null;
+                ope.debut = int.MaxValue;
+                ope.numPrecedentMachine = -1;
+                ope.precedentMachine = null;
+                ope.numSuivantMachine = -1;
+                ope.suivantMachine = null;
             }
 
             //tri des operations fixees de chaque machine par date de debut
@@ -177,28 +177,28 @@ namespace obvalio.vsordo3
             }
 
             //operations pretes au depart
-            for (i = 0; i < solOrigine.v.Length; i++)
+            for (i = 0; i < solOrigine.ListeOperations.Length; i++)
             {
-                ope = solOrigine.v[i];
+                ope = solOrigine.ListeOperations[i];
                 nbPredRestants[i] = ope.getNbPredecesseur();
                 // Fixed operations join the ready list even with pending predecessors, because
                 // their dates are imposed.
-                if (ope.getNbPredecesseur() == 0 || ope.aw)
+                if (ope.getNbPredecesseur() == 0 || ope.aDateLimiteInitiale)
                 {
-                    ma_num = ope.az[ope.ႭႠ];
-                    listeOpe[nbListe] = ope.Ⴗ;
-                    posDansListe[ope.Ⴗ] = nbListe;
+                    ma_num = ope.identifiant_machine[ope.numMachine];
+                    listeOpe[nbListe] = ope.indice;
+                    posDansListe[ope.indice] = nbListe;
                     nbListe++;
-                    ma = ope.bm;
-                    ope.ႷႠ = ma.Ⴈ(ma.ah, ope.bj);
-                    ope.ႷႷ = ma.Ⴐ(dispoMachine[ma_num]);
-                    debut = ma.Ⴍ(ope.ႷႷ, ope.ႷႠ);
-                    ope.ႭႳ = divers.max(ope.at, debut);
-                    ope.ႷႷ = 0;
-                    ope.ႭႷ = -1;
-                    ope.bl = null;
-                    ope.ႭႭ = -1;
-                    ope.bk = null;
+                    ma = ope.affecte;
+                    ope.tempsReglage = ma.GetSetupTime(ma.etatInitial, ope.attributs);
+                    ope.debutReglage = ma.GetEarliestStart(dispoMachine[ma_num]);
+                    debut = ma.GetEndTime(ope.debutReglage, ope.tempsReglage);
+                    ope.debut = divers.max(ope.dateDisponibilite, debut);
+                    ope.debutReglage = 0;
+                    ope.numPrecedentMachine = -1;
+                    ope.precedentMachine = null;
+                    ope.numSuivantMachine = -1;
+                    ope.suivantMachine = null;
                 }
             }
 
@@ -212,17 +212,17 @@ namespace obvalio.vsordo3
                 machineCritique = 0;
                 for (i = 0; i < nbListe; i++)
                 {
-                    ope = solOrigine.v[listeOpe[i]];
-                    ma = ope.bm;
-                    ope.ႭႳ = divers.max(ope.ႭႳ, dispoMachine[ope.az[ope.ႭႠ]]);
-                    debut = ma.Ⴐ(ope.ႭႳ);
-                    fin = ma.Ⴍ(debut, ope.ႭႰ);
+                    ope = solOrigine.ListeOperations[listeOpe[i]];
+                    ma = ope.affecte;
+                    ope.debut = divers.max(ope.debut, dispoMachine[ope.identifiant_machine[ope.numMachine]]);
+                    debut = ma.GetEarliestStart(ope.debut);
+                    fin = ma.GetEndTime(debut, ope.duree);
                     // Only unplaced operations with no pending predecessor can decide which
                     // machine is critical: the one whose operation finishes first.
-                    if (nbPredRestants[listeOpe[i]] == 0 && ope.ႭႨ == -1 && fin < finMin)
+                    if (nbPredRestants[listeOpe[i]] == 0 && ope.rang == -1 && fin < finMin)
                     {
                         finMin = fin;
-                        machineCritique = ope.az[ope.ႭႠ];
+                        machineCritique = ope.identifiant_machine[ope.numMachine];
                     }
                 }
 
@@ -231,42 +231,42 @@ namespace obvalio.vsordo3
                 debutChoix = int.MaxValue;
                 choix = -1;
                 ma_num = machineCritique;
-                ma = solOrigine.Ⴍ[machineCritique];
-                for (i = 0; i < solOrigine.v.Length; i++)
+                ma = solOrigine.ListeMachines[machineCritique];
+                for (i = 0; i < solOrigine.ListeOperations.Length; i++)
                 {
-                    ope = solOrigine.v[i];
-                    if (ope.ႭႨ != -1 || ope.az[ope.ႭႠ] != machineCritique)
+                    ope = solOrigine.ListeOperations[i];
+                    if (ope.rang != -1 || ope.identifiant_machine[ope.numMachine] != machineCritique)
                         continue;
 
                     machineOccupee = true;
-                    debut = ma.Ⴐ(ope.ႭႳ);
+                    debut = ma.GetEarliestStart(ope.debut);
                     // A priority operation with pending predecessors may still be chosen, starting
-                    // from a date derived from ႭႼ. A non-priority one must wait.
-                    if (nbPredRestants[i] != 0 && ope.bo)
-                        debut = ma.Ⴄ(ope.ႭႼ, ope.ႭႰ);
-                    if (ope.aw)
-                        debut = ope.at;
-                    if (nbPredRestants[i] != 0 && !ope.bo)
+                    // from a date derived from dateLimite. A non-priority one must wait.
+                    if (nbPredRestants[i] != 0 && ope.aDateLimite)
+                        debut = ma.GetStartTime(ope.dateLimite, ope.duree);
+                    if (ope.aDateLimiteInitiale)
+                        debut = ope.dateDisponibilite;
+                    if (nbPredRestants[i] != 0 && !ope.aDateLimite)
                         continue;
                     // Candidates that could only start after the earliest finish are left for a
                     // later round.
                     if (debut > finMin)
                         continue;
 
-                    fin = ma.Ⴍ(debut, ope.ႭႰ);
+                    fin = ma.GetEndTime(debut, ope.duree);
                     if (posDansListe[i] == -1)
                     {
-                        listeOpe[nbListe] = ope.Ⴗ;
+                        listeOpe[nbListe] = ope.indice;
                         posDansListe[i] = nbListe;
                         nbListe++;
                     }
-                    if (ope.bo)     //operations prioritaires
+                    if (ope.aDateLimite)     //operations prioritaires
                     {
                         // Any priority operation beats all non-priority ones. Among priority
-                        // operations the smallest ႭႼ wins.
-                        if (!prioritaireTrouve || critere > ope.ႭႼ)
+                        // operations the smallest dateLimite wins.
+                        if (!prioritaireTrouve || critere > ope.dateLimite)
                         {
-                            critere = ope.ႭႼ;
+                            critere = ope.dateLimite;
                             debutChoix = debut;
                             choix = i;
                             prioritaireTrouve = true;
@@ -275,9 +275,9 @@ namespace obvalio.vsordo3
                     else if (!prioritaireTrouve)
                     {
                         //debut le plus tot puis marge la plus faible
-                        if (debutChoix > debut || (debutChoix == debut && critere > ope.ႭႤ - fin))
+                        if (debutChoix > debut || (debutChoix == debut && critere > ope.dateEcheance - fin))
                         {
-                            critere = ope.ႭႤ - fin;
+                            critere = ope.dateEcheance - fin;
                             debutChoix = debut;
                             choix = i;
                         }
@@ -292,33 +292,33 @@ namespace obvalio.vsordo3
                         erreur = new cla_ordoException(-7);
                     else
                         erreur = new cla_ordoException(-1);
-                    erreur.code_machine = ma.Ⴅ;
+                    erreur.code_machine = ma.name;
                     throw erreur;
                 }
 
                 numChoisie = choix;
-                ope = solOrigine.v[numChoisie];
+                ope = solOrigine.ListeOperations[numChoisie];
                 ma_num = machineCritique;
-                ma = solOrigine.Ⴍ[ma_num];
-                if (ma.aq > 0)
+                ma = solOrigine.ListeMachines[ma_num];
+                if (ma.nbOperations > 0)
                 {
-                    ope2 = ma.an[ma.aq - 1];
-                    reglage = ma.Ⴈ(ope2.bj, ope.bj);
+                    ope2 = ma.operations[ma.nbOperations - 1];
+                    reglage = ma.GetSetupTime(ope2.attributs, ope.attributs);
                 }
                 else
                 {
-                    reglage = ma.Ⴈ(ma.ah, ope.bj);
+                    reglage = ma.GetSetupTime(ma.etatInitial, ope.attributs);
                 }
-                debut = ma.Ⴐ(ope.ႭႳ);
-                position = ma.Ⴄ(debut, reglage);
+                debut = ma.GetEarliestStart(ope.debut);
+                position = ma.GetStartTime(debut, reglage);
                 // A negative position falls back to the first slot from 0, and the start shifts
                 // past the setup.
                 if (position < 0)
                 {
-                    position = ma.Ⴐ(0);
-                    debut = ma.Ⴍ(position, reglage);
+                    position = ma.GetEarliestStart(0);
+                    debut = ma.GetEndTime(position, reglage);
                 }
-                fin = ma.Ⴍ(debut, ope.ႭႰ);
+                fin = ma.GetEndTime(debut, ope.duree);
 
                 //les operations fixees qui seraient retardees passent avant
                 fixeAvant = true;
@@ -330,9 +330,9 @@ namespace obvalio.vsordo3
                     fixeAvant = false;
                     indFixe = prochainFixe[ma_num];
                     numFixe = opesFixes[ma_num][indFixe];
-                    opeFixe = solOrigine.v[numFixe];
-                    reglage = ma.Ⴈ(ope.bj, opeFixe.bj);
-                    finAvecFixe = ma.Ⴍ(fin, opeFixe.ႭႰ + reglage);
+                    opeFixe = solOrigine.ListeOperations[numFixe];
+                    reglage = ma.GetSetupTime(ope.attributs, opeFixe.attributs);
+                    finAvecFixe = ma.GetEndTime(fin, opeFixe.duree + reglage);
                     // When the choice is itself the next fixed operation, only the index moves on.
                     if (numChoisie == numFixe)
                     {
@@ -356,57 +356,57 @@ namespace obvalio.vsordo3
                             }
                         }
 
-                        opeFixe.ႭႨ = ma.Ⴄ(opeFixe);
-                        dispoMachine[ma_num] = opeFixe.Ⴅ;
-                        if (ma.aq > 1)
+                        opeFixe.rang = ma.AddOperation(opeFixe);
+                        dispoMachine[ma_num] = opeFixe.dateLimiteInitiale;
+                        if (ma.nbOperations > 1)
                         {
-                            ope2 = ma.an[ma.aq - 2];
-                            numPrec = ope2.Ⴗ;
-                            ope2.ႭႭ = numFixe;
-                            ope2.bk = opeFixe;
-                            opeFixe.ႭႷ = numPrec;
-                            opeFixe.bl = ope2;
+                            ope2 = ma.operations[ma.nbOperations - 2];
+                            numPrec = ope2.indice;
+                            ope2.numSuivantMachine = numFixe;
+                            ope2.suivantMachine = opeFixe;
+                            opeFixe.numPrecedentMachine = numPrec;
+                            opeFixe.precedentMachine = ope2;
                         }
 
                         for (i = 0; i < nbListe; i++)
                         {
-                            ope2 = solOrigine.v[listeOpe[i]];
-                            if (ope2.ႭႨ == -1 && ope2.az[ope2.ႭႠ] == ma_num)
+                            ope2 = solOrigine.ListeOperations[listeOpe[i]];
+                            if (ope2.rang == -1 && ope2.identifiant_machine[ope2.numMachine] == ma_num)
                             {
-                                reglage = ma.Ⴈ(opeFixe.bj, ope2.bj);
-                                ope2.ႷႷ = ma.Ⴐ(dispoMachine[ma_num]);
-                                ope2.ႭႳ = divers.max(ope2.ႭႳ, ma.Ⴍ(ope2.ႷႷ, reglage));
+                                reglage = ma.GetSetupTime(opeFixe.attributs, ope2.attributs);
+                                ope2.debutReglage = ma.GetEarliestStart(dispoMachine[ma_num]);
+                                ope2.debut = divers.max(ope2.debut, ma.GetEndTime(ope2.debutReglage, reglage));
                             }
                         }
 
                         for (i = 0; i < opeFixe.getNbSuccesseur(); i++)
                         {
-                            ope2 = opeFixe.bd[i];
-                            if (ope2.ႭႨ != -1)
+                            ope2 = opeFixe.successeurs[i];
+                            if (ope2.rang != -1)
                                 continue;
-                            maSucc = ope2.az[ope2.ႭႠ];
-                            ope2.ႭႳ = divers.max(opeFixe.Ⴅ, dispoMachine[maSucc]);
-                            nbPredRestants[opeFixe.bc[i]]--;
-                            if (nbPredRestants[opeFixe.bc[i]] == 0 && posDansListe[opeFixe.bc[i]] == -1)
+                            maSucc = ope2.identifiant_machine[ope2.numMachine];
+                            ope2.debut = divers.max(opeFixe.dateLimiteInitiale, dispoMachine[maSucc]);
+                            nbPredRestants[opeFixe.succ[i]]--;
+                            if (nbPredRestants[opeFixe.succ[i]] == 0 && posDansListe[opeFixe.succ[i]] == -1)
                             {
-                                listeOpe[nbListe] = opeFixe.bc[i];
-                                posDansListe[opeFixe.bc[i]] = nbListe;
+                                listeOpe[nbListe] = opeFixe.succ[i];
+                                posDansListe[opeFixe.succ[i]] = nbListe;
                                 nbListe++;
                             }
                         }
 
-                        if (ma.aq > 0)
+                        if (ma.nbOperations > 0)
                         {
-                            ope2 = ma.an[ma.aq - 1];
-                            reglage = ma.Ⴈ(ope2.bj, ope.bj);
+                            ope2 = ma.operations[ma.nbOperations - 1];
+                            reglage = ma.GetSetupTime(ope2.attributs, ope.attributs);
                         }
                         else
                         {
                             reglage = 0;
                         }
-                        debut = ma.Ⴐ(ope.ႭႳ);
-                        position = ma.Ⴄ(debut, reglage);
-                        fin = ma.Ⴍ(debut, ope.ႭႰ);
+                        debut = ma.GetEarliestStart(ope.debut);
+                        position = ma.GetStartTime(debut, reglage);
+                        fin = ma.GetEndTime(debut, ope.duree);
                         // Fixed operations placed here count toward the total, so the main loop
                         // ends once every operation is placed.
                         nbPlacees++;
@@ -415,44 +415,44 @@ namespace obvalio.vsordo3
                 }
 
                 //placement de l'operation choisie
-                ope.ႭႨ = ma.Ⴄ(ope);
+                ope.rang = ma.AddOperation(ope);
                 // Machine availability and state come from the last placed operation. These drive
                 // the setup of the following ones.
                 dispoMachine[ma_num] = fin;
-                etatMachine[ma_num] = ope.bj;
-                if (ma.aq > 1)
+                etatMachine[ma_num] = ope.attributs;
+                if (ma.nbOperations > 1)
                 {
-                    ope2 = ma.an[ma.aq - 2];
-                    numPrec = ope2.Ⴗ;
-                    ope2.ႭႭ = numChoisie;
-                    ope2.bk = ope;
-                    ope.ႭႷ = numPrec;
-                    ope.bl = ope2;
+                    ope2 = ma.operations[ma.nbOperations - 2];
+                    numPrec = ope2.indice;
+                    ope2.numSuivantMachine = numChoisie;
+                    ope2.suivantMachine = ope;
+                    ope.numPrecedentMachine = numPrec;
+                    ope.precedentMachine = ope2;
                 }
 
                 // Unplaced ready operations on this machine have their earliest start pushed past
                 // the new availability plus setup.
                 for (i = 0; i < nbListe; i++)
                 {
-                    ope2 = solOrigine.v[listeOpe[i]];
-                    if (ope2.ႭႨ == -1 && ope2.az[ope2.ႭႠ] == ma_num)
+                    ope2 = solOrigine.ListeOperations[listeOpe[i]];
+                    if (ope2.rang == -1 && ope2.identifiant_machine[ope2.numMachine] == ma_num)
                     {
-                        reglage = ma.Ⴈ(ope.bj, ope2.bj);
-                        ope2.ႷႷ = ma.Ⴐ(dispoMachine[ma_num]);
-                        ope2.ႭႳ = divers.max(ope2.ႭႳ, ma.Ⴍ(ope2.ႷႷ, reglage));
+                        reglage = ma.GetSetupTime(ope.attributs, ope2.attributs);
+                        ope2.debutReglage = ma.GetEarliestStart(dispoMachine[ma_num]);
+                        ope2.debut = divers.max(ope2.debut, ma.GetEndTime(ope2.debutReglage, reglage));
                     }
                 }
 
                 //mise a jour des successeurs avec les delais
                 for (i = 0; i < ope.getNbSuccesseur(); i++)
                 {
-                    ope2 = ope.bd[i];
-                    if (ope2.ႭႨ != -1)
+                    ope2 = ope.successeurs[i];
+                    if (ope2.rang != -1)
                         continue;
-                    maSucc = ope2.az[ope2.ႭႠ];
-                    reglage = ma.Ⴈ(etatMachine[maSucc], ope2.bj);
-                    debut = divers.max(fin, ma.Ⴍ(dispoMachine[maSucc], reglage));
-                    delai = ope.be[i];
+                    maSucc = ope2.identifiant_machine[ope2.numMachine];
+                    reglage = ma.GetSetupTime(etatMachine[maSucc], ope2.attributs);
+                    debut = divers.max(fin, ma.GetEndTime(dispoMachine[maSucc], reglage));
+                    delai = ope.tempsArcsSucc[i];
                     // A non-negative lag simply adds to the finish. A negative lag goes through
                     // the machine functions with its absolute value.
                     if (delai >= 0)
@@ -463,26 +463,26 @@ namespace obvalio.vsordo3
                     }
                     else
                     {
-                        borne = ma.Ⴄ(fin, -delai);
-                        borne = ma.Ⴈ(borne);
+                        borne = ma.GetStartTime(fin, -delai);
+                        borne = ma.GetLatestEnd(borne);
                         if (debut < borne)
                             debut = borne;
                     }
-                    ope2.ႭႳ = divers.max(ope2.at, debut);
+                    ope2.debut = divers.max(ope2.dateDisponibilite, debut);
                     // A successor becomes ready once its last predecessor is placed, and it is
                     // added to the list only once.
-                    nbPredRestants[ope.bc[i]]--;
-                    if (nbPredRestants[ope.bc[i]] == 0 && posDansListe[ope.bc[i]] == -1)
+                    nbPredRestants[ope.succ[i]]--;
+                    if (nbPredRestants[ope.succ[i]] == 0 && posDansListe[ope.succ[i]] == -1)
                     {
-                        listeOpe[nbListe] = ope.bc[i];
-                        posDansListe[ope.bc[i]] = nbListe;
+                        listeOpe[nbListe] = ope.succ[i];
+                        posDansListe[ope.succ[i]] = nbListe;
                         nbListe++;
                     }
                 }
 
                 nbPlacees++;
             }
-            while (nbPlacees < solOrigine.v.Length);
+            while (nbPlacees < solOrigine.ListeOperations.Length);
 
             return solOrigine.calculerResultat(true);
         }
@@ -499,19 +499,19 @@ namespace obvalio.vsordo3
             // If any criterion has a range under 0.001 between its two bounds, normalisation is
             // dropped for all criteria, so no value is divided by a near-zero range.
             for (j = 0; j < alpha_vals.Length && normalisable; j++)
-                if (cla_fjssp.y[j] - cla_fjssp.Ⴅ[j] < 0.001)
+                if (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j] < 0.001)
                     normalisable = false;
 
             // Operations are read in order on each machine, and the scan stops at the first null
             // slot, so occupied slots must be packed at the front of the array.
-            for (j = 0; j < a.Ⴍ.Length; j++)
+            for (j = 0; j < a.ListeMachines.Length; j++)
             {
-                for (k = 0; k < a.Ⴍ[j].an.Length; k++)
+                for (k = 0; k < a.ListeMachines[j].operations.Length; k++)
                 {
-                    if (a.Ⴍ[j].an[k] == null)
+                    if (a.ListeMachines[j].operations[k] == null)
                         break;
-                    if (proCmax < a.Ⴍ[j].an[k].ႷႰ)
-                        proCmax = a.Ⴍ[j].an[k].ႷႰ;
+                    if (proCmax < a.ListeMachines[j].operations[k].fin)
+                        proCmax = a.ListeMachines[j].operations[k].fin;
                 }
                 somme += proCmax;
             }
@@ -521,11 +521,11 @@ namespace obvalio.vsordo3
                 // While the weights are perturbed, the random test weights replace the configured
                 // ones, but only when normalisation applies.
                 if (!normalisable)
-                    st += alpha_vals[j] * a.x[j];
+                    st += alpha_vals[j] * a.critereEfficacite[j];
                 else if (perturbation)
-                    st += alphaTest[j] * a.x[j] / (cla_fjssp.y[j] - cla_fjssp.Ⴅ[j]);
+                    st += alphaTest[j] * a.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
                 else
-                    st += alpha_vals[j] * a.x[j] / (cla_fjssp.y[j] - cla_fjssp.Ⴅ[j]);
+                    st += alpha_vals[j] * a.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
             }
             // The machine sum is always weighted by the first configured weight, even during a
             // perturbation.
@@ -545,9 +545,9 @@ namespace obvalio.vsordo3
             if (posmac2 == -1 || cible == -1)
                 return true;
 
-            ope1 = solOrigine.v[deb];
-            ope2 = solOrigine.v[posmac2];
-            ope3 = solOrigine.v[cible];
+            ope1 = solOrigine.ListeOperations[deb];
+            ope2 = solOrigine.ListeOperations[posmac2];
+            ope3 = solOrigine.ListeOperations[cible];
 
             nb_suivants = ope1.getNbSuccesseur();
             for (j = 0; j < nb_suivants; j++)
@@ -555,10 +555,10 @@ namespace obvalio.vsordo3
                 // The new machine predecessor must not be a job successor of the moved operation,
                 // and must not start after a successor ends, or the job and machine orders would
                 // form a cycle.
-                if (posmac2 == ope1.bc[j])
+                if (posmac2 == ope1.succ[j])
                     return false;
-                ope4 = ope1.bd[j];
-                if (ope2.ႷႨ >= ope4.ႷႨ + ope4.ႭႰ)
+                ope4 = ope1.successeurs[j];
+                if (ope2.starttimefixed >= ope4.starttimefixed + ope4.duree)
                     return false;
             }
 
@@ -567,10 +567,10 @@ namespace obvalio.vsordo3
             {
                 // In the same way, the new machine successor must not be a job predecessor and
                 // must not end before one starts.
-                if (cible == ope1.bf[j])
+                if (cible == ope1.arc[j])
                     return false;
-                ope4 = ope1.bg[j];
-                if (ope3.ႷႨ + ope3.ႭႰ <= ope4.ႷႨ)
+                ope4 = ope1.predecesseurs[j];
+                if (ope3.starttimefixed + ope3.duree <= ope4.starttimefixed)
                     return false;
             }
 
@@ -595,13 +595,13 @@ namespace obvalio.vsordo3
             {
                 return 0;
             }
-            if (b.an[0].ႷႨ >= a)
+            if (b.operations[0].starttimefixed >= a)
             {
                 return 0;
             }
 
-            ope_avant = b.an[nbope_ma - 1];                //derniere operation de la machine
-            ffin = b.Ⴍ(ope_avant.ႷႨ, ope_avant.ႭႰ);
+            ope_avant = b.operations[nbope_ma - 1];                //derniere operation de la machine
+            ffin = b.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
             if (ffin <= a)
             {
                 return nbope_ma;
@@ -616,28 +616,26 @@ namespace obvalio.vsordo3
             cherche = true;
             while (cherche)
             {
-                ope_avant = b.an[mil];
+                ope_avant = b.operations[mil];
                 if (mil < nbope_ma - 1)
-                    x = b.an[mil + 1].ႷႨ;
+                    x = b.operations[mil + 1].starttimefixed;
                 else
                     x = int.MaxValue;
 
-                ffin = b.Ⴍ(ope_avant.ႷႨ, ope_avant.ႭႰ);
+                ffin = b.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
 
                 trouve = false;
                 // A slot is accepted when the operation at mil ends by the date and the next one
-                // starts at or after it.
-                if (ffin <= a)
-                {
-                    if (x >= a)
-                        trouve = true;
-                    else if (ope_avant.ႷႨ < a && ffin >= a)
-                        trouve = true;
-                }
+                // starts at or after it, or when the date falls inside the operation at mil; the
+                // operation then goes in just after mil.
+                if (ffin <= a && x >= a)
+                    trouve = true;
+                else if (ope_avant.starttimefixed < a && ffin >= a)
+                    trouve = true;
 
                 if (trouve)
                 {
-                    position = mil;
+                    position = mil + 1;
                     cherche = false;
                 }
                 else
@@ -682,7 +680,7 @@ namespace obvalio.vsordo3
 
             // The move is applied to the shared solution and always undone further down, so every
             // neighbour is scored against the same base schedule.
-            solOrigine.Ⴐ(num, prec, succ);
+            solOrigine.insererOperation(num, prec, succ);
             // Only neighbours whose recalculation returns 0 are scored. Any other result discards
             // the move.
             if (solOrigine.calculerResultat(false) == 0)
@@ -698,7 +696,7 @@ namespace obvalio.vsordo3
                     meilleurSucc = succ;
                 }
             }
-            solOrigine.Ⴐ(num, precOrigine, succOrigine);   //on remet l'operation a sa place
+            solOrigine.insererOperation(num, precOrigine, succOrigine);   //on remet l'operation a sa place
         }
 
         //cherche le meilleur voisin (deplacement sur la machine ou changement de machine)
@@ -715,25 +713,25 @@ namespace obvalio.vsordo3
             cla_operation op, opPrec, opSuiv;
             cla_machine t, cible;
 
-            // The planned starts are copied into ႷႨ before the scan. Both the feasibility test and
-            // the binary search read ႷႨ, and it has to stay fixed while moves are tried and
+            // The planned starts are copied into starttimefixed before the scan. Both the feasibility test and
+            // the binary search read starttimefixed, and it has to stay fixed while moves are tried and
             // undone.
             evaluer(solOrigine);
-            for (i = 0; i < solOrigine.v.Length; i++)
+            for (i = 0; i < solOrigine.ListeOperations.Length; i++)
             {
-                solOrigine.v[i].ႷႨ = solOrigine.v[i].ႭႳ;
+                solOrigine.ListeOperations[i].starttimefixed = solOrigine.ListeOperations[i].debut;
             }
 
-            for (m = 0; m < solOrigine.Ⴍ.Length; m++)
+            for (m = 0; m < solOrigine.ListeMachines.Length; m++)
             {
-                t = solOrigine.Ⴍ[m];
+                t = solOrigine.ListeMachines[m];
                 nbOpeMa = t.getNbOperations();
                 for (i = 0; i < nbOpeMa; i++)
                 {
-                    num = t.an[i].Ⴗ;
-                    op = solOrigine.v[num];
-                    precOrigine = op.ႭႷ;
-                    succOrigine = op.ႭႭ;
+                    num = t.operations[i].indice;
+                    op = solOrigine.ListeOperations[num];
+                    precOrigine = op.numPrecedentMachine;
+                    succOrigine = op.numSuivantMachine;
                     // Outside the large neighbourhood, only critical operations are moved. This
                     // keeps each iteration cheap.
                     if (!grandVoisinage && !solOrigine.estCritique(num))    //seules les operations critiques
@@ -745,14 +743,14 @@ namespace obvalio.vsordo3
                     if (i > 1)
                     {
                         //deplacement vers la gauche en sautant les operations fixees en conflit
-                        prec = t.an[i - 2].Ⴗ;
-                        succ = t.an[i - 1].Ⴗ;
+                        prec = t.operations[i - 2].indice;
+                        succ = t.operations[i - 1].indice;
                         // A fixed operation is never chained past others. A free operation keeps
                         // stepping left while both neighbours are fixed and it would not fit
                         // between them. For example, if the previous fixed one ends at 40, the
                         // duration is 15 and the next fixed one starts at 50, then 55 > 50 and the
                         // move skips one more place.
-                        if (!op.aw)
+                        if (!op.aDateLimiteInitiale)
                         {
                             k = i;
                             chaine = true;
@@ -760,16 +758,16 @@ namespace obvalio.vsordo3
                             {
                                 k--;
                                 chaine = false;
-                                opPrec = solOrigine.v[prec];
-                                opSuiv = solOrigine.v[succ];
-                                if (k > 1 && opPrec.aw && opSuiv.aw)
+                                opPrec = solOrigine.ListeOperations[prec];
+                                opSuiv = solOrigine.ListeOperations[succ];
+                                if (k > 1 && opPrec.aDateLimiteInitiale && opSuiv.aDateLimiteInitiale)
                                 {
-                                    fin = t.Ⴍ(opPrec.Ⴅ, op.ႭႰ);
-                                    if (fin > opSuiv.at)
+                                    fin = t.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
+                                    if (fin > opSuiv.dateDisponibilite)
                                     {
                                         chaine = true;
-                                        prec = t.an[k - 2].Ⴗ;
-                                        succ = t.an[k - 1].Ⴗ;
+                                        prec = t.operations[k - 2].indice;
+                                        succ = t.operations[k - 1].indice;
                                     }
                                 }
                             }
@@ -780,11 +778,11 @@ namespace obvalio.vsordo3
                     else if (i < nbOpeMa - 2)
                     {
                         //deplacement vers la droite
-                        prec = t.an[i + 1].Ⴗ;
-                        succ = t.an[i + 2].Ⴗ;
+                        prec = t.operations[i + 1].indice;
+                        succ = t.operations[i + 2].indice;
                         // This mirrors the left chain. The bound k < count-2 keeps indices k+1 and
                         // k+2 inside the machine.
-                        if (!op.aw)
+                        if (!op.aDateLimiteInitiale)
                         {
                             k = i;
                             chaine = true;
@@ -792,16 +790,16 @@ namespace obvalio.vsordo3
                             {
                                 k++;
                                 chaine = false;
-                                opPrec = solOrigine.v[prec];
-                                opSuiv = solOrigine.v[succ];
-                                if (k < nbOpeMa - 2 && opPrec.aw && opSuiv.aw)
+                                opPrec = solOrigine.ListeOperations[prec];
+                                opSuiv = solOrigine.ListeOperations[succ];
+                                if (k < nbOpeMa - 2 && opPrec.aDateLimiteInitiale && opSuiv.aDateLimiteInitiale)
                                 {
-                                    fin = t.Ⴍ(opPrec.Ⴅ, op.ႭႰ);
-                                    if (fin > opSuiv.at)
+                                    fin = t.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
+                                    if (fin > opSuiv.dateDisponibilite)
                                     {
                                         chaine = true;
-                                        prec = t.an[k + 1].Ⴗ;
-                                        succ = t.an[k + 2].Ⴗ;
+                                        prec = t.operations[k + 1].indice;
+                                        succ = t.operations[k + 2].indice;
                                     }
                                 }
                             }
@@ -811,9 +809,9 @@ namespace obvalio.vsordo3
                     }
 
                     //changement de machine
-                    for (k = 0; k < op.ba.Length; k++)
+                    for (k = 0; k < op.machinesPossibles.Length; k++)
                     {
-                        cible = op.ba[k];
+                        cible = op.machinesPossibles[k];
                         nbOpeCible = cible.getNbOperations();
                         if (cible == t)
                             continue;
@@ -824,13 +822,13 @@ namespace obvalio.vsordo3
                         // The operation is inserted on the target machine at the place matching
                         // its current start, so the move disturbs the sequence as little as
                         // possible.
-                        pos = positionInsertion(op.ႷႨ, cible);
+                        pos = positionInsertion(op.starttimefixed, cible);
                         if (pos != 0)
-                            prec = cible.an[pos - 1].Ⴗ;
+                            prec = cible.operations[pos - 1].indice;
                         else
                             prec = -1;
                         if (pos != nbOpeCible)
-                            succ = cible.an[pos].Ⴗ;
+                            succ = cible.operations[pos].indice;
                         else
                             succ = -1;
                         essayerDeplacement(num, prec, succ, precOrigine, succOrigine,
@@ -846,7 +844,7 @@ namespace obvalio.vsordo3
                 return false;
             }
 
-            solOrigine.Ⴐ(meilleurOpe, meilleurPrec, meilleurSucc);
+            solOrigine.insererOperation(meilleurOpe, meilleurPrec, meilleurSucc);
             resultat = solOrigine.calculerResultat(true);
             // A move that was feasible while scanning must recalculate without error. A negative
             // result here is raised as -9.
@@ -892,7 +890,7 @@ namespace obvalio.vsordo3
             int i;
             double somme;
 
-            alpha_vals = (double[])cla_fenetre.Ⴗ<System.Array>(interf.ts_alphas[a], 912, 899);
+            alpha_vals = (double[])interf.ts_alphas[a].Clone();
             alphaTest = new double[alpha_vals.Length];
             cla_fjssp.resetBornes();
 
@@ -927,21 +925,21 @@ namespace obvalio.vsordo3
             {
                 //taille de la liste en fonction de la flexibilite et de la charge des machines
                 somme = 0d;
-                for (i = 0; i < solOrigine.v.Length; i++)
+                for (i = 0; i < solOrigine.ListeOperations.Length; i++)
                 {
                     // This is integer division. An operation with 3 candidates out of 5 machines
                     // adds 0, and only one that can run on every machine adds 1.
-                    somme += solOrigine.v[i].ba.Length / solOrigine.Ⴍ.Length;
+                    somme += solOrigine.ListeOperations[i].machinesPossibles.Length / solOrigine.ListeMachines.Length;
                 }
-                taille = divers.Ⴓ(somme + 2.718281828459045 - 1d, 569, 581);
+                taille = Math.Log(somme + 2.718281828459045 - 1d);
                 somme = 0d;
-                for (i = 0; i < solOrigine.Ⴍ.Length; i++)
+                for (i = 0; i < solOrigine.ListeMachines.Length; i++)
                 {
-                    somme += solOrigine.Ⴍ[i].aj;
+                    somme += solOrigine.ListeMachines[i].capacity;
                 }
-                // The size is 50 plus the flexibility factor times the mean of aj over the
+                // The size is 50 plus the flexibility factor times the mean of capacity over the
                 // machines. For example, a factor of 2 and a mean of 30 give 110 entries.
-                taille = 50d + taille * somme / solOrigine.Ⴍ.Length;
+                taille = 50d + taille * somme / solOrigine.ListeMachines.Length;
                 listeTabou = new cla_listeTabou((int)taille);
             }
             return resultat;
@@ -988,10 +986,10 @@ namespace obvalio.vsordo3
                 // ones.
                 if (!interf.miseAjourGraphique)
                 {
-                    interf.ts_CmaxSolutionCourante = solOrigine.x[0];
-                    interf.ts_LmaxSolutionCourante = solOrigine.x[1];
-                    interf.ts_ETiSolutionCourante = solOrigine.x[2];
-                    interf.ts_EUiSolutionCourante = solOrigine.x[3];
+                    interf.ts_CmaxSolutionCourante = solOrigine.critereEfficacite[0];
+                    interf.ts_LmaxSolutionCourante = solOrigine.critereEfficacite[1];
+                    interf.ts_ETiSolutionCourante = solOrigine.critereEfficacite[2];
+                    interf.ts_EUiSolutionCourante = solOrigine.critereEfficacite[3];
                     interf.miseAjourGraphique = true;
                 }
 
@@ -1009,7 +1007,7 @@ namespace obvalio.vsordo3
                     perturbation = true;
                     for (k = 0; k < alphaTest.Length; k++)
                     {
-                        alphaTest[k] = cla_job.Ⴅ<System.Random>(aleatoire, 'û', '¾');
+                        alphaTest[k] = cla_job.rand(aleatoire);
                     }
                 }
                 if (elites[0] != null && nbIterSansAmeliorationMax - nbIterSansAmelioration == nbIterSansAmeliorationMax / 10)
@@ -1024,6 +1022,15 @@ namespace obvalio.vsordo3
                 }
             }
             return 0;
+        }
+
+        /// <summary>
+        /// Texte masque (marqueur d'element vide lu par cla_workshopFlexible) : il n'est pas
+        /// dans les sources et n'est pas decode ; l'appel echoue.
+        /// </summary>
+        internal static string Ⴗ(int a, int b, long c)
+        {
+            throw new InvalidOperationException("Texte masqué, absent des sources : cla_ts.Ⴗ");
         }
 
         //liste tabou des deplacements (operation, precedent, suivant)

@@ -71,7 +71,7 @@ namespace obvalio.vsordo3
         public int ajouterMachine(string p_nom)
         {
             cla_machine machine = new cla_machine();
-            machine.Ⴅ = p_nom;
+            machine.name = p_nom;
 
             if (cb == null)
             {
@@ -83,7 +83,7 @@ namespace obvalio.vsordo3
                 cla_machine[] array = new cla_machine[cb.Length + 1];
                 for (int i = 0; i < cb.Length; i++)
                 {
-                    if (cb[i].Ⴅ == p_nom)
+                    if (cb[i].name == p_nom)
                         throw new cla_ordoException(-5);
                     array[i] = cb[i];
                 }
@@ -91,7 +91,7 @@ namespace obvalio.vsordo3
                 cb[cb.Length - 1] = machine;
             }
 
-            machine.ac = cb.Length - 1;
+            machine.id = cb.Length - 1;
             return cb.Length - 1;
         }
 
@@ -115,7 +115,7 @@ namespace obvalio.vsordo3
                 ca[ca.Length - 1] = job;
             }
 
-            job.Ⴍ = ca.Length - 1;
+            job.xjob = ca.Length - 1;
             return ca.Length - 1;
         }
 
@@ -125,55 +125,55 @@ namespace obvalio.vsordo3
             int num2;
 
             cla_operation operation = new cla_operation();
-            operation.Ⴀ = p_idOperation;
-            operation.ar = p_durees;
-            operation.ႭႰ = -1;
-            operation.Ⴓ = 0d;
-            operation.az = new int[p_durees.Length];
-            operation.ba = new cla_machine[p_durees.Length];
-            operation.bb = (string[])p_nomsMachines.Clone();
+            operation.identifiant = p_idOperation;
+            operation.tempsOperations = p_durees;
+            operation.duree = -1;
+            operation.temps_operationnel = 0d;
+            operation.identifiant_machine = new int[p_durees.Length];
+            operation.machinesPossibles = new cla_machine[p_durees.Length];
+            operation.identifiant_machine_string = (string[])p_nomsMachines.Clone();
 
-            // Every alternative machine must already exist; a missing name throws -1. Ⴓ builds the
+            // Every alternative machine must already exist; a missing name throws -1. temps_operationnel builds the
             // sum of the durations and is divided below to give their mean. Example: durations 4,
             // 6 and 8 give 6.
             for (num = 0; num < p_durees.Length; num++)
             {
                 for (num2 = 0; num2 < cb.Length; num2++)
                 {
-                    if (cb[num2].Ⴅ == p_nomsMachines[num])
+                    if (cb[num2].name == p_nomsMachines[num])
                         break;
                 }
                 if (num2 == cb.Length)
                     throw new cla_ordoException(-1);
 
-                operation.az[num] = num2;
-                operation.ba[num] = cb[num2];
-                cb[num2].aj++;
-                operation.Ⴓ += p_durees[num];
-                operation.ႭႰ = divers.max(operation.ႭႰ, p_durees[num]);
+                operation.identifiant_machine[num] = num2;
+                operation.machinesPossibles[num] = cb[num2];
+                cb[num2].capacity++;
+                operation.temps_operationnel += p_durees[num];
+                operation.duree = divers.max(operation.duree, p_durees[num]);
             }
 
-            for (num2 = 0; num2 < operation.bb.Length; num2++)
+            for (num2 = 0; num2 < operation.identifiant_machine_string.Length; num2++)
             {
-                if (operation.bb[num2] == p_nomMachineDefaut)
+                if (operation.identifiant_machine_string[num2] == p_nomMachineDefaut)
                     break;
             }
-            if (num2 == operation.bb.Length)
+            if (num2 == operation.identifiant_machine_string.Length)
                 throw new cla_ordoException(-1);
 
-            operation.Ⴜ = num2;
-            operation.ႭႠ = num2;
-            operation.bm = operation.ba[num2];
+            operation.machine_assignee = num2;
+            operation.numMachine = num2;
+            operation.affecte = operation.machinesPossibles[num2];
             // This replaces the running maximum from the loop, so the current duration is the one
             // on the default machine.
-            operation.ႭႰ = p_durees[num2];
-            operation.Ⴓ /= p_durees.Length;
-            operation.at = p_dateDebut;
-            operation.av = p_testDateFin;
-            operation.au = p_dateFin;
-            operation.aw = p_testDeadline;
-            operation.Ⴅ = p_deadline;
-            operation.bi = p_nomsElement;
+            operation.duree = p_durees[num2];
+            operation.temps_operationnel /= p_durees.Length;
+            operation.dateDisponibilite = p_dateDebut;
+            operation.aDateEcheanceInitiale = p_testDateFin;
+            operation.dateEcheanceInitiale = p_dateFin;
+            operation.aDateLimiteInitiale = p_testDeadline;
+            operation.dateLimiteInitiale = p_deadline;
+            operation.arccode = p_nomsElement;
 
             // p_nomsElement must have at least 20 entries. Levels with no registered elements, or
             // with the empty marker, are stored as -1.
@@ -181,7 +181,7 @@ namespace obvalio.vsordo3
             {
                 if (cc[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(3, 43818003, 14L))
                 {
-                    operation.bj[num] = -1;
+                    operation.attributs[num] = -1;
                     continue;
                 }
 
@@ -193,7 +193,7 @@ namespace obvalio.vsordo3
                 if (num2 == cc[num].Length)
                     throw new cla_ordoException(-6);
 
-                operation.bj[num] = num2;
+                operation.attributs[num] = num2;
             }
 
             if (Ⴃ == null)
@@ -212,7 +212,7 @@ namespace obvalio.vsordo3
                 Ⴃ[Ⴃ.Length - 1] = operation;
             }
 
-            operation.Ⴍ = Ⴃ.Length - 1;
+            operation.numero = Ⴃ.Length - 1;
             listeOperations.Add(p_idOperation);
             lierMachinesOperation(operation);
             interf.nbOperations++;
@@ -225,7 +225,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < Ⴃ.Length; num++)
             {
-                if (Ⴃ[num].Ⴀ == p_idOperation)
+                if (Ⴃ[num].identifiant == p_idOperation)
                     break;
             }
             if (num == Ⴃ.Length)
@@ -235,32 +235,32 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
                 throw new cla_ordoException(-1);
 
             cla_machine machine = cb[num];
-            // ႭႣ is written on the operation itself. Calling this again for another machine
+            // ordonancement is written on the operation itself. Calling this again for another machine
             // overwrites the value used to order the first one.
-            operation.ႭႣ = p_ti;
+            operation.ordonancement = p_ti;
 
-            if (machine.al == null)
+            if (machine.initialOperations == null)
             {
-                machine.al = new cla_operation[1];
-                machine.al[0] = operation;
+                machine.initialOperations = new cla_operation[1];
+                machine.initialOperations[0] = operation;
                 return 0;
             }
 
-            cla_operation[] array = new cla_operation[machine.al.Length + 1];
+            cla_operation[] array = new cla_operation[machine.initialOperations.Length + 1];
             num = 0;
-            // The sequence stays sorted by ascending ႭႣ. A new entry goes before the first
-            // existing entry whose ႭႣ is greater or equal, so equal ties land ahead of earlier
+            // The sequence stays sorted by ascending ordonancement. A new entry goes before the first
+            // existing entry whose ordonancement is greater or equal, so equal ties land ahead of earlier
             // ones.
-            while (num < machine.al.Length && machine.al[num].ႭႣ < p_ti)
+            while (num < machine.initialOperations.Length && machine.initialOperations[num].ordonancement < p_ti)
             {
-                array[num] = machine.al[num];
+                array[num] = machine.initialOperations[num];
                 num++;
             }
 
@@ -269,10 +269,10 @@ namespace obvalio.vsordo3
 
             for (; num < array.Length; num++)
             {
-                array[num] = machine.al[num - 1];
+                array[num] = machine.initialOperations[num - 1];
             }
 
-            machine.al = array;
+            machine.initialOperations = array;
             return 0;
         }
 
@@ -289,8 +289,8 @@ namespace obvalio.vsordo3
 
             // The link is stored on both ends, as a successor on depart and as a predecessor on
             // arrivee, each carrying the same delay.
-            depart.Ⴈ(p_indiceOperationArrive, arrivee, p_duree);
-            arrivee.Ⴃ(p_indiceOperationDepart, depart, p_duree);
+            depart.add2succ(p_indiceOperationArrive, arrivee, p_duree);
+            arrivee.add2pred(p_indiceOperationDepart, depart, p_duree);
 
             // Linked operations must end up in the same sub-problem, so their machines are joined.
             lierMachines(depart, arrivee);
@@ -303,20 +303,20 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
                 throw new cla_ordoException(-1);
 
             cla_fenetre fenetre = new cla_fenetre();
-            fenetre.Ⴈ = p_debut;
-            fenetre.Ⴅ = p_fin;
-            // Ⴐ holds the window length. Example: 10 to 25 gives 15.
-            fenetre.Ⴐ = p_fin - p_debut;
+            fenetre.start = p_debut;
+            fenetre.end = p_fin;
+            // valeur3 holds the window length. Example: 10 to 25 gives 15.
+            fenetre.valeur3 = p_fin - p_debut;
 
             cla_machine machine = cb[num];
-            machine.Ⴍ(fenetre);
+            machine.AddWindow(fenetre);
             return 0;
         }
 
@@ -358,7 +358,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
@@ -366,27 +366,27 @@ namespace obvalio.vsordo3
 
             cla_machine machine = cb[num];
 
-            if (machine.ae[p_niveau] == null)
+            if (machine.attributeValues[p_niveau] == null)
             {
-                machine.ae[p_niveau] = new string[1];
-                machine.ae[p_niveau][0] = p_nomElement;
+                machine.attributeValues[p_niveau] = new string[1];
+                machine.attributeValues[p_niveau][0] = p_nomElement;
             }
             else
             {
-                string[] elements = new string[machine.ae[p_niveau].Length + 1];
-                for (num = 0; num < machine.ae[p_niveau].Length; num++)
+                string[] elements = new string[machine.attributeValues[p_niveau].Length + 1];
+                for (num = 0; num < machine.attributeValues[p_niveau].Length; num++)
                 {
                     // A duplicate element on the same machine throws -4, even though the global
                     // list accepts it silently.
-                    if (machine.ae[p_niveau][num] == p_nomElement)
+                    if (machine.attributeValues[p_niveau][num] == p_nomElement)
                         throw new cla_ordoException(-4);
-                    elements[num] = machine.ae[p_niveau][num];
+                    elements[num] = machine.attributeValues[p_niveau][num];
                 }
-                machine.ae[p_niveau] = elements;
-                machine.ae[p_niveau][machine.ae[p_niveau].Length - 1] = p_nomElement;
+                machine.attributeValues[p_niveau] = elements;
+                machine.attributeValues[p_niveau][machine.attributeValues[p_niveau].Length - 1] = p_nomElement;
             }
 
-            return machine.ae[p_niveau].Length - 1;
+            return machine.attributeValues[p_niveau].Length - 1;
         }
 
         public int ajouterSetup(string p_nomMachine, int p_niveau, string p_nomElement1, string p_nomElement2, int p_duree)
@@ -398,7 +398,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
@@ -408,31 +408,31 @@ namespace obvalio.vsordo3
 
             // The setup matrix is sized to the elements known now. Elements added later at this
             // level are outside it.
-            if (machine.af[p_niveau] == null)
+            if (machine.setupMatrices[p_niveau] == null)
             {
-                int nbElements = machine.ae[p_niveau].Length;
-                machine.af[p_niveau] = new int[nbElements][];
+                int nbElements = machine.attributeValues[p_niveau].Length;
+                machine.setupMatrices[p_niveau] = new int[nbElements][];
                 for (num = 0; num < nbElements; num++)
                 {
-                    machine.af[p_niveau][num] = new int[nbElements];
+                    machine.setupMatrices[p_niveau][num] = new int[nbElements];
                 }
             }
 
             int indice1 = -1;
             int indice2 = -1;
 
-            for (num = 0; num < machine.ae[p_niveau].Length; num++)
+            for (num = 0; num < machine.attributeValues[p_niveau].Length; num++)
             {
-                if (machine.ae[p_niveau][num] == p_nomElement1)
+                if (machine.attributeValues[p_niveau][num] == p_nomElement1)
                     indice1 = num;
-                if (machine.ae[p_niveau][num] == p_nomElement2)
+                if (machine.attributeValues[p_niveau][num] == p_nomElement2)
                     indice2 = num;
             }
 
             if (indice1 == -1 || indice2 == -1)
                 throw new cla_ordoException(-6);
 
-            machine.af[p_niveau][indice1][indice2] = p_duree;
+            machine.setupMatrices[p_niveau][indice1][indice2] = p_duree;
             return 0;
         }
 
@@ -445,14 +445,14 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
                 throw new cla_ordoException(-1);
 
             cla_machine machine = cb[num];
-            machine.ag[p_niveau] = p_duree;
+            machine.setupTimes[p_niveau] = p_duree;
             return 0;
         }
 
@@ -460,26 +460,26 @@ namespace obvalio.vsordo3
         {
             int i;
 
-            // An operation that already has a job (ay) ends the recursion. This stops cycles and
+            // An operation that already has a job ends the recursion. This stops cycles and
             // stops an operation from being added to two jobs.
-            if (operation.ay != null)
+            if (operation.job != null)
                 return true;
 
-            job.Ⴐ(operation);
+            job.add(operation);
 
-            if (operation.bd != null)
+            if (operation.successeurs != null)
             {
-                for (i = 0; i < operation.bd.Length; i++)
+                for (i = 0; i < operation.successeurs.Length; i++)
                 {
-                    ajouterAuJob(operation.bd[i], job);
+                    ajouterAuJob(operation.successeurs[i], job);
                 }
             }
 
-            if (operation.bg != null)
+            if (operation.predecesseurs != null)
             {
-                for (i = 0; i < operation.bg.Length; i++)
+                for (i = 0; i < operation.predecesseurs.Length; i++)
                 {
-                    ajouterAuJob(operation.bg[i], job);
+                    ajouterAuJob(operation.predecesseurs[i], job);
                 }
             }
 
@@ -505,12 +505,12 @@ namespace obvalio.vsordo3
                 }
             }
 
-            for (i = 0; i < a.az.Length; i++)
+            for (i = 0; i < a.identifiant_machine.Length; i++)
             {
-                int machineA = a.az[i];
-                for (j = 0; j < b.az.Length; j++)
+                int machineA = a.identifiant_machine[i];
+                for (j = 0; j < b.identifiant_machine.Length; j++)
                 {
-                    int machineB = b.az[j];
+                    int machineB = b.identifiant_machine[j];
                     liensMachines[machineA][machineB] = true;
                     liensMachines[machineB][machineA] = true;
                 }
@@ -534,12 +534,12 @@ namespace obvalio.vsordo3
 
             // Every pair of alternatives for one operation is linked, since the operation may run
             // on any of them.
-            for (i = 0; i < a.az.Length; i++)
+            for (i = 0; i < a.identifiant_machine.Length; i++)
             {
-                int machineA = a.az[i];
-                for (j = 0; j < a.az.Length; j++)
+                int machineA = a.identifiant_machine[i];
+                for (j = 0; j < a.identifiant_machine.Length; j++)
                 {
-                    int machineB = a.az[j];
+                    int machineB = a.identifiant_machine[j];
                     liensMachines[machineA][machineB] = true;
                     liensMachines[machineB][machineA] = true;
                 }
@@ -575,47 +575,47 @@ namespace obvalio.vsordo3
             nbSousProblemes = 0;
             problemeGlobal = new cla_fjssp(4, interf);
 
-            problemeGlobal.Ⴍ = new cla_machine[cb.Length];
+            problemeGlobal.ListeMachines = new cla_machine[cb.Length];
             for (i = 0; i < cb.Length; i++)
             {
-                problemeGlobal.Ⴍ[i] = cb[i].clone();
+                problemeGlobal.ListeMachines[i] = cb[i].clone();
             }
 
-            problemeGlobal.v = new cla_operation[Ⴃ.Length];
+            problemeGlobal.ListeOperations = new cla_operation[Ⴃ.Length];
             for (j = 0; j < Ⴃ.Length; j++)
             {
-                problemeGlobal.v[j] = Ⴃ[j].clone(problemeGlobal);
-                cla_operation operation = problemeGlobal.v[j];
-                operation.Ⴗ = j;
-                operation.az = (int[])operation.az.Clone();
-                if (operation.bf != null)
-                    operation.bf = (int[])operation.bf.Clone();
-                if (operation.bc != null)
-                    operation.bc = (int[])operation.bc.Clone();
+                problemeGlobal.ListeOperations[j] = Ⴃ[j].clone(problemeGlobal);
+                cla_operation operation = problemeGlobal.ListeOperations[j];
+                operation.indice = j;
+                operation.identifiant_machine = (int[])operation.identifiant_machine.Clone();
+                if (operation.arc != null)
+                    operation.arc = (int[])operation.arc.Clone();
+                if (operation.succ != null)
+                    operation.succ = (int[])operation.succ.Clone();
             }
 
             for (j = 0; j < Ⴃ.Length; j++)
             {
-                cla_operation operation = problemeGlobal.v[j];
+                cla_operation operation = problemeGlobal.ListeOperations[j];
                 for (k = 0; k < operation.getNbPredecesseur(); k++)
                 {
-                    operation.bg[k] = problemeGlobal.v[operation.bf[k]];
+                    operation.predecesseurs[k] = problemeGlobal.ListeOperations[operation.arc[k]];
                 }
                 for (k = 0; k < operation.getNbSuccesseur(); k++)
                 {
-                    operation.bd[k] = problemeGlobal.v[operation.bc[k]];
+                    operation.successeurs[k] = problemeGlobal.ListeOperations[operation.succ[k]];
                 }
             }
 
-            problemeGlobal.Ⴓ = new cla_job[ca.Length];
+            problemeGlobal.ListeJobs = new cla_job[ca.Length];
             for (j = 0; j < ca.Length; j++)
             {
-                problemeGlobal.Ⴓ[j] = ca[j].clone();
-                cla_job job = problemeGlobal.Ⴓ[j];
-                for (k = 0; k < job.aa.Length; k++)
+                problemeGlobal.ListeJobs[j] = ca[j].clone();
+                cla_job job = problemeGlobal.ListeJobs[j];
+                for (k = 0; k < job.numOperations.Length; k++)
                 {
-                    job.Ⴀ[k] = problemeGlobal.v[job.aa[k]];
-                    job.Ⴀ[k].ay = job;
+                    job.operations[k] = problemeGlobal.ListeOperations[job.numOperations[k]];
+                    job.operations[k].job = job;
                 }
             }
 
@@ -627,14 +627,14 @@ namespace obvalio.vsordo3
             for (i = 0; i < cb.Length; i++)
             {
                 cla_machine machine = cb[i];
-                if (machine.ak != -1)
+                if (machine.group != -1)
                     continue;
 
-                machine.ak = nbSousProblemes;
+                machine.group = nbSousProblemes;
                 for (k = i + 1; k < cb.Length; k++)
                 {
                     if (liensMachines[i][k])
-                        cb[k].ak = nbSousProblemes;
+                        cb[k].group = nbSousProblemes;
                 }
                 nbSousProblemes++;
             }
@@ -658,16 +658,16 @@ namespace obvalio.vsordo3
                 // Only the first alternative machine picks the group. This holds because
                 // lierMachinesOperation links all alternatives of one operation into the same
                 // group.
-                int groupe = operation.ba[0].ak;
+                int groupe = operation.machinesPossibles[0].group;
                 operationsParSousProbleme[groupe].Add(operation);
-                if (!jobsParSousProbleme[groupe].Contains(operation.ay))
-                    jobsParSousProbleme[groupe].Add(operation.ay);
+                if (!jobsParSousProbleme[groupe].Contains(operation.job))
+                    jobsParSousProbleme[groupe].Add(operation.job);
             }
 
             for (i = 0; i < cb.Length; i++)
             {
                 cla_machine machine = cb[i];
-                machinesParSousProbleme[machine.ak].Add(machine);
+                machinesParSousProbleme[machine.group].Add(machine);
             }
 
             for (j = 0; j < nbSousProblemes; j++)
@@ -675,63 +675,63 @@ namespace obvalio.vsordo3
                 cla_fjssp sousProbleme = new cla_fjssp(4, interf);
                 sousProblemes[j] = sousProbleme;
 
-                sousProbleme.Ⴍ = new cla_machine[machinesParSousProbleme[j].Count];
+                sousProbleme.ListeMachines = new cla_machine[machinesParSousProbleme[j].Count];
                 for (k = 0; k < machinesParSousProbleme[j].Count; k++)
                 {
-                    sousProbleme.Ⴍ[k] = (cla_machine)machinesParSousProbleme[j][k];
+                    sousProbleme.ListeMachines[k] = (cla_machine)machinesParSousProbleme[j][k];
                 }
 
-                sousProbleme.v = new cla_operation[operationsParSousProbleme[j].Count];
+                sousProbleme.ListeOperations = new cla_operation[operationsParSousProbleme[j].Count];
                 for (k = 0; k < operationsParSousProbleme[j].Count; k++)
                 {
-                    sousProbleme.v[k] = (cla_operation)operationsParSousProbleme[j][k];
-                    cla_operation operation = sousProbleme.v[k];
-                    operation.Ⴗ = k;
+                    sousProbleme.ListeOperations[k] = (cla_operation)operationsParSousProbleme[j][k];
+                    cla_operation operation = sousProbleme.ListeOperations[k];
+                    operation.indice = k;
 
                     // Machine indices are rewritten to local positions inside the sub-problem.
                     // Name lookup is used because the shared operation still holds global indices.
-                    for (l = 0; l < operation.ar.Length; l++)
+                    for (l = 0; l < operation.tempsOperations.Length; l++)
                     {
                         int m;
-                        for (m = 0; m < sousProbleme.Ⴍ.Length; m++)
+                        for (m = 0; m < sousProbleme.ListeMachines.Length; m++)
                         {
-                            if (sousProbleme.Ⴍ[m].Ⴅ == operation.bb[l])
+                            if (sousProbleme.ListeMachines[m].name == operation.identifiant_machine_string[l])
                                 break;
                         }
-                        if (m == sousProbleme.Ⴍ.Length)
+                        if (m == sousProbleme.ListeMachines.Length)
                             throw new cla_ordoException(-1);
 
-                        operation.az[l] = m;
-                        operation.ba[l] = sousProbleme.Ⴍ[m];
+                        operation.identifiant_machine[l] = m;
+                        operation.machinesPossibles[l] = sousProbleme.ListeMachines[m];
                     }
                 }
 
                 for (k = 0; k < operationsParSousProbleme[j].Count; k++)
                 {
-                    cla_operation operation = sousProbleme.v[k];
-                    // Predecessor and successor indices are rebuilt from the Ⴗ values just set, so
+                    cla_operation operation = sousProbleme.ListeOperations[k];
+                    // Predecessor and successor indices are rebuilt from the indice values just set, so
                     // they refer to positions inside this sub-problem.
                     for (l = 0; l < operation.getNbPredecesseur(); l++)
                     {
-                        operation.bf[l] = operation.bg[l].Ⴗ;
+                        operation.arc[l] = operation.predecesseurs[l].indice;
                     }
                     for (l = 0; l < operation.getNbSuccesseur(); l++)
                     {
-                        operation.bc[l] = operation.bd[l].Ⴗ;
+                        operation.succ[l] = operation.successeurs[l].indice;
                     }
                 }
 
-                sousProbleme.Ⴓ = new cla_job[jobsParSousProbleme[j].Count];
+                sousProbleme.ListeJobs = new cla_job[jobsParSousProbleme[j].Count];
                 for (k = 0; k < jobsParSousProbleme[j].Count; k++)
                 {
-                    sousProbleme.Ⴓ[k] = (cla_job)jobsParSousProbleme[j][k];
+                    sousProbleme.ListeJobs[k] = (cla_job)jobsParSousProbleme[j][k];
                 }
             }
 
             // sub-problems without operations are dropped
             for (j = 0; j < nbSousProblemes; j++)
             {
-                if (sousProblemes[j].v.Length == 0)
+                if (sousProblemes[j].ListeOperations.Length == 0)
                 {
                     // Shifting left and stepping j back makes the next entry, now at j, get
                     // checked too. The array keeps its length, and only the first nbSousProblemes
@@ -763,20 +763,20 @@ namespace obvalio.vsordo3
                 cla_machine machine = cb[num];
                 // Tracks the largest operation count on one machine, to be used below for the
                 // factorial.
-                maxOperations = divers.Ⴐ(maxOperations, machine.aj, 'N', 113);
+                maxOperations = divers.max(maxOperations, machine.capacity);
 
-                for (num2 = 0; num2 < machine.ae.Length; num2++)
+                for (num2 = 0; num2 < machine.attributeValues.Length; num2++)
                 {
-                    if (machine.ae[num2] == null)
+                    if (machine.attributeValues[num2] == null)
                         break;
 
-                    if (machine.af[num2] == null)
+                    if (machine.setupMatrices[num2] == null)
                     {
-                        int nbElements = machine.ae[num2].Length;
-                        machine.af[num2] = new int[nbElements][];
+                        int nbElements = machine.attributeValues[num2].Length;
+                        machine.setupMatrices[num2] = new int[nbElements][];
                         for (num3 = 0; num3 < nbElements; num3++)
                         {
-                            machine.af[num2][num3] = new int[nbElements];
+                            machine.setupMatrices[num2][num3] = new int[nbElements];
                         }
                     }
                 }
@@ -787,9 +787,10 @@ namespace obvalio.vsordo3
                 cla_operation operation = Ⴃ[num];
                 // Only operations with no job and no predecessor start a new job. Everything
                 // reachable from them through successor and predecessor links joins that same job.
-                if (operation.ay == null && operation.bg == null)
+                if (operation.job == null && operation.predecesseurs == null)
                 {
-                    cla_job job = ca[ajouterJob()];
+                    int numJob = ajouterJob();
+                    cla_job job = ca[numJob];
                     ajouterAuJob(operation, job);
                 }
             }
@@ -799,12 +800,12 @@ namespace obvalio.vsordo3
             etat.operationsInitiales = Ⴃ;
             decomposer();
 
-            // Each machine gets a slot for every operation that may run on it. The count aj is
+            // Each machine gets a slot for every operation that may run on it. The count capacity is
             // raised once per alternative in ajouterOperation.
             for (num = 0; num < cb.Length; num++)
             {
                 cla_machine machine = cb[num];
-                machine.an = new cla_operation[machine.aj];
+                machine.operations = new cla_operation[machine.capacity];
             }
 
             etat.solutionsInitiales = new cla_fjssp[nbSousProblemes];
@@ -831,7 +832,7 @@ namespace obvalio.vsordo3
             nbSousProblemes = etat.nbSousProblemesDecomposition;
 
             etat.pareto = new cla_pareto(nbSousProblemes);
-            etat.pareto.Ⴐ = interf;
+            etat.pareto.interfaceOrdo = interf;
             interf.nbCombinaison = etat.nbCombinaisons;
 
             interf.nbSolEvaluees = 0L;
@@ -844,50 +845,50 @@ namespace obvalio.vsordo3
             int j;
             int k;
 
-            for (i = 0; i < probleme.Ⴍ.Length; i++)
+            for (i = 0; i < probleme.ListeMachines.Length; i++)
             {
-                cla_machine machine = probleme.Ⴍ[i];
-                machine.aq = 0;
+                cla_machine machine = probleme.ListeMachines[i];
+                machine.nbOperations = 0;
                 int indicePrecedent = -1;
                 cla_operation precedente = null;
 
-                if (machine.al == null)
+                if (machine.initialOperations == null)
                     continue;
 
-                for (j = 0; j < machine.al.Length; j++)
+                for (j = 0; j < machine.initialOperations.Length; j++)
                 {
-                    // al holds references from the operation list. The Ⴗ value, set per
+                    // initialOperations holds references from the operation list. The indice value, set per
                     // sub-problem in decomposer, picks the matching operation inside probleme.
-                    int indice = machine.al[j].Ⴗ;
-                    cla_operation operation = probleme.v[indice];
+                    int indice = machine.initialOperations[j].indice;
+                    cla_operation operation = probleme.ListeOperations[indice];
 
-                    operation.ႭႨ = machine.Ⴄ(operation);
-                    operation.ႭႷ = indicePrecedent;
-                    operation.bl = precedente;
+                    operation.rang = machine.AddOperation(operation);
+                    operation.numPrecedentMachine = indicePrecedent;
+                    operation.precedentMachine = precedente;
 
-                    for (k = 0; k < operation.ba.Length; k++)
+                    for (k = 0; k < operation.machinesPossibles.Length; k++)
                     {
                         // The comparison is by reference, so the sequence machine must be the same
-                        // object held in operation.ba.
-                        if ((object)operation.ba[k] == (object)machine)
+                        // object held in operation.machinesPossibles.
+                        if ((object)operation.machinesPossibles[k] == (object)machine)
                             break;
                     }
-                    if (k == operation.ba.Length)
+                    if (k == operation.machinesPossibles.Length)
                         throw new cla_ordoException(-1);
 
-                    operation.bm = operation.ba[k];
-                    operation.ႭႠ = k;
-                    operation.ႭႰ = operation.ar[k];
+                    operation.affecte = operation.machinesPossibles[k];
+                    operation.numMachine = k;
+                    operation.duree = operation.tempsOperations[k];
 
-                    if (j < machine.al.Length - 1)
+                    if (j < machine.initialOperations.Length - 1)
                     {
-                        operation.bk = machine.al[j + 1];
-                        operation.ႭႭ = machine.al[j + 1].Ⴗ;
+                        operation.suivantMachine = machine.initialOperations[j + 1];
+                        operation.numSuivantMachine = machine.initialOperations[j + 1].indice;
                     }
                     else
                     {
-                        operation.bk = null;
-                        operation.ႭႭ = -1;
+                        operation.suivantMachine = null;
+                        operation.numSuivantMachine = -1;
                     }
 
                     indicePrecedent = indice;
@@ -902,13 +903,13 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
                 throw new cla_ordoException(-1);
 
-            cb[num].ai = p_CInit;
+            cb[num].dateDispoInitiale = p_CInit;
         }
 
         public void setFInit(string p_nomMachine, string[] p_nomsElement)
@@ -918,7 +919,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
             if (num == cb.Length)
@@ -930,7 +931,7 @@ namespace obvalio.vsordo3
             {
                 if (cc[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(7, 43818007, 14L))
                 {
-                    machine.ah[num] = -1;
+                    machine.etatInitial[num] = -1;
                     continue;
                 }
 
@@ -942,7 +943,7 @@ namespace obvalio.vsordo3
                 if (num2 == cc[num].Length)
                     throw new cla_ordoException(-6);
 
-                machine.ah[num] = num2;
+                machine.etatInitial[num] = num2;
             }
         }
 
@@ -952,7 +953,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < cb.Length; num++)
             {
-                if (cb[num].Ⴅ == p_nomMachine)
+                if (cb[num].name == p_nomMachine)
                     break;
             }
 
@@ -1046,7 +1047,7 @@ namespace obvalio.vsordo3
 
             for (num = 0; num < Ⴃ.Length; num++)
             {
-                if (Ⴃ[num].Ⴀ == p_idOperation)
+                if (Ⴃ[num].identifiant == p_idOperation)
                     break;
             }
 
@@ -1066,7 +1067,7 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            return operation.ႷႷ;
+            return operation.debutReglage;
         }
 
         public int getDebutOperation(int p_indiceXGantt)
@@ -1074,7 +1075,7 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            return operation.ႭႳ;
+            return operation.debut;
         }
 
         public int getFinOperation(int p_indiceXGantt)
@@ -1082,7 +1083,7 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            return operation.ႷႰ;
+            return operation.fin;
         }
 
         public int getDureeOccupation(int p_indiceXGantt)
@@ -1090,8 +1091,8 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            // Occupation is the processing duration plus ႷႠ.
-            return operation.ႭႰ + operation.ႷႠ;
+            // Occupation is the processing duration plus tempsReglage.
+            return operation.duree + operation.tempsReglage;
         }
 
         public int getDuree(int p_indiceXGantt)
@@ -1099,7 +1100,7 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            return operation.ႭႰ;
+            return operation.duree;
         }
 
         public string getNomMachineAssignee(int p_indiceXGantt)
@@ -1107,7 +1108,7 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            return operation.bm.Ⴅ;
+            return operation.affecte.name;
         }
 
         public string getNomMachineDefaut(int p_indiceXGantt)
@@ -1115,8 +1116,8 @@ namespace obvalio.vsordo3
             int num = trouverIndiceOperation(p_indiceXGantt);
             cla_operation operation = Ⴃ[num];
 
-            int machineDefaut = operation.Ⴜ;
-            return operation.bb[machineDefaut];
+            int machineDefaut = operation.machine_assignee;
+            return operation.identifiant_machine_string[machineDefaut];
         }
 
         public bool isSolutionInitiale(int p_numSolution)
@@ -1145,25 +1146,25 @@ namespace obvalio.vsordo3
                 else
                     probleme = etat.meilleuresSolutions[num].clone();
 
-                if (probleme.v == null || probleme.v.Length <= 0)
+                if (probleme.ListeOperations == null || probleme.ListeOperations.Length <= 0)
                     continue;
 
                 etat.ts = new cla_ts(interf, probleme);
-                probleme.Ⴀ();
-                num2 = etat.ts.Ⴍ(p_indiceAlpha, p_premierAppel);
+                probleme.calculPasserelles();
+                num2 = etat.ts.initialiser(p_indiceAlpha, p_premierAppel);
 
                 if (num2 < 0)
                     return false;
 
-                etat.ts.Ⴄ();
+                etat.ts.rechercheTabou();
 
-                if (etat.ts.bs == null)
+                if (etat.ts.meilleure_solution == null)
                     return false;
 
-                solutions.Add(etat.ts.bs);
+                solutions.Add(etat.ts.meilleure_solution);
 
                 if (p_premierAppel)
-                    etat.meilleuresSolutions[num] = etat.ts.bs.clone();
+                    etat.meilleuresSolutions[num] = etat.ts.meilleure_solution.clone();
 
                 etat.ts = null;
             }
@@ -1199,16 +1200,16 @@ namespace obvalio.vsordo3
                 array = new int[etat.pareto.getNbSolutions()][][];
                 for (num = 0; num < etat.pareto.getNbSolutions(); num++)
                 {
-                    array[num] = new int[problemeGlobal.Ⴍ.Length][];
-                    for (num2 = 0; num2 < problemeGlobal.Ⴍ.Length; num2++)
+                    array[num] = new int[problemeGlobal.ListeMachines.Length][];
+                    for (num2 = 0; num2 < problemeGlobal.ListeMachines.Length; num2++)
                     {
-                        array[num][num2] = etat.pareto.toSequence(num, problemeGlobal.Ⴍ[num2].Ⴅ);
+                        array[num][num2] = etat.pareto.toSequence(num, problemeGlobal.ListeMachines[num2].name);
                     }
                 }
             }
 
             etat.ag = new cla_ag(interf, problemeGlobal);
-            problemeGlobal.Ⴀ();
+            problemeGlobal.calculPasserelles();
             num = etat.ag.initAG(array);
 
             if (num < 0)
@@ -1217,7 +1218,7 @@ namespace obvalio.vsordo3
             etat.ag.lancerAG();
             // After the genetic algorithm runs, the Pareto set covers the whole problem as a
             // single block, so nbSousProblemes becomes 1.
-            etat.pareto = etat.ag.k as cla_pareto;
+            etat.pareto = etat.ag.pareto as cla_pareto;
             nbSousProblemes = 1;
             majInterface();
             etat.ag = null;
@@ -1264,11 +1265,12 @@ namespace obvalio.vsordo3
                 {
                     cla_operation operation = array[num2];
 
-                    // When aw is set, the end must equal Ⴅ exactly, not just come before it.
-                    if (operation.aw && operation.ႷႰ != operation.Ⴅ)
+                    // When aDateLimiteInitiale is set, the end must equal dateLimiteInitiale
+                    // exactly, not just come before it.
+                    if (operation.aDateLimiteInitiale && operation.fin != operation.dateLimiteInitiale)
                         return false;
 
-                    if (operation.ႭႳ < operation.at)
+                    if (operation.debut < operation.dateDisponibilite)
                         return false;
                 }
             }
@@ -1311,51 +1313,51 @@ namespace obvalio.vsordo3
                 {
                     etat.solutionsInitiales[i].calculerResultat(false);
 
-                    for (j = 0; j < etat.solutionsInitiales[i].Ⴍ.Length; j++)
+                    for (j = 0; j < etat.solutionsInitiales[i].ListeMachines.Length; j++)
                     {
-                        cla_machine machineSousProbleme = etat.solutionsInitiales[i].Ⴍ[j];
+                        cla_machine machineSousProbleme = etat.solutionsInitiales[i].ListeMachines[j];
 
                         int m;
                         // The global machine is found by name. A name missing from the global
                         // problem would run m past the end.
-                        for (m = 0; m < global.Ⴍ.Length; m++)
+                        for (m = 0; m < global.ListeMachines.Length; m++)
                         {
-                            if (global.Ⴍ[m].Ⴅ == machineSousProbleme.Ⴅ)
+                            if (global.ListeMachines[m].name == machineSousProbleme.name)
                                 break;
                         }
 
-                        cla_machine machine = global.Ⴍ[m];
-                        machine.aq = 0;
+                        cla_machine machine = global.ListeMachines[m];
+                        machine.nbOperations = 0;
 
                         cla_operation precedente = null;
                         int indicePrecedent = -1;
 
-                        for (k = 0; k < machineSousProbleme.aq; k++)
+                        for (k = 0; k < machineSousProbleme.nbOperations; k++)
                         {
                             int l;
-                            for (l = 0; l < global.v.Length; l++)
+                            for (l = 0; l < global.ListeOperations.Length; l++)
                             {
-                                if (global.v[l].Ⴀ == machineSousProbleme.an[k].Ⴀ)
+                                if (global.ListeOperations[l].identifiant == machineSousProbleme.operations[k].identifiant)
                                     break;
                             }
 
-                            // ႭႠ is reset to the default machine index Ⴜ, not to the position of
-                            // this machine in the list of alternatives.
-                            global.v[l].bm = machine;
-                            global.v[l].ႭႠ = global.v[l].Ⴜ;
-                            global.v[l].bl = precedente;
-                            global.v[l].ႭႷ = indicePrecedent;
-                            global.v[l].bk = null;
-                            global.v[l].ႭႭ = -1;
+                            // numMachine is reset to the default machine index machine_assignee, not
+                            // to the position of this machine in the list of alternatives.
+                            global.ListeOperations[l].affecte = machine;
+                            global.ListeOperations[l].numMachine = global.ListeOperations[l].machine_assignee;
+                            global.ListeOperations[l].precedentMachine = precedente;
+                            global.ListeOperations[l].numPrecedentMachine = indicePrecedent;
+                            global.ListeOperations[l].suivantMachine = null;
+                            global.ListeOperations[l].numSuivantMachine = -1;
 
                             if (precedente != null)
                             {
-                                precedente.bk = global.v[l];
-                                precedente.ႭႭ = l;
+                                precedente.suivantMachine = global.ListeOperations[l];
+                                precedente.numSuivantMachine = l;
                             }
 
-                            machine.Ⴄ(problemeGlobal.v[l]);
-                            precedente = global.v[l];
+                            machine.AddOperation(problemeGlobal.ListeOperations[l]);
+                            precedente = global.ListeOperations[l];
                             indicePrecedent = l;
                         }
                     }
