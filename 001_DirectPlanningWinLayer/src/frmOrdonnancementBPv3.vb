@@ -37,7 +37,7 @@ Public Class frmOrdonnancementBPv3
     ''' Objet permettant de récupérer les paramètres de l'algo
     ''' </summary>
     ''' <remarks></remarks>
-    Public v_param As DirectPlanning.VSOrdo3.cla_interface
+    Public v_param As obvalio.vsordo3.cla_interface
 
     ''' <summary>
     ''' Thread principal

@@ -114,7 +114,7 @@ Partial Public Class frmOrdonnancementV3
 
     End Sub
 
-    Private Function construireMessageErreur(ByRef p_ex As vsordo3.cla_ordoException) As String
+    Private Function construireMessageErreur(ByRef p_ex As obvalio.vsordo3.cla_ordoException) As String
 
         Dim msg As String = "Unknow error"
 
@@ -296,7 +296,7 @@ Partial Public Class frmOrdonnancementV3
 
         ' init
         If _param Is Nothing Then
-            _param = New vsordo3.cla_interface
+            _param = New obvalio.vsordo3.cla_interface
         End If
 
         ' The counts are set between init() and allocation(). The loop below writes ts_alphas(i)
@@ -428,7 +428,7 @@ Partial Public Class frmOrdonnancementV3
 
             End If
 
-        Catch ex As vsordo3.cla_ordoException
+        Catch ex As obvalio.vsordo3.cla_ordoException
 
             _param.ordoTermine = True
             System.Threading.WaitHandle.WaitAny(_eventHandle)

@@ -3,15 +3,16 @@ Namespace DirectPlanning.AppLayer
     ''' <summary>
     ''' Clé d'une donnée d'une tâche, de la forme [PREFIXE_]ELEMENT[_NUMERO] : "COD_RESSOURCE_1",
     ''' "LIB_ENTITE_3", "ORDRE_GROUPE_RESSOURCE_1", "UNITE_OEUVRE"... Le préfixe dit quelle zone
-    ''' de l'élément est lue (code, libellé, numéro d'ordre), le numéro laquelle des entités ou
-    ''' des données techniques.
+    ''' de l'élément est lue (code, libellé, numéro d'ordre...), le numéro laquelle des entités ou
+    ''' des données techniques ; une donnée paramétrable (PARAM_ELEMENT_NUMERO_PARAMETRE) porte en
+    ''' plus le numéro du paramètre.
     ''' </summary>
     Public Class claStrDonnee
 
 #Region "Variables"
 
-        ' Préfixes reconnus, le plus long d'abord
-        Friend Shared ReadOnly Prefixes() As String = {"ORDRE", "COD", "LIB"}
+        ' Préfixes reconnus (un préfixe qui en commence un autre vient après lui)
+        Friend Shared ReadOnly Prefixes() As String = {"ID_ERP", "ORDRE", "PARAM", "COD", "LIB", "EXT", "ID"}
 
         ' Noms des membres pour les listes liées (DisplayMember / ValueMember)
         Public Const DisplayMember As String = "Label"
@@ -22,6 +23,7 @@ Namespace DirectPlanning.AppLayer
         Private _strPrefix As String = String.Empty
         Private _strElement As String = String.Empty
         Private _intNumDonnee As Integer
+        Private _intNumParam As Integer
 
 #End Region
 
@@ -33,7 +35,7 @@ Namespace DirectPlanning.AppLayer
         Public Sub New(ByVal p_strKey As String)
             _strKey = If(p_strKey, String.Empty).Trim
             _strLabel = _strKey
-            Decouper(_strKey, _strPrefix, _strElement, _intNumDonnee)
+            Decouper(_strKey, _strPrefix, _strElement, _intNumDonnee, _intNumParam)
         End Sub
 
         ''' <summary>
@@ -44,7 +46,7 @@ Namespace DirectPlanning.AppLayer
             _strElement = If(p_strElement, String.Empty)
             _intNumDonnee = p_intNumDonnee
             _strLabel = If(p_strLabel, String.Empty)
-            _strKey = _strElement & If(p_intNumDonnee > 0, "_" & p_intNumDonnee.ToString, String.Empty)
+            _strKey = BuildKey(_strElement, p_intNumDonnee)
         End Sub
 
 #End Region
@@ -90,6 +92,12 @@ Namespace DirectPlanning.AppLayer
             End Get
         End Property
 
+        Friend ReadOnly Property NumParam() As Integer
+            Get
+                Return _intNumParam
+            End Get
+        End Property
+
         ''' <summary>
         ''' La clé sans son numéro final : "COD_RESSOURCE" pour "COD_RESSOURCE_1".
         ''' </summary>
@@ -104,27 +112,49 @@ Namespace DirectPlanning.AppLayer
 #Region "Découpage"
 
         ''' <summary>
-        ''' Découpe une clé en préfixe, élément et numéro final.
+        ''' Clé d'un élément sans préfixe : ELEMENT[_NUMERO] (le numéro n'y figure que s'il est
+        ''' positif).
         ''' </summary>
-        Friend Shared Sub Decouper(ByVal p_strKey As String, ByRef p_strPrefix As String, ByRef p_strElement As String, ByRef p_intNumDonnee As Integer)
-            Dim l_strReste As String = p_strKey
+        Public Shared Function BuildKey(ByVal p_strElement As String, ByVal p_intNumDonnee As Integer) As String
+            Return p_strElement & If(p_intNumDonnee > 0, "_" & p_intNumDonnee.ToString, String.Empty)
+        End Function
+
+        ''' <summary>
+        ''' Numéro de la donnée porté par une clé (0 s'il n'y en a pas).
+        ''' </summary>
+        Public Shared Function GetNumDonnee(ByVal p_strKey As String) As Integer
+            Return New claStrDonnee(p_strKey).NumDonnee
+        End Function
+
+        ''' <summary>
+        ''' Découpe une clé en préfixe, élément, numéro de la donnée et, pour une donnée
+        ''' paramétrable, numéro du paramètre.
+        ''' </summary>
+        Friend Shared Sub Decouper(ByVal p_strKey As String, ByRef p_strPrefix As String, ByRef p_strElement As String, _
+                                   ByRef p_intNumDonnee As Integer, ByRef p_intNumParam As Integer)
+            Dim l_colParties As New List(Of String)(p_strKey.Split("_"c))
             p_strPrefix = String.Empty
             p_intNumDonnee = 0
+            p_intNumParam = 0
             For Each l_strPrefixe As String In Prefixes
-                If l_strReste.StartsWith(l_strPrefixe & "_", StringComparison.OrdinalIgnoreCase) Then
+                If p_strKey.StartsWith(l_strPrefixe & "_", StringComparison.OrdinalIgnoreCase) Then
                     p_strPrefix = l_strPrefixe
-                    l_strReste = l_strReste.Substring(l_strPrefixe.Length + 1)
+                    l_colParties.RemoveRange(0, l_strPrefixe.Split("_"c).Length)
                     Exit For
                 End If
             Next
-            Dim l_intPosition As Integer = l_strReste.LastIndexOf("_"c)
-            If l_intPosition > 0 AndAlso Integer.TryParse(l_strReste.Substring(l_intPosition + 1), p_intNumDonnee) Then
-                l_strReste = l_strReste.Substring(0, l_intPosition)
-            Else
-                p_intNumDonnee = 0
+            If p_strPrefix = "PARAM" AndAlso l_colParties.Count > 2 AndAlso f_Nombre(l_colParties(l_colParties.Count - 1), p_intNumParam) Then
+                l_colParties.RemoveAt(l_colParties.Count - 1)
             End If
-            p_strElement = l_strReste.ToUpperInvariant
+            If l_colParties.Count > 1 AndAlso f_Nombre(l_colParties(l_colParties.Count - 1), p_intNumDonnee) Then
+                l_colParties.RemoveAt(l_colParties.Count - 1)
+            End If
+            p_strElement = String.Join("_", l_colParties.ToArray).ToUpperInvariant
         End Sub
+
+        Private Shared Function f_Nombre(ByVal p_strTexte As String, ByRef p_intNombre As Integer) As Boolean
+            Return Integer.TryParse(p_strTexte, Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, p_intNombre)
+        End Function
 
 #End Region
 

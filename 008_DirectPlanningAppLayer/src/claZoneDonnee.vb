@@ -1,10 +1,10 @@
 Namespace DirectPlanning.AppLayer
 
     ''' <summary>
-    ''' Zone d'une donnée des tâches pour le regroupement, la projection, le tri ou la recherche :
-    ''' préfixe (COD, LIB, ORDRE), type (RESSOURCE, ENTITE...) et numéro de la donnée.
-    ''' ColonneDonnee est la clé complète rangée dans les modes d'affichage ("COD_RESSOURCE_1"),
-    ''' Key la donnée sans préfixe ("RESSOURCE_1").
+    ''' Zone d'une donnée des tâches pour le regroupement, la projection, le tri, les lignes ou la
+    ''' recherche : préfixe (COD, LIB, ORDRE, PARAM...), type (RESSOURCE, ENTITE...), numéro de la
+    ''' donnée et, pour une donnée paramétrable, numéro du paramètre. Sa clé (Key) est celle que
+    ''' rangent les modes d'affichage et que lit claAppDonnee.
     ''' </summary>
     Public Class claZoneDonnee
 
@@ -12,53 +12,61 @@ Namespace DirectPlanning.AppLayer
 
         ' Noms des membres pour les listes liées (DisplayMember / ValueMember)
         Public Const DisplayMember As String = "Label"
-        Public Const ValueMember As String = "ColonneDonnee"
+        Public Const ValueMember As String = "Key"
 
         Private _strPrefixe As String
         Private _strTypeDonnee As String
         Private _intNumDonnee As Integer
-        Private _oValeur As Object
-        Private _strLabel As String
+        Private _intNumParam As Integer
+        Private _strLabel As String = String.Empty
 
 #End Region
 
 #Region "Constructeurs"
 
         ''' <summary>
-        ''' Zone lue dans une clé ("COD_RESSOURCE_1", "ENTITE_2"...) ; sans préfixe, la zone lit le
-        ''' code.
+        ''' Zone lue dans une clé ("COD_RESSOURCE_1", "LIB_ENTITE_2", "PARAM_TACHE_0_3"...).
         ''' </summary>
         Public Sub New(ByVal p_strCle As String)
-            Dim l_strPrefixe As String = String.Empty
-            claStrDonnee.Decouper(If(p_strCle, String.Empty).Trim, l_strPrefixe, _strTypeDonnee, _intNumDonnee)
-            _strPrefixe = If(l_strPrefixe.Length > 0, l_strPrefixe, "COD")
-            _strLabel = String.Empty
+            claStrDonnee.Decouper(If(p_strCle, String.Empty).Trim, _strPrefixe, _strTypeDonnee, _intNumDonnee, _intNumParam)
         End Sub
 
         ''' <summary>
-        ''' Zone d'un élément d'une liste de choix (le préfixe de l'élément, COD à défaut).
+        ''' Zone d'un élément d'une liste de choix.
         ''' </summary>
         Public Sub New(ByVal p_oDonnee As claStrDonnee)
-            _strPrefixe = If(p_oDonnee.Prefix.Length > 0, p_oDonnee.Prefix, "COD")
+            _strPrefixe = p_oDonnee.Prefix
             _strTypeDonnee = p_oDonnee.Element
             _intNumDonnee = p_oDonnee.NumDonnee
+            _intNumParam = p_oDonnee.NumParam
             _strLabel = p_oDonnee.Label
         End Sub
 
         ''' <summary>
-        ''' Zone donnée par ses parties ; p_oValeur est la valeur (code) de la donnée quand elle
-        ''' est connue.
+        ''' Zone donnée par ses parties ; p_intNumParam est le numéro du paramètre d'une donnée
+        ''' paramétrable (0 sinon).
         ''' </summary>
         Public Sub New(ByVal p_strPrefixe As String, ByVal p_strTypeDonnee As String, _
                        Optional ByVal p_intNumDonnee As Integer = 1, _
-                       Optional ByVal p_oValeur As Object = Nothing, _
+                       Optional ByVal p_intNumParam As Integer = 0, _
                        Optional ByVal p_strLabel As String = "")
             _strPrefixe = If(p_strPrefixe, String.Empty).ToUpperInvariant
             _strTypeDonnee = If(p_strTypeDonnee, String.Empty).ToUpperInvariant
             _intNumDonnee = p_intNumDonnee
-            _oValeur = p_oValeur
+            _intNumParam = p_intNumParam
             _strLabel = If(p_strLabel, String.Empty)
         End Sub
+
+        ''' <summary>
+        ''' Clé d'une zone : PREFIXE_TYPE[_NUMERO] (numéro positif), PARAM_TYPE_NUMERO_PARAMETRE
+        ''' pour une donnée paramétrable, TYPE[_NUMERO] sans préfixe.
+        ''' </summary>
+        Public Shared Function BuildUniqueKey(ByVal p_strPrefixe As String, ByVal p_strTypeDonnee As String, _
+                                              ByVal p_intNumDonnee As Integer, ByVal p_intNumParam As Integer) As String
+            Dim l_strCle As String = If(p_strPrefixe.Length > 0, p_strPrefixe & "_", String.Empty) & p_strTypeDonnee
+            If p_strPrefixe = "PARAM" Then Return l_strCle & "_" & p_intNumDonnee.ToString & "_" & p_intNumParam.ToString
+            Return claStrDonnee.BuildKey(l_strCle, p_intNumDonnee)
+        End Function
 
 #End Region
 
@@ -70,6 +78,9 @@ Namespace DirectPlanning.AppLayer
             End Get
         End Property
 
+        ''' <summary>
+        ''' Type de la donnée, sans préfixe : RESSOURCE, GROUPE_RESSOURCE, ENTITE...
+        ''' </summary>
         Public ReadOnly Property TypeDonnee() As String
             Get
                 Return _strTypeDonnee
@@ -82,44 +93,35 @@ Namespace DirectPlanning.AppLayer
             End Get
         End Property
 
+        Friend ReadOnly Property NumParam() As Integer
+            Get
+                Return _intNumParam
+            End Get
+        End Property
+
         Public ReadOnly Property Label() As String
             Get
                 Return _strLabel
             End Get
         End Property
 
-        ''' <summary>
-        ''' Valeur (code) de la donnée pour cette zone, quand elle est connue.
-        ''' </summary>
-        Public Property Valeur() As Object
-            Get
-                Return _oValeur
-            End Get
-            Set(ByVal value As Object)
-                _oValeur = value
-            End Set
-        End Property
-
-        ''' <summary>
-        ''' La donnée sans préfixe : TYPE[_NUMERO].
-        ''' </summary>
         Public ReadOnly Property Key() As String
             Get
-                Return _strTypeDonnee & If(_intNumDonnee > 0, "_" & _intNumDonnee.ToString, String.Empty)
+                Return BuildUniqueKey(_strPrefixe, _strTypeDonnee, _intNumDonnee, _intNumParam)
             End Get
         End Property
 
         ''' <summary>
-        ''' La clé complète : PREFIXE_TYPE[_NUMERO].
+        ''' La clé telle que la rangent les colonnes ZONE_* des modes d'affichage.
         ''' </summary>
         Public ReadOnly Property ColonneDonnee() As String
             Get
-                Return If(_strPrefixe.Length > 0, _strPrefixe & "_", String.Empty) & Key
+                Return Key
             End Get
         End Property
 
         ''' <summary>
-        ''' Colonne de la tâche qui porte la donnée, pour un filtre : COD_RESSOURCE,
+        ''' Colonne de la tâche qui porte le code de la donnée, pour un filtre : COD_RESSOURCE,
         ''' COD_GROUPE_RESSOURCE, COD_ACTIVITE, COD_ENTITE_n, COD_ELEMENT_TECHNIQUE_n...
         ''' </summary>
         Public ReadOnly Property ColonneFiltre() As String
@@ -127,7 +129,7 @@ Namespace DirectPlanning.AppLayer
                 Select Case _strTypeDonnee
                     Case "ENTITE", "ELEMENT_TECHNIQUE"
                         Return "COD_" & _strTypeDonnee & "_" & _intNumDonnee.ToString
-                    Case "OPERATION"
+                    Case "OPERATION", "ACTIVITE_TACHE"
                         Return "COD_ACTIVITE"
                     Case Else
                         Return "COD_" & _strTypeDonnee

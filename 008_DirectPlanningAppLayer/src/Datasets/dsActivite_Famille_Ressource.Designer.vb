@@ -175,6 +175,8 @@ Namespace DirectPlanning
             
             Private columnID_ACTIVITE_FAMILLE_RESSOURCE As System.Data.DataColumn
             
+            Private columnCOD_ACTIVITE As System.Data.DataColumn
+            
             Private columnLIB_ACTIVITE_FAMILLE_RESSOURCE As System.Data.DataColumn
             
             Private columnNUM_FAMILLE_RESSOURCE As System.Data.DataColumn
@@ -218,6 +220,12 @@ Namespace DirectPlanning
                 End Get
             End Property
             
+            Public ReadOnly Property COD_ACTIVITEColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnCOD_ACTIVITE
+                End Get
+            End Property
+            
             Public ReadOnly Property LIB_ACTIVITE_FAMILLE_RESSOURCEColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnLIB_ACTIVITE_FAMILLE_RESSOURCE
@@ -248,9 +256,9 @@ Namespace DirectPlanning
                 Me.Rows.Add(row)
             End Sub
             
-            Public Overloads Function AddACTIVITE_FAMILLE_RESSOURCERow(ByVal LIB_ACTIVITE_FAMILLE_RESSOURCE As String, ByVal NUM_FAMILLE_RESSOURCE As Integer) As ACTIVITE_FAMILLE_RESSOURCERow
+            Public Overloads Function AddACTIVITE_FAMILLE_RESSOURCERow(ByVal COD_ACTIVITE As String, ByVal LIB_ACTIVITE_FAMILLE_RESSOURCE As String, ByVal NUM_FAMILLE_RESSOURCE As Integer) As ACTIVITE_FAMILLE_RESSOURCERow
                 Dim rowACTIVITE_FAMILLE_RESSOURCERow As ACTIVITE_FAMILLE_RESSOURCERow = CType(Me.NewRow,ACTIVITE_FAMILLE_RESSOURCERow)
-                rowACTIVITE_FAMILLE_RESSOURCERow.ItemArray = New Object() {Nothing, LIB_ACTIVITE_FAMILLE_RESSOURCE, NUM_FAMILLE_RESSOURCE}
+                rowACTIVITE_FAMILLE_RESSOURCERow.ItemArray = New Object() {Nothing, COD_ACTIVITE, LIB_ACTIVITE_FAMILLE_RESSOURCE, NUM_FAMILLE_RESSOURCE}
                 Me.Rows.Add(rowACTIVITE_FAMILLE_RESSOURCERow)
                 Return rowACTIVITE_FAMILLE_RESSOURCERow
             End Function
@@ -275,6 +283,7 @@ Namespace DirectPlanning
             
             Friend Sub InitVars()
                 Me.columnID_ACTIVITE_FAMILLE_RESSOURCE = Me.Columns("ID_ACTIVITE_FAMILLE_RESSOURCE")
+                Me.columnCOD_ACTIVITE = Me.Columns("COD_ACTIVITE")
                 Me.columnLIB_ACTIVITE_FAMILLE_RESSOURCE = Me.Columns("LIB_ACTIVITE_FAMILLE_RESSOURCE")
                 Me.columnNUM_FAMILLE_RESSOURCE = Me.Columns("NUM_FAMILLE_RESSOURCE")
             End Sub
@@ -282,6 +291,8 @@ Namespace DirectPlanning
             Private Sub InitClass()
                 Me.columnID_ACTIVITE_FAMILLE_RESSOURCE = New System.Data.DataColumn("ID_ACTIVITE_FAMILLE_RESSOURCE", GetType(Integer), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnID_ACTIVITE_FAMILLE_RESSOURCE)
+                Me.columnCOD_ACTIVITE = New System.Data.DataColumn("COD_ACTIVITE", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnCOD_ACTIVITE)
                 Me.columnLIB_ACTIVITE_FAMILLE_RESSOURCE = New System.Data.DataColumn("LIB_ACTIVITE_FAMILLE_RESSOURCE", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnLIB_ACTIVITE_FAMILLE_RESSOURCE)
                 Me.columnNUM_FAMILLE_RESSOURCE = New System.Data.DataColumn("NUM_FAMILLE_RESSOURCE", GetType(Integer), Nothing, System.Data.MappingType.Element)
@@ -359,6 +370,19 @@ Namespace DirectPlanning
                 End Set
             End Property
             
+            Public Property COD_ACTIVITE() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableACTIVITE_FAMILLE_RESSOURCE.COD_ACTIVITEColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableACTIVITE_FAMILLE_RESSOURCE.COD_ACTIVITEColumn) = value
+                End Set
+            End Property
+            
             Public Property LIB_ACTIVITE_FAMILLE_RESSOURCE() As String
                 Get
                     Try 
@@ -384,6 +408,14 @@ Namespace DirectPlanning
                     Me(Me.tableACTIVITE_FAMILLE_RESSOURCE.NUM_FAMILLE_RESSOURCEColumn) = value
                 End Set
             End Property
+            
+            Public Function IsCOD_ACTIVITENull() As Boolean
+                Return Me.IsNull(Me.tableACTIVITE_FAMILLE_RESSOURCE.COD_ACTIVITEColumn)
+            End Function
+            
+            Public Sub SetCOD_ACTIVITENull()
+                Me(Me.tableACTIVITE_FAMILLE_RESSOURCE.COD_ACTIVITEColumn) = System.Convert.DBNull
+            End Sub
             
             Public Function IsLIB_ACTIVITE_FAMILLE_RESSOURCENull() As Boolean
                 Return Me.IsNull(Me.tableACTIVITE_FAMILLE_RESSOURCE.LIB_ACTIVITE_FAMILLE_RESSOURCEColumn)

@@ -181,6 +181,8 @@ Namespace DirectPlanning
             
             Private columnCOULEUR As System.Data.DataColumn
             
+            Private columnORDRE As System.Data.DataColumn
+            
             Friend Sub New()
                 MyBase.New("ELEMENT_TECHNIQUE")
                 Me.InitClass
@@ -238,6 +240,12 @@ Namespace DirectPlanning
                 End Get
             End Property
             
+            Public ReadOnly Property ORDREColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnORDRE
+                End Get
+            End Property
+            
             Public Default ReadOnly Property Item(ByVal index As Integer) As ELEMENT_TECHNIQUERow
                 Get
                     Return CType(Me.Rows(index),ELEMENT_TECHNIQUERow)
@@ -256,9 +264,9 @@ Namespace DirectPlanning
                 Me.Rows.Add(row)
             End Sub
             
-            Public Overloads Function AddELEMENT_TECHNIQUERow(ByVal NUM_ELEMENT_TECHNIQUE As Integer, ByVal COD_ELEMENT_TECHNIQUE As String, ByVal LIB_ELEMENT_TECHNIQUE As String, ByVal COULEUR As Integer) As ELEMENT_TECHNIQUERow
+            Public Overloads Function AddELEMENT_TECHNIQUERow(ByVal NUM_ELEMENT_TECHNIQUE As Integer, ByVal COD_ELEMENT_TECHNIQUE As String, ByVal LIB_ELEMENT_TECHNIQUE As String, ByVal COULEUR As Integer, ByVal ORDRE As Integer) As ELEMENT_TECHNIQUERow
                 Dim rowELEMENT_TECHNIQUERow As ELEMENT_TECHNIQUERow = CType(Me.NewRow,ELEMENT_TECHNIQUERow)
-                rowELEMENT_TECHNIQUERow.ItemArray = New Object() {NUM_ELEMENT_TECHNIQUE, COD_ELEMENT_TECHNIQUE, LIB_ELEMENT_TECHNIQUE, COULEUR}
+                rowELEMENT_TECHNIQUERow.ItemArray = New Object() {NUM_ELEMENT_TECHNIQUE, COD_ELEMENT_TECHNIQUE, LIB_ELEMENT_TECHNIQUE, COULEUR, ORDRE}
                 Me.Rows.Add(rowELEMENT_TECHNIQUERow)
                 Return rowELEMENT_TECHNIQUERow
             End Function
@@ -286,6 +294,7 @@ Namespace DirectPlanning
                 Me.columnCOD_ELEMENT_TECHNIQUE = Me.Columns("COD_ELEMENT_TECHNIQUE")
                 Me.columnLIB_ELEMENT_TECHNIQUE = Me.Columns("LIB_ELEMENT_TECHNIQUE")
                 Me.columnCOULEUR = Me.Columns("COULEUR")
+                Me.columnORDRE = Me.Columns("ORDRE")
             End Sub
             
             Private Sub InitClass()
@@ -297,10 +306,13 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnLIB_ELEMENT_TECHNIQUE)
                 Me.columnCOULEUR = New System.Data.DataColumn("COULEUR", GetType(Integer), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnCOULEUR)
+                Me.columnORDRE = New System.Data.DataColumn("ORDRE", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnORDRE)
                 Me.Constraints.Add(New System.Data.UniqueConstraint("ELEMENT_TECHNIQUE_Cle", New System.Data.DataColumn() {Me.columnNUM_ELEMENT_TECHNIQUE, Me.columnCOD_ELEMENT_TECHNIQUE}, true))
                 Me.columnNUM_ELEMENT_TECHNIQUE.AllowDBNull = false
                 Me.columnCOD_ELEMENT_TECHNIQUE.AllowDBNull = false
                 Me.columnCOULEUR.DefaultValue = 0
+                Me.columnORDRE.DefaultValue = 0
             End Sub
             
             Public Function NewELEMENT_TECHNIQUERow() As ELEMENT_TECHNIQUERow
@@ -403,6 +415,19 @@ Namespace DirectPlanning
                 End Set
             End Property
             
+            Public Property ORDRE() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableELEMENT_TECHNIQUE.ORDREColumn),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableELEMENT_TECHNIQUE.ORDREColumn) = value
+                End Set
+            End Property
+            
             Public Function IsLIB_ELEMENT_TECHNIQUENull() As Boolean
                 Return Me.IsNull(Me.tableELEMENT_TECHNIQUE.LIB_ELEMENT_TECHNIQUEColumn)
             End Function
@@ -417,6 +442,14 @@ Namespace DirectPlanning
             
             Public Sub SetCOULEURNull()
                 Me(Me.tableELEMENT_TECHNIQUE.COULEURColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsORDRENull() As Boolean
+                Return Me.IsNull(Me.tableELEMENT_TECHNIQUE.ORDREColumn)
+            End Function
+            
+            Public Sub SetORDRENull()
+                Me(Me.tableELEMENT_TECHNIQUE.ORDREColumn) = System.Convert.DBNull
             End Sub
         End Class
         

@@ -40,6 +40,8 @@ Namespace DirectPlanning
         
         Private relationUNITE_OEUVRE_RESSOURCE As System.Data.DataRelation
         
+        Private relationACTIVITE_RESSOURCE As System.Data.DataRelation
+        
         Private relationRESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE As System.Data.DataRelation
         
         Public Sub New()
@@ -238,6 +240,7 @@ Namespace DirectPlanning
             End If
             Me.relationGROUPE_RESSOURCE_RESSOURCE = Me.Relations("GROUPE_RESSOURCE_RESSOURCE")
             Me.relationUNITE_OEUVRE_RESSOURCE = Me.Relations("UNITE_OEUVRE_RESSOURCE")
+            Me.relationACTIVITE_RESSOURCE = Me.Relations("ACTIVITE_RESSOURCE")
             Me.relationRESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE = Me.Relations("RESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE")
         End Sub
         
@@ -262,6 +265,8 @@ Namespace DirectPlanning
             Me.Relations.Add(Me.relationGROUPE_RESSOURCE_RESSOURCE)
             Me.relationUNITE_OEUVRE_RESSOURCE = New System.Data.DataRelation("UNITE_OEUVRE_RESSOURCE", New System.Data.DataColumn() {Me.tableUNITE_OEUVRE.COD_UNITE_OEUVREColumn}, New System.Data.DataColumn() {Me.tableRESSOURCE.COD_UNITE_OEUVREColumn}, false)
             Me.Relations.Add(Me.relationUNITE_OEUVRE_RESSOURCE)
+            Me.relationACTIVITE_RESSOURCE = New System.Data.DataRelation("ACTIVITE_RESSOURCE", New System.Data.DataColumn() {Me.tableACTIVITE.COD_ACTIVITEColumn}, New System.Data.DataColumn() {Me.tableRESSOURCE.COD_ACTIVITE_DEFAUTColumn}, false)
+            Me.Relations.Add(Me.relationACTIVITE_RESSOURCE)
             Me.relationRESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE = New System.Data.DataRelation("RESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE", New System.Data.DataColumn() {Me.tableRESSOURCE.COD_RESSOURCEColumn}, New System.Data.DataColumn() {Me.tableRESSOURCE_ELEMENT_TECHNIQUE.COD_RESSOURCEColumn}, false)
             Me.Relations.Add(Me.relationRESSOURCE_RESSOURCE_ELEMENT_TECHNIQUE)
         End Sub
@@ -355,6 +360,26 @@ Namespace DirectPlanning
             Private columnSUP_LIB_UNITE As System.Data.DataColumn
             
             Private columnSUP_LIB_GROUPE As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_1 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_2 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_3 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_4 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_5 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_6 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_7 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_8 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_9 As System.Data.DataColumn
+            
+            Private columnSUP_DONNEE_PARAM_10 As System.Data.DataColumn
             
             Friend Sub New()
                 MyBase.New("RESSOURCE")
@@ -533,6 +558,66 @@ Namespace DirectPlanning
                 End Get
             End Property
             
+            Public ReadOnly Property SUP_DONNEE_PARAM_1Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_1
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_2Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_2
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_3Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_3
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_4Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_4
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_5Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_5
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_6Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_6
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_7Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_7
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_8Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_8
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_9Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_9
+                End Get
+            End Property
+            
+            Public ReadOnly Property SUP_DONNEE_PARAM_10Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnSUP_DONNEE_PARAM_10
+                End Get
+            End Property
+            
             Public Default ReadOnly Property Item(ByVal index As Integer) As RESSOURCERow
                 Get
                     Return CType(Me.Rows(index),RESSOURCERow)
@@ -557,7 +642,7 @@ Namespace DirectPlanning
                         ByVal COD_CALENDRIER As String,  _
                         ByVal parentGROUPE_RESSOURCERowByGROUPE_RESSOURCE_RESSOURCE As GROUPE_RESSOURCERow,  _
                         ByVal parentUNITE_OEUVRERowByUNITE_OEUVRE_RESSOURCE As UNITE_OEUVRERow,  _
-                        ByVal COD_ACTIVITE_DEFAUT As String,  _
+                        ByVal parentACTIVITERowByACTIVITE_RESSOURCE As ACTIVITERow,  _
                         ByVal CADENCE_MOYENNE As Double,  _
                         ByVal DUREE_REGLAGE As Integer,  _
                         ByVal ORDRE As Integer,  _
@@ -575,9 +660,19 @@ Namespace DirectPlanning
                         ByVal DONNEE_PARAM_10 As String,  _
                         ByVal SUP_LIB_ACTIVITE As String,  _
                         ByVal SUP_LIB_UNITE As String,  _
-                        ByVal SUP_LIB_GROUPE As String) As RESSOURCERow
+                        ByVal SUP_LIB_GROUPE As String,  _
+                        ByVal SUP_DONNEE_PARAM_1 As String,  _
+                        ByVal SUP_DONNEE_PARAM_2 As String,  _
+                        ByVal SUP_DONNEE_PARAM_3 As String,  _
+                        ByVal SUP_DONNEE_PARAM_4 As String,  _
+                        ByVal SUP_DONNEE_PARAM_5 As String,  _
+                        ByVal SUP_DONNEE_PARAM_6 As String,  _
+                        ByVal SUP_DONNEE_PARAM_7 As String,  _
+                        ByVal SUP_DONNEE_PARAM_8 As String,  _
+                        ByVal SUP_DONNEE_PARAM_9 As String,  _
+                        ByVal SUP_DONNEE_PARAM_10 As String) As RESSOURCERow
                 Dim rowRESSOURCERow As RESSOURCERow = CType(Me.NewRow,RESSOURCERow)
-                rowRESSOURCERow.ItemArray = New Object() {COD_RESSOURCE, LIB_RESSOURCE, COD_CALENDRIER, parentGROUPE_RESSOURCERowByGROUPE_RESSOURCE_RESSOURCE(0), parentUNITE_OEUVRERowByUNITE_OEUVRE_RESSOURCE(0), COD_ACTIVITE_DEFAUT, CADENCE_MOYENNE, DUREE_REGLAGE, ORDRE, COULEUR, MEMO_RESSOURCE, DONNEE_PARAM_1, DONNEE_PARAM_2, DONNEE_PARAM_3, DONNEE_PARAM_4, DONNEE_PARAM_5, DONNEE_PARAM_6, DONNEE_PARAM_7, DONNEE_PARAM_8, DONNEE_PARAM_9, DONNEE_PARAM_10, SUP_LIB_ACTIVITE, SUP_LIB_UNITE, SUP_LIB_GROUPE}
+                rowRESSOURCERow.ItemArray = New Object() {COD_RESSOURCE, LIB_RESSOURCE, COD_CALENDRIER, parentGROUPE_RESSOURCERowByGROUPE_RESSOURCE_RESSOURCE(0), parentUNITE_OEUVRERowByUNITE_OEUVRE_RESSOURCE(0), parentACTIVITERowByACTIVITE_RESSOURCE(0), CADENCE_MOYENNE, DUREE_REGLAGE, ORDRE, COULEUR, MEMO_RESSOURCE, DONNEE_PARAM_1, DONNEE_PARAM_2, DONNEE_PARAM_3, DONNEE_PARAM_4, DONNEE_PARAM_5, DONNEE_PARAM_6, DONNEE_PARAM_7, DONNEE_PARAM_8, DONNEE_PARAM_9, DONNEE_PARAM_10, SUP_LIB_ACTIVITE, SUP_LIB_UNITE, SUP_LIB_GROUPE, SUP_DONNEE_PARAM_1, SUP_DONNEE_PARAM_2, SUP_DONNEE_PARAM_3, SUP_DONNEE_PARAM_4, SUP_DONNEE_PARAM_5, SUP_DONNEE_PARAM_6, SUP_DONNEE_PARAM_7, SUP_DONNEE_PARAM_8, SUP_DONNEE_PARAM_9, SUP_DONNEE_PARAM_10}
                 Me.Rows.Add(rowRESSOURCERow)
                 Return rowRESSOURCERow
             End Function
@@ -625,6 +720,16 @@ Namespace DirectPlanning
                 Me.columnSUP_LIB_ACTIVITE = Me.Columns("SUP_LIB_ACTIVITE")
                 Me.columnSUP_LIB_UNITE = Me.Columns("SUP_LIB_UNITE")
                 Me.columnSUP_LIB_GROUPE = Me.Columns("SUP_LIB_GROUPE")
+                Me.columnSUP_DONNEE_PARAM_1 = Me.Columns("SUP_DONNEE_PARAM_1")
+                Me.columnSUP_DONNEE_PARAM_2 = Me.Columns("SUP_DONNEE_PARAM_2")
+                Me.columnSUP_DONNEE_PARAM_3 = Me.Columns("SUP_DONNEE_PARAM_3")
+                Me.columnSUP_DONNEE_PARAM_4 = Me.Columns("SUP_DONNEE_PARAM_4")
+                Me.columnSUP_DONNEE_PARAM_5 = Me.Columns("SUP_DONNEE_PARAM_5")
+                Me.columnSUP_DONNEE_PARAM_6 = Me.Columns("SUP_DONNEE_PARAM_6")
+                Me.columnSUP_DONNEE_PARAM_7 = Me.Columns("SUP_DONNEE_PARAM_7")
+                Me.columnSUP_DONNEE_PARAM_8 = Me.Columns("SUP_DONNEE_PARAM_8")
+                Me.columnSUP_DONNEE_PARAM_9 = Me.Columns("SUP_DONNEE_PARAM_9")
+                Me.columnSUP_DONNEE_PARAM_10 = Me.Columns("SUP_DONNEE_PARAM_10")
             End Sub
             
             Private Sub InitClass()
@@ -676,6 +781,26 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnSUP_LIB_UNITE)
                 Me.columnSUP_LIB_GROUPE = New System.Data.DataColumn("SUP_LIB_GROUPE", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnSUP_LIB_GROUPE)
+                Me.columnSUP_DONNEE_PARAM_1 = New System.Data.DataColumn("SUP_DONNEE_PARAM_1", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_1)
+                Me.columnSUP_DONNEE_PARAM_2 = New System.Data.DataColumn("SUP_DONNEE_PARAM_2", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_2)
+                Me.columnSUP_DONNEE_PARAM_3 = New System.Data.DataColumn("SUP_DONNEE_PARAM_3", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_3)
+                Me.columnSUP_DONNEE_PARAM_4 = New System.Data.DataColumn("SUP_DONNEE_PARAM_4", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_4)
+                Me.columnSUP_DONNEE_PARAM_5 = New System.Data.DataColumn("SUP_DONNEE_PARAM_5", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_5)
+                Me.columnSUP_DONNEE_PARAM_6 = New System.Data.DataColumn("SUP_DONNEE_PARAM_6", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_6)
+                Me.columnSUP_DONNEE_PARAM_7 = New System.Data.DataColumn("SUP_DONNEE_PARAM_7", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_7)
+                Me.columnSUP_DONNEE_PARAM_8 = New System.Data.DataColumn("SUP_DONNEE_PARAM_8", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_8)
+                Me.columnSUP_DONNEE_PARAM_9 = New System.Data.DataColumn("SUP_DONNEE_PARAM_9", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_9)
+                Me.columnSUP_DONNEE_PARAM_10 = New System.Data.DataColumn("SUP_DONNEE_PARAM_10", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnSUP_DONNEE_PARAM_10)
                 Me.Constraints.Add(New System.Data.UniqueConstraint("RESSOURCE_Cle", New System.Data.DataColumn() {Me.columnCOD_RESSOURCE}, true))
                 Me.columnCOD_RESSOURCE.AllowDBNull = false
                 Me.columnCOD_RESSOURCE.Unique = true
@@ -1049,6 +1174,136 @@ Namespace DirectPlanning
                 End Set
             End Property
             
+            Public Property SUP_DONNEE_PARAM_1() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_1Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_1Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_2() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_2Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_2Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_3() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_3Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_3Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_4() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_4Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_4Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_5() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_5Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_5Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_6() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_6Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_6Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_7() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_7Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_7Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_8() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_8Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_8Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_9() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_9Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_9Column) = value
+                End Set
+            End Property
+            
+            Public Property SUP_DONNEE_PARAM_10() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_10Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_10Column) = value
+                End Set
+            End Property
+            
             Public Property GROUPE_RESSOURCERow() As GROUPE_RESSOURCERow
                 Get
                     Return CType(Me.GetParentRow(Me.Table.ParentRelations("GROUPE_RESSOURCE_RESSOURCE")),GROUPE_RESSOURCERow)
@@ -1064,6 +1319,15 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me.SetParentRow(value, Me.Table.ParentRelations("UNITE_OEUVRE_RESSOURCE"))
+                End Set
+            End Property
+            
+            Public Property ACTIVITERow() As ACTIVITERow
+                Get
+                    Return CType(Me.GetParentRow(Me.Table.ParentRelations("ACTIVITE_RESSOURCE")),ACTIVITERow)
+                End Get
+                Set
+                    Me.SetParentRow(value, Me.Table.ParentRelations("ACTIVITE_RESSOURCE"))
                 End Set
             End Property
             
@@ -1249,6 +1513,86 @@ Namespace DirectPlanning
             
             Public Sub SetSUP_LIB_GROUPENull()
                 Me(Me.tableRESSOURCE.SUP_LIB_GROUPEColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_1Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_1Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_1Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_1Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_2Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_2Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_2Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_2Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_3Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_3Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_3Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_3Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_4Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_4Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_4Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_4Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_5Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_5Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_5Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_5Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_6Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_6Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_6Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_6Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_7Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_7Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_7Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_7Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_8Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_8Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_8Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_8Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_9Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_9Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_9Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_9Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsSUP_DONNEE_PARAM_10Null() As Boolean
+                Return Me.IsNull(Me.tableRESSOURCE.SUP_DONNEE_PARAM_10Column)
+            End Function
+            
+            Public Sub SetSUP_DONNEE_PARAM_10Null()
+                Me(Me.tableRESSOURCE.SUP_DONNEE_PARAM_10Column) = System.Convert.DBNull
             End Sub
             
             Public Function GetRESSOURCE_ELEMENT_TECHNIQUERows() As RESSOURCE_ELEMENT_TECHNIQUERow()
@@ -2561,6 +2905,10 @@ Namespace DirectPlanning
             Public Sub SetSUP_VIDENull()
                 Me(Me.tableACTIVITE.SUP_VIDEColumn) = System.Convert.DBNull
             End Sub
+            
+            Public Function GetRESSOURCERows() As RESSOURCERow()
+                Return CType(Me.GetChildRows(Me.Table.ChildRelations("ACTIVITE_RESSOURCE")),RESSOURCERow())
+            End Function
         End Class
         
         <System.Diagnostics.DebuggerStepThrough()>  _
