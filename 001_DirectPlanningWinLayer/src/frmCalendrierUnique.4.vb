@@ -81,7 +81,7 @@ Partial Public Class frmCalendrierUnique
                 ' copied week.
                 Dim intRow As Integer = Me.f_getTopCellCurrentSelection.Row
                 For intIndexSource As Integer = 0 To _oCtrlCalendriers.CurrentCopyWeeks.Count - 1
-                    For Each oElementSource As CalendriersMachines.sCopieSemaine In _oCtrlCalendriers.CurrentCopyWeeks
+                    For Each oElementSource As sCopieSemaine In _oCtrlCalendriers.CurrentCopyWeeks
                         ' Row intRow+i is compared with every copied week date, not only the i-th.
                         ' Copying the weeks at rows 5 and 6 and pasting at row 6 is refused
                         ' because row 6 is itself a copied week.
@@ -230,7 +230,7 @@ Partial Public Class frmCalendrierUnique
             _blnActionEncours = True
             ' Only a copy holding a single date is pasted here.
             If _oCtrlCalendriers.CurrentCopyDates.Count > 1 Then Exit Sub
-            Dim oDateSelection As CalendriersMachines.sCopieSemaine = _oCtrlCalendriers.CurrentCopyWeeks.Item(0)
+            Dim oDateSelection As sCopieSemaine = _oCtrlCalendriers.CurrentCopyWeeks.Item(0)
             For Each intRowIndex As Integer In Me.gri_Calendrier.CurrentSelectionRows.Values
                 dteDateSemaineDestination = Me.f_getDateLigne(intRowIndex)
                 ' Rows whose copy fails are neither refreshed nor counted as a change for the
@@ -251,7 +251,7 @@ Partial Public Class frmCalendrierUnique
                 p_intIndexRow = Math.Min(intRowIndex, p_intIndexRow)
             Next : Dim intOffset As Integer = 0
             _blnActionEncours = True
-            For Each oDateSelection As CalendriersMachines.sCopieSemaine In _oCtrlCalendriers.CurrentCopyWeeks
+            For Each oDateSelection As sCopieSemaine In _oCtrlCalendriers.CurrentCopyWeeks
                 ' Only rows before the last grid row receive a week, and surplus copied weeks are
                 ' dropped. For example, with 53 rows, top row 50 and 4 copied weeks, rows 50 and
                 ' 51 are written, and offset 2 gives 52, which is not below 52.
@@ -406,7 +406,7 @@ Partial Public Class frmCalendrierUnique
 #End Region
 
 #Region "Fonctions Publiques"
-    Private Sub f_Affiche_Detail_Semaine_Selection(ByVal p_sSemaine As CalendriersMachines.sDetailSemaineUnique)
+    Private Sub f_Affiche_Detail_Semaine_Selection(ByVal p_sSemaine As sDetailSemaineUnique)
         ' The week is stored before f_Actualise_Detail is called, so the field already holds the
         ' new week when that method runs.
         Me._sDetailSemaineCourante = p_sSemaine

@@ -4,16 +4,6 @@ Imports DirectPlanning.AppLayer
 Partial Public Class frmGantt
 Inherits frmMDIRoot
 
-  Protected _obj_Gantt As NETRONIC.XGantt.VcGantt
-  Protected _oFormStatus As claGanttFormStatus
-  Protected _NodeCurr As NETRONIC.XGantt.VcNode
-  Protected _TacheCurr As dsTache1.TACHERow
-  Protected _NodeColMarked As NETRONIC.XGantt.VcNodeCollection
-  Protected _NodeOrder As List(Of Integer)
-
-  Protected _CalendrierEchelle As NETRONIC.XGantt.VcCalendar
-  Protected _Formulaire_Charge As Boolean
-  Protected _blnFormulaire_Geler As Boolean
 
   #Region "GESTION VUE DETAIL"
 #Region "CHANGER AFFICHAGE --> SUITE ACTION_CHANGER_AFFICHAGE sur frmganttFormEvents"
@@ -428,7 +418,6 @@ Inherits frmMDIRoot
   ''' <summary>
   ''' Written into the colour and marker fields to grey a node out.
   ''' </summary>
-  Protected Const INACTIF As Integer = &HFFC0C1CE
   Private Sub f_Mise_En_Evidence_Noeud_Actif(ByRef p_Node As NETRONIC.XGantt.VcNode)
     Dim l_tache As dsTache1.TACHERow
 
@@ -538,7 +527,6 @@ Inherits frmMDIRoot
     End Set
   End Property
 
-  Private _lstMiseEnEvidenceCourante As SortedSet(Of claItemEvidence)
   Public Sub Action_Mettre_En_Evidence()
 
     Dim blnProgression As Boolean = False

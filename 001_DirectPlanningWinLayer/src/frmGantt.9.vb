@@ -340,7 +340,7 @@ Partial Public Class frmGantt
         Dim _oColGantt As Collection
 
         Dim _Reponsse As System.Windows.Forms.DialogResult
-        Dim _oFrmAvertissement As Tache.frmAvertissementTache
+        Dim _oFrmAvertissement As frmAvertissementTache
         Dim _oAppgestionTache As claAppGestionTache
         Dim _frmGeler As Boolean = False
         Dim _iDSelNode As Integer
@@ -353,7 +353,7 @@ Partial Public Class frmGantt
         _blnErr = False
         _oColGantt = New Collection
         ' On affiche d'abord le formulaire pour modifier l'avertissement
-        _oFrmAvertissement = New Tache.frmAvertissementTache(_oBag, _oPlanning)
+        _oFrmAvertissement = New frmAvertissementTache(_oBag, _oPlanning)
         _oAppgestionTache = New claAppGestionTache(_oBag, _oPlanning)
 
         'Avant de commencer, geler le formulaire

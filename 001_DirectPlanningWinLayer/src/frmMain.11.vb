@@ -24,8 +24,8 @@ Partial Public Class frmMain
     ''' starts from an empty list.
     ''' </summary>
     Public Sub MDI_Finir_Chargement_Planning()
-        DirectCast(_frmGantt, Formulaire.frmGantt).Formulaire_Finir_Chargement()
-        DirectCast(_frmGantt, Formulaire.frmGantt).Formulaire_Mettre_A_Jour_Taches_Modifiees()
+        DirectCast(_frmGantt, frmGantt).Formulaire_Finir_Chargement()
+        DirectCast(_frmGantt, frmGantt).Formulaire_Mettre_A_Jour_Taches_Modifiees()
         _oPlanning.ClearColModifTache()
     End Sub 'MDI_Finir_Chargement_Planning
 

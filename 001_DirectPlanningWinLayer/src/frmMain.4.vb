@@ -17,8 +17,6 @@ Partial Public Class frmMain
     ' INTERCEPTION DES MESSAGES
     ' #WIN32
     '=================================================================================
-    Private Const WM_ACTIVATEAPP As Int32 = 28
-    Private Const WM_POWERBROADCAST As Int32 = 536
 
     '=================================================================================
     ' EVENEMENTS

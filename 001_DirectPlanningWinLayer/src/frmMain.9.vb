@@ -9,7 +9,6 @@ Partial Public Class frmMain
 
 #Region "Membre de la classe frmMain"
 
-    Private Const WM_ERASEBKGND As Integer = 20
 
     'issue ID: 9 0000447: En cas de lecture seule rendre les ecrans telquels Seul passage en couleurs
 

@@ -20,6 +20,7 @@ Public Class VSDataGrid
     Private _lstSelection As New List(Of Integer)
     Private _intLigneAncre As Integer = -1
     Private _intColonneDeplacee As Integer = -1
+    Private _strSelectionSignalee As String = String.Empty
 
     Private _blnExportColumnHeaders As Boolean = True
     Private _strExportStartStepMessage As String = "Ouverture du tableur"
@@ -45,6 +46,8 @@ Public Class VSDataGrid
     Public Event BackgroundRightClick(ByVal sender As Object, ByVal e As VSCellPositionEventArgs)
     ''' <summary>Raised along an export; setting Cancel stops it.</summary>
     Public Event ProcessingStep(ByVal sender As Object, ByRef e As VSProcessingStepEventArgs)
+    ''' <summary>The current row or the selection of rows changed.</summary>
+    Public Event SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
 
 #End Region
 
@@ -259,18 +262,20 @@ Public Class VSDataGrid
         _intLigneAncre = -1
         Me.ResetSelection()
         Me.Invalidate()
+        f_Signaler_Selection()
     End Sub
 
     ''' <summary>Selects the row and makes it current; it joins the selection of rows.</summary>
     Public Overloads Sub [Select](ByVal row As Integer)
         If row < 0 OrElse row >= f_Nb_Lignes() Then Return
-        Me.CurrentRowIndex = row
-        MyBase.Select(row)
         If _blnRowSelectionEnabled AndAlso Not _lstSelection.Contains(row) Then
             _lstSelection.Add(row)
             _lstSelection.Sort()
         End If
+        Me.CurrentRowIndex = row
+        MyBase.Select(row)
         Me.Invalidate()
+        f_Signaler_Selection()
     End Sub
 
     ''' <summary>
@@ -399,7 +404,13 @@ Public Class VSDataGrid
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
         _lstSelection.Clear()
         _intLigneAncre = -1
+        _strSelectionSignalee = String.Empty
         MyBase.OnDataSourceChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
+        MyBase.OnCurrentCellChanged(e)
+        f_Signaler_Selection()
     End Sub
 
 #End Region
@@ -471,6 +482,15 @@ Public Class VSDataGrid
         End If
         _lstSelection.Sort()
         Me.Invalidate()
+        f_Signaler_Selection()
+    End Sub
+
+    ''' <summary>Raises SelectionChanged when the current row or the selected rows differ from the last time.</summary>
+    Private Sub f_Signaler_Selection()
+        Dim strSelection As String = Me.CurrentRowIndex & ":" & String.Join(",", f_Selection().ConvertAll(Function(i As Integer) i.ToString).ToArray)
+        If strSelection = _strSelectionSignalee Then Return
+        _strSelectionSignalee = strSelection
+        RaiseEvent SelectionChanged(Me, EventArgs.Empty)
     End Sub
 
     ''' <summary>Moves the column style p_intSource to the position p_intCible.</summary>

@@ -124,6 +124,37 @@ Public Class VSDataGridTests
     End Sub
 
     <Fact>
+    Public Sub Boite_De_Filtre_Ecrit_Le_Filtre_SQL_Des_Listes()
+        Using oBoite As New VSFilterTextBox
+            ' As the parametrable list builds its SQL criteria.
+            oBoite.DefaultOperatorIsEqual = True
+            oBoite.Engine = eFilterTextBoxEngine.EngineSQL
+            Dim lstCas As New List(Of Object())
+            lstCas.Add(New Object() {"COD_RESSOURCE", eFilterTextBoxColumnType.ColumnString, "P01", "COD_RESSOURCE = 'P01'"})
+            lstCas.Add(New Object() {"COD_RESSOURCE", eFilterTextBoxColumnType.ColumnString, "P*", "COD_RESSOURCE LIKE 'P%'"})
+            lstCas.Add(New Object() {"ID_TIERS", eFilterTextBoxColumnType.ColumnId, "12;15", "ID_TIERS IN (12, 15)"})
+            lstCas.Add(New Object() {"FLAG", eFilterTextBoxColumnType.ColumnBoolean, "OUI", "FLAG = 1"})
+            lstCas.Add(New Object() {"DUREE", eFilterTextBoxColumnType.ColumnTime, ">1:30", "DUREE > 90"})
+            lstCas.Add(New Object() {"DATE_DEBUT", eFilterTextBoxColumnType.ColumnDate, "02/01/2024", "(DATE_DEBUT >= '2024-01-02T00:00:00' AND DATE_DEBUT < '2024-01-03T00:00:00')"})
+            For Each aoCas As Object() In lstCas
+                oBoite.ColumnName = CStr(aoCas(0))
+                oBoite.ColumnType = CType(aoCas(1), eFilterTextBoxColumnType)
+                oBoite.BoxText = CStr(aoCas(2))
+                Assert.True(oBoite.BuildFilter(), CStr(aoCas(2)))
+                Assert.Equal(CStr(aoCas(3)), oBoite.Filter)
+            Next
+            oBoite.SQLDateFormat = "yyyyMMdd"
+            oBoite.BoxText = ">=02/01/2024"
+            Assert.True(oBoite.BuildFilter())
+            Assert.Equal("DATE_DEBUT >= '20240102'", oBoite.Filter)
+            oBoite.ColumnType = eFilterTextBoxColumnType.ColumnNbr
+            oBoite.BoxText = "douze"
+            Assert.False(oBoite.BuildFilter())
+            Assert.Equal("", oBoite.Filter)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Colonnes_Formatent_Nombres_Zeros_Et_Dates()
         Using oForm As frmListe = f_Ouvrir()
             With oForm.Colonnes(2)
@@ -162,10 +193,13 @@ Public Class VSDataGridTests
                                                          lstLignesDessinees.Add(e.Row)
                                                          oGrille.SetRowBrushes(e)
                                                      End Sub
+            Dim intChangements As Integer = 0
+            AddHandler oGrille.SelectionChanged, Sub(s As Object, e As EventArgs) intChangements += 1
             oGrille.RowSelectionEnabled = True
             oGrille.RowSelectionBackColor = Color.LightBlue
             oGrille.Select(2)
             oGrille.Select(0)
+            Assert.Equal(2, intChangements)
             Assert.Equal(2, oGrille.GetSelection_Count)
             Assert.Equal(0, oGrille.GetSelection_FirstRowIndex)
             Assert.Equal(2, oGrille.GetSelection_NextRowIndex(0))
@@ -185,6 +219,7 @@ Public Class VSDataGridTests
             Assert.Equal(New Integer() {0, 1, 2}, lstLignesDessinees.Distinct.OrderBy(Function(i) i).ToArray)
 
             oGrille.UnSelectAllRows()
+            Assert.Equal(3, intChangements)
             Assert.Equal(0, oGrille.GetSelection_Count)
             Assert.Equal(-1, oGrille.GetSelection_FirstRowIndex)
         End Using
