@@ -92,20 +92,6 @@ Public MustInherit Class claDataAdapter
             Return _ErrorMsg
         End Get
     End Property
-
-    ''' <summary>Row whose save failed during the last Update, or Nothing.</summary>
-    Public ReadOnly Property ErrorRow() As DataRow
-        Get
-            Return _ErrorRow
-        End Get
-    End Property
-
-    ''' <summary>Trace written during the last Fill or Update while the trace is on.</summary>
-    Public ReadOnly Property StackTrace() As String
-        Get
-            Return _sbStackTrace.ToString()
-        End Get
-    End Property
 #End Region
 
 #Region "Lecture et écriture"

@@ -89,25 +89,6 @@ Public MustInherit Class claDataConnection
         End Set
     End Property
 
-    ''' <summary>Database file to attach; when set, claSQLConnection ignores the user and password.</summary>
-    Public Property FileName() As String
-        Get
-            Return _FileName
-        End Get
-        Set(ByVal value As String)
-            _FileName = value
-        End Set
-    End Property
-
-    Public Property TimeOut() As Integer
-        Get
-            Return _TimeOut
-        End Get
-        Set(ByVal value As Integer)
-            _TimeOut = value
-        End Set
-    End Property
-
     ''' <summary>True between a successful BeginTransaction and the Commit or Rollback.</summary>
     Public ReadOnly Property TransactionStarted() As Boolean
         Get
@@ -118,13 +99,6 @@ Public MustInherit Class claDataConnection
     Public ReadOnly Property ErrorMsg() As String
         Get
             Return _ErrorMsg
-        End Get
-    End Property
-
-    ''' <summary>Engine error number of the last failure.</summary>
-    Public ReadOnly Property ErrorCode() As Integer
-        Get
-            Return _ErrorCode
         End Get
     End Property
 #End Region

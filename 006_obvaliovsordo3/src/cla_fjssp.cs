@@ -380,7 +380,7 @@ namespace obvalio.vsordo3
             while (nbArcsTestes < nbArcs)
             {
                 ope = ListeOperations[ordre[nbArcsTestes]];
-                // The machine is looked up through idMachines/numMachine rather than affecte.
+                // The machine is looked up through identifiant_machine/numMachine rather than affecte.
                 int idMachine = ope.identifiant_machine[ope.numMachine];
                 cla_machine machine = ListeMachines[idMachine];
                 ope.debutAuPlusTard = machine.GetStartTime(ope.dateLimite, ope.duree);
@@ -457,8 +457,8 @@ namespace obvalio.vsordo3
                 }
 
                 // Initial earliest start accounts for the machine's availability plus a setup from
-                // its initial state; the machine's calendar is applied through prochainDebut and
-                // Fin.
+                // its initial state; the machine's calendar is applied through GetEarliestStart and
+                // GetEndTime.
                 cla_machine machine = operationCourante.affecte;
                 if (operationCourante.precedentMachine != null)
                     operationCourante.tempsReglage = machine.GetSetupTime(machine.etat, operationCourante.attributs);

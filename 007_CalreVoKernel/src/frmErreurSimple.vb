@@ -67,15 +67,13 @@ Namespace CalreVo.Kernel
         ''' </summary>
         Public Shared Sub afficherErreur(ByVal p_oException As Exception, ByVal p_strTitre As String)
             Using l_frmErreur As New frmErreurSimple
-                l_frmErreur.Formulaire_Configurer(p_oException, p_strTitre)
+                l_frmErreur.f_Configurer(p_oException, p_strTitre)
                 l_frmErreur.ShowDialog()
             End Using
         End Sub
 
-        ''' <summary>
-        ''' Remplit la boîte : titre, message, détail de la chaîne des exceptions.
-        ''' </summary>
-        Public Sub Formulaire_Configurer(ByVal p_oException As Exception, ByVal p_strTitre As String)
+        ' Remplit la boîte : titre, message, détail de la chaîne des exceptions
+        Private Sub f_Configurer(ByVal p_oException As Exception, ByVal p_strTitre As String)
             Dim l_oDetail As New System.Text.StringBuilder
             Dim l_oException As Exception = p_oException
 

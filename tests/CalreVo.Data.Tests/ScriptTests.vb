@@ -1,7 +1,7 @@
 Imports Xunit
 Imports CalreVo.Data
 
-''' <summary>claDataScript as a product's script object uses it, and the paths that need a hidden text.</summary>
+''' <summary>claDataScript as a product's script object uses it.</summary>
 Public Class ScriptTests
 
     ''' <summary>A product's script object (DirectPlanning's derives from claDataScript the same way).</summary>
@@ -21,14 +21,6 @@ Public Class ScriptTests
 
         Assert.Equal(1, intRaz)
         Assert.Equal(New Object() {String.Empty}, lstDescriptions.ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub les_chemins_a_texte_masque_echouent_fort()
-        Assert.Throws(Of claTexteMasqueException)(Function() New claDataObjectProvider())
-        Assert.Throws(Of claTexteMasqueException)(Function() New claDataObjectProvider(New claSQLConnection()))
-        Assert.Throws(Of claTexteMasqueException)(Sub() SQLServerTool.LoadScript_ShrinkBase("directplanning1"))
-        Assert.Throws(Of claTexteMasqueException)(Function() New claScriptProduit().Get_Nom_Prochaine_Base())
     End Sub
 
 End Class

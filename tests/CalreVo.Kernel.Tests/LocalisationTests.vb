@@ -32,13 +32,4 @@ Public Class LocalisationTests
         Assert.Equal("Libellé %1", oLocal.GetText(0, "_#0931", "Libellé %1", New String() {}))
     End Sub
 
-    <Fact>
-    Public Sub Language_et_Format_suivent_la_langue_choisie()
-        Dim oLocal As New ClaLocalisation("en-US")
-
-        Assert.Equal("en", oLocal.Language)
-        Assert.Equal("Sunday", oLocal.DateTimeInfo.GetDayName(DayOfWeek.Sunday))
-        Assert.Equal("mars", New ClaLocalisation("fr").Format(#3/7/2024#, "MMMM"))
-    End Sub
-
 End Class

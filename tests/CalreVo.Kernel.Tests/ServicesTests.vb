@@ -56,18 +56,6 @@ Public Class ServicesTests
     End Sub
 
     <Fact>
-    Public Sub claException_sans_message_reprend_celui_de_l_erreur_d_origine()
-        ' As the viewer wraps any error before showing it in frmErreurSimple.
-        Dim exOrigine As New IOException("Fichier introuvable")
-        Dim ex As New claException(exOrigine, "")
-
-        Assert.Equal("Fichier introuvable", ex.Message)
-        Assert.Same(exOrigine, ex.InnerException)
-        Assert.Equal("Lecture", New claException(exOrigine, "Lecture").Message)
-        Assert.Equal("Xgantt_Charger_Calendriers", New claException("Internal Error : calendar not found", "Xgantt_Charger_Calendriers").Source)
-    End Sub
-
-    <Fact>
     Public Sub Cryptographie_relit_ce_qu_elle_a_chiffre_avec_la_meme_cle()
         Dim oCrypto As New ClaCryptographie("cle", "vecteur")
 

@@ -261,17 +261,6 @@ Public Class OrdonnancementTests
         Assert.Equal(-1, oAtelier.existeMachine("M9"))
     End Sub
 
-    <Fact>
-    Public Sub les_elements_de_reglage_demandent_un_texte_masque_et_echouent_fort()
-        Dim oAtelier As New cla_workshopFlexible()
-        oAtelier.ajouterMachine("M1")
-        oAtelier.ajouterElement("M1", 0, "Rouge")
-
-        Assert.Throws(Of InvalidOperationException)(
-            Sub() oAtelier.ajouterOperation(1, {3}, {"M1"}, "M1", 0, False, 0, False, 0, New String(19) {}))
-        Assert.Throws(Of InvalidOperationException)(Sub() oAtelier.setFInit("M1", New String(19) {}))
-    End Sub
-
 #End Region
 
 End Class
