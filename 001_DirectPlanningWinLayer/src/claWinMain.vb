@@ -476,7 +476,4 @@ Public Class claXmlGroupe
     End Sub
 End Class
 
-Class Path
-
-End Class
 #End Region

@@ -950,7 +950,7 @@ Public Class frmDetailEntite
 			_ctl_Liaison = grp_Liaison.Controls("txt_Code_Liaison_" & index)
 			If _ctl_Liaison Is Nothing = False Then
 				_ctl_Liaison.Validate()
-				ClasseGestion.Liaison(index) = _ctl_Liaison.BoxText
+				ClasseGestion.Code_Entite_Liee(index) = _ctl_Liaison.BoxText
 			End If
 		Next
 

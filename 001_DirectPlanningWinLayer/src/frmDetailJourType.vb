@@ -33,7 +33,7 @@ Public Class frmDetailJourType
         MyBase.New(p_oBag, p_oPlanning, p_frmListParent)
         InitializeComponent()
         ' Every record operation on this form goes through this management object.
-        _oClassGestion = New DirectPlanning.AppLayer.claAppGestionJour(p_oBag, p_oPlanning)
+        _oClassGestion = New DirectPlanning.AppLayer.claAppGestionJourOld(p_oBag, p_oPlanning)
         _strTitreFenetre = _oBag.Local.GetText(My.Resources.ID_RES, "_#1519", "Jour type")
         ' This is the name of the code column of the JOUR_TYPE table.
         _strNomChampCode = _oPlanning.dsCalendrier.JOUR_TYPE.COD_JOUR_TYPEColumn.ColumnName

@@ -15,7 +15,7 @@ Public Class frmDetailLibelle
     Private _ColonneLibelle As String
     Private _FormulaireModifie As Boolean
 
-    Private _AppActivite As claAppActivite
+    Private _AppActivite As claAppGestionActivite
 
     Public Sub New()
 
@@ -56,7 +56,7 @@ Public Class frmDetailLibelle
 
         Select Case _TableLibelles
             Case eTableLibelles.UniteOeuvre
-                _AppActivite = New claAppActivite(_oBag, _oPlanning)
+                _AppActivite = New claAppGestionActivite(_oBag, _oPlanning)
 
                 _ColonneLibelle = _oPlanning.dsUniteOeuvre.UNITE_OEUVRE.LIB_UNITE_OEUVREColumn.ColumnName
 

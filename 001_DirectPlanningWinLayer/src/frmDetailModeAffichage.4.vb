@@ -273,7 +273,7 @@ Partial Public Class frmDetailModeAffichage
 
     End Sub
 
-    Protected Sub Formulaire_Saisie_Dupliquer(ByVal p_IdAffichage As Integer)
+    Protected Overrides Sub Formulaire_Saisie_Dupliquer(ByVal p_IdAffichage As Object)
 
         ' Loading sets a "Modification" title, so the duplication title and mode must be set after
         ' the load.
@@ -290,7 +290,7 @@ Partial Public Class frmDetailModeAffichage
         txt_Lib.Focus()
     End Sub
 
-    Protected Sub Formulaire_Saisie_Charger(ByVal p_IdAffichage As Integer)
+    Protected Overrides Sub Formulaire_Saisie_Charger(ByVal p_IdAffichage As Object)
         Dim l_intIndexLayer As Integer
         Dim l_intIndexLibelle As Integer
         Dim l_intIndex As Integer

@@ -14,6 +14,10 @@ Public Class frmDetailRoot
     Protected _frmListeParent As frmListeRoot
     ' Élément chargé dans la fiche
     Protected _oCodeCourant As Object
+    ' Identifiant de l'élément ouvert (Formulaire_Configurer_Identifiant / _Libelle)
+    Protected _IdModif As Integer
+    ' Table de libellés de la fiche ouverte par Formulaire_Configurer_Libelle
+    Protected _TableLibelles As eTableLibelles
 #End Region
 
 #Region "Constructeurs"
@@ -46,6 +50,7 @@ Public Class frmDetailRoot
     ''' </summary>
     Public Overridable Function Formulaire_Configurer_Identifiant(ByVal p_Mode As eModeSaisie, ByVal p_Identifiant As Integer) As Boolean
         If Not Formulaire_Configurer(p_Mode) Then Return False
+        _IdModif = p_Identifiant
         Formulaire_Agencer()
         Formulaire_Localiser()
         Select Case _ModeSaisie
@@ -66,6 +71,7 @@ Public Class frmDetailRoot
     Public Overridable Function Formulaire_Configurer_Libelle(ByVal p_Mode As eModeSaisie, _
                                                               ByVal p_TableLibelles As eTableLibelles, _
                                                               ByVal p_Id As Integer) As Boolean
+        _TableLibelles = p_TableLibelles
         Return Formulaire_Configurer_Identifiant(p_Mode, p_Id)
     End Function
 
@@ -121,6 +127,13 @@ Public Class frmDetailRoot
         _SaisieEnregistree = True
         If _frmListeParent IsNot Nothing Then _frmListeParent.Formulaire_Raffraichir_Liste()
         Return True
+    End Function
+
+    ''' <summary>
+    ''' Enregistrement demandé par l'utilisateur (bouton, menu de la fiche) : sans confirmation.
+    ''' </summary>
+    Protected Function Formulaire_Saisie_Enregistrer() As Boolean
+        Return Formulaire_Saisie_Enregistrer(False)
     End Function
 
     ''' <summary>Abandon de la saisie en cours.</summary>

@@ -73,8 +73,8 @@ Partial Public Class frmDetailTache
 
         If pckPicker IsNot Nothing Then
           'Position des entités a partir de la tache en cours de modification ( 1 seul sens ) 
-          If oGestionEntite.get_Code_Entite_Liee(lngIndex).Trim.Length > 0 Then
-            If oGestionEntiteLiee.Charger(lngIndex, oGestionEntite.get_Code_Entite_Liee(lngIndex)) Then
+          If oGestionEntite.Code_Entite_Liee(lngIndex).Trim.Length > 0 Then
+            If oGestionEntiteLiee.Charger(lngIndex, oGestionEntite.Code_Entite_Liee(lngIndex)) Then
               ClasseGestion.ChangeEntite(lngIndex, oGestionEntiteLiee.Enregistrement.COD_ENTITE)
             End If
             oGestionEntiteLiee.Decharger()
@@ -124,9 +124,9 @@ Partial Public Class frmDetailTache
         If oGestionEntite.Charger(p_intNumEntite, CodeEntite) Then
           ' Entities carry ten configurable fields, numbered 1 to 10 like the task's fields.
           For lngIndex As Integer = 1 To 10
-            strLabel = oGestionConfigEntite.Enregistrement.get_LABEL_PARAM(lngIndex)
-            eTypeParam = oGestionConfigEntite.Enregistrement.get_TYPE_PARAM(lngIndex)
-            strValeurParam = oGestionEntite.Enregistrement.get_DONNEE_PARAM(lngIndex)
+            strLabel = oGestionConfigEntite.Enregistrement.LABEL_PARAM(lngIndex)
+            eTypeParam = oGestionConfigEntite.Enregistrement.TYPE_PARAM(lngIndex)
+            strValeurParam = oGestionEntite.Enregistrement.DONNEE_PARAM(lngIndex)
             If strLabel.Trim.Length > 0 Then
               f_Ajoute_Parametre(lngIndex, strLabel, eTypeParam, strValeurParam, p_blnReadOnly)
             End If
@@ -187,12 +187,12 @@ Partial Public Class frmDetailTache
     Else
       strEntite = ClasseGestion.get_Code_Entite(_intSelectionCourante)
       If oGestionEntite.Charger(_intSelectionCourante, strEntite) Then
-        If oGestionEntite.Enregistrement.get_DONNEE_PARAM(objParam.Numero_Zone) <> CStr(objParam.ToString) Then
+        If oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) <> CStr(objParam.ToString) Then
           ' The refresh flag is raised as soon as the stored value differs, before validation. It
           ' is raised again if the record reports a change after validation.
           _blnActualiseAffichage = True
         End If
-        oGestionEntite.Enregistrement.set_DONNEE_PARAM(objParam.Numero_Zone, CStr(objParam.ToString))
+        oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) = CStr(objParam.ToString)
         If oGestionEntite.Valider(-1) Then
           If oGestionEntite.EstModifie Then
             _blnActualiseAffichage = True

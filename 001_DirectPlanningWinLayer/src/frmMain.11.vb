@@ -24,7 +24,7 @@ Partial Public Class frmMain
     ''' starts from an empty list.
     ''' </summary>
     Public Sub MDI_Finir_Chargement_Planning()
-        DirectCast(_frmGantt, frmGantt).Formulaire_Finir_Chargement()
+        DirectCast(_frmGantt, frmGanttIndus).Formulaire_Finir_Chargement()
         DirectCast(_frmGantt, frmGantt).Formulaire_Mettre_A_Jour_Taches_Modifiees()
         _oPlanning.ClearColModifTache()
     End Sub 'MDI_Finir_Chargement_Planning
@@ -666,7 +666,7 @@ Partial Public Class frmMain
                 ' cancelled when no node was created.
                 _oPlanning.Historique.Ajouter_Groupe(_oBag.Local.GetText(My.Resources.ID_RES, "_#2150", "Ajout d'une tache"), eTypeGroupeHistorique.Manuel, eTypeActionGroupeHistorique.Ajout, DirectCast(_frmGantt, frmGantt).GetDateGauche, DirectCast(_frmGantt, frmGantt).GetListeTacheSelectionnee())
 
-                DirectCast(_frmGantt, frmGantt).Action_Node_Ajouter(Nothing, "", intIdNode, DateTime.MinValue)
+                DirectCast(_frmGantt, frmGanttIndus).Action_Node_Ajouter(Nothing, "", intIdNode, DateTime.MinValue)
                 MDI_Mettre_A_Jour_Taches_Modifiees()
 
             If intIdNode <> -1 Then

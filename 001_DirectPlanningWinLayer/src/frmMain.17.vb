@@ -174,7 +174,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub rbtQuick_Impression_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtQuick_Impression.Click
-        Action_Imprimer()
+        Action_Imprimer(False)
     End Sub
 
     Private Sub rbtQuick_Ouvrir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtQuick_Ouvrir.Click
@@ -380,7 +380,7 @@ Partial Public Class frmMain
             Me.Evidence.SelectionChange(ClaAppPlanning.eSelectionTache.Aucune)
         End If
 
-        Menu_Ruban_Selection_Tache_Unique()
+        Menu_Ruban_Selection_Tache_Unique(False)
         Configuration_Menu_Parcourir()
         tss_Message.Text = String.Empty
         _frmGantt.Gantt.Focus()
@@ -397,7 +397,7 @@ Partial Public Class frmMain
         End If
 
         Menu_Ruban_Selection_Tache_Unique(False)
-        Menu_Ruban_Selection_Tache_Multiple()
+        Menu_Ruban_Selection_Tache_Multiple(True)
 
         ' #2174   "%1 taches sélectionnées"
         tss_Message.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2174", "%1 tâches sélectionnées", _frmGantt.GetListeTacheSelectionnee.Count)

@@ -267,7 +267,7 @@ Public Class frm_Visualisator
                             datagridview1.Dock = DockStyle.Fill
                             datagridview1.Visible = True
                             p_tab.Visible = True
-                            datagridview1.AutoSizeColumnsMode = AllCells
+                            AddHandler datagridview1.DataBindingComplete, Sub(s, e) CType(s, DataGridView).AutoSizeColumnsMode = AllCells
 
                             _ListTabPages.Add(p_tab.Text, p_tab)
                             ' Zero-based position in insertion order. For example, the third table

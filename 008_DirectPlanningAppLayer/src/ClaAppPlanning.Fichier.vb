@@ -125,6 +125,7 @@ Namespace DirectPlanning.AppLayer
             End If
 
             f_Creer_Calendrier_Standard()
+            f_Creer_Calendrier_Systeme()
             f_Creer_Mode_Affichage_Standard()
 
             RechargeListe_Utilisateurs()
@@ -152,7 +153,7 @@ Namespace DirectPlanning.AppLayer
                     l_oSemaine.COD_SEMAINE_TYPE = "STANDARD"
                     l_oSemaine.LIB_SEMAINE_TYPE = "Semaine standard"
                     l_oSemaine.COULEUR = Color.LightSteelBlue.ToArgb
-                    l_oSemaine.CATEGORIE_SEMAINE_TYPE = 0
+                    l_oSemaine.CATEGORIE_SEMAINE_TYPE = eSemaineType.Hebdo
                     l_oSemaine.ORDRE = 1
                     For l_intJour As Integer = 1 To 7
                         l_oSemaine("J" & l_intJour & "_COD_JOUR_TYPE") = If(l_intJour <= 5, "TRAVAIL", "CHOME")

@@ -345,7 +345,7 @@ Namespace DirectPlanning.AppLayer
         Private Function f_DataSets(ByVal p_blnAvecCopies As Boolean) As List(Of DataSet)
             Dim l_col As New List(Of DataSet)(New DataSet() { _
                 _dsSysRegistre, _dsSysUser, _dsCalendrier, _dsUniteOeuvre, _dsGroupeRessource, _dsRessource, _
-                _dsActivite, _dsActiviteRessource, _dsActiviteRessourceCadence, _dsActiviteRessourceReglage, _
+                _dsActivite, _dsActiviteRessource, _dsActiviteRessourceCadence, _dsActiviteRessourceReglage, _dsActiviteFamilleRessource, _
                 _dsConfigEntite, _dsEntite, _dsConfigElementTechnique, _dsElementTechnique, _dsMatriceTransition, _
                 _dsConfigMarqueur, _dsModeAffichage, _dsModeAffichageRessource, _dsListeParametrable, _
                 _dsTache, _dsLien, _dsTacheMarqueur})

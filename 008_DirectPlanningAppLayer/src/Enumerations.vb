@@ -428,9 +428,9 @@ Namespace DirectPlanning
 
     ''' <summary>Catégorie d'un jour type (JOUR_TYPE.CATEGORIE_JOUR_TYPE).</summary>
     Public Enum eJourType
-        Standard = 0
-        Exceptionnel = 1
-        Specifique = 2
+        Standard = 1
+        Exceptionnel = 2
+        Specifique = Exceptionnel
         ' Autres orthographes des appelants (dont eCategorieJour)
         JourReference = Standard
         CAP = Standard
@@ -443,8 +443,8 @@ Namespace DirectPlanning
 
     ''' <summary>Nature d'une semaine type (hebdomadaire ou exceptionnelle).</summary>
     Public Enum eSemaineType
-        Hebdo = 0
-        Exceptionnelle = 1
+        Hebdo = 1
+        Exceptionnelle = 2
         ' Autres orthographes des appelants (dont eCategorieSemaine)
         Ouvee = Hebdo
         eSemaineException = Exceptionnelle
@@ -522,6 +522,10 @@ Namespace DirectPlanning
         Marqueur7 = EightMarkerFillColor
         Marqueur8 = NinethMarkerFillColor
         Marqueur9 = TenthMarkerFillColor
+        ' ColonneNode (frmGantt.6)
+        identifiant = Id_Tache
+        dateDebut = StartTime
+        dateFin = EndTime
     End Enum
 
     ''' <summary>Indices des champs d'un lien du Gantt (tableau de 6 valeurs d'InsertLinkRecord).</summary>
@@ -605,7 +609,7 @@ Namespace DirectPlanning
 
     ''' <summary>Type d'un marqueur (CONFIG_MARQUEUR.TYPE_MARQUEUR).</summary>
     Public Enum eTypeMarqueur
-        marqueur_simple = 0
+        marqueur_simple = 1
         MarqueurON_OFF = 1
         ' Autres orthographes des appelants (dont eType_Marqueur, enuTypeMarqueur, TypeMarqueur)
         Simple = marqueur_simple
@@ -869,7 +873,7 @@ Namespace DirectPlanning
         Aucun_critere = 0
         <Description("Vue de recherche"), AttributLocalisation("_#2111"), AttributImage("mise_evidence_liste16"), _
          AttributCritereRapide(eTypesCriteresRapides.Filtre_avec_saisie, eTypePlanning.Service, True)> _
-        VueRecherche_Evidence = 1
+        VueRecherche_Evidence = 100
         <Description("Jour de ... à ..."), AttributLocalisation("_#2114"), AttributImage("mise_evidence_jour16"), _
          AttributCritereRapide(eTypesCriteresRapides.Filtre_avec_saisie, eTypePlanning.Service, True)> _
         JourDeA = 2
@@ -886,7 +890,7 @@ Namespace DirectPlanning
         Dernière_Liste_Recherche = 5
         <Description("Dernier import"), AttributLocalisation("_#2116"), AttributImage("mise_evidence_import16"), _
          AttributCritereRapide(eTypesCriteresRapides.Filtre_avec_saisie, eTypePlanning.Industrie, True)> _
-        Dernier_import = 6
+        Dernier_import = 101
         <Description("Liste des erreurs"), AttributLocalisation("_#2117"), AttributImage("mise_evidence_erreur16"), _
          AttributCritereRapide(eTypesCriteresRapides.Filtre_avec_saisie, eTypePlanning.Industrie, True)> _
         Liste_erreurs = 7

@@ -10,6 +10,7 @@ Namespace DirectPlanning.AppLayer
     ''' Gantt.
     ''' </summary>
     Public Class claAppDonnee
+        Inherits claAppRoot
 
 #Region "Variables"
 

@@ -1,3 +1,5 @@
+Imports CalreVo.Controls
+
 Namespace DirectPlanning.AppLayer
 
     ''' <summary>
@@ -14,8 +16,8 @@ Namespace DirectPlanning.AppLayer
 
         ' Visibilité des éléments techniques demandée, appliquée par Enregistrer
         Private _dicElementsVisibles As New Dictionary(Of Integer, Boolean)
-        ' Ressource copiée par Dupliquer (ses éléments techniques et son calendrier suivent)
-        Private _strCodeSource As String = String.Empty
+        ' La ressource en création est la copie de la ressource Code_Dupliquer
+        Private _blnCopie As Boolean
 
 #End Region
 
@@ -63,14 +65,12 @@ Namespace DirectPlanning.AppLayer
         Public Overrides Sub Decharger()
             MyBase.Decharger()
             _dicElementsVisibles.Clear()
-            _strCodeSource = String.Empty
+            _blnCopie = False
         End Sub
 
         Public Overrides Function Dupliquer(ByVal ParamArray p_tabParametres() As Object) As Boolean
-            Dim l_strSource As String = If(Enregistrement Is Nothing, String.Empty, Enregistrement.COD_RESSOURCE)
-            If Not MyBase.Dupliquer(p_tabParametres) Then Return False
-            _strCodeSource = l_strSource
-            Return True
+            _blnCopie = MyBase.Dupliquer(p_tabParametres)
+            Return _blnCopie
         End Function
 
         ''' <summary>
@@ -151,12 +151,12 @@ Namespace DirectPlanning.AppLayer
 
             If Not MyBase.Enregistrer() Then Return False
 
-            If l_blnNouvelle AndAlso _strCodeSource.Length > 0 Then f_Copier_Source(l_oRessource)
+            If l_blnNouvelle AndAlso _blnCopie Then f_Copier_Source(l_oRessource)
+            _blnCopie = False
             For Each l_oPaire As KeyValuePair(Of Integer, Boolean) In _dicElementsVisibles
                 f_Element_Ressource(l_oRessource.COD_RESSOURCE, l_oPaire.Key).FLAG_ELEMENT_TECHNIQUE_VISIBLE = l_oPaire.Value
             Next
             _dicElementsVisibles.Clear()
-            _strCodeSource = String.Empty
 
             If Not l_blnNouvelle Then
                 For Each l_oTache As dsTache.TACHERow In f_Lignes(_oPlanning.dsTache.TACHE, f_Filtre("COD_RESSOURCE", l_oRessource.COD_RESSOURCE))
@@ -208,9 +208,9 @@ Namespace DirectPlanning.AppLayer
         ''' d'origine.
         ''' </summary>
         Private Sub f_Copier_Source(ByVal p_oCopie As dsRessource.RESSOURCERow)
-            Dim l_oSource As dsRessource.RESSOURCERow = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(_strCodeSource)
+            Dim l_oSource As dsRessource.RESSOURCERow = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(Code_Dupliquer)
             If l_oSource Is Nothing Then Exit Sub
-            For Each l_oElement As DataRow In f_Lignes(_oPlanning.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE, f_Filtre("COD_RESSOURCE", _strCodeSource))
+            For Each l_oElement As DataRow In f_Lignes(_oPlanning.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE, f_Filtre("COD_RESSOURCE", Code_Dupliquer))
                 f_Copier_Ligne(l_oElement, "COD_RESSOURCE", p_oCopie.COD_RESSOURCE)
             Next
             If f_Texte(l_oSource("COD_CALENDRIER")).Length = 0 OrElse l_oSource.COD_CALENDRIER = p_oCopie.COD_CALENDRIER Then Exit Sub
@@ -227,6 +227,18 @@ Namespace DirectPlanning.AppLayer
             l_oCopie(p_strColonne) = p_oValeur
             If p_oLigne.Table.Rows.Find(Array.ConvertAll(p_oLigne.Table.PrimaryKey, Function(c) l_oCopie(c))) Is Nothing Then p_oLigne.Table.Rows.Add(l_oCopie)
         End Sub
+
+#End Region
+
+#Region "Couleurs"
+
+        ''' <summary>
+        ''' Couleurs des machines (la liste des machines repasse la classe en lecture seule après
+        ''' une suppression).
+        ''' </summary>
+        Public Shadows Function Action_Gestion_Couleur(ByVal p_eTypeAction As VSDBListeCouleur.eTypeActionCouleur) As Boolean
+            Return f_Gestion_Couleur_Liste(p_eTypeAction)
+        End Function
 
 #End Region
 

@@ -1,12 +1,13 @@
 Imports CalreVo.Kernel
+Imports CalreVo.Controls
 
 Namespace DirectPlanning.AppLayer
 
     ''' <summary>
     ''' Outils communs des classes de gestion des données de base (ressources, sections,
     ''' opérations, éléments techniques, entités...) : contrôle du code et du libellé, usages d'un
-    ''' élément, confirmation, report dans les tables recopiées d'autres datasets et couleurs des
-    ''' éléments d'une liste.
+    ''' élément, confirmation, report dans les tables recopiées d'autres datasets, valeurs vides
+    ''' des zones d'une ligne.
     ''' </summary>
     Partial Public MustInherit Class claAppGestionRoot
 
@@ -157,39 +158,63 @@ Namespace DirectPlanning.AppLayer
             Return Table.Rows.Find(p_tabCle)
         End Function
 
+        ''' <summary>
+        ''' Couleur d'un nouvel élément : la couleur libre suivante si l'attribution automatique
+        ''' des couleurs est active pour ce type d'élément dans le registre (p_intIndex : rang
+        ''' dans un tableau de drapeaux, -1 pour un drapeau unique), blanc sinon.
+        ''' </summary>
+        Protected Function f_Couleur_Nouvelle(ByVal p_eCle As SysRegistre.eCleSysRegistre_AttibutionCouleur, Optional ByVal p_intIndex As Integer = -1) As Integer
+            Dim l_oValeur As Object = _oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.PARAMETRE_SYSTEME, _
+                                                                                 SysRegistre.eSousChapitreSysRegistre_General.PARAMETRE_SYSTEME, p_eCle)
+            Dim l_blnAuto As Boolean
+            If TypeOf l_oValeur Is Boolean() Then
+                Dim l_tab() As Boolean = CType(l_oValeur, Boolean())
+                l_blnAuto = p_intIndex >= 0 AndAlso p_intIndex < l_tab.Length AndAlso l_tab(p_intIndex)
+            Else
+                l_blnAuto = l_oValeur IsNot Nothing AndAlso Convert.ToBoolean(l_oValeur)
+            End If
+            If l_blnAuto Then Return Get_Couleur_Suivante().ToArgb
+            Return Color.White.ToArgb
+        End Function
+
+        ''' <summary>
+        ''' Charge l'élément de clé p_tabCle, sauf s'il est déjà l'enregistrement chargé (pour
+        ''' dupliquer un élément désigné par sa clé).
+        ''' </summary>
+        Protected Function f_Charger_Cle(ByVal p_tabCle() As Object) As Boolean
+            If Enregistrement IsNot Nothing AndAlso Not EstNouveau AndAlso Enregistrement.RowState <> DataRowState.Deleted Then
+                Dim l_blnMeme As Boolean = p_tabCle.Length = Table.PrimaryKey.Length
+                For i As Integer = 0 To Math.Min(p_tabCle.Length, Table.PrimaryKey.Length) - 1
+                    If f_Texte(Enregistrement(Table.PrimaryKey(i))) <> f_Texte(p_tabCle(i)) Then l_blnMeme = False
+                Next
+                If l_blnMeme Then Return True
+            End If
+            Return Charger(p_tabCle)
+        End Function
+
+        ''' <summary>
+        ''' Action_Gestion_Couleur pour une liste : les listes gardent leur classe de gestion en
+        ''' lecture seule hors des suppressions, les couleurs de leurs éléments se changent quand
+        ''' même.
+        ''' </summary>
+        Protected Function f_Gestion_Couleur_Liste(ByVal p_eTypeAction As VSDBListeCouleur.eTypeActionCouleur) As Boolean
+            Dim l_blnLectureSeule As Boolean = _blnLecture_Seule
+            _blnLecture_Seule = False
+            Try
+                Return Action_Gestion_Couleur(p_eTypeAction)
+            Finally
+                _blnLecture_Seule = l_blnLectureSeule
+            End Try
+        End Function
+
+        Protected Shared Function f_Entier(ByVal p_oValeur As Object) As Integer
+            If p_oValeur Is Nothing OrElse IsDBNull(p_oValeur) Then Return 0
+            Return Convert.ToInt32(p_oValeur)
+        End Function
+
         Protected Shared Function f_Texte(ByVal p_oValeur As Object) As String
             If p_oValeur Is Nothing OrElse IsDBNull(p_oValeur) Then Return String.Empty
             Return Convert.ToString(p_oValeur)
-        End Function
-
-#End Region
-
-#Region "Couleurs"
-
-        ''' <summary>
-        ''' Couleurs des éléments de la table (colonne COULEUR) : p_intTypeAction 0 (Choisir)
-        ''' donne à chacun, dans l'ordre de la liste, une couleur de la palette bien distincte des
-        ''' précédentes, 1 (Aléatoire) une couleur de la palette tirée au hasard, 2 (Réinitialiser)
-        ''' la couleur par défaut. False si la table n'a pas de couleur ou l'action est inconnue.
-        ''' </summary>
-        Public Overridable Function Action_Gestion_Couleur(ByVal p_intTypeAction As Integer) As Boolean
-            Return f_Gestion_Couleur(f_Lignes(Table, "", If(Table.Columns.Contains("ORDRE"), "ORDRE", "")), p_intTypeAction)
-        End Function
-
-        Protected Function f_Gestion_Couleur(ByVal p_tabLignes() As DataRow, ByVal p_intTypeAction As Integer) As Boolean
-            If Not Table.Columns.Contains("COULEUR") Then Return False
-            Dim l_oPalette As New claPalette
-            Dim l_colCouleurs As New List(Of claCouleur)(l_oPalette.Couleurs.Values)
-            Dim l_oHasard As New Random
-            For Each l_oLigne As DataRow In p_tabLignes
-                Select Case p_intTypeAction
-                    Case 0 : l_oLigne("COULEUR") = l_oPalette.GetCouleurEloignee.ARGB
-                    Case 1 : l_oLigne("COULEUR") = l_colCouleurs(l_oHasard.Next(l_colCouleurs.Count)).ARGB
-                    Case 2 : l_oLigne("COULEUR") = l_oPalette.CouleurDefaut.ARGB
-                    Case Else : Return False
-                End Select
-            Next
-            Return True
         End Function
 
 #End Region

@@ -206,6 +206,7 @@ Namespace DirectPlanning.AppLayer
                 f_Message("Aucun élément n'est chargé : duplication impossible.", MessageBoxIcon.Error)
                 Return False
             End If
+            f_Noter_Code_Dupliquer()
             Dim l_tabValeurs() As Object = _oEnregistrement.ItemArray
             Decharger()
             Dim l_oRow As DataRow = Table.NewRow()

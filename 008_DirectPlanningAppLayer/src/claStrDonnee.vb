@@ -160,4 +160,16 @@ Namespace DirectPlanning.AppLayer
 
     End Class
 
+    ''' <summary>
+    ''' Clé d'un mode d'affichage dans les listes des modes actifs ou modifiés : son identifiant
+    ''' en texte (la clé que donne AffichageActif.Cle).
+    ''' </summary>
+    Public Class claStrModeAffichage
+
+        Public Shared Function BuildKey(ByVal p_oIdModeAffichage As Object) As String
+            Return Convert.ToString(p_oIdModeAffichage, Globalization.CultureInfo.InvariantCulture)
+        End Function
+
+    End Class
+
 End Namespace

@@ -121,19 +121,28 @@ Namespace DirectPlanning.AppLayer
         End Property
 
         ''' <summary>
+        ''' La donnée désignée, sans préfixe : TYPE, ou TYPE_NUMERO pour les données numérotées
+        ''' (ENTITE_3, ELEMENT_TECHNIQUE_2).
+        ''' </summary>
+        Public ReadOnly Property CleDonnee() As String
+            Get
+                Select Case _strTypeDonnee
+                    Case "ENTITE", "ELEMENT_TECHNIQUE"
+                        Return _strTypeDonnee & "_" & _intNumDonnee.ToString
+                    Case Else
+                        Return _strTypeDonnee
+                End Select
+            End Get
+        End Property
+
+        ''' <summary>
         ''' Colonne de la tâche qui porte le code de la donnée, pour un filtre : COD_RESSOURCE,
         ''' COD_GROUPE_RESSOURCE, COD_ACTIVITE, COD_ENTITE_n, COD_ELEMENT_TECHNIQUE_n...
         ''' </summary>
         Public ReadOnly Property ColonneFiltre() As String
             Get
-                Select Case _strTypeDonnee
-                    Case "ENTITE", "ELEMENT_TECHNIQUE"
-                        Return "COD_" & _strTypeDonnee & "_" & _intNumDonnee.ToString
-                    Case "OPERATION", "ACTIVITE_TACHE"
-                        Return "COD_ACTIVITE"
-                    Case Else
-                        Return "COD_" & _strTypeDonnee
-                End Select
+                If _strTypeDonnee = "OPERATION" OrElse _strTypeDonnee = "ACTIVITE_TACHE" Then Return "COD_ACTIVITE"
+                Return "COD_" & CleDonnee
             End Get
         End Property
 

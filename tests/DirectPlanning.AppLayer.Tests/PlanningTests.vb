@@ -141,6 +141,24 @@ Public Class PlanningTests
     End Sub
 
     <Fact>
+    Public Sub Les_modeles_et_plannings_de_demonstration_livres_s_ouvrent_avec_leur_type()
+        Dim l_strProgramme As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(PlanningTests).Assembly.Location), "..", "..", "..", "..", "..", "001_DirectPlanningWinLayer", "src"))
+        Dim l_colFichiers As New List(Of String)(Directory.GetFiles(Path.Combine(l_strProgramme, "DataInitServer", "Model"), "*.mdpl2", SearchOption.AllDirectories))
+        For Each l_strDossier As String In {"Exemples en Francais", "Examples in English"}
+            l_colFichiers.AddRange(Directory.GetFiles(Path.Combine(l_strProgramme, l_strDossier), "*.dpl2", SearchOption.AllDirectories))
+        Next
+        Assert.Equal(12, l_colFichiers.Count)
+        For Each l_strFichier As String In l_colFichiers
+            Dim l_oPlanning As ClaAppPlanning = f_Ouvrir(l_strFichier)
+            Dim l_strType As String = Path.GetFileName(Path.GetDirectoryName(l_strFichier))
+            Assert.Equal(Array.IndexOf({"", "industrie", "projet", "service"}, l_strType), CInt(l_oPlanning.Type_Planning))
+            Assert.Equal(l_strFichier.EndsWith(".mdpl2"), l_oPlanning.Est_Modele)
+            Assert.Equal(Not l_oPlanning.Est_Modele, l_oPlanning.Planning_Demonstration)
+            Assert.True(l_oPlanning.dsTache.TACHE.Rows.Count > 0, l_strFichier)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Defaire_remet_les_lignes_comme_avant_et_refaire_reapplique_le_changement()
         Dim l_oPlanning As ClaAppPlanning = f_Planning()
         l_oPlanning.Initialisation_Memoire()

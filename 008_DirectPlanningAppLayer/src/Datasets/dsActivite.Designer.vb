@@ -255,7 +255,7 @@ Namespace DirectPlanning
             
             Private columnSUP_VIDE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE")
                 Me.InitClass
             End Sub
@@ -657,7 +657,7 @@ Namespace DirectPlanning
             
             Private columnLIB_RESSOURCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE_RESSOURCE")
                 Me.InitClass
             End Sub
@@ -1526,7 +1526,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("UNITE_OEUVRE")
                 Me.InitClass
             End Sub

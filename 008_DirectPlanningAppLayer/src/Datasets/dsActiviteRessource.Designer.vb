@@ -217,7 +217,7 @@ Namespace DirectPlanning
             
             Private columnLIB_RESSOURCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE_RESSOURCE")
                 Me.InitClass
             End Sub

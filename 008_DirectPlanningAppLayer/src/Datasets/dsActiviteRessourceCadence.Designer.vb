@@ -187,7 +187,7 @@ Namespace DirectPlanning
             
             Private columnCOEFF_CADENCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE_RESSOURCE_CADENCE")
                 Me.InitClass
             End Sub

@@ -187,7 +187,7 @@ Namespace DirectPlanning
             
             Private columnDUREE_REGLAGE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE_RESSOURCE_REGLAGE")
                 Me.InitClass
             End Sub

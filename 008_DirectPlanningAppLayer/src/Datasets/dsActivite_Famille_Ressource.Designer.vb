@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnNUM_FAMILLE_RESSOURCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE_FAMILLE_RESSOURCE")
                 Me.InitClass
             End Sub

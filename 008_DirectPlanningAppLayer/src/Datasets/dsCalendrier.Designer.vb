@@ -398,7 +398,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("JOUR_TYPE")
                 Me.InitClass
             End Sub
@@ -933,7 +933,7 @@ Namespace DirectPlanning
             
             Private columnFIN_PAUSE_4 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("JOUR_TYPE_DETAIL")
                 Me.InitClass
             End Sub
@@ -1617,19 +1617,11 @@ Namespace DirectPlanning
             
             Private columnPLAGE_1_FIN As System.Data.DataColumn
             
-            Private columnDP_PLAGE_1_DEBUT As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_1_FIN As System.Data.DataColumn
-            
             Private columnFLAG_PLAGE_2_ACTIVE As System.Data.DataColumn
             
             Private columnPLAGE_2_DEBUT As System.Data.DataColumn
             
             Private columnPLAGE_2_FIN As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_2_DEBUT As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_2_FIN As System.Data.DataColumn
             
             Private columnFLAG_PLAGE_3_ACTIVE As System.Data.DataColumn
             
@@ -1637,19 +1629,11 @@ Namespace DirectPlanning
             
             Private columnPLAGE_3_FIN As System.Data.DataColumn
             
-            Private columnDP_PLAGE_3_DEBUT As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_3_FIN As System.Data.DataColumn
-            
             Private columnFLAG_PLAGE_4_ACTIVE As System.Data.DataColumn
             
             Private columnPLAGE_4_DEBUT As System.Data.DataColumn
             
             Private columnPLAGE_4_FIN As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_4_DEBUT As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_4_FIN As System.Data.DataColumn
             
             Private columnFLAG_PLAGE_5_ACTIVE As System.Data.DataColumn
             
@@ -1657,11 +1641,7 @@ Namespace DirectPlanning
             
             Private columnPLAGE_5_FIN As System.Data.DataColumn
             
-            Private columnDP_PLAGE_5_DEBUT As System.Data.DataColumn
-            
-            Private columnDP_PLAGE_5_FIN As System.Data.DataColumn
-            
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("JOUR_TYPE_OLD")
                 Me.InitClass
             End Sub
@@ -1736,18 +1716,6 @@ Namespace DirectPlanning
                 End Get
             End Property
             
-            Public ReadOnly Property DP_PLAGE_1_DEBUTColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_1_DEBUT
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_1_FINColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_1_FIN
-                End Get
-            End Property
-            
             Public ReadOnly Property FLAG_PLAGE_2_ACTIVEColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnFLAG_PLAGE_2_ACTIVE
@@ -1763,18 +1731,6 @@ Namespace DirectPlanning
             Public ReadOnly Property PLAGE_2_FINColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnPLAGE_2_FIN
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_2_DEBUTColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_2_DEBUT
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_2_FINColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_2_FIN
                 End Get
             End Property
             
@@ -1796,18 +1752,6 @@ Namespace DirectPlanning
                 End Get
             End Property
             
-            Public ReadOnly Property DP_PLAGE_3_DEBUTColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_3_DEBUT
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_3_FINColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_3_FIN
-                End Get
-            End Property
-            
             Public ReadOnly Property FLAG_PLAGE_4_ACTIVEColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnFLAG_PLAGE_4_ACTIVE
@@ -1826,18 +1770,6 @@ Namespace DirectPlanning
                 End Get
             End Property
             
-            Public ReadOnly Property DP_PLAGE_4_DEBUTColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_4_DEBUT
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_4_FINColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_4_FIN
-                End Get
-            End Property
-            
             Public ReadOnly Property FLAG_PLAGE_5_ACTIVEColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnFLAG_PLAGE_5_ACTIVE
@@ -1853,18 +1785,6 @@ Namespace DirectPlanning
             Public ReadOnly Property PLAGE_5_FINColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnPLAGE_5_FIN
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_5_DEBUTColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_5_DEBUT
-                End Get
-            End Property
-            
-            Public ReadOnly Property DP_PLAGE_5_FINColumn() As System.Data.DataColumn
-                Get
-                    Return Me.columnDP_PLAGE_5_FIN
                 End Get
             End Property
             
@@ -1894,30 +1814,20 @@ Namespace DirectPlanning
                         ByVal FLAG_PLAGE_1_ACTIVE As Boolean,  _
                         ByVal PLAGE_1_DEBUT As Date,  _
                         ByVal PLAGE_1_FIN As Date,  _
-                        ByVal DP_PLAGE_1_DEBUT As Date,  _
-                        ByVal DP_PLAGE_1_FIN As Date,  _
                         ByVal FLAG_PLAGE_2_ACTIVE As Boolean,  _
                         ByVal PLAGE_2_DEBUT As Date,  _
                         ByVal PLAGE_2_FIN As Date,  _
-                        ByVal DP_PLAGE_2_DEBUT As Date,  _
-                        ByVal DP_PLAGE_2_FIN As Date,  _
                         ByVal FLAG_PLAGE_3_ACTIVE As Boolean,  _
                         ByVal PLAGE_3_DEBUT As Date,  _
                         ByVal PLAGE_3_FIN As Date,  _
-                        ByVal DP_PLAGE_3_DEBUT As Date,  _
-                        ByVal DP_PLAGE_3_FIN As Date,  _
                         ByVal FLAG_PLAGE_4_ACTIVE As Boolean,  _
                         ByVal PLAGE_4_DEBUT As Date,  _
                         ByVal PLAGE_4_FIN As Date,  _
-                        ByVal DP_PLAGE_4_DEBUT As Date,  _
-                        ByVal DP_PLAGE_4_FIN As Date,  _
                         ByVal FLAG_PLAGE_5_ACTIVE As Boolean,  _
                         ByVal PLAGE_5_DEBUT As Date,  _
-                        ByVal PLAGE_5_FIN As Date,  _
-                        ByVal DP_PLAGE_5_DEBUT As Date,  _
-                        ByVal DP_PLAGE_5_FIN As Date) As JOUR_TYPE_OLDRow
+                        ByVal PLAGE_5_FIN As Date) As JOUR_TYPE_OLDRow
                 Dim rowJOUR_TYPE_OLDRow As JOUR_TYPE_OLDRow = CType(Me.NewRow,JOUR_TYPE_OLDRow)
-                rowJOUR_TYPE_OLDRow.ItemArray = New Object() {COD_JOUR_TYPE, LIB_JOUR_TYPE, CATEGORIE_JOUR_TYPE, FLAG_SUPPRIMABLE, FLAG_PLAGE_1_ACTIVE, PLAGE_1_DEBUT, PLAGE_1_FIN, DP_PLAGE_1_DEBUT, DP_PLAGE_1_FIN, FLAG_PLAGE_2_ACTIVE, PLAGE_2_DEBUT, PLAGE_2_FIN, DP_PLAGE_2_DEBUT, DP_PLAGE_2_FIN, FLAG_PLAGE_3_ACTIVE, PLAGE_3_DEBUT, PLAGE_3_FIN, DP_PLAGE_3_DEBUT, DP_PLAGE_3_FIN, FLAG_PLAGE_4_ACTIVE, PLAGE_4_DEBUT, PLAGE_4_FIN, DP_PLAGE_4_DEBUT, DP_PLAGE_4_FIN, FLAG_PLAGE_5_ACTIVE, PLAGE_5_DEBUT, PLAGE_5_FIN, DP_PLAGE_5_DEBUT, DP_PLAGE_5_FIN}
+                rowJOUR_TYPE_OLDRow.ItemArray = New Object() {COD_JOUR_TYPE, LIB_JOUR_TYPE, CATEGORIE_JOUR_TYPE, FLAG_SUPPRIMABLE, FLAG_PLAGE_1_ACTIVE, PLAGE_1_DEBUT, PLAGE_1_FIN, FLAG_PLAGE_2_ACTIVE, PLAGE_2_DEBUT, PLAGE_2_FIN, FLAG_PLAGE_3_ACTIVE, PLAGE_3_DEBUT, PLAGE_3_FIN, FLAG_PLAGE_4_ACTIVE, PLAGE_4_DEBUT, PLAGE_4_FIN, FLAG_PLAGE_5_ACTIVE, PLAGE_5_DEBUT, PLAGE_5_FIN}
                 Me.Rows.Add(rowJOUR_TYPE_OLDRow)
                 Return rowJOUR_TYPE_OLDRow
             End Function
@@ -1948,28 +1858,18 @@ Namespace DirectPlanning
                 Me.columnFLAG_PLAGE_1_ACTIVE = Me.Columns("FLAG_PLAGE_1_ACTIVE")
                 Me.columnPLAGE_1_DEBUT = Me.Columns("PLAGE_1_DEBUT")
                 Me.columnPLAGE_1_FIN = Me.Columns("PLAGE_1_FIN")
-                Me.columnDP_PLAGE_1_DEBUT = Me.Columns("DP_PLAGE_1_DEBUT")
-                Me.columnDP_PLAGE_1_FIN = Me.Columns("DP_PLAGE_1_FIN")
                 Me.columnFLAG_PLAGE_2_ACTIVE = Me.Columns("FLAG_PLAGE_2_ACTIVE")
                 Me.columnPLAGE_2_DEBUT = Me.Columns("PLAGE_2_DEBUT")
                 Me.columnPLAGE_2_FIN = Me.Columns("PLAGE_2_FIN")
-                Me.columnDP_PLAGE_2_DEBUT = Me.Columns("DP_PLAGE_2_DEBUT")
-                Me.columnDP_PLAGE_2_FIN = Me.Columns("DP_PLAGE_2_FIN")
                 Me.columnFLAG_PLAGE_3_ACTIVE = Me.Columns("FLAG_PLAGE_3_ACTIVE")
                 Me.columnPLAGE_3_DEBUT = Me.Columns("PLAGE_3_DEBUT")
                 Me.columnPLAGE_3_FIN = Me.Columns("PLAGE_3_FIN")
-                Me.columnDP_PLAGE_3_DEBUT = Me.Columns("DP_PLAGE_3_DEBUT")
-                Me.columnDP_PLAGE_3_FIN = Me.Columns("DP_PLAGE_3_FIN")
                 Me.columnFLAG_PLAGE_4_ACTIVE = Me.Columns("FLAG_PLAGE_4_ACTIVE")
                 Me.columnPLAGE_4_DEBUT = Me.Columns("PLAGE_4_DEBUT")
                 Me.columnPLAGE_4_FIN = Me.Columns("PLAGE_4_FIN")
-                Me.columnDP_PLAGE_4_DEBUT = Me.Columns("DP_PLAGE_4_DEBUT")
-                Me.columnDP_PLAGE_4_FIN = Me.Columns("DP_PLAGE_4_FIN")
                 Me.columnFLAG_PLAGE_5_ACTIVE = Me.Columns("FLAG_PLAGE_5_ACTIVE")
                 Me.columnPLAGE_5_DEBUT = Me.Columns("PLAGE_5_DEBUT")
                 Me.columnPLAGE_5_FIN = Me.Columns("PLAGE_5_FIN")
-                Me.columnDP_PLAGE_5_DEBUT = Me.Columns("DP_PLAGE_5_DEBUT")
-                Me.columnDP_PLAGE_5_FIN = Me.Columns("DP_PLAGE_5_FIN")
             End Sub
             
             Private Sub InitClass()
@@ -1987,50 +1887,30 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnPLAGE_1_DEBUT)
                 Me.columnPLAGE_1_FIN = New System.Data.DataColumn("PLAGE_1_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_1_FIN)
-                Me.columnDP_PLAGE_1_DEBUT = New System.Data.DataColumn("DP_PLAGE_1_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_1_DEBUT)
-                Me.columnDP_PLAGE_1_FIN = New System.Data.DataColumn("DP_PLAGE_1_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_1_FIN)
                 Me.columnFLAG_PLAGE_2_ACTIVE = New System.Data.DataColumn("FLAG_PLAGE_2_ACTIVE", GetType(Boolean), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnFLAG_PLAGE_2_ACTIVE)
                 Me.columnPLAGE_2_DEBUT = New System.Data.DataColumn("PLAGE_2_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_2_DEBUT)
                 Me.columnPLAGE_2_FIN = New System.Data.DataColumn("PLAGE_2_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_2_FIN)
-                Me.columnDP_PLAGE_2_DEBUT = New System.Data.DataColumn("DP_PLAGE_2_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_2_DEBUT)
-                Me.columnDP_PLAGE_2_FIN = New System.Data.DataColumn("DP_PLAGE_2_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_2_FIN)
                 Me.columnFLAG_PLAGE_3_ACTIVE = New System.Data.DataColumn("FLAG_PLAGE_3_ACTIVE", GetType(Boolean), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnFLAG_PLAGE_3_ACTIVE)
                 Me.columnPLAGE_3_DEBUT = New System.Data.DataColumn("PLAGE_3_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_3_DEBUT)
                 Me.columnPLAGE_3_FIN = New System.Data.DataColumn("PLAGE_3_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_3_FIN)
-                Me.columnDP_PLAGE_3_DEBUT = New System.Data.DataColumn("DP_PLAGE_3_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_3_DEBUT)
-                Me.columnDP_PLAGE_3_FIN = New System.Data.DataColumn("DP_PLAGE_3_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_3_FIN)
                 Me.columnFLAG_PLAGE_4_ACTIVE = New System.Data.DataColumn("FLAG_PLAGE_4_ACTIVE", GetType(Boolean), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnFLAG_PLAGE_4_ACTIVE)
                 Me.columnPLAGE_4_DEBUT = New System.Data.DataColumn("PLAGE_4_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_4_DEBUT)
                 Me.columnPLAGE_4_FIN = New System.Data.DataColumn("PLAGE_4_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_4_FIN)
-                Me.columnDP_PLAGE_4_DEBUT = New System.Data.DataColumn("DP_PLAGE_4_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_4_DEBUT)
-                Me.columnDP_PLAGE_4_FIN = New System.Data.DataColumn("DP_PLAGE_4_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_4_FIN)
                 Me.columnFLAG_PLAGE_5_ACTIVE = New System.Data.DataColumn("FLAG_PLAGE_5_ACTIVE", GetType(Boolean), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnFLAG_PLAGE_5_ACTIVE)
                 Me.columnPLAGE_5_DEBUT = New System.Data.DataColumn("PLAGE_5_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_5_DEBUT)
                 Me.columnPLAGE_5_FIN = New System.Data.DataColumn("PLAGE_5_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnPLAGE_5_FIN)
-                Me.columnDP_PLAGE_5_DEBUT = New System.Data.DataColumn("DP_PLAGE_5_DEBUT", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_5_DEBUT)
-                Me.columnDP_PLAGE_5_FIN = New System.Data.DataColumn("DP_PLAGE_5_FIN", GetType(Date), Nothing, System.Data.MappingType.Element)
-                Me.Columns.Add(Me.columnDP_PLAGE_5_FIN)
                 Me.Constraints.Add(New System.Data.UniqueConstraint("JOUR_TYPE_OLD_Cle", New System.Data.DataColumn() {Me.columnCOD_JOUR_TYPE}, true))
                 Me.columnCOD_JOUR_TYPE.AllowDBNull = false
                 Me.columnCOD_JOUR_TYPE.Unique = true
@@ -2186,32 +2066,6 @@ Namespace DirectPlanning
                 End Set
             End Property
             
-            Public Property DP_PLAGE_1_DEBUT() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_DEBUTColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_DEBUTColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_1_FIN() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_FINColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_FINColumn) = value
-                End Set
-            End Property
-            
             Public Property FLAG_PLAGE_2_ACTIVE() As Boolean
                 Get
                     Try 
@@ -2248,32 +2102,6 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me(Me.tableJOUR_TYPE_OLD.PLAGE_2_FINColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_2_DEBUT() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_DEBUTColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_DEBUTColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_2_FIN() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_FINColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_FINColumn) = value
                 End Set
             End Property
             
@@ -2316,32 +2144,6 @@ Namespace DirectPlanning
                 End Set
             End Property
             
-            Public Property DP_PLAGE_3_DEBUT() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_DEBUTColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_DEBUTColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_3_FIN() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_FINColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_FINColumn) = value
-                End Set
-            End Property
-            
             Public Property FLAG_PLAGE_4_ACTIVE() As Boolean
                 Get
                     Try 
@@ -2381,32 +2183,6 @@ Namespace DirectPlanning
                 End Set
             End Property
             
-            Public Property DP_PLAGE_4_DEBUT() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_DEBUTColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_DEBUTColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_4_FIN() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_FINColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_FINColumn) = value
-                End Set
-            End Property
-            
             Public Property FLAG_PLAGE_5_ACTIVE() As Boolean
                 Get
                     Try 
@@ -2443,32 +2219,6 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me(Me.tableJOUR_TYPE_OLD.PLAGE_5_FINColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_5_DEBUT() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_DEBUTColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_DEBUTColumn) = value
-                End Set
-            End Property
-            
-            Public Property DP_PLAGE_5_FIN() As Date
-                Get
-                    Try 
-                        Return CType(Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_FINColumn),Date)
-                    Catch e As System.InvalidCastException
-                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
-                    End Try
-                End Get
-                Set
-                    Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_FINColumn) = value
                 End Set
             End Property
             
@@ -2520,22 +2270,6 @@ Namespace DirectPlanning
                 Me(Me.tableJOUR_TYPE_OLD.PLAGE_1_FINColumn) = System.Convert.DBNull
             End Sub
             
-            Public Function IsDP_PLAGE_1_DEBUTNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_DEBUTColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_1_DEBUTNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_DEBUTColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_1_FINNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_FINColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_1_FINNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_1_FINColumn) = System.Convert.DBNull
-            End Sub
-            
             Public Function IsFLAG_PLAGE_2_ACTIVENull() As Boolean
                 Return Me.IsNull(Me.tableJOUR_TYPE_OLD.FLAG_PLAGE_2_ACTIVEColumn)
             End Function
@@ -2558,22 +2292,6 @@ Namespace DirectPlanning
             
             Public Sub SetPLAGE_2_FINNull()
                 Me(Me.tableJOUR_TYPE_OLD.PLAGE_2_FINColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_2_DEBUTNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_DEBUTColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_2_DEBUTNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_DEBUTColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_2_FINNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_FINColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_2_FINNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_2_FINColumn) = System.Convert.DBNull
             End Sub
             
             Public Function IsFLAG_PLAGE_3_ACTIVENull() As Boolean
@@ -2600,22 +2318,6 @@ Namespace DirectPlanning
                 Me(Me.tableJOUR_TYPE_OLD.PLAGE_3_FINColumn) = System.Convert.DBNull
             End Sub
             
-            Public Function IsDP_PLAGE_3_DEBUTNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_DEBUTColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_3_DEBUTNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_DEBUTColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_3_FINNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_FINColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_3_FINNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_3_FINColumn) = System.Convert.DBNull
-            End Sub
-            
             Public Function IsFLAG_PLAGE_4_ACTIVENull() As Boolean
                 Return Me.IsNull(Me.tableJOUR_TYPE_OLD.FLAG_PLAGE_4_ACTIVEColumn)
             End Function
@@ -2640,22 +2342,6 @@ Namespace DirectPlanning
                 Me(Me.tableJOUR_TYPE_OLD.PLAGE_4_FINColumn) = System.Convert.DBNull
             End Sub
             
-            Public Function IsDP_PLAGE_4_DEBUTNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_DEBUTColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_4_DEBUTNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_DEBUTColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_4_FINNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_FINColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_4_FINNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_4_FINColumn) = System.Convert.DBNull
-            End Sub
-            
             Public Function IsFLAG_PLAGE_5_ACTIVENull() As Boolean
                 Return Me.IsNull(Me.tableJOUR_TYPE_OLD.FLAG_PLAGE_5_ACTIVEColumn)
             End Function
@@ -2678,22 +2364,6 @@ Namespace DirectPlanning
             
             Public Sub SetPLAGE_5_FINNull()
                 Me(Me.tableJOUR_TYPE_OLD.PLAGE_5_FINColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_5_DEBUTNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_DEBUTColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_5_DEBUTNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_DEBUTColumn) = System.Convert.DBNull
-            End Sub
-            
-            Public Function IsDP_PLAGE_5_FINNull() As Boolean
-                Return Me.IsNull(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_FINColumn)
-            End Function
-            
-            Public Sub SetDP_PLAGE_5_FINNull()
-                Me(Me.tableJOUR_TYPE_OLD.DP_PLAGE_5_FINColumn) = System.Convert.DBNull
             End Sub
         End Class
         
@@ -2782,7 +2452,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_J7_HORAIRE_EXCEPTIONNEL_ACTIF As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SEMAINE_TYPE")
                 Me.InitClass
             End Sub
@@ -3849,7 +3519,7 @@ Namespace DirectPlanning
             
             Private columnCOD_SEMAINE_TYPE_ANNUELLE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("CALENDRIER_ANNEE")
                 Me.InitClass
             End Sub
@@ -4111,7 +3781,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_SEMAINE_EXCEPTIONNELLE_ACTIVE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("CALENDRIER_SEMAINE")
                 Me.InitClass
             End Sub

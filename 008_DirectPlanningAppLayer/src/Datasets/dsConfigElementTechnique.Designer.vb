@@ -183,7 +183,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_ACTIF As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("CONFIG_ELEMENT_TECHNIQUE")
                 Me.InitClass
             End Sub

@@ -243,7 +243,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_LIAISON_ENTITE_9 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("CONFIG_ENTITE")
                 Me.InitClass
             End Sub

@@ -201,6 +201,42 @@ Namespace DirectPlanning
             
             Private columnMOTIF_ETAT_1 As System.Data.DataColumn
             
+            Private columnCOULEUR_ETAT_2 As System.Data.DataColumn
+            
+            Private columnMOTIF_ETAT_2 As System.Data.DataColumn
+            
+            Private columnCOULEUR_ETAT_3 As System.Data.DataColumn
+            
+            Private columnMOTIF_ETAT_3 As System.Data.DataColumn
+            
+            Private columnCOULEUR_ETAT_4 As System.Data.DataColumn
+            
+            Private columnMOTIF_ETAT_4 As System.Data.DataColumn
+            
+            Private columnCOULEUR_ETAT_5 As System.Data.DataColumn
+            
+            Private columnMOTIF_ETAT_5 As System.Data.DataColumn
+            
+            Private columnLABEL_ETAT_1 As System.Data.DataColumn
+            
+            Private columnLABEL_ETAT_2 As System.Data.DataColumn
+            
+            Private columnLABEL_ETAT_3 As System.Data.DataColumn
+            
+            Private columnLABEL_ETAT_4 As System.Data.DataColumn
+            
+            Private columnLABEL_ETAT_5 As System.Data.DataColumn
+            
+            Private columnRECEPTION_ELEMENT_ETAT_1 As System.Data.DataColumn
+            
+            Private columnRECEPTION_ELEMENT_ETAT_2 As System.Data.DataColumn
+            
+            Private columnRECEPTION_ELEMENT_ETAT_3 As System.Data.DataColumn
+            
+            Private columnRECEPTION_ELEMENT_ETAT_4 As System.Data.DataColumn
+            
+            Private columnRECEPTION_ELEMENT_ETAT_5 As System.Data.DataColumn
+            
             Private columnCOULEUR_ALERTE As System.Data.DataColumn
             
             Private columnCOULEUR_INACTIF As System.Data.DataColumn
@@ -249,7 +285,7 @@ Namespace DirectPlanning
             
             Private columnLABEL_PARAM_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("CONFIG_MARQUEUR")
                 Me.InitClass
             End Sub
@@ -363,6 +399,114 @@ Namespace DirectPlanning
             Public ReadOnly Property MOTIF_ETAT_1Column() As System.Data.DataColumn
                 Get
                     Return Me.columnMOTIF_ETAT_1
+                End Get
+            End Property
+            
+            Public ReadOnly Property COULEUR_ETAT_2Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnCOULEUR_ETAT_2
+                End Get
+            End Property
+            
+            Public ReadOnly Property MOTIF_ETAT_2Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnMOTIF_ETAT_2
+                End Get
+            End Property
+            
+            Public ReadOnly Property COULEUR_ETAT_3Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnCOULEUR_ETAT_3
+                End Get
+            End Property
+            
+            Public ReadOnly Property MOTIF_ETAT_3Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnMOTIF_ETAT_3
+                End Get
+            End Property
+            
+            Public ReadOnly Property COULEUR_ETAT_4Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnCOULEUR_ETAT_4
+                End Get
+            End Property
+            
+            Public ReadOnly Property MOTIF_ETAT_4Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnMOTIF_ETAT_4
+                End Get
+            End Property
+            
+            Public ReadOnly Property COULEUR_ETAT_5Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnCOULEUR_ETAT_5
+                End Get
+            End Property
+            
+            Public ReadOnly Property MOTIF_ETAT_5Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnMOTIF_ETAT_5
+                End Get
+            End Property
+            
+            Public ReadOnly Property LABEL_ETAT_1Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnLABEL_ETAT_1
+                End Get
+            End Property
+            
+            Public ReadOnly Property LABEL_ETAT_2Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnLABEL_ETAT_2
+                End Get
+            End Property
+            
+            Public ReadOnly Property LABEL_ETAT_3Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnLABEL_ETAT_3
+                End Get
+            End Property
+            
+            Public ReadOnly Property LABEL_ETAT_4Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnLABEL_ETAT_4
+                End Get
+            End Property
+            
+            Public ReadOnly Property LABEL_ETAT_5Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnLABEL_ETAT_5
+                End Get
+            End Property
+            
+            Public ReadOnly Property RECEPTION_ELEMENT_ETAT_1Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnRECEPTION_ELEMENT_ETAT_1
+                End Get
+            End Property
+            
+            Public ReadOnly Property RECEPTION_ELEMENT_ETAT_2Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnRECEPTION_ELEMENT_ETAT_2
+                End Get
+            End Property
+            
+            Public ReadOnly Property RECEPTION_ELEMENT_ETAT_3Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnRECEPTION_ELEMENT_ETAT_3
+                End Get
+            End Property
+            
+            Public ReadOnly Property RECEPTION_ELEMENT_ETAT_4Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnRECEPTION_ELEMENT_ETAT_4
+                End Get
+            End Property
+            
+            Public ReadOnly Property RECEPTION_ELEMENT_ETAT_5Column() As System.Data.DataColumn
+                Get
+                    Return Me.columnRECEPTION_ELEMENT_ETAT_5
                 End Get
             End Property
             
@@ -543,6 +687,24 @@ Namespace DirectPlanning
                         ByVal MOTIF_ETAT As Integer,  _
                         ByVal COULEUR_ETAT_1 As Integer,  _
                         ByVal MOTIF_ETAT_1 As Integer,  _
+                        ByVal COULEUR_ETAT_2 As Integer,  _
+                        ByVal MOTIF_ETAT_2 As Integer,  _
+                        ByVal COULEUR_ETAT_3 As Integer,  _
+                        ByVal MOTIF_ETAT_3 As Integer,  _
+                        ByVal COULEUR_ETAT_4 As Integer,  _
+                        ByVal MOTIF_ETAT_4 As Integer,  _
+                        ByVal COULEUR_ETAT_5 As Integer,  _
+                        ByVal MOTIF_ETAT_5 As Integer,  _
+                        ByVal LABEL_ETAT_1 As String,  _
+                        ByVal LABEL_ETAT_2 As String,  _
+                        ByVal LABEL_ETAT_3 As String,  _
+                        ByVal LABEL_ETAT_4 As String,  _
+                        ByVal LABEL_ETAT_5 As String,  _
+                        ByVal RECEPTION_ELEMENT_ETAT_1 As Integer,  _
+                        ByVal RECEPTION_ELEMENT_ETAT_2 As Integer,  _
+                        ByVal RECEPTION_ELEMENT_ETAT_3 As Integer,  _
+                        ByVal RECEPTION_ELEMENT_ETAT_4 As Integer,  _
+                        ByVal RECEPTION_ELEMENT_ETAT_5 As Integer,  _
                         ByVal COULEUR_ALERTE As Integer,  _
                         ByVal COULEUR_INACTIF As Integer,  _
                         ByVal FLAG_INACTIF_VISIBLE As Boolean,  _
@@ -568,7 +730,7 @@ Namespace DirectPlanning
                         ByVal LABEL_PARAM_9 As String,  _
                         ByVal LABEL_PARAM_10 As String) As CONFIG_MARQUEURRow
                 Dim rowCONFIG_MARQUEURRow As CONFIG_MARQUEURRow = CType(Me.NewRow,CONFIG_MARQUEURRow)
-                rowCONFIG_MARQUEURRow.ItemArray = New Object() {NUM_MARQUEUR, LABEL_MARQUEUR, TYPE_MARQUEUR, FLAG_ACTIF, FLAG_PORTEE_ETENDUE, NUM_ENTITE_PORTEE, RECEPTION_ELEMENT_ETAT, LABEL_ETAT, COULEUR_SIMPLE, MOTIF_SIMPLE, COULEUR_ETAT, MOTIF_ETAT, COULEUR_ETAT_1, MOTIF_ETAT_1, COULEUR_ALERTE, COULEUR_INACTIF, FLAG_INACTIF_VISIBLE, FLAG_ALERTE_ELEMENT_NON_RECU, TYPE_PARAM_1, TYPE_PARAM_2, TYPE_PARAM_3, TYPE_PARAM_4, TYPE_PARAM_5, TYPE_PARAM_6, TYPE_PARAM_7, TYPE_PARAM_8, TYPE_PARAM_9, TYPE_PARAM_10, LABEL_PARAM_1, LABEL_PARAM_2, LABEL_PARAM_3, LABEL_PARAM_4, LABEL_PARAM_5, LABEL_PARAM_6, LABEL_PARAM_7, LABEL_PARAM_8, LABEL_PARAM_9, LABEL_PARAM_10}
+                rowCONFIG_MARQUEURRow.ItemArray = New Object() {NUM_MARQUEUR, LABEL_MARQUEUR, TYPE_MARQUEUR, FLAG_ACTIF, FLAG_PORTEE_ETENDUE, NUM_ENTITE_PORTEE, RECEPTION_ELEMENT_ETAT, LABEL_ETAT, COULEUR_SIMPLE, MOTIF_SIMPLE, COULEUR_ETAT, MOTIF_ETAT, COULEUR_ETAT_1, MOTIF_ETAT_1, COULEUR_ETAT_2, MOTIF_ETAT_2, COULEUR_ETAT_3, MOTIF_ETAT_3, COULEUR_ETAT_4, MOTIF_ETAT_4, COULEUR_ETAT_5, MOTIF_ETAT_5, LABEL_ETAT_1, LABEL_ETAT_2, LABEL_ETAT_3, LABEL_ETAT_4, LABEL_ETAT_5, RECEPTION_ELEMENT_ETAT_1, RECEPTION_ELEMENT_ETAT_2, RECEPTION_ELEMENT_ETAT_3, RECEPTION_ELEMENT_ETAT_4, RECEPTION_ELEMENT_ETAT_5, COULEUR_ALERTE, COULEUR_INACTIF, FLAG_INACTIF_VISIBLE, FLAG_ALERTE_ELEMENT_NON_RECU, TYPE_PARAM_1, TYPE_PARAM_2, TYPE_PARAM_3, TYPE_PARAM_4, TYPE_PARAM_5, TYPE_PARAM_6, TYPE_PARAM_7, TYPE_PARAM_8, TYPE_PARAM_9, TYPE_PARAM_10, LABEL_PARAM_1, LABEL_PARAM_2, LABEL_PARAM_3, LABEL_PARAM_4, LABEL_PARAM_5, LABEL_PARAM_6, LABEL_PARAM_7, LABEL_PARAM_8, LABEL_PARAM_9, LABEL_PARAM_10}
                 Me.Rows.Add(rowCONFIG_MARQUEURRow)
                 Return rowCONFIG_MARQUEURRow
             End Function
@@ -606,6 +768,24 @@ Namespace DirectPlanning
                 Me.columnMOTIF_ETAT = Me.Columns("MOTIF_ETAT")
                 Me.columnCOULEUR_ETAT_1 = Me.Columns("COULEUR_ETAT_1")
                 Me.columnMOTIF_ETAT_1 = Me.Columns("MOTIF_ETAT_1")
+                Me.columnCOULEUR_ETAT_2 = Me.Columns("COULEUR_ETAT_2")
+                Me.columnMOTIF_ETAT_2 = Me.Columns("MOTIF_ETAT_2")
+                Me.columnCOULEUR_ETAT_3 = Me.Columns("COULEUR_ETAT_3")
+                Me.columnMOTIF_ETAT_3 = Me.Columns("MOTIF_ETAT_3")
+                Me.columnCOULEUR_ETAT_4 = Me.Columns("COULEUR_ETAT_4")
+                Me.columnMOTIF_ETAT_4 = Me.Columns("MOTIF_ETAT_4")
+                Me.columnCOULEUR_ETAT_5 = Me.Columns("COULEUR_ETAT_5")
+                Me.columnMOTIF_ETAT_5 = Me.Columns("MOTIF_ETAT_5")
+                Me.columnLABEL_ETAT_1 = Me.Columns("LABEL_ETAT_1")
+                Me.columnLABEL_ETAT_2 = Me.Columns("LABEL_ETAT_2")
+                Me.columnLABEL_ETAT_3 = Me.Columns("LABEL_ETAT_3")
+                Me.columnLABEL_ETAT_4 = Me.Columns("LABEL_ETAT_4")
+                Me.columnLABEL_ETAT_5 = Me.Columns("LABEL_ETAT_5")
+                Me.columnRECEPTION_ELEMENT_ETAT_1 = Me.Columns("RECEPTION_ELEMENT_ETAT_1")
+                Me.columnRECEPTION_ELEMENT_ETAT_2 = Me.Columns("RECEPTION_ELEMENT_ETAT_2")
+                Me.columnRECEPTION_ELEMENT_ETAT_3 = Me.Columns("RECEPTION_ELEMENT_ETAT_3")
+                Me.columnRECEPTION_ELEMENT_ETAT_4 = Me.Columns("RECEPTION_ELEMENT_ETAT_4")
+                Me.columnRECEPTION_ELEMENT_ETAT_5 = Me.Columns("RECEPTION_ELEMENT_ETAT_5")
                 Me.columnCOULEUR_ALERTE = Me.Columns("COULEUR_ALERTE")
                 Me.columnCOULEUR_INACTIF = Me.Columns("COULEUR_INACTIF")
                 Me.columnFLAG_INACTIF_VISIBLE = Me.Columns("FLAG_INACTIF_VISIBLE")
@@ -661,6 +841,42 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnCOULEUR_ETAT_1)
                 Me.columnMOTIF_ETAT_1 = New System.Data.DataColumn("MOTIF_ETAT_1", GetType(Integer), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnMOTIF_ETAT_1)
+                Me.columnCOULEUR_ETAT_2 = New System.Data.DataColumn("COULEUR_ETAT_2", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnCOULEUR_ETAT_2)
+                Me.columnMOTIF_ETAT_2 = New System.Data.DataColumn("MOTIF_ETAT_2", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnMOTIF_ETAT_2)
+                Me.columnCOULEUR_ETAT_3 = New System.Data.DataColumn("COULEUR_ETAT_3", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnCOULEUR_ETAT_3)
+                Me.columnMOTIF_ETAT_3 = New System.Data.DataColumn("MOTIF_ETAT_3", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnMOTIF_ETAT_3)
+                Me.columnCOULEUR_ETAT_4 = New System.Data.DataColumn("COULEUR_ETAT_4", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnCOULEUR_ETAT_4)
+                Me.columnMOTIF_ETAT_4 = New System.Data.DataColumn("MOTIF_ETAT_4", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnMOTIF_ETAT_4)
+                Me.columnCOULEUR_ETAT_5 = New System.Data.DataColumn("COULEUR_ETAT_5", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnCOULEUR_ETAT_5)
+                Me.columnMOTIF_ETAT_5 = New System.Data.DataColumn("MOTIF_ETAT_5", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnMOTIF_ETAT_5)
+                Me.columnLABEL_ETAT_1 = New System.Data.DataColumn("LABEL_ETAT_1", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnLABEL_ETAT_1)
+                Me.columnLABEL_ETAT_2 = New System.Data.DataColumn("LABEL_ETAT_2", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnLABEL_ETAT_2)
+                Me.columnLABEL_ETAT_3 = New System.Data.DataColumn("LABEL_ETAT_3", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnLABEL_ETAT_3)
+                Me.columnLABEL_ETAT_4 = New System.Data.DataColumn("LABEL_ETAT_4", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnLABEL_ETAT_4)
+                Me.columnLABEL_ETAT_5 = New System.Data.DataColumn("LABEL_ETAT_5", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnLABEL_ETAT_5)
+                Me.columnRECEPTION_ELEMENT_ETAT_1 = New System.Data.DataColumn("RECEPTION_ELEMENT_ETAT_1", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnRECEPTION_ELEMENT_ETAT_1)
+                Me.columnRECEPTION_ELEMENT_ETAT_2 = New System.Data.DataColumn("RECEPTION_ELEMENT_ETAT_2", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnRECEPTION_ELEMENT_ETAT_2)
+                Me.columnRECEPTION_ELEMENT_ETAT_3 = New System.Data.DataColumn("RECEPTION_ELEMENT_ETAT_3", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnRECEPTION_ELEMENT_ETAT_3)
+                Me.columnRECEPTION_ELEMENT_ETAT_4 = New System.Data.DataColumn("RECEPTION_ELEMENT_ETAT_4", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnRECEPTION_ELEMENT_ETAT_4)
+                Me.columnRECEPTION_ELEMENT_ETAT_5 = New System.Data.DataColumn("RECEPTION_ELEMENT_ETAT_5", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnRECEPTION_ELEMENT_ETAT_5)
                 Me.columnCOULEUR_ALERTE = New System.Data.DataColumn("COULEUR_ALERTE", GetType(Integer), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnCOULEUR_ALERTE)
                 Me.columnCOULEUR_INACTIF = New System.Data.DataColumn("COULEUR_INACTIF", GetType(Integer), Nothing, System.Data.MappingType.Element)
@@ -723,6 +939,19 @@ Namespace DirectPlanning
                 Me.columnMOTIF_ETAT.DefaultValue = 0
                 Me.columnCOULEUR_ETAT_1.DefaultValue = 0
                 Me.columnMOTIF_ETAT_1.DefaultValue = 0
+                Me.columnCOULEUR_ETAT_2.DefaultValue = 0
+                Me.columnMOTIF_ETAT_2.DefaultValue = 0
+                Me.columnCOULEUR_ETAT_3.DefaultValue = 0
+                Me.columnMOTIF_ETAT_3.DefaultValue = 0
+                Me.columnCOULEUR_ETAT_4.DefaultValue = 0
+                Me.columnMOTIF_ETAT_4.DefaultValue = 0
+                Me.columnCOULEUR_ETAT_5.DefaultValue = 0
+                Me.columnMOTIF_ETAT_5.DefaultValue = 0
+                Me.columnRECEPTION_ELEMENT_ETAT_1.DefaultValue = 0
+                Me.columnRECEPTION_ELEMENT_ETAT_2.DefaultValue = 0
+                Me.columnRECEPTION_ELEMENT_ETAT_3.DefaultValue = 0
+                Me.columnRECEPTION_ELEMENT_ETAT_4.DefaultValue = 0
+                Me.columnRECEPTION_ELEMENT_ETAT_5.DefaultValue = 0
                 Me.columnCOULEUR_ALERTE.DefaultValue = 0
                 Me.columnCOULEUR_INACTIF.DefaultValue = 0
                 Me.columnFLAG_INACTIF_VISIBLE.DefaultValue = false
@@ -970,6 +1199,240 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_1Column) = value
+                End Set
+            End Property
+            
+            Public Property COULEUR_ETAT_2() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_2Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_2Column) = value
+                End Set
+            End Property
+            
+            Public Property MOTIF_ETAT_2() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_2Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_2Column) = value
+                End Set
+            End Property
+            
+            Public Property COULEUR_ETAT_3() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_3Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_3Column) = value
+                End Set
+            End Property
+            
+            Public Property MOTIF_ETAT_3() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_3Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_3Column) = value
+                End Set
+            End Property
+            
+            Public Property COULEUR_ETAT_4() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_4Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_4Column) = value
+                End Set
+            End Property
+            
+            Public Property MOTIF_ETAT_4() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_4Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_4Column) = value
+                End Set
+            End Property
+            
+            Public Property COULEUR_ETAT_5() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_5Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_5Column) = value
+                End Set
+            End Property
+            
+            Public Property MOTIF_ETAT_5() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_5Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_5Column) = value
+                End Set
+            End Property
+            
+            Public Property LABEL_ETAT_1() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_1Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_1Column) = value
+                End Set
+            End Property
+            
+            Public Property LABEL_ETAT_2() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_2Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_2Column) = value
+                End Set
+            End Property
+            
+            Public Property LABEL_ETAT_3() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_3Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_3Column) = value
+                End Set
+            End Property
+            
+            Public Property LABEL_ETAT_4() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_4Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_4Column) = value
+                End Set
+            End Property
+            
+            Public Property LABEL_ETAT_5() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_5Column),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_5Column) = value
+                End Set
+            End Property
+            
+            Public Property RECEPTION_ELEMENT_ETAT_1() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_1Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_1Column) = value
+                End Set
+            End Property
+            
+            Public Property RECEPTION_ELEMENT_ETAT_2() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_2Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_2Column) = value
+                End Set
+            End Property
+            
+            Public Property RECEPTION_ELEMENT_ETAT_3() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_3Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_3Column) = value
+                End Set
+            End Property
+            
+            Public Property RECEPTION_ELEMENT_ETAT_4() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_4Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_4Column) = value
+                End Set
+            End Property
+            
+            Public Property RECEPTION_ELEMENT_ETAT_5() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_5Column),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_5Column) = value
                 End Set
             End Property
             
@@ -1387,6 +1850,150 @@ Namespace DirectPlanning
             
             Public Sub SetMOTIF_ETAT_1Null()
                 Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_1Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsCOULEUR_ETAT_2Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_2Column)
+            End Function
+            
+            Public Sub SetCOULEUR_ETAT_2Null()
+                Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_2Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsMOTIF_ETAT_2Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_2Column)
+            End Function
+            
+            Public Sub SetMOTIF_ETAT_2Null()
+                Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_2Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsCOULEUR_ETAT_3Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_3Column)
+            End Function
+            
+            Public Sub SetCOULEUR_ETAT_3Null()
+                Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_3Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsMOTIF_ETAT_3Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_3Column)
+            End Function
+            
+            Public Sub SetMOTIF_ETAT_3Null()
+                Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_3Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsCOULEUR_ETAT_4Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_4Column)
+            End Function
+            
+            Public Sub SetCOULEUR_ETAT_4Null()
+                Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_4Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsMOTIF_ETAT_4Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_4Column)
+            End Function
+            
+            Public Sub SetMOTIF_ETAT_4Null()
+                Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_4Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsCOULEUR_ETAT_5Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_5Column)
+            End Function
+            
+            Public Sub SetCOULEUR_ETAT_5Null()
+                Me(Me.tableCONFIG_MARQUEUR.COULEUR_ETAT_5Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsMOTIF_ETAT_5Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_5Column)
+            End Function
+            
+            Public Sub SetMOTIF_ETAT_5Null()
+                Me(Me.tableCONFIG_MARQUEUR.MOTIF_ETAT_5Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsLABEL_ETAT_1Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_1Column)
+            End Function
+            
+            Public Sub SetLABEL_ETAT_1Null()
+                Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_1Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsLABEL_ETAT_2Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_2Column)
+            End Function
+            
+            Public Sub SetLABEL_ETAT_2Null()
+                Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_2Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsLABEL_ETAT_3Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_3Column)
+            End Function
+            
+            Public Sub SetLABEL_ETAT_3Null()
+                Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_3Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsLABEL_ETAT_4Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_4Column)
+            End Function
+            
+            Public Sub SetLABEL_ETAT_4Null()
+                Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_4Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsLABEL_ETAT_5Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_5Column)
+            End Function
+            
+            Public Sub SetLABEL_ETAT_5Null()
+                Me(Me.tableCONFIG_MARQUEUR.LABEL_ETAT_5Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsRECEPTION_ELEMENT_ETAT_1Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_1Column)
+            End Function
+            
+            Public Sub SetRECEPTION_ELEMENT_ETAT_1Null()
+                Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_1Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsRECEPTION_ELEMENT_ETAT_2Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_2Column)
+            End Function
+            
+            Public Sub SetRECEPTION_ELEMENT_ETAT_2Null()
+                Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_2Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsRECEPTION_ELEMENT_ETAT_3Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_3Column)
+            End Function
+            
+            Public Sub SetRECEPTION_ELEMENT_ETAT_3Null()
+                Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_3Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsRECEPTION_ELEMENT_ETAT_4Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_4Column)
+            End Function
+            
+            Public Sub SetRECEPTION_ELEMENT_ETAT_4Null()
+                Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_4Column) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsRECEPTION_ELEMENT_ETAT_5Null() As Boolean
+                Return Me.IsNull(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_5Column)
+            End Function
+            
+            Public Sub SetRECEPTION_ELEMENT_ETAT_5Null()
+                Me(Me.tableCONFIG_MARQUEUR.RECEPTION_ELEMENT_ETAT_5Column) = System.Convert.DBNull
             End Sub
             
             Public Function IsCOULEUR_ALERTENull() As Boolean

@@ -183,7 +183,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ELEMENT_TECHNIQUE")
                 Me.InitClass
             End Sub

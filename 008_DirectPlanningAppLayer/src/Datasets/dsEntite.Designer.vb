@@ -241,7 +241,7 @@ Namespace DirectPlanning
             
             Private columnDONNEE_PARAM_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ENTITE")
                 Me.InitClass
             End Sub

@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnDUREE_LIEN As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("LIEN")
                 Me.InitClass
             End Sub

@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnJoinParent As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("LISTECHAMP")
                 Me.InitClass
             End Sub

@@ -258,7 +258,7 @@ Namespace DirectPlanning
             
             Private columnPlanning_Service As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("dtListeChamp")
                 Me.InitClass
             End Sub
@@ -1227,7 +1227,7 @@ Namespace DirectPlanning
             
             Private columnposition As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("dtListeGroupe")
                 Me.InitClass
             End Sub

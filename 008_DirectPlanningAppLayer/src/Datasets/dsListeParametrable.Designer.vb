@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnSERIALIZE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("LISTE_PARAMETRABLE")
                 Me.InitClass
             End Sub

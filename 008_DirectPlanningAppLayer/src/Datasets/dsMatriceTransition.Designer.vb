@@ -183,7 +183,7 @@ Namespace DirectPlanning
             
             Private columnDUREE_TRANSITION As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("MATRICE_TRANSITION")
                 Me.InitClass
             End Sub

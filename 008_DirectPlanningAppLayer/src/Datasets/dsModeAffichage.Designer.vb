@@ -243,6 +243,30 @@ Namespace DirectPlanning
             
             Private columnZONE_LAYER_3_A As System.Data.DataColumn
             
+            Private columnZONE_LAYER_1_B As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_2_B As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_3_B As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_1_C As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_2_C As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_3_C As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_1_D As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_2_D As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_3_D As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_1_E As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_2_E As System.Data.DataColumn
+            
+            Private columnZONE_LAYER_3_E As System.Data.DataColumn
+            
             Private columnZONE_COULEUR_LAYER_1 As System.Data.DataColumn
             
             Private columnZONE_COULEUR_LAYER_2 As System.Data.DataColumn
@@ -317,7 +341,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_AFFICHE_MARQUEUR_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("MODE_AFFICHAGE")
                 Me.InitClass
             End Sub
@@ -557,6 +581,78 @@ Namespace DirectPlanning
             Public ReadOnly Property ZONE_LAYER_3_AColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnZONE_LAYER_3_A
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_1_BColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_1_B
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_2_BColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_2_B
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_3_BColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_3_B
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_1_CColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_1_C
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_2_CColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_2_C
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_3_CColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_3_C
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_1_DColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_1_D
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_2_DColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_2_D
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_3_DColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_3_D
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_1_EColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_1_E
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_2_EColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_2_E
+                End Get
+            End Property
+            
+            Public ReadOnly Property ZONE_LAYER_3_EColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnZONE_LAYER_3_E
                 End Get
             End Property
             
@@ -835,6 +931,18 @@ Namespace DirectPlanning
                         ByVal ZONE_LAYER_1_A As String,  _
                         ByVal ZONE_LAYER_2_A As String,  _
                         ByVal ZONE_LAYER_3_A As String,  _
+                        ByVal ZONE_LAYER_1_B As String,  _
+                        ByVal ZONE_LAYER_2_B As String,  _
+                        ByVal ZONE_LAYER_3_B As String,  _
+                        ByVal ZONE_LAYER_1_C As String,  _
+                        ByVal ZONE_LAYER_2_C As String,  _
+                        ByVal ZONE_LAYER_3_C As String,  _
+                        ByVal ZONE_LAYER_1_D As String,  _
+                        ByVal ZONE_LAYER_2_D As String,  _
+                        ByVal ZONE_LAYER_3_D As String,  _
+                        ByVal ZONE_LAYER_1_E As String,  _
+                        ByVal ZONE_LAYER_2_E As String,  _
+                        ByVal ZONE_LAYER_3_E As String,  _
                         ByVal ZONE_COULEUR_LAYER_1 As String,  _
                         ByVal ZONE_COULEUR_LAYER_2 As String,  _
                         ByVal ZONE_COULEUR_LAYER_3 As String,  _
@@ -873,7 +981,7 @@ Namespace DirectPlanning
                         ByVal FLAG_AFFICHE_MARQUEUR_9 As Boolean,  _
                         ByVal FLAG_AFFICHE_MARQUEUR_10 As Boolean) As MODE_AFFICHAGERow
                 Dim rowMODE_AFFICHAGERow As MODE_AFFICHAGERow = CType(Me.NewRow,MODE_AFFICHAGERow)
-                rowMODE_AFFICHAGERow.ItemArray = New Object() {Nothing, LIB_MODE_AFFICHAGE, ORDRE, FLAG_ACTIF, NB_LIGNE_PAR_TACHE, AFFICHE_MARQUEUR, TAILLE_TEXTE, NUM_ECHELLE_TEMPS, COEFF_ECHELLE_1, COEFF_ECHELLE_2, COEFF_ECHELLE_3, COEFF_ECHELLE_4, COEFF_ECHELLE_5, RAPPORT_ZOOM_ECHELLE_2, RAPPORT_ZOOM_ECHELLE_3, RAPPORT_ZOOM_ECHELLE_4, RAPPORT_ZOOM_ECHELLE_5, ZONE_PROJECTION, TYPE_PERIODE_AVANT, NB_PERIODE_AVANT, TYPE_PERIODE_APRES, NB_PERIODE_APRES, ZONE_GROUPEMENT, ZONE_GROUPEMENT_AFFICHAGE, ZONE_GROUPEMENT_TRI, FLAG_TRI_ASC_GROUPEMENT, ZONE_PROJECTION_AFFICHAGE, ZONE_PROJECTION_TRI, FLAG_TRI_ASC_PROJECTION, ZONE_LAYER, ZONE_COULEUR_LAYER, ZONE_COULEUR_TACHE, ZONE_LAYER_1_A, ZONE_LAYER_2_A, ZONE_LAYER_3_A, ZONE_COULEUR_LAYER_1, ZONE_COULEUR_LAYER_2, ZONE_COULEUR_LAYER_3, ZONE_COULEUR_LAYER_4, ZONE_COULEUR_LAYER_5, FLAG_IMPOSE_COULEUR_LAYER_1, FLAG_IMPOSE_COULEUR_LAYER_2, FLAG_IMPOSE_COULEUR_LAYER_3, FLAG_IMPOSE_COULEUR_LAYER_4, FLAG_IMPOSE_COULEUR_LAYER_5, IMPOSE_COULEUR_LAYER, FLAG_ACTIVE_COULEUR_TRANSITION, FLAG_ACTIVE_COULEUR_DEGRADEE, COULEUR_ZONES_INACTIVITE, FLAG_COULEUR_ZONES_INACTIVITE_DEGRADEE, FLAG_ACTIVE_FILTRE_TEMPOREL_AVANT, DATE_FILTRE_TEMPOREL_AVANT, FLAG_ACTIVE_FILTRE_TEMPOREL_APRES, DATE_FILTRE_TEMPOREL_APRES, FLAG_ACTIVE_EXCLUSION_A_PLANIFIER, FLAG_AFFICHE_ALERTE, NUM_LIGNE_ALERTE, FLAG_AFFICHE_LIENS_DIRECTS_SEULEMENT, FLAG_AFFICHE_JAUGE, FLAG_AFFICHE_VERROU, FLAG_ECHELLE_TEMPS_CONDENSEE, FLAG_AFFICHE_GRILLE, FLAG_AFFICHE_MARQUEUR_1, FLAG_AFFICHE_MARQUEUR_2, FLAG_AFFICHE_MARQUEUR_3, FLAG_AFFICHE_MARQUEUR_4, FLAG_AFFICHE_MARQUEUR_5, FLAG_AFFICHE_MARQUEUR_6, FLAG_AFFICHE_MARQUEUR_7, FLAG_AFFICHE_MARQUEUR_8, FLAG_AFFICHE_MARQUEUR_9, FLAG_AFFICHE_MARQUEUR_10}
+                rowMODE_AFFICHAGERow.ItemArray = New Object() {Nothing, LIB_MODE_AFFICHAGE, ORDRE, FLAG_ACTIF, NB_LIGNE_PAR_TACHE, AFFICHE_MARQUEUR, TAILLE_TEXTE, NUM_ECHELLE_TEMPS, COEFF_ECHELLE_1, COEFF_ECHELLE_2, COEFF_ECHELLE_3, COEFF_ECHELLE_4, COEFF_ECHELLE_5, RAPPORT_ZOOM_ECHELLE_2, RAPPORT_ZOOM_ECHELLE_3, RAPPORT_ZOOM_ECHELLE_4, RAPPORT_ZOOM_ECHELLE_5, ZONE_PROJECTION, TYPE_PERIODE_AVANT, NB_PERIODE_AVANT, TYPE_PERIODE_APRES, NB_PERIODE_APRES, ZONE_GROUPEMENT, ZONE_GROUPEMENT_AFFICHAGE, ZONE_GROUPEMENT_TRI, FLAG_TRI_ASC_GROUPEMENT, ZONE_PROJECTION_AFFICHAGE, ZONE_PROJECTION_TRI, FLAG_TRI_ASC_PROJECTION, ZONE_LAYER, ZONE_COULEUR_LAYER, ZONE_COULEUR_TACHE, ZONE_LAYER_1_A, ZONE_LAYER_2_A, ZONE_LAYER_3_A, ZONE_LAYER_1_B, ZONE_LAYER_2_B, ZONE_LAYER_3_B, ZONE_LAYER_1_C, ZONE_LAYER_2_C, ZONE_LAYER_3_C, ZONE_LAYER_1_D, ZONE_LAYER_2_D, ZONE_LAYER_3_D, ZONE_LAYER_1_E, ZONE_LAYER_2_E, ZONE_LAYER_3_E, ZONE_COULEUR_LAYER_1, ZONE_COULEUR_LAYER_2, ZONE_COULEUR_LAYER_3, ZONE_COULEUR_LAYER_4, ZONE_COULEUR_LAYER_5, FLAG_IMPOSE_COULEUR_LAYER_1, FLAG_IMPOSE_COULEUR_LAYER_2, FLAG_IMPOSE_COULEUR_LAYER_3, FLAG_IMPOSE_COULEUR_LAYER_4, FLAG_IMPOSE_COULEUR_LAYER_5, IMPOSE_COULEUR_LAYER, FLAG_ACTIVE_COULEUR_TRANSITION, FLAG_ACTIVE_COULEUR_DEGRADEE, COULEUR_ZONES_INACTIVITE, FLAG_COULEUR_ZONES_INACTIVITE_DEGRADEE, FLAG_ACTIVE_FILTRE_TEMPOREL_AVANT, DATE_FILTRE_TEMPOREL_AVANT, FLAG_ACTIVE_FILTRE_TEMPOREL_APRES, DATE_FILTRE_TEMPOREL_APRES, FLAG_ACTIVE_EXCLUSION_A_PLANIFIER, FLAG_AFFICHE_ALERTE, NUM_LIGNE_ALERTE, FLAG_AFFICHE_LIENS_DIRECTS_SEULEMENT, FLAG_AFFICHE_JAUGE, FLAG_AFFICHE_VERROU, FLAG_ECHELLE_TEMPS_CONDENSEE, FLAG_AFFICHE_GRILLE, FLAG_AFFICHE_MARQUEUR_1, FLAG_AFFICHE_MARQUEUR_2, FLAG_AFFICHE_MARQUEUR_3, FLAG_AFFICHE_MARQUEUR_4, FLAG_AFFICHE_MARQUEUR_5, FLAG_AFFICHE_MARQUEUR_6, FLAG_AFFICHE_MARQUEUR_7, FLAG_AFFICHE_MARQUEUR_8, FLAG_AFFICHE_MARQUEUR_9, FLAG_AFFICHE_MARQUEUR_10}
                 Me.Rows.Add(rowMODE_AFFICHAGERow)
                 Return rowMODE_AFFICHAGERow
             End Function
@@ -932,6 +1040,18 @@ Namespace DirectPlanning
                 Me.columnZONE_LAYER_1_A = Me.Columns("ZONE_LAYER_1_A")
                 Me.columnZONE_LAYER_2_A = Me.Columns("ZONE_LAYER_2_A")
                 Me.columnZONE_LAYER_3_A = Me.Columns("ZONE_LAYER_3_A")
+                Me.columnZONE_LAYER_1_B = Me.Columns("ZONE_LAYER_1_B")
+                Me.columnZONE_LAYER_2_B = Me.Columns("ZONE_LAYER_2_B")
+                Me.columnZONE_LAYER_3_B = Me.Columns("ZONE_LAYER_3_B")
+                Me.columnZONE_LAYER_1_C = Me.Columns("ZONE_LAYER_1_C")
+                Me.columnZONE_LAYER_2_C = Me.Columns("ZONE_LAYER_2_C")
+                Me.columnZONE_LAYER_3_C = Me.Columns("ZONE_LAYER_3_C")
+                Me.columnZONE_LAYER_1_D = Me.Columns("ZONE_LAYER_1_D")
+                Me.columnZONE_LAYER_2_D = Me.Columns("ZONE_LAYER_2_D")
+                Me.columnZONE_LAYER_3_D = Me.Columns("ZONE_LAYER_3_D")
+                Me.columnZONE_LAYER_1_E = Me.Columns("ZONE_LAYER_1_E")
+                Me.columnZONE_LAYER_2_E = Me.Columns("ZONE_LAYER_2_E")
+                Me.columnZONE_LAYER_3_E = Me.Columns("ZONE_LAYER_3_E")
                 Me.columnZONE_COULEUR_LAYER_1 = Me.Columns("ZONE_COULEUR_LAYER_1")
                 Me.columnZONE_COULEUR_LAYER_2 = Me.Columns("ZONE_COULEUR_LAYER_2")
                 Me.columnZONE_COULEUR_LAYER_3 = Me.Columns("ZONE_COULEUR_LAYER_3")
@@ -1042,6 +1162,30 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnZONE_LAYER_2_A)
                 Me.columnZONE_LAYER_3_A = New System.Data.DataColumn("ZONE_LAYER_3_A", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnZONE_LAYER_3_A)
+                Me.columnZONE_LAYER_1_B = New System.Data.DataColumn("ZONE_LAYER_1_B", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_1_B)
+                Me.columnZONE_LAYER_2_B = New System.Data.DataColumn("ZONE_LAYER_2_B", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_2_B)
+                Me.columnZONE_LAYER_3_B = New System.Data.DataColumn("ZONE_LAYER_3_B", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_3_B)
+                Me.columnZONE_LAYER_1_C = New System.Data.DataColumn("ZONE_LAYER_1_C", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_1_C)
+                Me.columnZONE_LAYER_2_C = New System.Data.DataColumn("ZONE_LAYER_2_C", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_2_C)
+                Me.columnZONE_LAYER_3_C = New System.Data.DataColumn("ZONE_LAYER_3_C", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_3_C)
+                Me.columnZONE_LAYER_1_D = New System.Data.DataColumn("ZONE_LAYER_1_D", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_1_D)
+                Me.columnZONE_LAYER_2_D = New System.Data.DataColumn("ZONE_LAYER_2_D", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_2_D)
+                Me.columnZONE_LAYER_3_D = New System.Data.DataColumn("ZONE_LAYER_3_D", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_3_D)
+                Me.columnZONE_LAYER_1_E = New System.Data.DataColumn("ZONE_LAYER_1_E", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_1_E)
+                Me.columnZONE_LAYER_2_E = New System.Data.DataColumn("ZONE_LAYER_2_E", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_2_E)
+                Me.columnZONE_LAYER_3_E = New System.Data.DataColumn("ZONE_LAYER_3_E", GetType(String), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnZONE_LAYER_3_E)
                 Me.columnZONE_COULEUR_LAYER_1 = New System.Data.DataColumn("ZONE_COULEUR_LAYER_1", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnZONE_COULEUR_LAYER_1)
                 Me.columnZONE_COULEUR_LAYER_2 = New System.Data.DataColumn("ZONE_COULEUR_LAYER_2", GetType(String), Nothing, System.Data.MappingType.Element)
@@ -1678,6 +1822,162 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_AColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_1_B() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_BColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_BColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_2_B() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_BColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_BColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_3_B() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_BColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_BColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_1_C() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_CColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_CColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_2_C() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_CColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_CColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_3_C() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_CColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_CColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_1_D() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_DColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_DColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_2_D() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_DColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_DColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_3_D() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_DColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_DColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_1_E() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_EColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_EColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_2_E() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_EColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_EColumn) = value
+                End Set
+            End Property
+            
+            Public Property ZONE_LAYER_3_E() As String
+                Get
+                    Try 
+                        Return CType(Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_EColumn),String)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_EColumn) = value
                 End Set
             End Property
             
@@ -2432,6 +2732,102 @@ Namespace DirectPlanning
             
             Public Sub SetZONE_LAYER_3_ANull()
                 Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_AColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_1_BNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_BColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_1_BNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_BColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_2_BNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_BColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_2_BNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_BColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_3_BNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_BColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_3_BNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_BColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_1_CNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_CColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_1_CNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_CColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_2_CNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_CColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_2_CNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_CColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_3_CNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_CColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_3_CNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_CColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_1_DNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_DColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_1_DNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_DColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_2_DNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_DColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_2_DNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_DColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_3_DNull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_DColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_3_DNull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_DColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_1_ENull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_EColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_1_ENull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_1_EColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_2_ENull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_EColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_2_ENull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_2_EColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsZONE_LAYER_3_ENull() As Boolean
+                Return Me.IsNull(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_EColumn)
+            End Function
+            
+            Public Sub SetZONE_LAYER_3_ENull()
+                Me(Me.tableMODE_AFFICHAGE.ZONE_LAYER_3_EColumn) = System.Convert.DBNull
             End Sub
             
             Public Function IsZONE_COULEUR_LAYER_1Null() As Boolean

@@ -183,7 +183,7 @@ Namespace DirectPlanning
             
             Private columnLIB_GROUPE_RESSOURCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("MODE_AFFICHAGE_RESSOURCE")
                 Me.InitClass
             End Sub

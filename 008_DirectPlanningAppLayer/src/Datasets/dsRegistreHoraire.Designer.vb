@@ -177,7 +177,7 @@ Namespace DirectPlanning
             
             Private columnDATE_FIN_ORDONNANCEMENT As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_REGISTRE_HORAIRE")
                 Me.InitClass
             End Sub

@@ -381,7 +381,7 @@ Namespace DirectPlanning
             
             Private columnSUP_DONNEE_PARAM_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("RESSOURCE")
                 Me.InitClass
             End Sub
@@ -1645,7 +1645,7 @@ Namespace DirectPlanning
             
             Private columnFLAG_ACTIVE_MATRICE_TRANSITION As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("RESSOURCE_ELEMENT_TECHNIQUE")
                 Me.InitClass
             End Sub
@@ -1997,7 +1997,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("GROUPE_RESSOURCE")
                 Me.InitClass
             End Sub
@@ -2294,7 +2294,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("UNITE_OEUVRE")
                 Me.InitClass
             End Sub
@@ -2595,7 +2595,7 @@ Namespace DirectPlanning
             
             Private columnSUP_VIDE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("ACTIVITE")
                 Me.InitClass
             End Sub

@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnVALEUR As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_REGISTRE")
                 Me.InitClass
             End Sub

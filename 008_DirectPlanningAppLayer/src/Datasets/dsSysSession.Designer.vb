@@ -271,7 +271,7 @@ Namespace DirectPlanning
             
             Private columnMEMO_SESSION As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_SESSION")
                 Me.InitClass
             End Sub
@@ -884,7 +884,7 @@ Namespace DirectPlanning
             
             Private columnLIB_TYPE_SESSION As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("TYPE_SESSION")
                 Me.InitClass
             End Sub
@@ -1115,7 +1115,7 @@ Namespace DirectPlanning
             
             Private columnNOM_PRENOM_USER As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_USER")
                 Me.InitClass
             End Sub

@@ -263,7 +263,7 @@ Namespace DirectPlanning
             
             Private columnID_MODE_AFFICHAGE_DEFAUT As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_USER")
                 Me.InitClass
             End Sub
@@ -744,7 +744,7 @@ Namespace DirectPlanning
             
             Private columnID_MODE_AFFICHAGE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_USER_MODE_AFFICHAGE_INTERDIT")
                 Me.InitClass
             End Sub
@@ -968,7 +968,7 @@ Namespace DirectPlanning
             
             Private columnID_LISTE_PARAMETRABLE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("SYS_USER_LISTE_PARAMETRABLE_INTERDIT")
                 Me.InitClass
             End Sub

@@ -371,7 +371,7 @@ Namespace DirectPlanning
             
             Private columnDONNEE_PARAM_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("TACHE")
                 Me.InitClass
             End Sub
@@ -2556,7 +2556,7 @@ Namespace DirectPlanning
             
             Private columnCOD_ELEMENT_TECHNIQUE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("TACHE_ELEMENT_TECHNIQUE")
                 Me.InitClass
             End Sub
@@ -2810,7 +2810,7 @@ Namespace DirectPlanning
             
             Private columnCOD_RESSOURCE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("RESSOURCE_LIEE")
                 Me.InitClass
             End Sub

@@ -211,7 +211,7 @@ Namespace DirectPlanning
             
             Private columnDONNEE_PARAM_10 As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("TACHE_MARQUEUR")
                 Me.InitClass
             End Sub

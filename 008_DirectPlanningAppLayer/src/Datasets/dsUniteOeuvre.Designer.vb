@@ -181,7 +181,7 @@ Namespace DirectPlanning
             
             Private columnORDRE As System.Data.DataColumn
             
-            Friend Sub New()
+            Public Sub New()
                 MyBase.New("UNITE_OEUVRE")
                 Me.InitClass
             End Sub
