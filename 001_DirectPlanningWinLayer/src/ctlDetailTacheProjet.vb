@@ -78,10 +78,10 @@ Public Class ctlDetailTacheProjet
         'Si actif
         If loConf.EstActif Then
           If lintCpt < 6 Then
-            Me.ctl_Marqueurs_H.Marqueur(lintCpt) = True
+            Me.ctl_Marqueurs_H.MarqueurActif(lintCpt) = True
             Me.ctl_Marqueurs_H.SetToolTipMarqueur(lintCpt, loConf.Enregistrement.LABEL_MARQUEUR)
           Else
-            Me.ctl_Marqueurs_V.Marqueur(lintCpt - 5) = True
+            Me.ctl_Marqueurs_V.MarqueurActif(lintCpt - 5) = True
             Me.ctl_Marqueurs_V.SetToolTipMarqueur(lintCpt - 5, loConf.Enregistrement.LABEL_MARQUEUR)
           End If
         End If

@@ -153,7 +153,7 @@ Partial Public Class frmDetailModeAffichage
         ' visible.
         For i = 0 To 9
             _tab_chk_VisuMarqueur(i).Visible = False
-            Ctl_SchemaTache.Item(i) = False
+            Ctl_SchemaTache.MarqueurVisible(i) = False
         Next i
 
         Dim rowConfigMarqueur As dsConfigMarqueur.CONFIG_MARQUEURRow
@@ -171,7 +171,7 @@ Partial Public Class frmDetailModeAffichage
                     If rowConfigMarqueur.NUM_MARQUEUR < 6 OrElse (rowConfigMarqueur.NUM_MARQUEUR - 5) <= upd_Nb_Ligne_Par_Tache.Value Then
                         ' NUM_MARQUEUR runs from 1 to 10, the arrays from 0 to 9.
                         _tab_chk_VisuMarqueur(rowConfigMarqueur.NUM_MARQUEUR - 1).Visible = True
-                        Ctl_SchemaTache.Item(rowConfigMarqueur.NUM_MARQUEUR - 1) = True
+                        Ctl_SchemaTache.MarqueurVisible(rowConfigMarqueur.NUM_MARQUEUR - 1) = True
                     End If
                 End If
             End If

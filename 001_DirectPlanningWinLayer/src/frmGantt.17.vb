@@ -672,6 +672,7 @@ Partial Public Class frmGantt
             End If
         Next
 
+        f_Calculer_Distances_Deplacement(MachinesCompatibles_Mode_Affichage_Filtre, p_Id_Tache)
         ' Appeller la procédure de configuration des bases des Menus des Ribbons 
         '------------------------------------------------------
         If p_menuConfigurer.GetType Is GetType(RibbonButton) Then

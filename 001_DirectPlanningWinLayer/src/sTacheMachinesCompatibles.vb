@@ -22,4 +22,16 @@ Public Structure sTacheMachinesCompatibles
   ''' Position
   ''' </summary>
   Public Position As Boolean
+
+  ''' <summary>
+  ''' Écart de rang avec la machine d'origine de la tâche (négatif : avant, positif : après)
+  ''' </summary>
+  Public DistanceDeplacement As Integer
+
+  ''' <summary>
+  ''' Prédicat de FindAll : l'entrée désigne la même machine
+  ''' </summary>
+  Public Function Comparaison_deplacement_Machine(ByVal p_oMachine As sTacheMachinesCompatibles) As Boolean
+    Return p_oMachine.Cod_Ressource = Cod_Ressource
+  End Function
 End Structure

@@ -327,6 +327,21 @@ Public Class CalendriersTests
         Assert.Null(_oPlanning.dsCalendrier.JOUR_TYPE.FindByCOD_JOUR_TYPE("CA1-2026-01-14-JT"))
     End Sub
 
+    <Fact()>
+    Public Sub Couleurs_De_La_Liste_Ne_Changent_Que_Les_Jours_Types_Standard()
+        ' frmListeJoursTypeV2.Action_Gestion_Couleur
+        Dim l_oExceptionnel As New claAppGestionJour(_oBag, _oPlanning)
+        Assert.True(l_oExceptionnel.Ajouter("", "CA1-2026-01-12-ST", 2, eJourType.Exceptionnel))
+        l_oExceptionnel.LIB_JOUR_TYPE = "Mardi court"
+        l_oExceptionnel.Enregistrement.COULEUR = Color.Black.ToArgb
+        Assert.True(l_oExceptionnel.Enregistrer())
+
+        Assert.True(New claAppGestionJour(_oBag, _oPlanning).Action_Gestion_Couleur(CalreVo.Controls.VSDBListeCouleur.eTypeActionCouleur.Reinitialiser))
+        Dim l_intDefaut As Integer = New CalreVo.Kernel.claPalette().CouleurDefaut.ARGB
+        Assert.Equal(l_intDefaut, _oPlanning.dsCalendrier.JOUR_TYPE.FindByCOD_JOUR_TYPE("TRAVAIL").COULEUR)
+        Assert.Equal(Color.Black.ToArgb, _oPlanning.dsCalendrier.JOUR_TYPE.FindByCOD_JOUR_TYPE("CA1-2026-01-13-JT").COULEUR)
+    End Sub
+
 #End Region
 
 #Region "Profils de semaine du Gantt"
