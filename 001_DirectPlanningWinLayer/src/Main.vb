@@ -13,7 +13,7 @@ Module Main
   ''' Méthode principale définie comme le point d'entrée de DirectPlanning
   ''' </summary>
   <STAThread()> _
-  Public Sub ca()
+  Public Sub Main()
 
     Dim f As New frmDemarrage
     Dim oBag As claBag = Nothing

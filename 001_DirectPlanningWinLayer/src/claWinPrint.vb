@@ -139,7 +139,7 @@ Public Class claWinPrint
         Dim l_strPage As String = "Page " & _intPage.ToString
         Dim l_intY As Integer = p_e.MarginBounds.Bottom + DPPrint_Marge_Bas_Ligne
 
-        If _oBag IsNot Nothing Then l_strPage = _oBag.Local.GetText(My.Resources.ID_RES, "_#0988", "Page %1", _intPage)
+        If _oBag IsNot Nothing Then l_strPage = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Page %1", _intPage)
         If p_blnTrait Then p_e.Graphics.DrawLine(Pens.Black, p_e.MarginBounds.Left, l_intY, p_e.MarginBounds.Right, l_intY)
         p_e.Graphics.DrawString(l_strDate, _oPolicePied, Brushes.Black, p_e.MarginBounds.Left, l_intY + 2)
         p_e.Graphics.DrawString(l_strPage, _oPolicePied, Brushes.Black, _

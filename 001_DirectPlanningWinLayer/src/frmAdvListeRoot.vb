@@ -199,14 +199,14 @@ Partial Public Class frmAdvListeRoot
         MyBase.Formulaire_Localiser()
         If _oLocal Is Nothing Then Exit Sub
         ts_btn_Couleur.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0677", "Couleur")
-        ts_pop_Couleur_Choisir.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2248", "Choisir la couleur...")
-        ts_pop_Couleur_Aleatoire.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2249", "Couleurs aléatoires")
-        ts_pop_Couleur_Reinitialiser.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2250", "Couleurs par défaut")
-        ts_btn_Colonnes.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2251", "Colonnes")
+        ts_pop_Couleur_Choisir.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Choisir la couleur...")
+        ts_pop_Couleur_Aleatoire.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Couleurs aléatoires")
+        ts_pop_Couleur_Reinitialiser.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Couleurs par défaut")
+        ts_btn_Colonnes.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Colonnes")
         ts_btn_Recherche_Taches.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1054", "Tâches")
-        ts_btn_Recherche_Taches.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#2256", "Rechercher les tâches de l'élément")
+        ts_btn_Recherche_Taches.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Rechercher les tâches de l'élément")
         ts_pop_Recherche_Taches.Text = ts_btn_Recherche_Taches.ToolTipText
-        btn_Selectionner.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2257", "Sélectionner")
+        btn_Selectionner.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2556", "Sélectionner")
         If _strNomClairTable.Length > 0 AndAlso Me.Text.Length = 0 Then Me.Text = _strNomClairTable
     End Sub
 
@@ -392,7 +392,7 @@ Partial Public Class frmAdvListeRoot
     Protected Sub Formulaire_Raffraichir_Barre_Status()
         f_Afficher_Nombre_Elements()
         If grf_Liste.Filter IsNot Nothing AndAlso grf_Liste.Filter.Length > 0 Then
-            bar_Status_pan_1.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2788", "Liste filtrée")
+            bar_Status_pan_1.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Liste filtrée")
         Else
             bar_Status_pan_1.Text = ""
         End If
@@ -411,7 +411,7 @@ Partial Public Class frmAdvListeRoot
         Next
         If ts_popr_Liste.Items.ContainsKey("ts_pop_Couleur") Then ts_popr_Liste.Items("ts_pop_Couleur").Visible = False
         If _oLocal IsNot Nothing Then
-            ts_btn_Liste_Modifier.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0965", "Consulter")
+            ts_btn_Liste_Modifier.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1474", "Consulter")
             ts_pop_Liste_Modifier.Text = ts_btn_Liste_Modifier.Text
         End If
     End Sub
@@ -637,7 +637,7 @@ Partial Public Class frmAdvListeRoot
         Dim l_oTable As DataTable = Table_Source
         If l_oTable Is Nothing OrElse Not l_oTable.Columns.Contains(_NomColonneCode) Then Exit Sub
 
-        If MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#0980", "Voulez-vous supprimer l'élément sélectionné ?"), _
+        If MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Voulez-vous supprimer l'élément sélectionné ?"), _
                            If(_strNomClairTable.Length > 0, _strNomClairTable, Me.Text), MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
         For Each l_oRow As DataRow In l_oTable.Select(_NomColonneCode & " = " & SqlTools.PrepareString(CStr(p_Code)))
             l_oRow.Delete()

@@ -983,9 +983,9 @@ Public Class frmCalendrierJoursFeries
 
                     v_xmlElement.RemoveAll()
 
-                    For Each v_intGroup In Me._xmlClaCalendrier.Groupes.Keys
+                    For Each v_intGroup In Me._xmlClaCalendrier.get_Groupes.Keys
 
-                        f_Add_Group(p_xml, v_xmlElement, v_intGroup, Me._xmlClaCalendrier.Groupes(v_intGroup))
+                        f_Add_Group(p_xml, v_xmlElement, v_intGroup, Me._xmlClaCalendrier.get_Groupes(v_intGroup))
 
                     Next
 
@@ -1719,7 +1719,7 @@ Public Class frmCalendrierJoursFeries
 
         Dim v_frm As New frm_DetailJourFerie(Me._oBag, Me._oPlanning)
 
-        v_frm.Liste_Groupe = Me._xmlClaCalendrier.Groupes
+        v_frm.Liste_Groupe = Me._xmlClaCalendrier.get_Groupes
 
         v_frm.Formulaire_Configurer(eModeSaisie.Ajout, Me._oAnneeCourante)
 
@@ -1774,7 +1774,7 @@ Public Class frmCalendrierJoursFeries
 
             End If
 
-            v_frm.Liste_Groupe = Me._xmlClaCalendrier.Groupes
+            v_frm.Liste_Groupe = Me._xmlClaCalendrier.get_Groupes
 
 
             ' Only the first selected row is edited. The DataRow is changed in place, so both the
@@ -2005,9 +2005,9 @@ Public Class frmCalendrierJoursFeries
 
         Dim v_xmlNoeuFils As Xml.XmlNode = Me.f_Recherche_Noeud(v_xmlDoc, "Groups")
 
-        For Each v_intGroup As Integer In Me._xmlClaCalendrier.Groupes.Keys
+        For Each v_intGroup As Integer In Me._xmlClaCalendrier.get_Groupes.Keys
 
-            f_Add_Group(v_xmlDoc, v_xmlNoeuFils, v_intGroup, Me._xmlClaCalendrier.Groupes(v_intGroup))
+            f_Add_Group(v_xmlDoc, v_xmlNoeuFils, v_intGroup, Me._xmlClaCalendrier.get_Groupes(v_intGroup))
 
         Next
 

@@ -260,7 +260,7 @@ Partial Public Class frmCalendrierRessouces
                 oMenuItem = p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#3156", "Modifier Semaine Type"))
                 f_Ajoute_Sous_Menu_SemaineType(oMenuItem, AddressOf f_Menu_Modifier_Semaine_Type)
             End If
-            oMenuItem = p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#3073", "Afficher détail"), Nothing, Sub(sender As Object, e As EventArgs) f_Clique_Affiche_Detail())
+            oMenuItem = p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#3073", "Afficher détail"), Nothing, Sub(sender As Object, e As EventArgs) f_Menu_Afficher_Detail())
             oMenuItem.Checked = _blnAfficheDetail
             If Not blnSelectionEmpty Then
                 oToolStrip = p_Menu.Items.Add("-")
@@ -296,7 +296,7 @@ Partial Public Class frmCalendrierRessouces
                 p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#1169", "Supprimer..."), Nothing, AddressOf f_Menu_Effacer_Contenu_Cellule)
             End If
         Else
-            oMenuItem = p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#3073", "Afficher détail"), Nothing, Sub(sender As Object, e As EventArgs) f_Affichage_Calendrier_Ressource_Detail())
+            oMenuItem = p_Menu.Items.Add(_oBag.Local.GetText(My.Resources.ID_RES, "_#3073", "Afficher détail"), Nothing, Sub(sender As Object, e As EventArgs) f_Menu_Afficher_Detail())
             oMenuItem.Checked = _blnAfficheDetail
         End If
     End Sub

@@ -41,7 +41,7 @@ Partial Class frmCalendrierRessouces
         _WinPrint = New claWinPrint(_oBag, PrintDocument1)
     End Sub
 
-    Public Shadows Sub Dispose()
+    Public Overloads Sub Dispose()
         If _frmSelectionMachine IsNot Nothing Then _frmSelectionMachine.Dispose()
         If _frmSelectionSemaine IsNot Nothing Then _frmSelectionSemaine.Dispose()
         _oBag = Nothing

@@ -52,7 +52,7 @@ Partial Public Class frmCalendrierRessouces
 
 			oSSmenuItem = p_Menu.Items.Add(Me._oBag.Local.GetText( _
 			My.Resources.ID_RES, "_#3073", _
-			"Afficher Détail"), Nothing, AddressOf Me.f_Menu_Afficher_Details)
+			"Afficher Détail"), Nothing, AddressOf Me.f_Menu_Afficher_Detail)
 			oSSmenuItem.Checked = _blnAfficheDetail
 
 			' Copy and delete entries are shown only when at least one selected column already has
@@ -116,7 +116,7 @@ Partial Public Class frmCalendrierRessouces
 		Else
 			oSSmenuItem = p_Menu.Items.Add(Me._oBag.Local.GetText( _
 			My.Resources.ID_RES, "_#3073", _
-			"Afficher Détail"), Nothing, AddressOf Me.f_Menu_Afficher_Details_Lect_Seule)
+			"Afficher Détail"), Nothing, AddressOf Me.f_Menu_Afficher_Detail)
 			oSSmenuItem.Checked = _blnAfficheDetail
 		End If
 

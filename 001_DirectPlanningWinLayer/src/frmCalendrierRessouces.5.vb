@@ -521,7 +521,7 @@ Partial Class frmCalendrierRessouces
         ' Clears the day on every selected week and repaints each affected grid cell. With no
         ' selected week nothing changes, yet the detail is still refreshed and True returned.
         For Each oSemaine As sCopieSemaine In _sDetailSemaineCourante.tabSemaines
-            _oCtrlCalendriers.Jour_Type(oSemaine.strCodeCalendrier, oSemaine.dteDateSemaine, p_IntNumJour) = String.Empty
+            _oCtrlCalendriers.set_Jour_Type(oSemaine.strCodeCalendrier, oSemaine.dteDateSemaine, p_IntNumJour, String.Empty)
             f_Actualise_Cellule(f_getCalColonne(oSemaine.strCodeCalendrier), f_getLigneDate(oSemaine.dteDateSemaine))
             _blnActualisePlanning = True
         Next

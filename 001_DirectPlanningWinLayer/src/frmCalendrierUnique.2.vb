@@ -171,7 +171,7 @@ Partial Public Class frmCalendrierUnique
 
         If _blnEchelleDeTemps = False Then
             'On positionne la code du Jour type dans la Textbox
-            txt_Calendrier.SetCode(_oCtrlCalendriers.Code_Ressource_Calendrier(p_strCodeCalendrier))
+            txt_Calendrier.SetCode(_oCtrlCalendriers.get_Code_Ressource_Calendrier(p_strCodeCalendrier))
 
             'Configurer le calendrier               
             _oCtrlCalendriers.Code_Calendrier_Unique = p_strCodeCalendrier
@@ -304,7 +304,7 @@ Partial Public Class frmCalendrierUnique
 
     Private Sub f_Action_ChangementCalendrier(ByVal p_strCodeRessource As String)
         ' Order matters. Set the calendar code, then Initialiser, then load the current year.
-        _oCtrlCalendriers.Code_Calendrier_Unique = _oCtrlCalendriers.Calendrier_Ressource(p_strCodeRessource)
+        _oCtrlCalendriers.Code_Calendrier_Unique = _oCtrlCalendriers.get_Calendrier_Ressource(p_strCodeRessource)
         _oCtrlCalendriers.Initialiser()
         _oCtrlCalendriers.Charger(_oAnneeCourante)
     End Sub
@@ -581,7 +581,7 @@ Partial Public Class frmCalendrierUnique
 
         ' An empty Date equals Date.MinValue, so rows that have no date are left unchanged.
         If pdteDate > Nothing Then
-            _oCtrlCalendriers.Jour_Calendrier(_oCtrlCalendriers.Code_Calendrier_Unique, _
+            _oCtrlCalendriers.get_Jour_Calendrier(_oCtrlCalendriers.Code_Calendrier_Unique, _
                                                            _oAnneeCourante, pdteDate, pintNum_Jour, _
                  pstrNextColumn, pstrCodeTypeJour, pstrLibJourType)
             ' The three cells of the day's triple are written together, at offsets 0, 1 and 2 from

@@ -97,7 +97,7 @@ Partial Public Class frmCalendrierUnique
             f_Ajoute_Sous_Menu_JourType(MenuModifierJourType, AddressOf f_Menu_Modifier_Jour_Type)
 
             ' Ajoute du menu froid pour affichage du détail des jours
-            MenuModifierJourType = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Afficher_Detail), ToolStripMenuItem)
+            MenuModifierJourType = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Menu_Afficher_Detail), ToolStripMenuItem)
             MenuModifierJourType.Checked = _blnAfficheDetail
 
             If gri_Calendrier.CurrentSelectionType = eDataGridViewTypeSelection.Cell Then
@@ -125,7 +125,7 @@ Partial Public Class frmCalendrierUnique
             p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#1169", "Supprimer"), Nothing, AddressOf f_Menu_Effacer_Contenu_Cellule)
         Else
             ' Ajoute du menu froid pour affichage du détail des jours
-            MenuModifierJourType = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Afficher_Detail), ToolStripMenuItem)
+            MenuModifierJourType = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Menu_Afficher_Detail), ToolStripMenuItem)
             MenuModifierJourType.Checked = _blnAfficheDetail
         End If
     End Sub
@@ -503,7 +503,7 @@ Partial Public Class frmCalendrierUnique
         If (Not _oCtrlCalendriers.Lecture_Seule) AndAlso _oCtrlCalendriers.getCodeSemaineAnnuelle(_oCtrlCalendriers.Code_Calendrier_Unique, _oAnneeCourante).Trim().Length <> 0 _
             AndAlso Not _blnEchelleDeTemps Then
 
-            MenuAfficheDetail = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Afficher_Detail), ToolStripMenuItem)
+            MenuAfficheDetail = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Menu_Afficher_Detail), ToolStripMenuItem)
             MenuAfficheDetail.Checked = _blnAfficheDetail
 
             Separator = p_Menu.Items.Add("-")
@@ -511,7 +511,7 @@ Partial Public Class frmCalendrierUnique
 
         Else
             ' Ajout du menu froid pour affichage du détail des semaines
-            MenuAfficheDetail = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Afficher_Detail), ToolStripMenuItem)
+            MenuAfficheDetail = DirectCast(p_Menu.Items.Add(_oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3073", "Afficher détail"), Nothing, AddressOf f_Menu_Afficher_Detail), ToolStripMenuItem)
             MenuAfficheDetail.Checked = _blnAfficheDetail
         End If
 

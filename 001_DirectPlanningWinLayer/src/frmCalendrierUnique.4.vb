@@ -96,7 +96,7 @@ Partial Public Class frmCalendrierUnique
     End Function
     Private Sub f_Menu_Coller_Calendrier_Machines(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim formularyCopieVers As New frmSelectionCopieVers(Me._oBag, Me._oPlanning)
-        formularyCopieVers.CodeRessourceCopiee = _oCtrlCalendriers.Code_Ressource_Calendrier(Me._oCtrlCalendriers.CurrentCopyCalendar)
+        formularyCopieVers.CodeRessourceCopiee = _oCtrlCalendriers.get_Code_Ressource_Calendrier(Me._oCtrlCalendriers.CurrentCopyCalendar)
         formularyCopieVers.Formulaire_Configurer(_OptionsCopieCourante, True, True)
         If formularyCopieVers.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' The grid selection is replaced by every column whose resource matches a chosen

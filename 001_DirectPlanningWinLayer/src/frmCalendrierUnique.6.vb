@@ -102,7 +102,7 @@ Partial Public Class frmCalendrierUnique
         End Using
     End Sub
     Private Sub f_Action_Detail_Visu_Semaine_Type(ByVal p_strCodeSemaine As String)
-        Using ofrmDetailSemaineType As New frmDetailSemaineTypeV2(_oBag, _oPlanning)
+        Using ofrmDetailSemaineType As New frmDetailSemaineTypeV2(_oBag, _oPlanning, Nothing)
             ofrmDetailSemaineType.Formulaire_Configurer(DirectPlanning.eModeSaisie.Lecture_Seule, p_strCodeSemaine)
             ofrmDetailSemaineType.ShowDialog(Me)
         End Using

@@ -253,7 +253,7 @@ Partial Public Class frmGantt
         ' Page names are z{zoom}_{year}_{month}_{day}.htm with no zero padding, e.g. zoom 4 on
         ' day 16 of month 3 gives zoom4/z4_{year}_3_16.htm. Every link built below must
         ' produce the same name, so the date helpers must return exact page start dates.
-        fich_js = _PathHtml & "zoom" & p_zoom & "/z" & p_zoom & "_" & Year(p_JourConside) & "_" & Month(p_JourConside) & "_" & Day(p_JourConside) & ".htm"
+        fich_js = _PathHtml & "zoom" & p_zoom & "/z" & p_zoom & "_" & Year(p_JourConside) & "_" & Month(p_JourConside) & "_" & DateAndTime.Day(p_JourConside) & ".htm"
         _HtmlImg.CreerFichier(fich_js)
 
         temp = _HtmlImgTemplate
@@ -274,7 +274,7 @@ Partial Public Class frmGantt
                 dt = Bouton_Pre(p_zoom, p_JourConside)
             End If
 
-            href = ".\z" & p_zoom & "_" & Year(dt) & "_" & Month(dt) & "_" & Day(dt) & ".htm"
+            href = ".\z" & p_zoom & "_" & Year(dt) & "_" & Month(dt) & "_" & DateAndTime.Day(dt) & ".htm"
             liste_coord = "<A class=""button left""  onclick=""this.blur(); "" href=""" & href & """>"
         Else
             liste_coord = "<A class=""button activite left""  onclick=""this.blur(); "" href=""" & href & """>"
@@ -293,7 +293,7 @@ Partial Public Class frmGantt
             If (i <> p_zoom) Then
                 dt = Bouton_table(i, p_JourConside)
                 href = "../zoom" & i
-                href = href & "/z" & i & "_" & Year(dt) & "_" & Month(dt) & "_" & Day(dt) & ".htm"
+                href = href & "/z" & i & "_" & Year(dt) & "_" & Month(dt) & "_" & DateAndTime.Day(dt) & ".htm"
                 liste_coord = liste_coord & "<A class=""button left"" onclick=""this.blur(); "" href=""" & href & """> " & Environment.NewLine
 
             Else
@@ -325,7 +325,7 @@ Partial Public Class frmGantt
 
 
             dt = Calcul_Jour_Considere(p_zoom, p_JourConside)  'Calcul de la date de la prochaine image
-            href = "./z" & p_zoom & "_" & Year(dt) & "_" & Month(dt) & "_" & Day(dt) & ".htm"
+            href = "./z" & p_zoom & "_" & Year(dt) & "_" & Month(dt) & "_" & DateAndTime.Day(dt) & ".htm"
             liste_coord = "<A class=""button right""  onclick=""this.blur(); "" href=""" & href & """>"
         Else
             liste_coord = "<A class=""button activite right""  onclick=""this.blur(); "" href=""#"">"

@@ -70,4 +70,36 @@ Partial Public Class frmGantt
 
 #End Region
 
+#Region "Machines compatibles"
+
+    ''' <summary>
+    ''' Prédicat de TrueForAll : la machine est de la même famille pour la tâche de l'entrée.
+    ''' </summary>
+    Private Function VerifPosition(ByVal p_oMachine As sTacheMachinesCompatibles) As Boolean
+        Return p_oMachine.Famille_Identique
+    End Function
+
+    ''' <summary>
+    ''' Écart de rang de chaque machine avec la machine d'origine de la tâche p_Id_Tache dans la
+    ''' liste (ordre des groupes puis des ressources) : les menus proposent avant elle les
+    ''' machines à écart négatif, après elle celles à écart positif.
+    ''' </summary>
+    Private Sub f_Calculer_Distances_Deplacement(ByVal p_lstMachines As List(Of sTacheMachinesCompatibles), ByVal p_Id_Tache As Integer)
+        Dim l_rowTache As dsTache1.TACHERow = _oPlanning.dsTache.TACHE.FindByID_TACHE(p_Id_Tache)
+        Dim l_intOrigine As Integer
+        Dim l_oMachine As sTacheMachinesCompatibles
+
+        If l_rowTache Is Nothing Then Exit Sub
+        l_intOrigine = p_lstMachines.FindIndex(Function(p) p.Cod_Ressource = l_rowTache.COD_RESSOURCE)
+        If l_intOrigine < 0 Then Exit Sub
+
+        For l_intIndex As Integer = 0 To p_lstMachines.Count - 1
+            l_oMachine = p_lstMachines(l_intIndex)
+            l_oMachine.DistanceDeplacement = l_intIndex - l_intOrigine
+            p_lstMachines(l_intIndex) = l_oMachine
+        Next
+    End Sub
+
+#End Region
+
 End Class

@@ -455,7 +455,7 @@ Partial Public Class frmGantt
             _oJournal.AjouterChrono("changer le temps commence")
             ' Named from the step date without zero padding. Zoom 3 on 7 March gives
             ' zoom3/z3_Y_3_7 plus _TypeImage, where Y is the year.
-            _DayImgName = "zoom" & p_zoom & "/z" & p_zoom & "_" & Year(tim) & "_" & Month(tim) & "_" & Day(tim) & _TypeImage
+            _DayImgName = "zoom" & p_zoom & "/z" & p_zoom & "_" & Year(tim) & "_" & Month(tim) & "_" & DateAndTime.Day(tim) & _TypeImage
             tim_date_fin_derniere_tache = Calcul_Date_Fin(p_zoom, tim)
 
             ' Verifier si le temps arrive à la derniere tache, et assigner le date debut

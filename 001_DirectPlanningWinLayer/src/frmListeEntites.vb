@@ -142,7 +142,7 @@ Partial Public Class frmListeEntites
         _tabIdxColonneCodes.Clear()
         If MyBase.Formulaire_Generer_ListeChamp Then
             oCol = _tabListeColonnes.Find(_oPlanning.dsEntite.ENTITE.COULEURColumn.ColumnName)
-            oCol.strTitre = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000")
+            oCol.strTitre = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", String.Empty)
             oCol.blnVisible = True
             oCol.blnModifiable = False
             oCol.typType = GetType(Integer)

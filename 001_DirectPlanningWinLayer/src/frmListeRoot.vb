@@ -78,12 +78,12 @@ Partial Public Class frmListeRoot
     ''' </summary>
     Protected Overridable Sub Formulaire_Localiser()
         If _oLocal Is Nothing Then Exit Sub
-        ts_btn_Liste_Nouveau.Text = _oLocal.GetText(My.Resources.ID_RES, "_#2258", "Nouveau")
-        ts_btn_Liste_Dupliquer.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0972", "Dupliquer")
-        ts_btn_Liste_Modifier.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0964", "Modifier")
-        ts_btn_Liste_Supprimer.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0966", "Supprimer")
-        ts_btn_Liste_Up.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#0975", "Monter")
-        ts_btn_Liste_Down.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#0976", "Descendre")
+        ts_btn_Liste_Nouveau.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0606", "Nouveau")
+        ts_btn_Liste_Dupliquer.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1640", "Dupliquer")
+        ts_btn_Liste_Modifier.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1401", "Modifier")
+        ts_btn_Liste_Supprimer.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1169", "Supprimer")
+        ts_btn_Liste_Up.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Monter")
+        ts_btn_Liste_Down.ToolTipText = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Descendre")
         ts_pop_Liste_Nouveau.Text = ts_btn_Liste_Nouveau.Text
         ts_pop_Liste_Dupliquer.Text = ts_btn_Liste_Dupliquer.Text
         ts_pop_Liste_Modifier.Text = ts_btn_Liste_Modifier.Text
@@ -205,7 +205,7 @@ Partial Public Class frmListeRoot
         Dim l_intLigne As Integer = Ligne_Courante
         If l_intLigne < 0 Then Exit Sub
 
-        If MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#0980", "Voulez-vous supprimer l'élément sélectionné ?"), _
+        If MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Voulez-vous supprimer l'élément sélectionné ?"), _
                            Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             _dv_Liste(l_intLigne).Delete()
             _SaisieEnregistree = True

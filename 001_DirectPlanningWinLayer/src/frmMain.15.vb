@@ -51,7 +51,7 @@ Partial Public Class frmMain
         ' refreshes the context and brings the window forward, and it keeps the filters already
         ' shown.
         If _frmRechercheTaches Is Nothing OrElse _frmRechercheTaches.IsDisposed Then
-            _frmRechercheTaches = New frmDetailListeParametrable(_oBag, _oPlanning)
+            _frmRechercheTaches = New frmDetailListeParametrable(_oBag, _oPlanning, Nothing)
             If _frmGantt IsNot Nothing Then _frmRechercheTaches.AffichageActif = _frmGantt.FormStatus.AffichageActif
 
             ' The search window takes only two modes: Consultation is kept and every other mode
@@ -174,7 +174,7 @@ Partial Public Class frmMain
             _frmListeTaches = Nothing
         End If
 
-        _frmListeTaches = New frmDetailListeParametrable(_oBag, _oPlanning)
+        _frmListeTaches = New frmDetailListeParametrable(_oBag, _oPlanning, Nothing)
         If _frmGantt IsNot Nothing Then _frmListeTaches.AffichageActif = _frmGantt.FormStatus.AffichageActif
 
         ' Editing requires a planning that is neither in consultation nor restricted, and a user
@@ -353,9 +353,9 @@ Partial Public Class frmMain
              (_oPlanning.Utilisateur_Courant.Test_Niveau_Acces(eNiveauAccesUtilisateur.Expert) OrElse _
               _oPlanning.Utilisateur_Courant.Test_Role(ePrivilegesUtilisateur.GroupeRessources)) _
          Then
-            frmRessource.Formulaire_Configurer(eModeSaisie.Transactionnel)    ' On est pas en mode consultation OK
+            frmRessource.Formulaire_Configurer(eModeSaisie.Transactionnel, "")    ' On est pas en mode consultation OK
         Else
-            frmRessource.Formulaire_Configurer(eModeSaisie.Consultation)    ' On est en mode consultation OK
+            frmRessource.Formulaire_Configurer(eModeSaisie.Consultation, "")    ' On est en mode consultation OK
         End If
         Me.Cursor = Cursors.Default
 

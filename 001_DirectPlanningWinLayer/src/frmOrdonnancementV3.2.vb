@@ -21,14 +21,14 @@ Partial Public Class frmOrdonnancementV3
     ''' <summary>
     ''' With an upper bound of 3, the array has four elements, indices 0 to 3.
     ''' </summary>
-    Private _alphasUtilisateur(3) As Double
+    Friend _alphasUtilisateur(3) As Double
     Private _ordoSucces As Boolean = False
 
     ''' <summary>
     ''' With an upper bound of 1, the array holds two wait handles, indices 0 and 1.
     ''' </summary>
     Private _eventHandle(1) As System.Threading.EventWaitHandle
-    Private _batch As Boolean = True
+    Friend _batch As Boolean = True
     ''' <summary>
     ''' The background and selection colours for chosen and non-chosen rows are kept in pairs here,
     ''' so a change to one state should keep its two colours distinct.

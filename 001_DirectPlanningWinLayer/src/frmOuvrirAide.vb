@@ -79,8 +79,8 @@ Public Class frmOuvrirAide
 
 #Region "Méthodes"
     Private Sub Formulaire_Localiser()
-        Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2901", "Documentation")
-        btn_Ouvrir.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0962", "Ouvrir")
+        Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Documentation")
+        btn_Ouvrir.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2064", "Ouvrir")
         btn_Fermer.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0684", "Fermer")
     End Sub
 
@@ -98,9 +98,9 @@ Public Class frmOuvrirAide
         End If
         If lst_Documents.Items.Count > 0 Then
             lst_Documents.SelectedIndex = 0
-            lbl_Titre.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2902", "Choisissez le document à ouvrir :")
+            lbl_Titre.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Choisissez le document à ouvrir :")
         Else
-            lbl_Titre.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2903", "Aucune documentation n'est installée.")
+            lbl_Titre.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Aucune documentation n'est installée.")
         End If
         btn_Ouvrir.Enabled = lst_Documents.Items.Count > 0
     End Sub

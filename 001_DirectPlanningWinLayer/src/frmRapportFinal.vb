@@ -98,8 +98,8 @@ Public Class frmRapportFinal
 
 #Region "Méthodes"
     Private Sub Formulaire_Localiser()
-        Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#1486", "Rapport du traitement")
-        btn_Copier.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#1487", "Copier")
+        Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Rapport du traitement")
+        btn_Copier.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#1048", "Copier")
         btn_Fermer.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0684", "Fermer")
     End Sub
 

@@ -13,7 +13,8 @@ Partial Public MustInherit Class frmSaisieRoot
     Protected _oBag As claBag
     Protected _oLocal As ClaLocalisation
     Protected _oPlanning As ClaAppPlanning
-    Protected _ModeSaisie As eModeSaisie = eModeSaisie.Consultation
+    ' Mode de saisie (propriété : des fiches le lisent sous la forme _ModeSaisie())
+    Protected Property _ModeSaisie As eModeSaisie = eModeSaisie.Consultation
     ' Vrai une fois la fiche configurée et remplie
     Protected _FormulaireCharge As Boolean = False
     ' Vrai dès qu'une saisie a été enregistrée
@@ -90,7 +91,7 @@ Partial Public MustInherit Class frmSaisieRoot
                               (_ModeSaisie = eModeSaisie.Creation OrElse _ModeSaisie = eModeSaisie.Duplication)
         If _oLocal Is Nothing Then Exit Sub
         btn_OK.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1026", "OK")
-        btn_Suivant.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1027", "Enregistrer et suivant")
+        btn_Suivant.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0000", "Enregistrer et suivant")
         If Mode_Consultation Then
             btn_Annuler.Text = _oLocal.GetText(My.Resources.ID_RES, "_#0684", "Fermer")
         Else

@@ -31,7 +31,7 @@ Public Class claSQLCommand : Inherits claDataCommand
         param = New SqlClient.SqlParameter
 
         CType(param, SqlClient.SqlParameter).ParameterName = "@" & Name
-        CType(param, SqlClient.SqlParameter).DbType = claSQLConnection.SQLDataType(Type)
+        CType(param, SqlClient.SqlParameter).SqlDbType = claSQLConnection.SQLDataType(Type)
         CType(param, SqlClient.SqlParameter).SourceColumn = Column
 
         If Original Then

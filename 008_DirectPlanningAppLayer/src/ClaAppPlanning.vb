@@ -563,6 +563,7 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Public Sub Fermer(ByVal p_blnForcer As Boolean)
             If p_blnForcer Then _blnForcerFermeture = True
+            f_Fermer_Base()
             f_Vider()
             _oFichierExport = Nothing
             _oUtilisateur_Courant = Nothing

@@ -841,7 +841,7 @@ Namespace DirectPlanning
         Surface = Money
         Pourcentage = Percent
         Numerique_Entier = [Integer]
-        PickerGeneriqueRepere = Repere
+        PickerGeneriqueRepere = 15 ' code/libellé choisi dans une table jointe (texte), distinct de Repere (numérique)
         Jour = CodeTemps
     End Enum
 
@@ -996,7 +996,7 @@ Namespace DirectPlanning.AppLayer
     Public Enum eStatutPlanning
         Aucun = 0
         ChargementPlanning = 1
-        FonctionnementNormal = 2
+        FonctionnementNormal = 0
         Import = 3
         Rotation_Curseur = 4
         Fin = 5

@@ -18,6 +18,8 @@ Namespace DirectPlanning.AppLayer
         Private _dicElementsVisibles As New Dictionary(Of Integer, Boolean)
         ' La ressource en création est la copie de la ressource Code_Dupliquer
         Private _blnCopie As Boolean
+        ' Calendrier de la ressource chargée, lu à la première demande
+        Private _oCalendrier As claAppGestionCalendrier
 
 #End Region
 
@@ -66,6 +68,8 @@ Namespace DirectPlanning.AppLayer
             MyBase.Decharger()
             _dicElementsVisibles.Clear()
             _blnCopie = False
+            If _oCalendrier IsNot Nothing Then _oCalendrier.Decharger()
+            _oCalendrier = Nothing
         End Sub
 
         Public Overrides Function Dupliquer(ByVal ParamArray p_tabParametres() As Object) As Boolean
@@ -321,6 +325,68 @@ Namespace DirectPlanning.AppLayer
             l_oLigne.FLAG_ACTIVE_MATRICE_TRANSITION = False
             l_oTable.AddRESSOURCE_ELEMENT_TECHNIQUERow(l_oLigne)
             Return l_oLigne
+        End Function
+
+#End Region
+
+#Region "Calendrier"
+
+        ''' <summary>
+        ''' Calendrier de la ressource chargée (COD_CALENDRIER, à défaut son code), chargé ;
+        ''' Nothing sans ressource chargée ou si le calendrier n'existe pas encore (ressource
+        ''' nouvelle non enregistrée).
+        ''' </summary>
+        Public ReadOnly Property Calendrier() As claAppGestionCalendrier
+            Get
+                If Enregistrement Is Nothing Then Return Nothing
+                Dim l_strCode As String = f_Code_Calendrier()
+                If _oCalendrier IsNot Nothing AndAlso _oCalendrier.EstCharger AndAlso _oCalendrier.CodeCalendrier = l_strCode Then Return _oCalendrier
+                Dim l_oCalendrier As New claAppGestionCalendrier(_oBag, _oPlanning)
+                l_oCalendrier.Active_Evenement_Message = False
+                Dim l_blnCharge As Boolean = l_oCalendrier.Charger(l_strCode)
+                l_oCalendrier.Active_Evenement_Message = True
+                If Not l_blnCharge Then Return Nothing
+                l_oCalendrier.Lecture_Seule = Lecture_Seule
+                _oCalendrier = l_oCalendrier
+                Return _oCalendrier
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Copie l'année p_intAnnee du calendrier p_oSource (semaine annuelle, semaines
+        ''' hebdomadaires, jours exceptionnels et fériés) dans le calendrier de la ressource, créé
+        ''' au besoin, et l'enregistre. False (Dernier_Message dit pourquoi) sans ressource
+        ''' chargée, en lecture seule, vers son propre calendrier ou si la source n'a pas l'année.
+        ''' </summary>
+        Public Function Copie_Calendrier(ByVal p_oSource As claAppGestionCalendrier, ByVal p_intAnnee As Integer) As Boolean
+            If Enregistrement Is Nothing OrElse Lecture_Seule OrElse p_oSource Is Nothing OrElse Not p_oSource.EstCharger Then Return False
+            Dim l_oCalendrier As claAppGestionCalendrier = Calendrier
+            If l_oCalendrier Is Nothing Then
+                l_oCalendrier = New claAppGestionCalendrier(_oBag, _oPlanning)
+                If Not l_oCalendrier.Ajouter(f_Code_Calendrier()) Then Return False
+                _oCalendrier = l_oCalendrier
+            End If
+            If l_oCalendrier.CodeCalendrier = p_oSource.CodeCalendrier Then
+                f_Message("Un calendrier ne peut pas être copié sur lui-même.", MessageBoxIcon.Error)
+                Return False
+            End If
+            ' Le message éventuel du calendrier devient celui de la ressource
+            l_oCalendrier.Active_Evenement_Message = False
+            Dim l_blnCopie As Boolean = l_oCalendrier.Copie(p_oSource, p_intAnnee) AndAlso l_oCalendrier.Enregistrer()
+            l_oCalendrier.Active_Evenement_Message = True
+            If Not l_blnCopie Then
+                If l_oCalendrier.Dernier_Message.Length > 0 Then f_Message(l_oCalendrier.Dernier_Message, MessageBoxIcon.Error)
+                Return False
+            End If
+            If f_Texte(Enregistrement("COD_CALENDRIER")).Trim.Length = 0 Then Enregistrement.COD_CALENDRIER = l_oCalendrier.CodeCalendrier
+            Return True
+        End Function
+
+        ''' <summary>Code du calendrier de la ressource chargée : COD_CALENDRIER, à défaut son code.</summary>
+        Private Function f_Code_Calendrier() As String
+            Dim l_strCode As String = f_Texte(Enregistrement("COD_CALENDRIER")).Trim
+            If l_strCode.Length = 0 Then l_strCode = f_Texte(Enregistrement("COD_RESSOURCE"))
+            Return l_strCode
         End Function
 
 #End Region

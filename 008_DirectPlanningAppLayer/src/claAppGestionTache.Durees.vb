@@ -117,8 +117,10 @@ Namespace DirectPlanning.AppLayer
                 Return Not Enregistrement.IsFLAG_DUREE_REGLAGE_PREVUE_IMPOSEENull AndAlso Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE
             End Get
             Set(ByVal value As Boolean)
+                If value = Imposer_Duree_Reglage_Prevue Then Exit Property
                 Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE = value
                 If Not value Then f_Changer_Duree("DUREE_REGLAGE_PLANIFIEE", Calcul_Temps_Reglage_Automatique())
+                f_Signaler(eTypeActualisation.InfosTache)
             End Set
         End Property
 
@@ -151,8 +153,10 @@ Namespace DirectPlanning.AppLayer
                 Return Not Enregistrement.IsFLAG_IMPOSE_DUREE_PASSAGE_PREVUENull AndAlso Enregistrement.FLAG_IMPOSE_DUREE_PASSAGE_PREVUE
             End Get
             Set(ByVal value As Boolean)
+                If value = Imposer_Duree_Passage_Prevue Then Exit Property
                 Enregistrement.FLAG_IMPOSE_DUREE_PASSAGE_PREVUE = value
                 If Not value Then f_Changer_Duree("DUREE_PASSAGE_PREVUE", Calcul_Temps_Passage_Automatique())
+                f_Signaler(eTypeActualisation.InfosTache)
             End Set
         End Property
 
@@ -362,6 +366,7 @@ Namespace DirectPlanning.AppLayer
             Enregistrement.DUREE_PASSAGE_PLANIFIEE = Duree_Passage_Planifie
             Enregistrement.DUREE_TACHE_PLANIFIEE = Duree_Total_Planifie
             f_Recalculer_Dates()
+            f_Signaler(eTypeActualisation.Prevu Or eTypeActualisation.Realise Or eTypeActualisation.Planifie)
         End Sub
 
         Private Shared Function f_Minutes(ByVal p_oValeur As Object) As Integer

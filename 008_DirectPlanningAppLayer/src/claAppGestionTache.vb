@@ -29,6 +29,20 @@ Namespace DirectPlanning.AppLayer
 
 #End Region
 
+#Region "Evénements"
+
+        ''' <summary>
+        ''' Durées, dates ou impositions de la tâche changées : les contrôles qui la montrent se
+        ''' redessinent (eType : parties concernées).
+        ''' </summary>
+        Public Event Actualise_Affichage(ByRef sender As Object, ByVal eType As eTypeActualisation)
+
+        Private Sub f_Signaler(ByVal p_eType As eTypeActualisation)
+            RaiseEvent Actualise_Affichage(Me, p_eType)
+        End Sub
+
+#End Region
+
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
@@ -957,6 +971,7 @@ Namespace DirectPlanning.AppLayer
         Friend Sub f_Recalculer_Dates()
             If Enregistrement.IsDATE_DEBUT_TACHENull Then Exit Sub
             _oPlanning.Chrono.Tache_Modifier_DateDebut(Enregistrement, Enregistrement.DATE_DEBUT_TACHE)
+            f_Signaler(eTypeActualisation.DatesTache)
         End Sub
 
 #End Region

@@ -17,8 +17,6 @@ Namespace DirectPlanning.DataLayer
         ' Structure des bases (tables, colonnes et clés), relative au dossier du programme
         Public Shared ReadOnly cst_FICHIER_STRUCTURE As String = Path.DirectorySeparatorChar & Path.Combine("DataInitServer", "Structure", "DirectPlanning.xml")
 
-        Private _oBag As claBag
-
 #End Region
 
 #Region "Evènements"
@@ -30,9 +28,12 @@ Namespace DirectPlanning.DataLayer
 
 #Region "Constructeur"
 
+        ''' <summary>
+        ''' Script des bases du programme de p_oBag ; le fichier de structure doit être livré dans
+        ''' le dossier du programme.
+        ''' </summary>
         Public Sub New(ByVal p_oBag As claBag)
             MyBase.New()
-            _oBag = p_oBag
             Fichier_Modele = cst_FICHIER_STRUCTURE
         End Sub
 

@@ -228,6 +228,8 @@ Namespace DirectPlanning
             
             Private columnOrder As System.Data.DataColumn
             
+            Private columnPickerPosition As System.Data.DataColumn
+            
             Private columnJoinTable As System.Data.DataColumn
             
             Private columnJoinCodColumn As System.Data.DataColumn
@@ -351,6 +353,12 @@ Namespace DirectPlanning
                 End Get
             End Property
             
+            Public ReadOnly Property PickerPositionColumn() As System.Data.DataColumn
+                Get
+                    Return Me.columnPickerPosition
+                End Get
+            End Property
+            
             Public ReadOnly Property JoinTableColumn() As System.Data.DataColumn
                 Get
                     Return Me.columnJoinTable
@@ -470,6 +478,7 @@ Namespace DirectPlanning
                         ByVal DecimalDigits As Integer,  _
                         ByVal Checked As Boolean,  _
                         ByVal Order As Integer,  _
+                        ByVal PickerPosition As Integer,  _
                         ByVal JoinTable As String,  _
                         ByVal JoinCodColumn As String,  _
                         ByVal JoinDataColumn As String,  _
@@ -486,7 +495,7 @@ Namespace DirectPlanning
                         ByVal Planning_Projet As Boolean,  _
                         ByVal Planning_Service As Boolean) As dtListeChampRow
                 Dim rowdtListeChampRow As dtListeChampRow = CType(Me.NewRow,dtListeChampRow)
-                rowdtListeChampRow.ItemArray = New Object() {FilterColumn, FieldName, LongName, HeaderText, parentdtListeGroupeRowBydtListeGroupe_dtListeChamp(0), id_Style, Width, DecimalDigits, Checked, Order, JoinTable, JoinCodColumn, JoinDataColumn, CodColumn, GridEnabled, FilterEnabled, FilterText, CalcExpression, NumDonnee, PickerEnabled, Required, SumVisible, Planning_Industrie, Planning_Projet, Planning_Service}
+                rowdtListeChampRow.ItemArray = New Object() {FilterColumn, FieldName, LongName, HeaderText, parentdtListeGroupeRowBydtListeGroupe_dtListeChamp(0), id_Style, Width, DecimalDigits, Checked, Order, PickerPosition, JoinTable, JoinCodColumn, JoinDataColumn, CodColumn, GridEnabled, FilterEnabled, FilterText, CalcExpression, NumDonnee, PickerEnabled, Required, SumVisible, Planning_Industrie, Planning_Projet, Planning_Service}
                 Me.Rows.Add(rowdtListeChampRow)
                 Return rowdtListeChampRow
             End Function
@@ -520,6 +529,7 @@ Namespace DirectPlanning
                 Me.columnDecimalDigits = Me.Columns("DecimalDigits")
                 Me.columnChecked = Me.Columns("Checked")
                 Me.columnOrder = Me.Columns("Order")
+                Me.columnPickerPosition = Me.Columns("PickerPosition")
                 Me.columnJoinTable = Me.Columns("JoinTable")
                 Me.columnJoinCodColumn = Me.Columns("JoinCodColumn")
                 Me.columnJoinDataColumn = Me.Columns("JoinDataColumn")
@@ -558,6 +568,8 @@ Namespace DirectPlanning
                 Me.Columns.Add(Me.columnChecked)
                 Me.columnOrder = New System.Data.DataColumn("Order", GetType(Integer), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnOrder)
+                Me.columnPickerPosition = New System.Data.DataColumn("PickerPosition", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.Columns.Add(Me.columnPickerPosition)
                 Me.columnJoinTable = New System.Data.DataColumn("JoinTable", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnJoinTable)
                 Me.columnJoinCodColumn = New System.Data.DataColumn("JoinCodColumn", GetType(String), Nothing, System.Data.MappingType.Element)
@@ -596,6 +608,7 @@ Namespace DirectPlanning
                 Me.columnDecimalDigits.DefaultValue = 0
                 Me.columnChecked.DefaultValue = false
                 Me.columnOrder.DefaultValue = 0
+                Me.columnPickerPosition.DefaultValue = 0
                 Me.columnGridEnabled.DefaultValue = false
                 Me.columnFilterEnabled.DefaultValue = false
                 Me.columnNumDonnee.DefaultValue = 0
@@ -786,6 +799,19 @@ Namespace DirectPlanning
                 End Get
                 Set
                     Me(Me.tabledtListeChamp.OrderColumn) = value
+                End Set
+            End Property
+            
+            Public Property PickerPosition() As Integer
+                Get
+                    Try 
+                        Return CType(Me(Me.tabledtListeChamp.PickerPositionColumn),Integer)
+                    Catch e As System.InvalidCastException
+                        Throw New System.Data.StrongTypingException("StrongTyping_CananotAccessDBNull", e)
+                    End Try
+                End Get
+                Set
+                    Me(Me.tabledtListeChamp.PickerPositionColumn) = value
                 End Set
             End Property
             
@@ -1063,6 +1089,14 @@ Namespace DirectPlanning
             
             Public Sub SetOrderNull()
                 Me(Me.tabledtListeChamp.OrderColumn) = System.Convert.DBNull
+            End Sub
+            
+            Public Function IsPickerPositionNull() As Boolean
+                Return Me.IsNull(Me.tabledtListeChamp.PickerPositionColumn)
+            End Function
+            
+            Public Sub SetPickerPositionNull()
+                Me(Me.tabledtListeChamp.PickerPositionColumn) = System.Convert.DBNull
             End Sub
             
             Public Function IsJoinTableNull() As Boolean
