@@ -360,15 +360,6 @@ Public MustInherit Class VSBaseBox
         End Get
     End Property
 
-    ''' <summary>
-    ''' Zone à droite de la boîte et de ses boutons (voir f_Largeur_Zone_Droite).
-    ''' </summary>
-    Protected ReadOnly Property ZoneDroite() As Rectangle
-        Get
-            Return _RectZoneDroite
-        End Get
-    End Property
-
 #End Region
 
 #Region "Evènements"

@@ -152,12 +152,6 @@ Public Class VSDataGridTextBoxColumn
         End Set
     End Property
 
-    Friend ReadOnly Property Colonne() As Integer
-        Get
-            Return _intColonne
-        End Get
-    End Property
-
 #End Region
 
 #Region "Méthodes"

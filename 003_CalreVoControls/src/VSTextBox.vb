@@ -162,10 +162,6 @@ Public Class VSTextBox
         Return True
     End Function
 
-    Protected Overrides Function f_Texte_Copier() As String
-        Return Msg_Copy
-    End Function
-
 #End Region
 
 #Region "Unité et info-bulle"

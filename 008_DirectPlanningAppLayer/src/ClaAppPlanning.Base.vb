@@ -203,6 +203,7 @@ Namespace DirectPlanning.AppLayer
                 Return False
             End If
             f_Accepter_Modifications()
+            Call New claImportExportFichier(_oBag, Me).lanceExport()
             _oLock.Set_Session_Date_Sauvegarde(l_dteSauvegarde)
             If p_blnFermeture Then
                 _oLock.Pose_Lock(eTypeLock.Libre)
@@ -227,6 +228,7 @@ Namespace DirectPlanning.AppLayer
             Dim l_oDonnees As New claDataPlanning(l_oBase, f_DataSets(False))
             If Not f_Enregistrer_Tables(l_oDonnees, l_oDonnees.Tables_Enregistrees, True) Then Return False
             f_Accepter_Modifications()
+            Call New claImportExportFichier(_oBag, Me).lanceExport()
 
             ' Un planning venu d'une autre base la quitte (verrou rendu, session terminée)
             f_Fermer_Base()

@@ -18,8 +18,9 @@ Namespace DirectPlanning.AppLayer
     ''' planifier sans ressource), une tâche connue mise à jour (sauf verrouillée) ; une zone
     ''' invalide est ignorée et la tâche marquée à contrôler. Le fichier traité part dans
     ''' histo\aaaa.MM.jj-HH.mm ; le déroulement est écrit dans journal.log (dossier du registre).
-    ''' Export : les fichiers export_taches.csv (version 1), export_taches_detail.csv (version 2)
-    ''' et export_charge.csv (charge par ressource et par jour) du dossier d'export.
+    ''' Export (à chaque enregistrement) : export_taches.csv (version 1), export_taches_detail.csv
+    ''' et export_liens.csv (version 2), export_charge.csv et export_charge_hebdo.csv (charge par
+    ''' ressource par jour et par semaine) dans le dossier d'export.
     ''' </summary>
     Public Class claImportExportFichier
 
@@ -424,28 +425,35 @@ Namespace DirectPlanning.AppLayer
 #Region "Export automatique"
 
         ''' <summary>
-        ''' Ecrit les fichiers d'export que le registre active dans le dossier d'export : tâches
-        ''' (version 1 : dates ; version 2 : dates et avancement) et charge des ressources par jour
-        ''' sur la période choisie. Vrai si au moins un fichier a été écrit.
+        ''' Export automatique fait à chaque enregistrement du planning, si la configuration
+        ''' l'active : version 1 (tâches), version 2 (tâches en détail et liens), charge par
+        ''' ressource et par jour et par semaine. Faux si rien n'est écrit ou si le dossier refuse
+        ''' l'écriture (ErreurRencontre, l'enregistrement du planning reste fait).
         ''' </summary>
         Public Function lanceExport() As Boolean
             If Not CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer)) Then Return False
             Dim l_strDossier As String = CStr(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Repertoire))
             If String.IsNullOrEmpty(l_strDossier) Then Return False
-            Directory.CreateDirectory(l_strDossier)
             Dim l_blnEcrit As Boolean = False
-            If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Version_1)) Then
-                f_Exporter_Taches(Path.Combine(l_strDossier, "export_taches.csv"), False)
-                l_blnEcrit = True
-            End If
-            If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Version_2)) Then
-                f_Exporter_Taches(Path.Combine(l_strDossier, "export_taches_detail.csv"), True)
-                l_blnEcrit = True
-            End If
-            If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Charge)) Then
-                f_Exporter_Charge(Path.Combine(l_strDossier, "export_charge.csv"))
-                l_blnEcrit = True
-            End If
+            Try
+                Directory.CreateDirectory(l_strDossier)
+                If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Version_1)) Then
+                    f_Exporter_Taches(Path.Combine(l_strDossier, "export_taches.csv"), False)
+                    l_blnEcrit = True
+                End If
+                If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Version_2)) Then
+                    f_Exporter_Taches(Path.Combine(l_strDossier, "export_taches_detail.csv"), True)
+                    f_Exporter_Liens(Path.Combine(l_strDossier, "export_liens.csv"))
+                    l_blnEcrit = True
+                End If
+                If CBool(f_Registre_Export(SysRegistre.eCleSysRegistre_Export.Activer_Charge)) Then
+                    f_Exporter_Charge(l_strDossier)
+                    l_blnEcrit = True
+                End If
+            Catch l_oErreur As Exception When TypeOf l_oErreur Is IOException OrElse TypeOf l_oErreur Is UnauthorizedAccessException
+                _blnErreur = True
+                Return False
+            End Try
             Return l_blnEcrit
         End Function
 
@@ -468,11 +476,27 @@ Namespace DirectPlanning.AppLayer
             File.WriteAllText(p_strFichier, l_oTexte.ToString, Encoding.UTF8)
         End Sub
 
+        Private Sub f_Exporter_Liens(ByVal p_strFichier As String)
+            Dim l_oTexte As New StringBuilder
+            l_oTexte.AppendLine(String.Join(SEPARATEUR, New String() {"ID_TACHE_SOURCE", "ID_TACHE_ERP_SOURCE", "ID_TACHE_DESTINATION", "ID_TACHE_ERP_DESTINATION", "TYPE_LIEN", "DUREE_LIEN"}))
+            For Each l_oLien As dsLien.LIENRow In _oPlanning.dsLien.LIEN.Select("", "ID_TACHE_SOURCE, ID_TACHE_DESTINATION", DataViewRowState.CurrentRows)
+                l_oTexte.AppendLine(String.Join(SEPARATEUR, New String() {l_oLien.ID_TACHE_SOURCE.ToString, f_Erp(l_oLien.ID_TACHE_SOURCE), _
+                    l_oLien.ID_TACHE_DESTINATION.ToString, f_Erp(l_oLien.ID_TACHE_DESTINATION), l_oLien.TYPE_LIEN.ToString, f_Texte_Export(l_oLien("DUREE_LIEN"))}))
+            Next
+            File.WriteAllText(p_strFichier, l_oTexte.ToString, Encoding.UTF8)
+        End Sub
+
+        Private Function f_Erp(ByVal p_intTache As Integer) As String
+            Dim l_oTache As dsTache.TACHERow = _oPlanning.dsTache.TACHE.FindByID_TACHE(p_intTache)
+            Return If(l_oTache Is Nothing, String.Empty, f_Texte_Export(l_oTache("ID_TACHE_ERP")))
+        End Function
+
         ''' <summary>
-        ''' Charge (minutes de travail planifiées) de chaque ressource par jour entre le début et
-        ''' la fin d'export (base : tâches, année ou semaine en cours, décalées de n semaines).
+        ''' Charge (minutes de travail planifiées) de chaque ressource entre le début et la fin
+        ''' d'export (base : tâches, année ou semaine en cours, décalées de n semaines) :
+        ''' export_charge.csv par jour, export_charge_hebdo.csv par semaine (lundi).
         ''' </summary>
-        Private Sub f_Exporter_Charge(ByVal p_strFichier As String)
+        Private Sub f_Exporter_Charge(ByVal p_strDossier As String)
             Dim l_colTaches As New List(Of dsTache.TACHERow)
             For Each l_oTache As dsTache.TACHERow In _oPlanning.dsTache.TACHE.Select("FLAG_TACHE_A_PLANIFIER = False AND COD_RESSOURCE IS NOT NULL AND DATE_DEBUT_TACHE IS NOT NULL AND DATE_FIN_TACHE IS NOT NULL", "", DataViewRowState.CurrentRows)
                 l_colTaches.Add(l_oTache)
@@ -480,10 +504,13 @@ Namespace DirectPlanning.AppLayer
             Dim l_dteDebut As Date = f_Base_Charge(True, l_colTaches)
             Dim l_dteFin As Date = f_Base_Charge(False, l_colTaches)
 
-            Dim l_oTexte As New StringBuilder
-            l_oTexte.AppendLine("COD_RESSOURCE" & SEPARATEUR & "DATE" & SEPARATEUR & "CHARGE_MINUTES")
+            Dim l_oJours As New StringBuilder
+            Dim l_oSemaines As New StringBuilder
+            l_oJours.AppendLine("COD_RESSOURCE" & SEPARATEUR & "DATE" & SEPARATEUR & "CHARGE_MINUTES")
+            l_oSemaines.AppendLine("COD_RESSOURCE" & SEPARATEUR & "SEMAINE" & SEPARATEUR & "CHARGE_MINUTES")
             For Each l_oRessource As dsRessource.RESSOURCERow In _oPlanning.dsRessource.RESSOURCE.Select("", "ORDRE, COD_RESSOURCE", DataViewRowState.CurrentRows)
                 Dim l_strCalendrier As String = If(l_oRessource.IsCOD_CALENDRIERNull, String.Empty, l_oRessource.COD_CALENDRIER)
+                Dim l_dicSemaines As New SortedDictionary(Of Date, Integer)
                 Dim l_dteJour As Date = l_dteDebut
                 While l_dteJour < l_dteFin
                     Dim l_intCharge As Integer = 0
@@ -493,11 +520,17 @@ Namespace DirectPlanning.AppLayer
                         Dim l_dteFinPart As Date = If(l_oTache.DATE_FIN_TACHE < l_dteJour.AddDays(1), l_oTache.DATE_FIN_TACHE, l_dteJour.AddDays(1))
                         l_intCharge += claAppGestionTache.f_Minutes_Travaillees(_oPlanning, l_strCalendrier, l_dteDebutPart, l_dteFinPart)
                     Next
-                    l_oTexte.AppendLine(l_oRessource.COD_RESSOURCE & SEPARATEUR & l_dteJour.ToString("yyyy-MM-dd") & SEPARATEUR & l_intCharge.ToString)
+                    l_oJours.AppendLine(l_oRessource.COD_RESSOURCE & SEPARATEUR & l_dteJour.ToString("yyyy-MM-dd") & SEPARATEUR & l_intCharge.ToString)
+                    Dim l_dteLundi As Date = l_dteJour.AddDays(-((CInt(l_dteJour.DayOfWeek) + 6) Mod 7))
+                    l_dicSemaines(l_dteLundi) = If(l_dicSemaines.ContainsKey(l_dteLundi), l_dicSemaines(l_dteLundi), 0) + l_intCharge
                     l_dteJour = l_dteJour.AddDays(1)
                 End While
+                For Each l_oSemaine As KeyValuePair(Of Date, Integer) In l_dicSemaines
+                    l_oSemaines.AppendLine(l_oRessource.COD_RESSOURCE & SEPARATEUR & l_oSemaine.Key.ToString("yyyy-MM-dd") & SEPARATEUR & l_oSemaine.Value.ToString)
+                Next
             Next
-            File.WriteAllText(p_strFichier, l_oTexte.ToString, Encoding.UTF8)
+            File.WriteAllText(Path.Combine(p_strDossier, "export_charge.csv"), l_oJours.ToString, Encoding.UTF8)
+            File.WriteAllText(Path.Combine(p_strDossier, "export_charge_hebdo.csv"), l_oSemaines.ToString, Encoding.UTF8)
         End Sub
 
         ''' <summary>

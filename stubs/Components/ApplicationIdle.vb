@@ -6,33 +6,18 @@ Imports System.ComponentModel
 Namespace Winforms.Components.ApplicationIdleData
 
     ''' <summary>
-    ''' Whether the component warns once the user has been inactive for WarnTime, and whether
-    ''' the warning is also written to the trace.
+    ''' Whether the component warns once the user has been inactive for WarnTime.
     ''' </summary>
     Public Enum WarnSettings
         IsDisabled = 0
         IsEnabledAndNotLogged = 1
-        IsEnabledAndLogged = 2
     End Enum
 
     ''' <summary>
-    ''' Arguments of Activity: how long the application had been idle before the input came back.
+    ''' Arguments of Activity.
     ''' </summary>
     Public Class ActivityEventArgs
         Inherits EventArgs
-
-        Private _oIdleDuration As TimeSpan
-
-        Public Sub New(ByVal p_oIdleDuration As TimeSpan)
-            _oIdleDuration = p_oIdleDuration
-        End Sub
-
-        Public ReadOnly Property IdleDuration As TimeSpan
-            Get
-                Return _oIdleDuration
-            End Get
-        End Property
-
     End Class
 
 End Namespace
@@ -163,12 +148,11 @@ Namespace Winforms.Components
         End Function
 
         Private Sub f_Activite()
-            Dim l_oDuree As TimeSpan = DateTime.Now - _dteDerniereActivite
             _dteDerniereActivite = DateTime.Now
             _blnAverti = False
             If _blnIdle Then
                 _blnIdle = False
-                RaiseEvent Activity(Me, New ApplicationIdleData.ActivityEventArgs(l_oDuree))
+                RaiseEvent Activity(Me, New ApplicationIdleData.ActivityEventArgs())
             End If
         End Sub
 
@@ -176,9 +160,6 @@ Namespace Winforms.Components
             Dim l_oDuree As TimeSpan = DateTime.Now - _dteDerniereActivite
             If Not _blnAverti AndAlso _eWarnSetting <> ApplicationIdleData.WarnSettings.IsDisabled AndAlso l_oDuree >= _oWarnTime Then
                 _blnAverti = True
-                If _eWarnSetting = ApplicationIdleData.WarnSettings.IsEnabledAndLogged Then
-                    Trace.WriteLine(String.Format("ApplicationIdle : aucune activité depuis {0}.", l_oDuree))
-                End If
                 RaiseEvent Warn(Me, EventArgs.Empty)
             End If
             If Not _blnIdle AndAlso l_oDuree >= _oTickInterval Then

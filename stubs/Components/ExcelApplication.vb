@@ -1,9 +1,9 @@
 ' Stand-in for the spreadsheet program reached through CreateObject("Excel.Application") (COM
 ' automation, late bound): the part of its object model the exports use (application,
 ' workbooks, worksheets, cells and ranges with values, number formats, borders and column
-' widths). It keeps the workbooks in memory and writes each one as a real .xlsx file when it is
-' saved, or when the application is made visible (where the real program would show it): then
-' to the temporary folder, as ClasseurN.xlsx, unless SaveAs gave it a path.
+' widths). It keeps the workbooks in memory and writes each one as a real .xlsx file when the
+' application is made visible (where the real program would show it): to the temporary folder,
+' as ClasseurN.xlsx.
 Imports System.Globalization
 Imports System.IO
 Imports System.Runtime.InteropServices
@@ -22,7 +22,7 @@ Namespace Excel
         Private _oWorkbooks As Workbooks
 
         Public Sub New()
-            _oWorkbooks = New Workbooks(Me)
+            _oWorkbooks = New Workbooks()
         End Sub
 
         Public ReadOnly Property Workbooks As Workbooks
@@ -65,52 +65,24 @@ Namespace Excel
             End Set
         End Property
 
-        ''' <summary>Closes every workbook without saving.</summary>
-        Public Sub Quit()
-            _oWorkbooks.f_Vider()
-        End Sub
-
     End Class
 
     Public Class Workbooks
         Implements IEnumerable(Of Workbook)
 
-        Private _oApplication As Application
         Private _lstClasseurs As New List(Of Workbook)
         Private Shared _intNumero As Integer
 
-        Friend Sub New(ByVal p_oApplication As Application)
-            _oApplication = p_oApplication
+        Friend Sub New()
         End Sub
 
         ''' <summary>A new workbook with one empty sheet, named ClasseurN.</summary>
         Public Function Add() As Workbook
             _intNumero += 1
-            Dim l_oClasseur As New Workbook(Me, "Classeur" & _intNumero)
+            Dim l_oClasseur As New Workbook("Classeur" & _intNumero)
             _lstClasseurs.Add(l_oClasseur)
             Return l_oClasseur
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _lstClasseurs.Count
-            End Get
-        End Property
-
-        ''' <summary>The workbook at p_intIndex (from 1).</summary>
-        Default Public ReadOnly Property Item(ByVal p_intIndex As Integer) As Workbook
-            Get
-                Return _lstClasseurs(p_intIndex - 1)
-            End Get
-        End Property
-
-        Friend Sub f_Retirer(ByVal p_oClasseur As Workbook)
-            _lstClasseurs.Remove(p_oClasseur)
-        End Sub
-
-        Friend Sub f_Vider()
-            _lstClasseurs.Clear()
-        End Sub
 
         Public Function GetEnumerator() As IEnumerator(Of Workbook) Implements IEnumerable(Of Workbook).GetEnumerator
             Return _lstClasseurs.ToList().GetEnumerator()
@@ -124,32 +96,16 @@ Namespace Excel
 
     Public Class Workbook
 
-        Private _oWorkbooks As Workbooks
-        Private _strNom As String
         Private _strFullName As String
         Private _oWorksheets As Sheets
         Private _blnSaved As Boolean
 
-        Friend Sub New(ByVal p_oWorkbooks As Workbooks, ByVal p_strNom As String)
-            _oWorkbooks = p_oWorkbooks
-            _strNom = p_strNom
+        ''' <summary>A workbook written to the temporary folder as p_strNom.xlsx.</summary>
+        Friend Sub New(ByVal p_strNom As String)
             _strFullName = Path.Combine(Path.GetTempPath(), p_strNom & ".xlsx")
             _oWorksheets = New Sheets(Me)
             _oWorksheets.Add()
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return _strNom
-            End Get
-        End Property
-
-        ''' <summary>File the workbook is written to.</summary>
-        Public ReadOnly Property FullName As String
-            Get
-                Return _strFullName
-            End Get
-        End Property
 
         Public ReadOnly Property Worksheets As Sheets
             Get
@@ -158,35 +114,20 @@ Namespace Excel
         End Property
 
         ''' <summary>False once a cell changed since the workbook was last written.</summary>
-        Public Property Saved As Boolean
+        Friend ReadOnly Property Saved As Boolean
             Get
                 Return _blnSaved
             End Get
-            Set(ByVal p_value As Boolean)
-                _blnSaved = p_value
-            End Set
         End Property
 
         Friend Sub f_Modifie()
             _blnSaved = False
         End Sub
 
-        ''' <summary>Writes the workbook to p_strFichier (.xlsx) and keeps it as its file.</summary>
-        Public Sub SaveAs(ByVal p_strFichier As String)
-            _strFullName = Path.GetFullPath(p_strFichier)
-            _strNom = Path.GetFileName(_strFullName)
-            Save()
-        End Sub
-
-        Public Sub Save()
+        ''' <summary>Writes the workbook to its .xlsx file.</summary>
+        Friend Sub Save()
             ClasseurXlsx.f_Ecrire(Me, _strFullName)
             _blnSaved = True
-        End Sub
-
-        ''' <summary>Closes the workbook, writing it first when p_blnEnregistrer.</summary>
-        Public Sub Close(Optional ByVal p_blnEnregistrer As Boolean = False)
-            If p_blnEnregistrer Then Save()
-            _oWorkbooks.f_Retirer(Me)
         End Sub
 
     End Class
@@ -202,26 +143,17 @@ Namespace Excel
         End Sub
 
         ''' <summary>A new empty sheet at the end, named FeuilN.</summary>
-        Public Function Add() As Worksheet
+        Friend Function Add() As Worksheet
             Dim l_oFeuille As New Worksheet(_oClasseur, "Feuil" & (_lstFeuilles.Count + 1))
             _lstFeuilles.Add(l_oFeuille)
             _oClasseur.f_Modifie()
             Return l_oFeuille
         End Function
 
-        Public ReadOnly Property Count As Integer
+        ''' <summary>The sheet at p_intIndex (from 1).</summary>
+        Default Public ReadOnly Property Item(ByVal p_intIndex As Integer) As Worksheet
             Get
-                Return _lstFeuilles.Count
-            End Get
-        End Property
-
-        ''' <summary>The sheet at p_oIndex (a number from 1, or a sheet name).</summary>
-        Default Public ReadOnly Property Item(ByVal p_oIndex As Object) As Worksheet
-            Get
-                If TypeOf p_oIndex Is String Then
-                    Return _lstFeuilles.First(Function(f) String.Equals(f.Name, CStr(p_oIndex), StringComparison.OrdinalIgnoreCase))
-                End If
-                Return _lstFeuilles(CInt(p_oIndex) - 1)
+                Return _lstFeuilles(p_intIndex - 1)
             End Get
         End Property
 
@@ -251,14 +183,10 @@ Namespace Excel
             _strNom = p_strNom
         End Sub
 
-        Public Property Name As String
+        Friend ReadOnly Property Name As String
             Get
                 Return _strNom
             End Get
-            Set(ByVal p_value As String)
-                _strNom = p_value
-                _oClasseur.f_Modifie()
-            End Set
         End Property
 
         ''' <summary>All the cells of the sheet; Cells(row, column) is one of them.</summary>
@@ -351,11 +279,6 @@ Namespace Excel
                 Return New Range(_oFeuille, l_intLigne, l_intColonne, l_intLigne, l_intColonne)
             End Get
         End Property
-
-        ''' <summary>The range's cells that hold something (the whole sheet stays sparse).</summary>
-        Private Function f_CellulesExistantes() As IEnumerable(Of Cellule)
-            Return _oFeuille.Cellules.Values.Where(Function(c) c.Ligne >= _intLigne1 AndAlso c.Ligne <= _intLigne2 AndAlso c.Colonne >= _intColonne1 AndAlso c.Colonne <= _intColonne2).ToList()
-        End Function
 
         ''' <summary>Each cell of the range, created when needed.</summary>
         Private Function f_Cellules() As IEnumerable(Of Cellule)

@@ -29,24 +29,6 @@ Namespace LicenceClient
 
 #Region "Propriétés"
 
-        Public ReadOnly Property Serveur As String
-            Get
-                Return _strServeur
-            End Get
-        End Property
-
-        Public ReadOnly Property Poste As String
-            Get
-                Return _strPoste
-            End Get
-        End Property
-
-        Public ReadOnly Property Session_Ouverte As Boolean
-            Get
-                Return _blnSessionOuverte
-            End Get
-        End Property
-
         ''' <summary>
         ''' Why the last request was refused (empty before any request).
         ''' </summary>

@@ -256,10 +256,6 @@ Namespace System.Windows.Forms
             MyBase.New()
         End Sub
 
-        Public Sub New(ByVal p_strTexte As String)
-            MyBase.New(p_strTexte)
-        End Sub
-
     End Class
 
     ''' <summary>

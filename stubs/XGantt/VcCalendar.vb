@@ -9,23 +9,11 @@
 ''' </summary>
 Public MustInherit Class VcCalendarProfile
 
-    Private ReadOnly _strNom As String
-
     ''' <summary>
     ''' Compteur partagé des modifications : tout changement d'un profil ou d'un calendrier
     ''' rend caduques les journées déjà calculées.
     ''' </summary>
     Friend Shared Version As Integer
-
-    Protected Sub New(ByVal p_strNom As String)
-        _strNom = p_strNom
-    End Sub
-
-    Friend ReadOnly Property Name() As String
-        Get
-            Return _strNom
-        End Get
-    End Property
 
 End Class
 
@@ -39,8 +27,7 @@ Public Class VcWorkday
     Private ReadOnly _tabTravail(1439) As Boolean
     Private _tabSegments As Integer()
 
-    Friend Sub New(ByVal p_strNom As String)
-        MyBase.New(p_strNom)
+    Friend Sub New()
         For i As Integer = 0 To 1439
             _tabTravail(i) = True
         Next
@@ -118,8 +105,7 @@ Public Class VcWorkweek
 
     Private ReadOnly _tabJours(7) As VcWorkday
 
-    Friend Sub New(ByVal p_strNom As String)
-        MyBase.New(p_strNom)
+    Friend Sub New()
     End Sub
 
     ''' <summary>
@@ -164,7 +150,7 @@ Public Class VcWorkdayCollection
     Public Function CreateWorkday(ByVal p_strNom As String) As VcWorkday
         Dim oJour As VcWorkday = WorkdayByName(p_strNom)
         If oJour Is Nothing Then
-            oJour = New VcWorkday(p_strNom)
+            oJour = New VcWorkday()
             _dicJours.Add(p_strNom, oJour)
         End If
         Return oJour
@@ -193,7 +179,7 @@ Public Class VcWorkweekCollection
     Public Function CreateWorkweek(ByVal p_strNom As String) As VcWorkweek
         Dim oSemaine As VcWorkweek = WorkweekByName(p_strNom)
         If oSemaine Is Nothing Then
-            oSemaine = New VcWorkweek(p_strNom)
+            oSemaine = New VcWorkweek()
             _dicSemaines.Add(p_strNom, oSemaine)
         End If
         Return oSemaine

@@ -413,14 +413,12 @@ Public Class VcToolTipTextSupplyingEventArgs
     Private ReadOnly _oObjet As Object
     Private ReadOnly _eType As VcObjectType
     Private ReadOnly _intX As Integer
-    Private ReadOnly _intY As Integer
     Private _strTexte As String = ""
 
-    Friend Sub New(ByVal p_oObjet As Object, ByVal p_eType As VcObjectType, ByVal p_intX As Integer, ByVal p_intY As Integer)
+    Friend Sub New(ByVal p_oObjet As Object, ByVal p_eType As VcObjectType, ByVal p_intX As Integer)
         _oObjet = p_oObjet
         _eType = p_eType
         _intX = p_intX
-        _intY = p_intY
     End Sub
 
     Public ReadOnly Property HitObject() As Object
@@ -438,12 +436,6 @@ Public Class VcToolTipTextSupplyingEventArgs
     Public ReadOnly Property X() As Integer
         Get
             Return _intX
-        End Get
-    End Property
-
-    Friend ReadOnly Property Y() As Integer
-        Get
-            Return _intY
         End Get
     End Property
 

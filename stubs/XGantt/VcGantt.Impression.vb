@@ -167,12 +167,6 @@ Partial Public Class VcGantt
         Rafraichir(False)
     End Sub
 
-    Friend ReadOnly Property Hauteur_Totale() As Integer
-        Get
-            Return _intHauteurTotale
-        End Get
-    End Property
-
 #End Region
 
 End Class

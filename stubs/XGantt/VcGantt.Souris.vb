@@ -394,7 +394,7 @@ Partial Public Class VcGantt
             _oBulle.Hide(Me)
             Return
         End If
-        Dim oArgs As New VcToolTipTextSupplyingEventArgs(oObjet, eType, p_oPoint.X, p_oPoint.Y)
+        Dim oArgs As New VcToolTipTextSupplyingEventArgs(oObjet, eType, p_oPoint.X)
         RaiseEvent VcToolTipTextSupplying(Me, oArgs)
         If oArgs.Text = "" Then
             _oBulle.Hide(Me)

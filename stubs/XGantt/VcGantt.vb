@@ -1040,18 +1040,6 @@ Public Class VcGantt
         Return New Rectangle(oDiagramme.Left, 0, oDiagramme.Width, Hauteur_Echelle())
     End Function
 
-    Friend ReadOnly Property DecalageVertical() As Integer
-        Get
-            Return _intDecalageVertical
-        End Get
-    End Property
-
-    Friend ReadOnly Property DebutVue() As Date
-        Get
-            Return _dteVue
-        End Get
-    End Property
-
 #End Region
 
 #Region "Temps et abscisses"

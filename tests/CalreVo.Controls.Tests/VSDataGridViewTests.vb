@@ -10,10 +10,6 @@ Public Class VSDataGridViewTests
 
 #Region "Grille de calendrier"
 
-    ''' <summary>
-    ''' Form holding the grid of frmCalendrierUnique: Date (hidden), three header columns, the week
-    ''' type code (hidden), then one day column with its hidden code.
-    ''' </summary>
     ''' <summary>The grid, with a way to press a key combination on it.</summary>
     Private Class GrilleTest
         Inherits VSDataGridView
@@ -31,6 +27,10 @@ Public Class VSDataGridViewTests
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Form holding the grid of frmCalendrierUnique: Date (hidden), three header columns, then the
+    ''' day columns of one resource group (Lundi with its hidden code J1, Mardi).
+    ''' </summary>
     Private Class frmGrille
         Inherits Form
 

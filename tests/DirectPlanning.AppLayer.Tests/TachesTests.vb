@@ -347,6 +347,7 @@ Public Class TachesTests
         Dim l_tabCharge() As String = File.ReadAllLines(Path.Combine(l_strExport, "export_charge.csv"))
         Assert.Contains("M1;" & _dteLundi.ToString("yyyy-MM-dd") & ";60", l_tabCharge)
         Assert.Contains("M2;" & _dteLundi.ToString("yyyy-MM-dd") & ";0", l_tabCharge)
+        Assert.Contains("M1;" & _dteLundi.ToString("yyyy-MM-dd") & ";60", File.ReadAllLines(Path.Combine(l_strExport, "export_charge_hebdo.csv")))
 
         ' Export désactivé : rien n'est écrit.
         l_oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Chap_Specif, eSousChapitreSysRegistre_General.Export, eCleSysRegistre_Export.Activer, False)
