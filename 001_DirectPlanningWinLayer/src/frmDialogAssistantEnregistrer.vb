@@ -19,7 +19,7 @@ Public Class frmDialogAssistantEnregistrer
     Private Const _ctEtapeMaximum As Integer = 9
     Private _tabPanelEtape As New List(Of Panel)
 
-    Private _lastPoint As Point
+    Private _lastPoint As Drawing.Point
     Private _blnAutorisePlanningDemo As Boolean = False
 
     Private _blnEcraserBase As Boolean = False
@@ -90,7 +90,7 @@ Public Class frmDialogAssistantEnregistrer
         'dessine le contour 
         tmpGraph = Graphics.FromImage(Me.BackgroundImage)
         tmpGraph.DrawPath(New Pen(Brushes.Black, 2), tmpRect)
-        tmpGraph.DrawImage(Me.BackgroundImage, New Point(0, 0))             'reutilisation 
+        tmpGraph.DrawImage(Me.BackgroundImage, New Drawing.Point(0, 0))             'reutilisation 
         'place une region 
         Me.Region = New Region(tmpRect)
         Me.SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
@@ -1521,7 +1521,7 @@ Public Class frmDialogAssistantEnregistrer
     Handles lbl_Titre_Etape.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Me.SuspendLayout()
-            Me.Location = Me.lbl_Titre_Etape.PointToScreen(New Point(e.X - _lastPoint.X, e.Y - _lastPoint.Y))
+            Me.Location = Me.lbl_Titre_Etape.PointToScreen(New Drawing.Point(e.X - _lastPoint.X, e.Y - _lastPoint.Y))
             Me.ResumeLayout()
         End If
 

@@ -76,7 +76,7 @@ Partial Public Class frmMain
             ' Only the top-left corner is tested. A window saved on a monitor that has since been
             ' disconnected would otherwise open off-screen.
             For Each oEcran As Screen In Screen.AllScreens
-                If oEcran.Bounds.Contains(New Point(_frmRechercheTaches.Left, _frmRechercheTaches.Top)) Then
+                If oEcran.Bounds.Contains(New Drawing.Point(_frmRechercheTaches.Left, _frmRechercheTaches.Top)) Then
                     existeDansLeVirutelEcran = True
                     Exit For
                 End If

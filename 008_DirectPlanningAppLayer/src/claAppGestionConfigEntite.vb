@@ -77,14 +77,6 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         ''' <summary>
-        ''' Décharge l'entité ; avec p_blnAnnuler, ses changements sont d'abord abandonnés.
-        ''' </summary>
-        Public Overloads Sub Decharger(ByVal p_blnAnnuler As Boolean)
-            If p_blnAnnuler Then Annuler()
-            Decharger()
-        End Sub
-
-        ''' <summary>
         ''' Nouvelle configuration de l'entité n° p_tabParametres(0) : active, sans nom, zones de
         ''' texte, sans liaison.
         ''' </summary>

@@ -94,14 +94,6 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         ''' <summary>
-        ''' Décharge la valeur ; avec p_blnAnnuler, ses changements sont d'abord abandonnés.
-        ''' </summary>
-        Public Overloads Sub Decharger(ByVal p_blnAnnuler As Boolean)
-            If p_blnAnnuler Then Annuler()
-            Decharger()
-        End Sub
-
-        ''' <summary>
         ''' Copie de la valeur (numéro, code), chargée d'abord si ce n'est pas déjà elle.
         ''' </summary>
         Public Overrides Function Dupliquer(ByVal ParamArray p_tabParametres() As Object) As Boolean

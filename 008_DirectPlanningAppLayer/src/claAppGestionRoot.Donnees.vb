@@ -59,6 +59,19 @@ Namespace DirectPlanning.AppLayer
 
 #End Region
 
+#Region "Chargement"
+
+        ''' <summary>
+        ''' Décharge l'élément ; avec p_blnAnnuler, ses changements sont d'abord abandonnés
+        ''' (détail de tâche, configuration des entités).
+        ''' </summary>
+        Public Sub Decharger(ByVal p_blnAnnuler As Boolean)
+            If p_blnAnnuler Then Annuler()
+            Decharger()
+        End Sub
+
+#End Region
+
 #Region "Lignes"
 
         ''' <summary>
