@@ -128,12 +128,13 @@ Namespace DirectPlanning.AppLayer
 
         ''' <summary>
         ''' Ferme le groupe ouvert : s'il contient quelque chose, il devient l'action à défaire.
+        ''' Rend True quand le groupe a été enregistré comme action à défaire.
         ''' </summary>
-        Public Sub Valider_Groupe(Optional ByVal p_dteDateGauche As Object = Nothing, _
-                                  Optional ByVal p_colTaches As List(Of Integer) = Nothing)
-            If _oGroupeOuvert Is Nothing Then Exit Sub
+        Public Function Valider_Groupe(Optional ByVal p_dteDateGauche As Object = Nothing, _
+                                  Optional ByVal p_colTaches As List(Of Integer) = Nothing) As Boolean
+            If _oGroupeOuvert Is Nothing Then Return False
             _intNiveau -= 1
-            If _intNiveau > 0 Then Exit Sub
+            If _intNiveau > 0 Then Return False
 
             Dim l_oGroupe As claAppGroupeHistorique = _oGroupeOuvert
             _oGroupeOuvert = Nothing
@@ -141,10 +142,11 @@ Namespace DirectPlanning.AppLayer
             l_oGroupe.TachesApres = f_Copie(p_colTaches)
             If l_oGroupe.ModesAvant IsNot Nothing Then l_oGroupe.ModesApres = f_Lire_Modes()
 
-            If l_oGroupe.Elements.Count = 0 AndAlso l_oGroupe.ModesAvant Is Nothing Then Exit Sub
+            If l_oGroupe.Elements.Count = 0 AndAlso l_oGroupe.ModesAvant Is Nothing Then Return False
             _colDefaire.Add(l_oGroupe)
             _colRefaire.Clear()
-        End Sub
+            Return True
+        End Function
 
         ''' <summary>
         ''' Abandonne le groupe ouvert : ce qu'il a enregistré est défait.

@@ -109,6 +109,7 @@ Public Class BaseDonneesTests
                 Dim l_strType As String
                 Select Case Type.GetTypeCode(l_oColonne.DataType)
                     Case TypeCode.Int32 : l_strType = "int"
+                    Case TypeCode.Int16 : l_strType = "smallint"
                     Case TypeCode.Boolean : l_strType = "bit"
                     Case TypeCode.DateTime : l_strType = "datetime"
                     Case TypeCode.Double : l_strType = "float"

@@ -673,7 +673,7 @@ Namespace DirectPlanning
             End Sub
             
             Public Overloads Function AddCONFIG_MARQUEURRow( _
-                        ByVal NUM_MARQUEUR As Integer,  _
+                        ByVal NUM_MARQUEUR As Short,  _
                         ByVal LABEL_MARQUEUR As String,  _
                         ByVal TYPE_MARQUEUR As Integer,  _
                         ByVal FLAG_ACTIF As Boolean,  _
@@ -735,7 +735,7 @@ Namespace DirectPlanning
                 Return rowCONFIG_MARQUEURRow
             End Function
             
-            Public Function FindByNUM_MARQUEUR(ByVal NUM_MARQUEUR As Integer) As CONFIG_MARQUEURRow
+            Public Function FindByNUM_MARQUEUR(ByVal NUM_MARQUEUR As Short) As CONFIG_MARQUEURRow
                 Return CType(Me.Rows.Find(New Object() {NUM_MARQUEUR}),CONFIG_MARQUEURRow)
             End Function
             
@@ -813,7 +813,7 @@ Namespace DirectPlanning
             End Sub
             
             Private Sub InitClass()
-                Me.columnNUM_MARQUEUR = New System.Data.DataColumn("NUM_MARQUEUR", GetType(Integer), Nothing, System.Data.MappingType.Element)
+                Me.columnNUM_MARQUEUR = New System.Data.DataColumn("NUM_MARQUEUR", GetType(Short), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnNUM_MARQUEUR)
                 Me.columnLABEL_MARQUEUR = New System.Data.DataColumn("LABEL_MARQUEUR", GetType(String), Nothing, System.Data.MappingType.Element)
                 Me.Columns.Add(Me.columnLABEL_MARQUEUR)
@@ -1024,9 +1024,9 @@ Namespace DirectPlanning
                 Me.tableCONFIG_MARQUEUR = CType(Me.Table,CONFIG_MARQUEURDataTable)
             End Sub
             
-            Public Property NUM_MARQUEUR() As Integer
+            Public Property NUM_MARQUEUR() As Short
                 Get
-                    Return CType(Me(Me.tableCONFIG_MARQUEUR.NUM_MARQUEURColumn),Integer)
+                    Return CType(Me(Me.tableCONFIG_MARQUEUR.NUM_MARQUEURColumn),Short)
                 End Get
                 Set
                     Me(Me.tableCONFIG_MARQUEUR.NUM_MARQUEURColumn) = value
