@@ -15,7 +15,8 @@ Partial Public Class frmGanttIndus
 
         InitializeComponent()
 
-        _obj_Gantt = obj_gantt
+        ' Le champ de frmGantt : ici « _obj_Gantt » désigne le champ caché de obj_gantt (WithEvents)
+        MyBase._obj_Gantt = obj_gantt
 
         ' Listes de travail des déplacements et des créations de tâches
         _TabNodeModifier = New List(Of sNodeModifier)

@@ -277,7 +277,15 @@ Partial Public Class frmMain
 
         'pour gerer les suspend/resume spécifiques au matériel Tablette Motion C50 
         _eventWatcher = New System.Management.ManagementEventWatcher()
-        Dim query = New System.Management.WqlEventQuery("Win32_PowerManagementEvent")
+        Dim query As System.Management.WqlEventQuery
+        Try
+            query = New System.Management.WqlEventQuery("Win32_PowerManagementEvent")
+        Catch ex As NotImplementedException
+            ' Mono n'implémente pas WMI : pas de veilleur (son finaliseur lèverait aussi)
+            GC.SuppressFinalize(_eventWatcher)
+            _eventWatcher = Nothing
+            Return
+        End Try
         _eventWatcher.Query = query
         AddHandler _eventWatcher.EventArrived, New System.Management.EventArrivedEventHandler(AddressOf eventWatcher_EventArrived)
         ' If the watcher cannot start, the failure is swallowed and its handler removed. Power

@@ -87,7 +87,7 @@ Namespace DirectPlanning.AppLayer
         ''' Ouvre le planning de la base p_oFileInfo : ses datasets sont lus, ses utilisateurs
         ''' chargés ; un utilisateur qui peut modifier le planning le prend en modification si son
         ''' verrou est libre, sinon le planning s'ouvre en consultation. Une base en maintenance
-        ''' n'est pas ouverte. Une session est ouverte.
+        ''' n'est pas ouverte. Une session est ouverte. p_blnRetour : True si le planning a été chargé.
         ''' </summary>
         Private Sub f_Ouvrir_Base(ByVal p_oFileInfo As claFileInfo, ByRef p_blnRetour As Boolean)
             p_blnRetour = False

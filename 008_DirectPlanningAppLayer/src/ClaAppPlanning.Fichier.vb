@@ -74,13 +74,6 @@ Namespace DirectPlanning.AppLayer
             Return True
         End Function
 
-        ''' <summary>
-        ''' Ouverture d'un planning en base, écrite avec la couche de données : p_blnRetour à True
-        ''' si le planning a été chargé, CodeRetourOuverture et DerniereErreur sinon.
-        ''' </summary>
-        Partial Private Sub f_Ouvrir_Base(ByVal p_oFileInfo As claFileInfo, ByRef p_blnRetour As Boolean)
-        End Sub
-
         Private Sub f_Refuser_Ouverture(ByVal p_intCode As Integer, ByVal p_strMessage As String)
             _intCodeRetourOuverture = p_intCode
             _strDerniereErreur = p_strMessage
@@ -148,26 +141,56 @@ Namespace DirectPlanning.AppLayer
                 If .JOUR_TYPE.FindByCOD_JOUR_TYPE("CHOME") Is Nothing Then
                     .JOUR_TYPE.AddJOUR_TYPERow("CHOME", "Jour chômé", Color.LightGray.ToArgb, eJourType.Standard, False, False, False, False, False, 2)
                 End If
-                If .SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD") Is Nothing Then
-                    Dim l_oSemaine As dsCalendrier.SEMAINE_TYPERow = .SEMAINE_TYPE.NewSEMAINE_TYPERow
-                    l_oSemaine.COD_SEMAINE_TYPE = "STANDARD"
-                    l_oSemaine.LIB_SEMAINE_TYPE = "Semaine standard"
-                    l_oSemaine.COULEUR = Color.LightSteelBlue.ToArgb
-                    l_oSemaine.CATEGORIE_SEMAINE_TYPE = eSemaineType.Hebdo
-                    l_oSemaine.ORDRE = 1
-                    For l_intJour As Integer = 1 To 7
-                        l_oSemaine("J" & l_intJour & "_COD_JOUR_TYPE") = If(l_intJour <= 5, "TRAVAIL", "CHOME")
-                        l_oSemaine("FLAG_J" & l_intJour & "_JOUR_TYPE_ACTIF") = True
-                        l_oSemaine("FLAG_J" & l_intJour & "_HORAIRE_EXCEPTIONNEL_ACTIF") = False
-                    Next
-                    .SEMAINE_TYPE.AddSEMAINE_TYPERow(l_oSemaine)
-                End If
+                f_Creer_Semaine_Type("STANDARD", "Semaine standard", Color.LightSteelBlue, 1, _
+                                     New String() {"TRAVAIL", "TRAVAIL", "TRAVAIL", "TRAVAIL", "TRAVAIL", "CHOME", "CHOME"})
                 For l_intAnnee As Integer = Today.Year - 1 To Today.Year + 2
                     If .CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE("STANDARD", l_intAnnee) Is Nothing Then
                         .CALENDRIER_ANNEE.AddCALENDRIER_ANNEERow("STANDARD", l_intAnnee, .SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD"))
                     End If
                 Next
             End With
+        End Sub
+
+        ''' <summary>
+        ''' Jours types système, que les écrans de calendrier nomment et qu'on ne peut pas
+        ''' supprimer : non travaillé (JT_NT), férié (JT_FERIE), 24 h sur 24 (JT_24H), et la
+        ''' semaine type 24 h sur 24 (ST_24H), semaine annuelle par défaut. Ce qui existe déjà est
+        ''' gardé.
+        ''' </summary>
+        Private Sub f_Creer_Calendrier_Systeme()
+            With _dsCalendrier
+                If .JOUR_TYPE.FindByCOD_JOUR_TYPE(claAppGestionJour.JOUR_NON_TRAVAILLE) Is Nothing Then
+                    .JOUR_TYPE.AddJOUR_TYPERow(claAppGestionJour.JOUR_NON_TRAVAILLE, "Non travaillé", Color.Gainsboro.ToArgb, eJourType.Standard, False, False, False, False, False, 0)
+                End If
+                If .JOUR_TYPE.FindByCOD_JOUR_TYPE(claAppGestionJour.JOUR_FERIE) Is Nothing Then
+                    .JOUR_TYPE.AddJOUR_TYPERow(claAppGestionJour.JOUR_FERIE, "Férié", Color.LightCoral.ToArgb, eJourType.Standard, False, False, False, False, False, 0)
+                End If
+                If .JOUR_TYPE.FindByCOD_JOUR_TYPE("JT_24H") Is Nothing Then
+                    .JOUR_TYPE.AddJOUR_TYPERow("JT_24H", "24 h sur 24", Color.PaleGreen.ToArgb, eJourType.Standard, False, True, False, False, False, 0)
+                    .JOUR_TYPE_DETAIL.AddJOUR_TYPE_DETAILRow(.JOUR_TYPE.FindByCOD_JOUR_TYPE("JT_24H"), eFaction.Jour, 0, MINUTES_24H00, False, 0, 0, False, 0, 0, False, 0, 0, False, 0, 0)
+                End If
+            End With
+            f_Creer_Semaine_Type("ST_24H", "Semaine 24 h sur 24", Color.PaleGreen, 0, _
+                                 New String() {"JT_24H", "JT_24H", "JT_24H", "JT_24H", "JT_24H", "JT_24H", "JT_24H"})
+        End Sub
+
+        ''' <summary>
+        ''' Semaine type hebdomadaire p_strCode, si elle n'existe pas : le jour n° i + 1 (lundi = 1)
+        ''' suit le jour type p_tabJours(i).
+        ''' </summary>
+        Private Sub f_Creer_Semaine_Type(ByVal p_strCode As String, ByVal p_strLibelle As String, ByVal p_oCouleur As Color, _
+                                         ByVal p_intOrdre As Integer, ByVal p_tabJours() As String)
+            If _dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(p_strCode) IsNot Nothing Then Exit Sub
+            Dim l_oSemaine As dsCalendrier.SEMAINE_TYPERow = _dsCalendrier.SEMAINE_TYPE.NewSEMAINE_TYPERow
+            l_oSemaine.COD_SEMAINE_TYPE = p_strCode
+            l_oSemaine.LIB_SEMAINE_TYPE = p_strLibelle
+            l_oSemaine.COULEUR = p_oCouleur.ToArgb
+            l_oSemaine.CATEGORIE_SEMAINE_TYPE = eSemaineType.Hebdo
+            l_oSemaine.ORDRE = p_intOrdre
+            For l_intJour As Integer = 1 To 7
+                claAppGestionSemaine.f_Definir(l_oSemaine, l_intJour, True, p_tabJours(l_intJour - 1))
+            Next
+            _dsCalendrier.SEMAINE_TYPE.AddSEMAINE_TYPERow(l_oSemaine)
         End Sub
 
         ''' <summary>

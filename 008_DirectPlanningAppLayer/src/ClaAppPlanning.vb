@@ -98,6 +98,7 @@ Namespace DirectPlanning.AppLayer
         Private _dsActiviteRessource As New dsActiviteRessource
         Private _dsActiviteRessourceCadence As New dsActiviteRessourceCadence
         Private _dsActiviteRessourceReglage As New dsActiviteRessourceReglage
+        Private _dsActiviteFamilleRessource As New dsActivite_Famille_Ressource
         Private _dsCalendrier As New dsCalendrier
         Private _dsConfigElementTechnique As New dsConfigElementTechnique
         Private _dsConfigEntite As New dsConfigEntite
@@ -201,6 +202,15 @@ Namespace DirectPlanning.AppLayer
         Public ReadOnly Property dsActiviteRessourceReglage() As dsActiviteRessourceReglage
             Get
                 Return _dsActiviteRessourceReglage
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Familles de machines compatibles de chaque opération (rattachées par COD_ACTIVITE).
+        ''' </summary>
+        Public ReadOnly Property dsActiviteFamilleRessource() As dsActivite_Famille_Ressource
+            Get
+                Return _dsActiviteFamilleRessource
             End Get
         End Property
 

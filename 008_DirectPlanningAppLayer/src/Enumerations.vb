@@ -322,9 +322,8 @@ Namespace DirectPlanning
         Export_Format_Date_Oo = US_ScrInOoDtFmtd
     End Enum
 
-    ''' <summary>Tableur choisi pour les exports (réglage TypeTableur : 1 = OpenOffice).</summary>
+    ''' <summary>Tableur choisi pour les exports (réglage TypeTableur : 1 = OpenOffice, sinon Excel).</summary>
     Public Enum eTypeTableurExport
-        Excel = 0
         OpenOffice = 1
     End Enum
 
@@ -450,14 +449,9 @@ Namespace DirectPlanning
         eSemaineException = Exceptionnelle
     End Enum
 
-    ''' <summary>Jours de la semaine (lundi = 1).</summary>
+    ''' <summary>Premier et dernier jours de la semaine (lundi = 1, dimanche = 7).</summary>
     Public Enum eJOUR
         LUNDI_id = 1
-        MARDI_id = 2
-        MERCREDI_id = 3
-        JEUDI_id = 4
-        VENDREDI_id = 5
-        SAMEDI_id = 6
         DIMANCHE_id = 7
     End Enum
 
@@ -902,11 +896,8 @@ Namespace DirectPlanning
         Datas = 1
     End Enum
 
-    ''' <summary>Période d'une restriction de recherche (1 + index de la liste des périodes).</summary>
+    ''' <summary>Période d'une restriction de recherche (1 + index de la liste des périodes ; 4 = année).</summary>
     Public Enum eTypePeriode
-        Jour = 1
-        Semaine = 2
-        Mois = 3
         Annee = 4
     End Enum
 
@@ -974,7 +965,8 @@ Namespace DirectPlanning
         Excel = Tableur
         eExportTableur = Tableur
         Concoct_table = Tableur
-        OPENOFFICE = Tableur
+        ' Réglage du tableur qui désigne OpenOffice (frmHistogrammeCharge : non fixé, c'est Excel)
+        OPENOFFICE = eTypeTableurExport.OpenOffice
         Excel2007 = XLSX
         Excel_Xlsx = XLSX
         Excel2003 = XLS

@@ -35,6 +35,14 @@ Namespace DirectPlanning.AppLayer
             _dicCodes.Clear()
         End Sub
 
+        ''' <summary>
+        ''' Fenêtre fermée : les codes retrouvés par libellé sont oubliés.
+        ''' </summary>
+        Public Overrides Sub Dispose()
+            _dicCodes.Clear()
+            MyBase.Dispose()
+        End Sub
+
 #End Region
 
 #Region "Données d'une tâche"

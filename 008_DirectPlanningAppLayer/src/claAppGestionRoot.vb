@@ -159,7 +159,7 @@ Namespace DirectPlanning.AppLayer
             Decharger()
             Dim l_oRow As DataRow = Table.Rows.Find(p_tabCle)
             If l_oRow Is Nothing Then
-                f_Message("L'élément '" & String.Join(" ", Array.ConvertAll(p_tabCle, Function(x) Convert.ToString(x))) & "' n'existe pas.", MessageBoxIcon.Error)
+                f_Message_Court("L'élément '" & String.Join(" ", Array.ConvertAll(p_tabCle, Function(x) Convert.ToString(x))) & "' n'existe pas.", MessageBoxIcon.Error)
                 Return False
             End If
             _oEnregistrement = l_oRow

@@ -10,7 +10,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Variables"
 
         Private _eAction As eTypeActionModification
-        Private _eElement As eTypeElementModification
         Private _oTable As DataTable
         Private _oRow As DataRow
         ' Valeurs de la clé primaire de l'enregistrement
@@ -23,18 +22,6 @@ Namespace DirectPlanning.AppLayer
 #End Region
 
 #Region "Propriétés"
-
-        Public ReadOnly Property Action() As eTypeActionModification
-            Get
-                Return _eAction
-            End Get
-        End Property
-
-        Public ReadOnly Property Element() As eTypeElementModification
-            Get
-                Return _eElement
-            End Get
-        End Property
 
         Friend ReadOnly Property Table() As DataTable
             Get
@@ -71,7 +58,6 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Public Sub Initialiser(ByVal p_eAction As eTypeActionModification, ByVal p_eElement As eTypeElementModification, ByVal p_oRow As DataRow)
             _eAction = p_eAction
-            _eElement = p_eElement
             _oRow = p_oRow
             _oTable = p_oRow.Table
             _tabCle = f_Lire_Cle(p_oRow)

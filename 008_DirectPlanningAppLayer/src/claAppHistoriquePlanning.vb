@@ -1,7 +1,7 @@
 Namespace DirectPlanning.AppLayer
 
     ''' <summary>
-    ''' Groupe de l'historique : une action de l'utilisateur (libellé, type), ses éléments, la
+    ''' Groupe de l'historique : une action de l'utilisateur (son libellé), ses éléments, la
     ''' vue (date de gauche, tâches sélectionnées) avant et après l'action, et pour un groupe de
     ''' paramètre les modes de planification avant et après.
     ''' </summary>
@@ -10,8 +10,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Variables"
 
         Private _strLibelle As String
-        Private _eType As eTypeGroupeHistorique
-        Private _eTypeAction As eTypeActionGroupeHistorique
         Private _colElements As New List(Of claAppHistorique)
         Private _colTacheModifiees As New Collection
 
@@ -27,10 +25,8 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Constructeur"
 
-        Friend Sub New(ByVal p_strLibelle As String, ByVal p_eType As eTypeGroupeHistorique, ByVal p_eTypeAction As eTypeActionGroupeHistorique)
+        Friend Sub New(ByVal p_strLibelle As String)
             _strLibelle = If(p_strLibelle, String.Empty)
-            _eType = p_eType
-            _eTypeAction = p_eTypeAction
         End Sub
 
 #End Region
@@ -40,18 +36,6 @@ Namespace DirectPlanning.AppLayer
         Public ReadOnly Property Libelle() As String
             Get
                 Return _strLibelle
-            End Get
-        End Property
-
-        Public ReadOnly Property Type() As eTypeGroupeHistorique
-            Get
-                Return _eType
-            End Get
-        End Property
-
-        Public ReadOnly Property TypeAction() As eTypeActionGroupeHistorique
-            Get
-                Return _eTypeAction
             End Get
         End Property
 
@@ -119,7 +103,7 @@ Namespace DirectPlanning.AppLayer
                 _intNiveau += 1
                 Exit Sub
             End If
-            _oGroupeOuvert = New claAppGroupeHistorique(p_strLibelle, p_eType, p_eTypeAction)
+            _oGroupeOuvert = New claAppGroupeHistorique(p_strLibelle)
             _intNiveau = 1
             If p_dteDateGauche IsNot Nothing AndAlso TypeOf p_dteDateGauche Is Date Then _oGroupeOuvert.DateGaucheAvant = CDate(p_dteDateGauche)
             _oGroupeOuvert.TachesAvant = f_Copie(p_colTaches)
@@ -182,7 +166,7 @@ Namespace DirectPlanning.AppLayer
         Public ReadOnly Property Groupe_Courant() As claAppGroupeHistorique
             Get
                 If _oGroupeOuvert IsNot Nothing Then Return _oGroupeOuvert
-                If _oGroupeCourant Is Nothing Then _oGroupeCourant = New claAppGroupeHistorique(String.Empty, Nothing, Nothing)
+                If _oGroupeCourant Is Nothing Then _oGroupeCourant = New claAppGroupeHistorique(String.Empty)
                 Return _oGroupeCourant
             End Get
         End Property

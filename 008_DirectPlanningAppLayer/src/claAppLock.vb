@@ -95,15 +95,6 @@ Namespace DirectPlanning.AppLayer
         End Property
 
         ''' <summary>
-        ''' Session ouverte (0 sans session).
-        ''' </summary>
-        Public ReadOnly Property Id_Session() As Integer
-            Get
-                Return _intIdSession
-            End Get
-        End Property
-
-        ''' <summary>
         ''' La dernière session s'est terminée en erreur : son verrou n'est pas rendu.
         ''' </summary>
         Public ReadOnly Property Session_En_Erreur() As Boolean

@@ -7,16 +7,8 @@ Namespace DirectPlanning.AppLayer
     Public MustInherit Class claAppRoot
         Implements IDisposable
 
-        Private _blnLibere As Boolean
-
-        Public ReadOnly Property Est_Libere() As Boolean
-            Get
-                Return _blnLibere
-            End Get
-        End Property
-
         Public Overridable Sub Dispose() Implements IDisposable.Dispose
-            _blnLibere = True
+            ' Rien à libérer ici : chaque classe dérivée libère ce qu'elle tient
         End Sub
 
     End Class

@@ -46,10 +46,12 @@ Public Class DemarrageTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         RemoveHandler Application.ThreadException, AddressOf f_Erreur
+        ' Les fenêtres ouvertes d'abord, la fenêtre principale (et son planning) ensuite
         f_Repondre(Sub()
                        For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
-                           l_oForm.Close()
+                           If l_oForm IsNot _frmMain AndAlso Not l_oForm.IsMdiChild AndAlso Not l_oForm.IsDisposed Then l_oForm.Close()
                        Next
+                       _frmMain.Close()
                    End Sub)
         Try
             Directory.Delete(_strDossier, True)
@@ -63,13 +65,10 @@ Public Class DemarrageTests
         _colErreurs.Add(e.Exception)
     End Sub
 
-    ''' <summary>Le fichier de démonstration livré avec le programme (001).</summary>
+    ''' <summary>Le planning de démonstration de l'atelier, copié à côté du programme.</summary>
     Private Shared Function f_Demonstration() As String
-        Dim l_oDossier As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While l_oDossier IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(l_oDossier.FullName, "001_DirectPlanningWinLayer"))
-            l_oDossier = l_oDossier.Parent
-        End While
-        Return Directory.GetFiles(Path.Combine(l_oDossier.FullName, "001_DirectPlanningWinLayer", "src", "Exemples en Francais", "industrie"), "*.dpl2")(0)
+        Dim l_strDossier As String = Path.GetDirectoryName(GetType(DemarrageTests).Assembly.Location)
+        Return Directory.GetFiles(Path.Combine(l_strDossier, "Exemples en Francais", "industrie"), "*.dpl2")(0)
     End Function
 
     Private Shared Function f_Membre(Of T)(ByVal p_oObjet As Object, ByVal p_strNom As String) As T
@@ -150,7 +149,7 @@ Public Class DemarrageTests
     <Theory>
     <InlineData("rbtAccueil_Recherche_Liste", "frmDetailListeParametrable")>
     <InlineData("rbtEdition_Detail_Tache", "frmDetailTache")>
-    <InlineData("rbtPlanification_Configurer_Dates", "frmDialogDatesPlanning")>
+    <InlineData("rbtPlanification_Histogramme", "frmHistogrammeCharge")>
     <InlineData("rbtDonnees_GroupeRessource", "frmListeGroupes_Ressources")>
     <InlineData("rbtConfiguration_Utilisateurs", "frmListeUtilisateur")>
     <InlineData("rbtCalendriers_Calendrier_Generale", "frmCalendrierRessouces")>
