@@ -1,20 +1,25 @@
 #!/usr/bin/env bash
-# Builds every project of the solution, then runs every test assembly of tests/ with the xunit
-# console runner under Mono and Xvfb. Prints "N passed, N failed" and fails when a build or a test does.
+# Builds every project of the solution, then runs each test assembly of tests/ with the xunit
+# console runner under Mono and Xvfb (one process each, with a time limit). Prints
+# "N passed, N failed" and fails when the build or a test does.
 set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build DirectPlanning.sln -nologo -v q -clp:ErrorsOnly || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe 2>/dev/null)
-dlls=$(ls tests/*/bin/Debug/net48/*.Tests.dll 2>/dev/null)
-if [ -z "$dlls" ]; then echo "0 passed, 0 failed"; exit 0; fi
+total=0; failed=0; skipped=0; errors=0; rc=0
 log=$(mktemp)
-xvfb-run -a -s "-screen 0 1600x1200x24" mono "$runner" $dlls -noappdomain -parallel none 2>&1 | tee "$log"
-rc=${PIPESTATUS[0]}
-total=0; failed=0; skipped=0; errors=0
-while read -r t e f s; do
+for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
+  [ -f "$dll" ] || continue
+  timeout 1800 xvfb-run -a -s "-screen 0 1600x1200x24" mono "$runner" "$dll" -noappdomain -parallel none > "$log" 2>&1
+  r=$?
+  cat "$log"
+  [ $r -eq 0 ] || rc=1
+  line=$(sed -n 's/.*Total: *\([0-9]*\), Errors: *\([0-9]*\), Failed: *\([0-9]*\), Skipped: *\([0-9]*\).*/\1 \2 \3 \4/p' "$log" | tail -1)
+  if [ -z "$line" ]; then echo "$dll: no result (exit $r)"; errors=$((errors + 1)); continue; fi
+  read -r t e f s <<< "$line"
   total=$((total + t)); errors=$((errors + e)); failed=$((failed + f)); skipped=$((skipped + s))
-done < <(sed -n 's/.*Total: *\([0-9]*\), Errors: *\([0-9]*\), Failed: *\([0-9]*\), Skipped: *\([0-9]*\).*/\1 \2 \3 \4/p' "$log")
+done
 rm -f "$log"
 echo "$((total - failed - skipped)) passed, $((failed + errors)) failed"
 [ "$rc" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$errors" -eq 0 ]
