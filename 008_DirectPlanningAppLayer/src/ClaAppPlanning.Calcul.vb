@@ -784,9 +784,9 @@ Namespace DirectPlanning.AppLayer
 
         ''' <summary>
         ''' Durée de réglage de la tâche sur la nouvelle ressource : la durée imposée, celle de la
-        ''' tâche si la ressource ne change pas, sinon celle des réglages de l'activité sur la
-        ''' ressource pour les éléments techniques de la tâche, celle de l'activité sur la
-        ''' ressource, ou celle de la ressource.
+        ''' tâche si la ressource ne change pas, sinon selon l'imposition du réglage de l'activité
+        ''' sur la ressource : la durée unique, ou celle des éléments techniques de la tâche ; sans
+        ''' imposition (ou sans durée pour ces éléments), le réglage par défaut de la ressource.
         ''' </summary>
         Public Function IndusTache_getDureeReglage(ByVal p_oTache As dsTache.TACHERow, ByVal p_oAncienne As dsRessource.RESSOURCERow, ByVal p_oNouvelle As dsRessource.RESSOURCERow) As Integer
             Dim l_intActuelle As Integer = f_Valeur(p_oTache, "DUREE_REGLAGE_PLANIFIEE")
@@ -794,38 +794,39 @@ Namespace DirectPlanning.AppLayer
             If p_oAncienne IsNot Nothing AndAlso p_oAncienne.COD_RESSOURCE = p_oNouvelle.COD_RESSOURCE AndAlso Not p_oTache.IsDUREE_REGLAGE_PLANIFIEENull Then Return l_intActuelle
 
             Dim l_oActivite As dsActiviteRessource.ACTIVITE_RESSOURCERow = f_Activite_Ressource(p_oTache, p_oNouvelle)
-            If l_oActivite IsNot Nothing Then
-                If Not l_oActivite.IsNUM_ELEMENT_TECHNIQUE_REGLAGE_1Null Then
-                    Dim l_intNum1 As Integer = l_oActivite.NUM_ELEMENT_TECHNIQUE_REGLAGE_1
-                    Dim l_strCod1 As String = f_Element_Technique(p_oTache.ID_TACHE, l_intNum1)
-                    Dim l_intNum2 As Integer = If(l_oActivite.IsNUM_ELEMENT_TECHNIQUE_REGLAGE_2Null, -1, l_oActivite.NUM_ELEMENT_TECHNIQUE_REGLAGE_2)
-                    Dim l_strCod2 As String = If(l_intNum2 < 0, String.Empty, f_Element_Technique(p_oTache.ID_TACHE, l_intNum2))
-                    For Each l_oReglage As dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow In _dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("", "", DataViewRowState.CurrentRows)
-                        If l_oReglage.COD_ACTIVITE <> l_oActivite.COD_ACTIVITE OrElse l_oReglage.COD_RESSOURCE <> l_oActivite.COD_RESSOURCE Then Continue For
-                        If l_oReglage.NUM_ELEMENT_TECHNIQUE_1 <> l_intNum1 OrElse l_oReglage.COD_ELEMENT_TECHNIQUE_1 <> l_strCod1 Then Continue For
-                        If l_intNum2 >= 0 AndAlso (l_oReglage.NUM_ELEMENT_TECHNIQUE_2 <> l_intNum2 OrElse l_oReglage.COD_ELEMENT_TECHNIQUE_2 <> l_strCod2) Then Continue For
-                        If Not l_oReglage.IsDUREE_REGLAGENull Then Return l_oReglage.DUREE_REGLAGE
-                    Next
-                End If
+            Dim l_intType As Integer = If(l_oActivite Is Nothing, claAppGestionActiviteRessource.cntTypeImpositionReglage_Aucune, f_Valeur(l_oActivite, "TYPE_IMPOSITION_DUREE_REGLAGE"))
+            If l_intType = claAppGestionActiviteRessource.cntTypeImpositionReglage_Unique Then
                 If Not l_oActivite.IsDUREE_REGLAGENull Then Return l_oActivite.DUREE_REGLAGE
+            ElseIf l_intType >= claAppGestionActiviteRessource.cntTypeImpositionReglage_Elemennt_Technique_1 Then
+                Dim l_intNum1 As Integer = f_Valeur(l_oActivite, "NUM_ELEMENT_TECHNIQUE_REGLAGE_1")
+                Dim l_strCod1 As String = f_Element_Technique(p_oTache.ID_TACHE, l_intNum1)
+                Dim l_intNum2 As Integer = If(l_intType = claAppGestionActiviteRessource.cntTypeImpositionReglage_Elemennt_Technique_2, f_Valeur(l_oActivite, "NUM_ELEMENT_TECHNIQUE_REGLAGE_2"), -1)
+                Dim l_strCod2 As String = If(l_intNum2 < 0, String.Empty, f_Element_Technique(p_oTache.ID_TACHE, l_intNum2))
+                For Each l_oReglage As dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow In _dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("", "", DataViewRowState.CurrentRows)
+                    If l_oReglage.COD_ACTIVITE <> l_oActivite.COD_ACTIVITE OrElse l_oReglage.COD_RESSOURCE <> l_oActivite.COD_RESSOURCE Then Continue For
+                    If l_oReglage.NUM_ELEMENT_TECHNIQUE_1 <> l_intNum1 OrElse l_oReglage.COD_ELEMENT_TECHNIQUE_1 <> l_strCod1 Then Continue For
+                    If l_intNum2 >= 0 AndAlso (l_oReglage.NUM_ELEMENT_TECHNIQUE_2 <> l_intNum2 OrElse l_oReglage.COD_ELEMENT_TECHNIQUE_2 <> l_strCod2) Then Continue For
+                    If Not l_oReglage.IsDUREE_REGLAGENull Then Return l_oReglage.DUREE_REGLAGE
+                Next
             End If
             If Not p_oNouvelle.IsDUREE_REGLAGENull Then Return p_oNouvelle.DUREE_REGLAGE
             Return 0
         End Function
 
         ''' <summary>
-        ''' Cadence (quantité par heure) de la tâche sur la ressource : celle de l'activité sur la
-        ''' ressource, par palier de quantité, corrigée du coefficient des éléments techniques de
-        ''' la tâche ; à défaut la cadence moyenne de la ressource.
+        ''' Cadence (quantité par heure) de la tâche sur la ressource, selon l'imposition de la
+        ''' cadence de l'activité sur la ressource : sans imposition la cadence moyenne de la
+        ''' ressource ; sinon la cadence saisie (la moyenne tant qu'elle ne l'est pas), par palier
+        ''' de quantité, corrigée du coefficient des éléments techniques de la tâche.
         ''' </summary>
         Friend Function f_Cadence(ByVal p_oTache As dsTache.TACHERow, ByVal p_oRessource As dsRessource.RESSOURCERow) As Double
+            Dim l_dblDefaut As Double = If(p_oRessource.IsCADENCE_MOYENNENull, 0, p_oRessource.CADENCE_MOYENNE)
             Dim l_oActivite As dsActiviteRessource.ACTIVITE_RESSOURCERow = f_Activite_Ressource(p_oTache, p_oRessource)
-            If l_oActivite Is Nothing OrElse l_oActivite.IsCADENCENull Then
-                If p_oRessource.IsCADENCE_MOYENNENull Then Return 0
-                Return p_oRessource.CADENCE_MOYENNE
-            End If
+            If l_oActivite Is Nothing Then Return l_dblDefaut
+            Dim l_intType As Integer = f_Valeur(l_oActivite, "TYPE_IMPOSITION_CADENCE")
+            If l_intType = claAppGestionActiviteRessource.cntTypeImpositionCadence_Aucune Then Return l_dblDefaut
 
-            Dim l_dblCadence As Double = l_oActivite.CADENCE
+            Dim l_dblCadence As Double = If(l_oActivite.IsCADENCENull OrElse l_oActivite.CADENCE <= 0, l_dblDefaut, l_oActivite.CADENCE)
             Dim l_dblQuantite As Double = If(p_oTache.IsQTE_PREVUENull, 0, p_oTache.QTE_PREVUE)
             For l_intPalier As Integer = 2 To 6
                 If IsDBNull(l_oActivite("QUANTITE_" & l_intPalier)) OrElse IsDBNull(l_oActivite("CADENCE_" & l_intPalier)) Then Continue For
@@ -833,9 +834,9 @@ Namespace DirectPlanning.AppLayer
                 If l_dblSeuil > 0 AndAlso l_dblQuantite >= l_dblSeuil Then l_dblCadence = CDbl(l_oActivite("CADENCE_" & l_intPalier))
             Next
 
-            If Not l_oActivite.IsNUM_ELEMENT_TECHNIQUE_PASSAGE_1Null Then
-                Dim l_intNum1 As Integer = l_oActivite.NUM_ELEMENT_TECHNIQUE_PASSAGE_1
-                Dim l_intNum2 As Integer = If(l_oActivite.IsNUM_ELEMENT_TECHNIQUE_PASSAGE_2Null, -1, l_oActivite.NUM_ELEMENT_TECHNIQUE_PASSAGE_2)
+            If l_intType >= claAppGestionActiviteRessource.cntTypeImpositionCadence_Element_Technique_1 Then
+                Dim l_intNum1 As Integer = f_Valeur(l_oActivite, "NUM_ELEMENT_TECHNIQUE_PASSAGE_1")
+                Dim l_intNum2 As Integer = If(l_intType = claAppGestionActiviteRessource.cntTypeImpositionCadence_Element_Technique_2, f_Valeur(l_oActivite, "NUM_ELEMENT_TECHNIQUE_PASSAGE_2"), -1)
                 For Each l_oCoeff As dsActiviteRessourceCadence.ACTIVITE_RESSOURCE_CADENCERow In _dsActiviteRessourceCadence.ACTIVITE_RESSOURCE_CADENCE.Select("", "", DataViewRowState.CurrentRows)
                     If l_oCoeff.COD_ACTIVITE <> l_oActivite.COD_ACTIVITE OrElse l_oCoeff.COD_RESSOURCE <> l_oActivite.COD_RESSOURCE Then Continue For
                     If l_oCoeff.NUM_ELEMENT_TECHNIQUE_1 <> l_intNum1 OrElse l_oCoeff.COD_ELEMENT_TECHNIQUE_1 <> f_Element_Technique(p_oTache.ID_TACHE, l_intNum1) Then Continue For

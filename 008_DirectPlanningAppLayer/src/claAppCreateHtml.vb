@@ -26,12 +26,6 @@ Namespace DirectPlanning.AppLayer
 
         Private _strFichier As String = String.Empty
 
-        Public ReadOnly Property Fichier() As String
-            Get
-                Return _strFichier
-            End Get
-        End Property
-
         Public Sub CreerFichier(ByVal p_strFichier As String)
             _strFichier = p_strFichier
             Dim l_strDossier As String = Path.GetDirectoryName(p_strFichier)

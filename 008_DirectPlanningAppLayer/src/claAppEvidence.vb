@@ -129,15 +129,6 @@ Namespace DirectPlanning.AppLayer
         End Property
 
         ''' <summary>
-        ''' Critère rapide courant.
-        ''' </summary>
-        Public ReadOnly Property Contexte() As eCleCriteresRapides
-            Get
-                Return _eContexte
-            End Get
-        End Property
-
-        ''' <summary>
         ''' Nature du critère courant (filtre, liste, critère lié à la sélection...).
         ''' </summary>
         Public ReadOnly Property TypeCleCourante() As eTypesCriteresRapides

@@ -12,7 +12,6 @@ Namespace DirectPlanning.AppLayer
 
         ''' <summary>Résultat de la validation d'un lien.</summary>
         Public Enum eRetour
-            eOK = 0
             ePAS_DE_MODIFICATION = 1
             eERREUR_DONNEE_OBLIGATOIRE = 2
             eLIEN_EXISTANT = 3

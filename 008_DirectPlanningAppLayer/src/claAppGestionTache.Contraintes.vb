@@ -191,7 +191,7 @@ Namespace DirectPlanning.AppLayer
         End Property
 
         Public Function Libelle_Alerte_Tache() As String
-            Return claAppTache.f_Libelle_Alerte_Tache(_oBag, Num_Alerte_Tache)
+            Return claAppTache.f_Libelle_Alerte_Tache(Num_Alerte_Tache)
         End Function
 
         Public Function Couleur_Alerte_Tache() As Integer
@@ -199,7 +199,7 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         Public Function GetLibAlerte_Cycle(ByVal p_intNumAlerte As Integer) As String
-            Return claAppTache.f_Libelle_Alerte_Cycle(_oBag, p_intNumAlerte)
+            Return claAppTache.f_Libelle_Alerte_Cycle(p_intNumAlerte)
         End Function
 
         Public Function Couleur_Alerte_Cycle() As Integer
@@ -245,7 +245,7 @@ Namespace DirectPlanning.AppLayer
         ''' Libellé de l'alerte d'un marqueur (1 : élément en retard de réception).
         ''' </summary>
         Public Function GetLibAlerte_Marqueur(ByVal p_intNumAlerte As Integer) As String
-            Return claAppTache.f_Libelle_Alerte_Marqueur(_oBag, p_intNumAlerte)
+            Return claAppTache.f_Libelle_Alerte_Marqueur(p_intNumAlerte)
         End Function
 
 #End Region

@@ -84,12 +84,6 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Propriétés"
 
-        Public ReadOnly Property Jour() As Date
-            Get
-                Return _dteJour
-            End Get
-        End Property
-
         ''' <summary>
         ''' Code de la journée (jour type) ; vide pour une journée propre à sa semaine.
         ''' </summary>

@@ -7,7 +7,6 @@ Namespace DirectPlanning.AppLayer
     Public Class claAppTache
         Inherits claAppRoot
 
-        Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
 
 #Region "Numéros d'alerte (icônes du Gantt)"
@@ -25,7 +24,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
-            _oBag = p_oBag
             _oPlanning = p_oPlanning
         End Sub
 
@@ -33,7 +31,6 @@ Namespace DirectPlanning.AppLayer
         ''' L'objet se détache du planning.
         ''' </summary>
         Public Overrides Sub Dispose()
-            _oBag = Nothing
             _oPlanning = Nothing
             MyBase.Dispose()
         End Sub
@@ -87,12 +84,12 @@ Namespace DirectPlanning.AppLayer
                     l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_MANUELLE, If(.IsLIB_ALERTE_MANUELLENull, String.Empty, .LIB_ALERTE_MANUELLE)))
                 End If
                 If Not .IsNUM_ALERTE_CYCLENull AndAlso .NUM_ALERTE_CYCLE > 0 Then
-                    l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_CYCLE, f_Libelle_Alerte_Cycle(_oBag, .NUM_ALERTE_CYCLE)))
+                    l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_CYCLE, f_Libelle_Alerte_Cycle(.NUM_ALERTE_CYCLE)))
                 End If
                 Dim l_intAlerte As Integer = If(.IsNUM_ALERTE_TACHENull, 0, .NUM_ALERTE_TACHE)
-                If (l_intAlerte And eAlerteTache.TropTard) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_TROP_TARD, f_Libelle_Alerte_Tache(_oBag, eAlerteTache.TropTard)))
-                If (l_intAlerte And eAlerteTache.RisqueTropTard) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_RISQUE_TROP_TARD, f_Libelle_Alerte_Tache(_oBag, eAlerteTache.RisqueTropTard)))
-                If (l_intAlerte And eAlerteTache.TropTot) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_TROP_TOT, f_Libelle_Alerte_Tache(_oBag, eAlerteTache.TropTot)))
+                If (l_intAlerte And eAlerteTache.TropTard) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_TROP_TARD, f_Libelle_Alerte_Tache(eAlerteTache.TropTard)))
+                If (l_intAlerte And eAlerteTache.RisqueTropTard) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_RISQUE_TROP_TARD, f_Libelle_Alerte_Tache(eAlerteTache.RisqueTropTard)))
+                If (l_intAlerte And eAlerteTache.TropTot) <> 0 Then l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_TROP_TOT, f_Libelle_Alerte_Tache(eAlerteTache.TropTot)))
                 If p_blnMarqueurs Then
                     For Each l_oMarqueur As dsTacheMarqueur.TACHE_MARQUEURRow In _oPlanning.dsTacheMarqueur.TACHE_MARQUEUR.FindByID_TACHE(.ID_TACHE)
                         If l_oMarqueur.IsNUM_ALERTE_MARQUEURNull OrElse l_oMarqueur.NUM_ALERTE_MARQUEUR <= 0 Then Continue For
@@ -100,7 +97,7 @@ Namespace DirectPlanning.AppLayer
                         If p_oAffichage IsNot Nothing AndAlso Not f_Marqueur_Affiche(p_oAffichage, l_oMarqueur.NUM_MARQUEUR) Then Continue For
                         Dim l_oConfig As dsConfigMarqueur.CONFIG_MARQUEURRow = _oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.FindByNUM_MARQUEUR(l_oMarqueur.NUM_MARQUEUR)
                         Dim l_strMarqueur As String = If(l_oConfig Is Nothing OrElse l_oConfig.IsLABEL_MARQUEURNull, l_oMarqueur.NUM_MARQUEUR.ToString, l_oConfig.LABEL_MARQUEUR)
-                        l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_MARQUEUR, l_strMarqueur & " : " & f_Libelle_Alerte_Marqueur(_oBag, l_oMarqueur.NUM_ALERTE_MARQUEUR)))
+                        l_colAlertes.Add(New KeyValuePair(Of Integer, String)(ALERTE_MARQUEUR, l_strMarqueur & " : " & f_Libelle_Alerte_Marqueur(l_oMarqueur.NUM_ALERTE_MARQUEUR)))
                     Next
                 End If
                 If Not .IsSUP_A_CONTROLERNull AndAlso .SUP_A_CONTROLER = 1 Then
@@ -119,7 +116,7 @@ Namespace DirectPlanning.AppLayer
         ''' <summary>
         ''' Libellé de l'alerte de dates (eAlerteTache) la plus grave portée par p_intAlerte.
         ''' </summary>
-        Friend Shared Function f_Libelle_Alerte_Tache(ByVal p_oBag As claBag, ByVal p_intAlerte As Integer) As String
+        Friend Shared Function f_Libelle_Alerte_Tache(ByVal p_intAlerte As Integer) As String
             If (p_intAlerte And eAlerteTache.TropTard) <> 0 Then Return "Fin trop tard"
             If (p_intAlerte And eAlerteTache.RisqueTropTard) <> 0 Then Return "Risque de fin trop tard"
             If (p_intAlerte And eAlerteTache.TropTot) <> 0 Then Return "Début trop tôt"
@@ -135,12 +132,12 @@ Namespace DirectPlanning.AppLayer
             Return f_Couleur_Alerte(p_oPlanning, SysRegistre.eCleSysRegistre_Alertes.ALERTE_TROP_TOT_COULEUR)
         End Function
 
-        Friend Shared Function f_Libelle_Alerte_Cycle(ByVal p_oBag As claBag, ByVal p_intAlerte As Integer) As String
+        Friend Shared Function f_Libelle_Alerte_Cycle(ByVal p_intAlerte As Integer) As String
             If p_intAlerte <= 0 Then Return String.Empty
             Return "La tâche fait partie d'un cycle de liens"
         End Function
 
-        Friend Shared Function f_Libelle_Alerte_Marqueur(ByVal p_oBag As claBag, ByVal p_intAlerte As Integer) As String
+        Friend Shared Function f_Libelle_Alerte_Marqueur(ByVal p_intAlerte As Integer) As String
             If p_intAlerte <= 0 Then Return String.Empty
             Return "Elément en retard de réception"
         End Function

@@ -212,21 +212,26 @@ Public Class CalculPlanningTests
         Dim l_oPlanning As ClaAppPlanning = f_Planning()
         Dim l_oM1 As dsRessource.RESSOURCERow = l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M1")
         Dim l_oM2 As dsRessource.RESSOURCERow = l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M2")
-        ' Découpe : 50 pièces / h et 30 min de réglage sur M2, 100 pièces / h sur M1.
+        ' Découpe : 50 pièces / h et 30 min de réglage imposés sur M2 ; sur M1 rien d'imposé, les
+        ' valeurs par défaut de la machine (100 pièces / h, 10 min) valent, pas celles saisies.
         With l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE
             Dim l_oSurM2 As dsActiviteRessource.ACTIVITE_RESSOURCERow = .NewACTIVITE_RESSOURCERow
             l_oSurM2.COD_ACTIVITE = "DECOUPE" : l_oSurM2.COD_RESSOURCE = "M2" : l_oSurM2.CADENCE = 50 : l_oSurM2.DUREE_REGLAGE = 30
+            l_oSurM2.TYPE_IMPOSITION_CADENCE = claAppGestionActiviteRessource.cntTypeImpositionCadence_Unique
+            l_oSurM2.TYPE_IMPOSITION_DUREE_REGLAGE = claAppGestionActiviteRessource.cntTypeImpositionReglage_Unique
             .AddACTIVITE_RESSOURCERow(l_oSurM2)
             Dim l_oSurM1 As dsActiviteRessource.ACTIVITE_RESSOURCERow = .NewACTIVITE_RESSOURCERow
-            l_oSurM1.COD_ACTIVITE = "DECOUPE" : l_oSurM1.COD_RESSOURCE = "M1" : l_oSurM1.CADENCE = 100 : l_oSurM1.DUREE_REGLAGE = 10
+            l_oSurM1.COD_ACTIVITE = "DECOUPE" : l_oSurM1.COD_RESSOURCE = "M1" : l_oSurM1.CADENCE = 20 : l_oSurM1.DUREE_REGLAGE = 99
             .AddACTIVITE_RESSOURCERow(l_oSurM1)
         End With
+        l_oM1.CADENCE_MOYENNE = 100 : l_oM1.DUREE_REGLAGE = 10
         Dim l_oTache As dsTache.TACHERow = f_Tache(l_oPlanning, 1, "M1", _dteLundi.AddHours(8), 70)
         l_oTache.COD_ACTIVITE = "DECOUPE" : l_oTache.QTE_PREVUE = 100 : l_oTache.DUREE_REGLAGE_PLANIFIEE = 10
 
         Assert.True(l_oPlanning.IndusTache_isRessourceCompatible(l_oTache, l_oM2))
         Assert.Equal(30, l_oPlanning.IndusTache_getDureeReglage(l_oTache, l_oM1, l_oM2))
         Assert.Equal(30 + 120, l_oPlanning.IndusTache_CalculerDuree(l_oTache, l_oM1, l_oM2))
+        Assert.Equal(10 + 60, l_oPlanning.IndusTache_CalculerDuree(l_oTache, l_oM2, l_oM1))
 
         ' Transition entre deux tâches de M1 : la matrice de l'élément technique 1 (couleur).
         l_oPlanning.SysRegistre.Mode_Temps_Transition = True

@@ -50,6 +50,8 @@ Public Class TachesTests
         l_oActiviteRessource.COD_RESSOURCE = "M1"
         l_oActiviteRessource.CADENCE = 30
         l_oActiviteRessource.DUREE_REGLAGE = 45
+        l_oActiviteRessource.TYPE_IMPOSITION_CADENCE = claAppGestionActiviteRessource.cntTypeImpositionCadence_Unique
+        l_oActiviteRessource.TYPE_IMPOSITION_DUREE_REGLAGE = claAppGestionActiviteRessource.cntTypeImpositionReglage_Unique
         l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.AddACTIVITE_RESSOURCERow(l_oActiviteRessource)
         Return l_oPlanning
     End Function

@@ -45,7 +45,6 @@ Public Class DemarrageTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        RemoveHandler Application.ThreadException, AddressOf f_Erreur
         ' Les fenêtres ouvertes d'abord, la fenêtre principale (et son planning) ensuite
         f_Repondre(Sub()
                        For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -53,6 +52,7 @@ Public Class DemarrageTests
                        Next
                        _frmMain.Close()
                    End Sub)
+        RemoveHandler Application.ThreadException, AddressOf f_Erreur
         Try
             Directory.Delete(_strDossier, True)
         Catch ex As IOException
@@ -84,21 +84,28 @@ Public Class DemarrageTests
     End Function
 
     ''' <summary>
-    ''' Le temps de l'action, chaque nouvelle fenêtre est notée puis fermée (les boîtes de message
-    ''' et les dialogues modaux rendent ainsi la main) ; les fenêtres non modales ouvertes par
-    ''' l'action sont notées et fermées ensuite.
+    ''' Le temps de l'action, chaque nouvelle fenêtre modale (boîtes de message comprises) est notée
+    ''' puis fermée après le tic du minuteur, comme par l'utilisateur, jusqu'à ce qu'elle rende la
+    ''' main ; les fenêtres non modales ouvertes par l'action sont notées et fermées ensuite.
     ''' </summary>
     Private Sub f_Repondre(ByVal p_oAction As Action)
         Dim l_colAvant As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim l_colNotees As New Dictionary(Of Form, Integer)
         Dim l_oMinuteur As New Timer
         l_oMinuteur.Interval = 300
         AddHandler l_oMinuteur.Tick, Sub()
                                          For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                             If Not l_colAvant.Contains(l_oForm) AndAlso l_oForm.Modal Then
-                                                 l_colAvant.Add(l_oForm)
+                                             If l_colAvant.Contains(l_oForm) OrElse Not l_oForm.Modal Then Continue For
+                                             If Not l_colNotees.ContainsKey(l_oForm) Then
+                                                 l_colNotees(l_oForm) = 0
                                                  _colFenetres.Add(l_oForm.GetType.Name)
-                                                 l_oForm.Close()
                                              End If
+                                             ' Une fenêtre qui refuse de se fermer (saisie refusée) est
+                                             ' fermée ensuite sans validation de ses champs
+                                             l_colNotees(l_oForm) += 1
+                                             Dim l_oFenetre As Form = l_oForm
+                                             If l_colNotees(l_oForm) > 3 Then f_Sans_Validation(l_oFenetre)
+                                             l_oFenetre.BeginInvoke(New MethodInvoker(AddressOf l_oFenetre.Close))
                                          Next
                                      End Sub
         l_oMinuteur.Start()
@@ -114,6 +121,13 @@ Public Class DemarrageTests
                 _colFenetres.Add(l_oForm.GetType.Name)
                 l_oForm.Close()
             End If
+        Next
+    End Sub
+
+    Private Shared Sub f_Sans_Validation(ByVal p_oControle As Control)
+        p_oControle.CausesValidation = False
+        For Each l_oEnfant As Control In p_oControle.Controls
+            f_Sans_Validation(l_oEnfant)
         Next
     End Sub
 
@@ -162,8 +176,40 @@ Public Class DemarrageTests
         l_frmGantt.Action_SelectionnerNoeud(_frmMain.Planning.dsTache.TACHE(0).ID_TACHE, False)
         f_Repondre(Sub() f_Cliquer(p_strBouton))
 
+        ' La fenêtre s'ouvre la première, sans boîte de message ni erreur avant elle
         Assert.Empty(_colErreurs)
         Assert.Equal(p_strFenetre, _colFenetres.FirstOrDefault)
+    End Sub
+
+    <Fact>
+    Public Sub Clic_Droit_Sur_Une_Tache_Ouvre_Son_Menu_Puis_Son_Detail()
+        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = l_frmGantt.Gantt
+        Dim l_oMenu As ContextMenuStrip = f_Membre(Of ContextMenuStrip)(l_frmGantt, "popr_Tache")
+        Dim l_oNoeud As NETRONIC.XGantt.VcNode
+        Dim l_rectNoeud As Rectangle
+        Dim l_oClic As Point
+
+        ' Le clic droit au début de la barre de la première tâche visible
+        l_oGantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAllVisible)
+        l_oNoeud = l_oGantt.NodeCollection.FirstNode
+        l_frmGantt.Action_Aller_UneDate(CDate(l_oNoeud.DataField(1)))
+        Application.DoEvents()
+        l_rectNoeud = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, New Object() {l_oNoeud}), Rectangle)
+        l_oClic = New Point(l_rectNoeud.Left + Math.Min(5, l_rectNoeud.Width \ 2), l_rectNoeud.Top + l_rectNoeud.Height \ 2)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, New Object() {New MouseEventArgs(MouseButtons.Right, 1, l_oClic.X, l_oClic.Y, 0)})
+        Application.DoEvents()
+
+        ' Planning ouvert en lecture : le menu montre le détail, sans couper ni coller
+        Assert.True(l_oMenu.Visible)
+        Assert.True(l_oNoeud.Marked)
+        Assert.True(f_Membre(Of ToolStripMenuItem)(l_frmGantt, "pop_Tache_Detail").Visible)
+        Assert.False(f_Membre(Of ToolStripMenuItem)(l_frmGantt, "pop_Tache_Couper").Enabled)
+
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(l_frmGantt, "pop_Tache_Detail").PerformClick())
+        Assert.Empty(_colErreurs)
+        Assert.Equal("frmDetailTache", _colFenetres.FirstOrDefault)
     End Sub
 
 End Class
