@@ -1,0 +1,147 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports DirectPlanning
+Imports DirectPlanning.AppLayer
+Imports DirectPlanning.WinLayer
+
+''' <summary>
+''' Le programme démarré derrière la licence comme le fait Main (le sac, la couche fenêtres,
+''' frmMain, Formulaire_Initialiser), puis un planning de démonstration .dpl2 ouvert comme par la
+''' ligne de commande ; les outils des tests qui conduisent les travaux par ses fenêtres. Les
+''' boîtes de dialogue sont fermées par un minuteur, comme le ferait l'utilisateur, après la
+''' saisie que le test y fait.
+''' </summary>
+Public MustInherit Class ProgrammeTests
+    Implements IDisposable
+
+    Protected _strDossier As String = Path.Combine(Path.GetTempPath(), "winlayer-" & Guid.NewGuid.ToString("N"))
+    Protected _oBag As claBag
+    Protected _oWin As claWinMain
+    Protected _frmMain As frmMain
+    ' Fenêtres ouvertes pendant une action (nom du type), erreurs levées dans la boucle des messages
+    Protected _colFenetres As New List(Of String)
+    Protected _colErreurs As New List(Of Exception)
+
+    Protected Sub New(Optional ByVal p_strType As String = "industrie")
+        Directory.CreateDirectory(_strDossier)
+        AddHandler Application.ThreadException, AddressOf f_Erreur
+
+        ' Comme Main, la licence en moins (elle refuse toujours)
+        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
+        _oWin = New claWinMain(_oBag)
+        _oWin.Initialiser_Application()
+        _frmMain = New frmMain(_oBag)
+        _frmMain.WinMain = _oWin
+        _frmMain.Formulaire_Initialiser()
+        _frmMain.Show()
+        Application.DoEvents()
+
+        ' Le planning de démonstration de l'atelier, ouvert comme un fichier donné en argument
+        _oWin.Argument_Fichier = Path.Combine(_strDossier, "atelier.dpl2")
+        File.Copy(f_Demonstration(p_strType), _oWin.Argument_Fichier)
+        f_Repondre(Sub() _frmMain.Fichier_Ouvrir_Par_ArgumentLigneCommande())
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' Les fenêtres ouvertes d'abord, la fenêtre principale (et son planning) ensuite
+        f_Repondre(Sub()
+                       For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
+                           If l_oForm IsNot _frmMain AndAlso Not l_oForm.IsMdiChild AndAlso Not l_oForm.IsDisposed Then l_oForm.Close()
+                       Next
+                       _frmMain.Close()
+                   End Sub)
+        RemoveHandler Application.ThreadException, AddressOf f_Erreur
+        Try
+            Directory.Delete(_strDossier, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+#Region "Outils"
+
+    Protected Sub f_Erreur(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        _colErreurs.Add(e.Exception)
+    End Sub
+
+    ''' <summary>Le planning de démonstration d'un type (industrie, projet, service), copié à côté du programme.</summary>
+    Protected Shared Function f_Demonstration(Optional ByVal p_strType As String = "industrie") As String
+        Dim l_strDossier As String = Path.GetDirectoryName(GetType(ProgrammeTests).Assembly.Location)
+        Return Directory.GetFiles(Path.Combine(l_strDossier, "Exemples en Francais", p_strType), "*.dpl2")(0)
+    End Function
+
+    Protected Shared Function f_Membre(Of T)(ByVal p_oObjet As Object, ByVal p_strNom As String) As T
+        Dim l_oType As Type = p_oObjet.GetType
+        While l_oType IsNot Nothing
+            Dim l_oChamp As FieldInfo = l_oType.GetField(p_strNom, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If l_oChamp IsNot Nothing Then Return CType(l_oChamp.GetValue(p_oObjet), T)
+            Dim l_oPropriete As PropertyInfo = l_oType.GetProperty(p_strNom, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If l_oPropriete IsNot Nothing Then Return CType(l_oPropriete.GetValue(p_oObjet, Nothing), T)
+            l_oType = l_oType.BaseType
+        End While
+        Throw New MissingMemberException(p_oObjet.GetType.Name, p_strNom)
+    End Function
+
+    ''' <summary>
+    ''' Le temps de l'action, chaque nouvelle fenêtre modale (boîtes de message comprises) est notée
+    ''' puis fermée après le tic du minuteur, comme par l'utilisateur, jusqu'à ce qu'elle rende la
+    ''' main ; les fenêtres non modales ouvertes par l'action sont notées et fermées ensuite.
+    ''' </summary>
+    Protected Sub f_Repondre(ByVal p_oAction As Action, Optional ByVal p_oDialogue As Action(Of Form) = Nothing)
+        Dim l_colAvant As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim l_colNotees As New Dictionary(Of Form, Integer)
+        Dim l_oMinuteur As New Timer
+        l_oMinuteur.Interval = 300
+        AddHandler l_oMinuteur.Tick, Sub()
+                                         For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             If l_colAvant.Contains(l_oForm) OrElse Not l_oForm.Modal Then Continue For
+                                             If Not l_colNotees.ContainsKey(l_oForm) Then
+                                                 l_colNotees(l_oForm) = 0
+                                                 _colFenetres.Add(l_oForm.GetType.Name)
+                                                 ' La saisie du test dans le dialogue (valeurs, bouton) d'abord
+                                                 If p_oDialogue IsNot Nothing Then
+                                                     p_oDialogue(l_oForm)
+                                                     Continue For
+                                                 End If
+                                             End If
+                                             ' Une fenêtre qui refuse de se fermer (saisie refusée) est
+                                             ' fermée ensuite sans validation de ses champs
+                                             l_colNotees(l_oForm) += 1
+                                             Dim l_oFenetre As Form = l_oForm
+                                             If l_colNotees(l_oForm) > 3 Then f_Sans_Validation(l_oFenetre)
+                                             l_oFenetre.BeginInvoke(New MethodInvoker(AddressOf l_oFenetre.Close))
+                                         Next
+                                     End Sub
+        l_oMinuteur.Start()
+        Try
+            p_oAction()
+            Application.DoEvents()
+        Finally
+            l_oMinuteur.Stop()
+            l_oMinuteur.Dispose()
+        End Try
+        For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not l_colAvant.Contains(l_oForm) AndAlso l_oForm IsNot _frmMain AndAlso Not l_oForm.IsMdiChild Then
+                _colFenetres.Add(l_oForm.GetType.Name)
+                l_oForm.Close()
+            End If
+        Next
+    End Sub
+
+    Protected Shared Sub f_Sans_Validation(ByVal p_oControle As Control)
+        p_oControle.CausesValidation = False
+        For Each l_oEnfant As Control In p_oControle.Controls
+            f_Sans_Validation(l_oEnfant)
+        Next
+    End Sub
+
+    ''' <summary>Clic de l'utilisateur sur le bouton p_strBouton du ruban.</summary>
+    Protected Sub f_Cliquer(ByVal p_strBouton As String)
+        Dim l_oBouton As RibbonItem = f_Membre(Of RibbonItem)(_frmMain, p_strBouton)
+        GetType(RibbonItem).GetMethod("f_Cliquer", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oBouton, New Object() {Nothing})
+    End Sub
+
+#End Region
+
+End Class
