@@ -17,7 +17,7 @@ Public Class ctlDetailJourType
     Private _claGestionDetail As claAppGestionDetailJour
     Private _oBag As claBag
     Private _oPlanning As DirectPlanning.AppLayer.ClaAppPlanning
-    Private _ToolTip As ToolTip
+    Private _ToolTip As New ToolTip
     ''' <summary>
     ''' Night range bounds: a time at or after CONST_H_D_NUIT counts as the evening part, and a time
     ''' at or before CONST_H_F_NUIT counts as the morning part after midnight.

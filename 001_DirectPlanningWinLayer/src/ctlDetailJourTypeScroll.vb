@@ -376,7 +376,7 @@ Public Class ctlDetailJourTypeScroll
     Private _oPlanning As AppLayer.ClaAppPlanning
 
     'Déclaration d'une ToolTip
-    Private _ToolTip As ToolTip
+    Private _ToolTip As New ToolTip
 
 #End Region
 

@@ -123,8 +123,7 @@ Partial Public Class frmAdvConfigRoot
     ''' <summary>
     ''' Affiche le contrôle de la clé p_index. p_ctlConfig est le contrôle à créer pour cette clé :
     ''' la première fois il est initialisé, chargé depuis le planning et gardé ; ensuite le contrôle
-    ''' gardé est réaffiché (p_ctlConfig peut être Nothing). Faux si la clé n'a pas de contrôle ou si
-    ''' son chargement échoue.
+    ''' gardé est réaffiché (p_ctlConfig peut être Nothing). Faux si la clé n'a pas de contrôle.
     ''' </summary>
     Protected Function f_AfficheControle(ByVal p_index As Integer, ByVal p_ctlConfig As ctlConfigBase) As Boolean
         If p_ctlConfig IsNot Nothing Then
@@ -133,10 +132,9 @@ Partial Public Class frmAdvConfigRoot
             Else
                 p_ctlConfig.Formulaire_Conteneur = Me
                 p_ctlConfig.Controle_Initialiser()
-                If Not p_ctlConfig.Controle_Charger(_oPlanning) Then
-                    p_ctlConfig.Dispose()
-                    Return False
-                End If
+                ' Une rubrique encore sans configuration (entité non configurée) garde son
+                ' contrôle, vide, pour être activée
+                p_ctlConfig.Controle_Charger(_oPlanning)
                 _olstConfigControles.Add(p_index, p_ctlConfig)
             End If
         End If

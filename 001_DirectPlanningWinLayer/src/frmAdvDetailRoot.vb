@@ -129,9 +129,14 @@ Public Class frmAdvDetailRoot
 
     ''' <summary>
     ''' Élément p_Code chargé par la classe de gestion et affiché ; la fiche se ferme s'il n'est pas
-    ''' trouvé.
+    ''' trouvé. En création sans code, c'est un nouvel élément (frmDetailTache ouvre ainsi la
+    ''' tâche à créer).
     ''' </summary>
     Public Overridable Sub Formulaire_Saisie_Charger(ByVal p_Code As Object)
+        If _ModeSaisie = eModeSaisie.Creation AndAlso p_Code Is Nothing Then
+            Formulaire_Saisie_Initialiser()
+            Exit Sub
+        End If
         _oClassGestion.Decharger()
         If Not _oClassGestion.Charger(p_Code) Then
             _Btn_Escape_clic = True

@@ -259,7 +259,8 @@ Partial Public Class frmAdvListeRoot
         Dim l_oBouton As New ToolStripButton(p_strTexte, p_oImage, AddressOf f_Reference_Click)
         l_oBouton.Tag = p_Action
         l_oBouton.Alignment = ToolStripItemAlignment.Right
-        ts_bar_Liste.Items.Add(l_oBouton)
+        ' En tête de la barre : les listes cherchent leurs références parmi ses boutons
+        ts_bar_Liste.Items.Insert(0, l_oBouton)
 
         Dim l_oMenu As New ToolStripMenuItem(p_strTexte, p_oImage, AddressOf f_Reference_Click)
         l_oMenu.Name = cst_PREFIXE_REFERENCE & p_strTexte
@@ -288,6 +289,8 @@ Partial Public Class frmAdvListeRoot
         For Each l_oColonne As Colonne In _tabListeColonnes
             ' Une colonne sans colonne de table (filtre par relation) ne se montre pas
             If Not l_oTable.Columns.Contains(l_oColonne.Mapping) Then Continue For
+            ' Une colonne non proposée dont une colonne de relation montre la place n'y figure pas
+            If Not l_oColonne.blnVisualisable AndAlso f_Mapping_Repris(l_oColonne) Then Continue For
             l_oStyle.GridColumnStyles.Add(f_Creer_Colonne_Grille(l_oColonne, l_intPosition))
             l_intPosition += 1
         Next
@@ -296,6 +299,14 @@ Partial Public Class frmAdvListeRoot
         gri_Liste.TableStyles.Add(l_oStyle)
         gri_Liste.CalcAutosize()
         Return True
+    End Function
+
+    ' Vrai si une autre colonne de la liste montre la même colonne de la table
+    Private Function f_Mapping_Repris(ByVal p_oColonne As Colonne) As Boolean
+        For Each l_oAutre As Colonne In _tabListeColonnes
+            If l_oAutre IsNot p_oColonne AndAlso l_oAutre.Mapping = p_oColonne.Mapping Then Return True
+        Next
+        Return False
     End Function
 
     ' Colonne de grille d'une colonne de la liste
@@ -399,11 +410,12 @@ Partial Public Class frmAdvListeRoot
     End Sub
 
     ''' <summary>
-    ''' Liste en lecture seule : seules la consultation des éléments et les références restent.
+    ''' Liste en consultation : seules la consultation des éléments et les références restent ; les
+    ''' éléments s'ouvrent dans le mode de la liste (la liste des calendriers, en consultation par
+    ''' construction, ouvre un calendrier en modification quand le planning l'est).
     ''' </summary>
     Protected Sub Mode_Consultation()
         _blnModeConsultation = True
-        _ModeSaisie = eModeSaisie.Consultation
         For Each l_oItem As ToolStripItem In New ToolStripItem() {ts_btn_Liste_Nouveau, ts_btn_Liste_Dupliquer, ts_btn_Liste_Supprimer, _
                                                                   ts_pop_Liste_Nouveau, ts_pop_Liste_Dupliquer, ts_pop_Liste_Supprimer, _
                                                                   ts_btn_Liste_Up, ts_btn_Liste_Down, ts_btn_Couleur}
@@ -419,39 +431,34 @@ Partial Public Class frmAdvListeRoot
 
 #Region "Colonnes enregistrées"
     ''' <summary>
-    ''' Reprend les largeurs et la visibilité des colonnes enregistrées au registre du planning
-    ''' (_eChapitreSauvegarde, _eSousChapitreSauvegarde, _eCleSauvegarde) ; la liste les y écrit
-    ''' à sa fermeture.
+    ''' Reprend la visibilité des colonnes enregistrée au registre du planning (_eChapitreSauvegarde,
+    ''' _eSousChapitreSauvegarde, _eCleSauvegarde) : un booléen par colonne proposée, dans l'ordre de
+    ''' la liste ; la liste l'y écrit à sa fermeture.
     ''' </summary>
     Protected Sub f_Lecture_Colonne_Registre()
         _blnSauvegardeColonnes = True
         If _tabListeColonnes Is Nothing OrElse _oPlanning Is Nothing Then Exit Sub
 
-        Dim l_oValeur As Object = _oPlanning.SysRegistre.Get_Valeur_Registre(_eChapitreSauvegarde, _eSousChapitreSauvegarde, _eCleSauvegarde)
-        If l_oValeur Is Nothing OrElse IsDBNull(l_oValeur) Then Exit Sub
+        Dim l_tabVisibles() As Boolean = TryCast(_oPlanning.SysRegistre.Get_Valeur_Registre(_eChapitreSauvegarde, _eSousChapitreSauvegarde, _eCleSauvegarde), Boolean())
+        If l_tabVisibles Is Nothing Then Exit Sub
 
-        ' Format : NOM:LARGEUR:VISIBLE;NOM:LARGEUR:VISIBLE...
-        For Each l_strColonne As String In CStr(l_oValeur).Split(";"c)
-            Dim l_tabParties() As String = l_strColonne.Split(":"c)
-            If l_tabParties.Length <> 3 Then Continue For
-            Dim l_oColonne As Colonne = _tabListeColonnes.Find(l_tabParties(0))
-            If l_oColonne Is Nothing OrElse Not l_oColonne.blnVisualisable Then Continue For
-            Dim l_intLargeur As Integer
-            If Integer.TryParse(l_tabParties(1), l_intLargeur) AndAlso l_intLargeur > 0 Then l_oColonne.intWidth = l_intLargeur
-            l_oColonne.blnVisible = (l_tabParties(2) = "1")
+        Dim l_intIdx As Integer = 0
+        For Each l_oColonne As Colonne In _tabListeColonnes
+            If Not l_oColonne.blnVisualisable Then Continue For
+            If l_intIdx >= l_tabVisibles.Length Then Exit For
+            l_oColonne.blnVisible = l_tabVisibles(l_intIdx)
+            l_intIdx += 1
         Next
     End Sub
 
-    ' Écrit les largeurs et la visibilité des colonnes au registre du planning
+    ' Écrit la visibilité des colonnes au registre du planning
     Private Sub f_Ecriture_Colonne_Registre()
-        Dim l_oTexte As New System.Text.StringBuilder
+        Dim l_colVisibles As New List(Of Boolean)
 
         For Each l_oColonne As Colonne In _tabListeColonnes
-            If Not l_oColonne.blnVisualisable Then Continue For
-            If l_oTexte.Length > 0 Then l_oTexte.Append(";")
-            l_oTexte.Append(l_oColonne.strNom).Append(":").Append(l_oColonne.intWidth).Append(":").Append(If(l_oColonne.blnVisible, "1", "0"))
+            If l_oColonne.blnVisualisable Then l_colVisibles.Add(l_oColonne.blnVisible)
         Next
-        _oPlanning.SysRegistre.Set_Valeur_Registre(_eChapitreSauvegarde, _eSousChapitreSauvegarde, _eCleSauvegarde, l_oTexte.ToString)
+        _oPlanning.SysRegistre.Set_Valeur_Registre(_eChapitreSauvegarde, _eSousChapitreSauvegarde, _eCleSauvegarde, l_colVisibles.ToArray)
     End Sub
 
     ' Une colonne redimensionnée garde sa nouvelle largeur

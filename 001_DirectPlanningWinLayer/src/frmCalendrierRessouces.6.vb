@@ -463,7 +463,7 @@ Partial Public Class frmCalendrierRessouces
 
     Private Sub Formulaire_Configurer_Export()
 
-        For Each eTypeExport As eTypeExportFichier In [Enum].GetValues(GetType(eTypeExportFichier))
+        For Each eTypeExport As eTypeExportFichier In [Enum].GetValues(GetType(eTypeExportFichier)).Cast(Of eTypeExportFichier).Distinct
 
             Dim TypeExportTexte As String = claEnumAcces.GetDescription(eTypeExport)
             Dim TypeExportCodeLocalisation As String = claEnumAcces.GetCodeLocalisation(eTypeExport)

@@ -329,7 +329,7 @@ Partial Public Class frmCalendrierUnique
 
         ' One drop-down item is added per export type, in enum order. The Tag keeps the type for
         ' f_Exporte.
-        For Each eType In [Enum].GetValues(GetType(eTypeExportFichier))
+        For Each eType In [Enum].GetValues(GetType(eTypeExportFichier)).Cast(Of eTypeExportFichier).Distinct
             sDescription = claEnumAcces.GetDescription(eType)
             sCode = claEnumAcces.GetCodeLocalisation(eType)
             ' The source must parse as an integer for the CInt used in the GetText call below.

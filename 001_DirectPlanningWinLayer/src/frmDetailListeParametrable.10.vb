@@ -97,7 +97,7 @@ Partial Public Class frmDetailListeParametrable
         ' follows.
         Try
             Select Case _Id_TypeExport
-                Case eTypeExportFichier.Excel
+                Case eTypeExportFichier.XLSX
                     bRes1 = gri_Liste.ExportOpenXML(oExpFrm.FileName)
                 Case eTypeExportFichier.Csv
                     bRes1 = gri_Liste.ExportCSV(oExpFrm.FileName, ";")

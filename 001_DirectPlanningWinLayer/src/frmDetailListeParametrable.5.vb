@@ -178,7 +178,7 @@ Partial Public Class frmDetailListeParametrable
         Dim intBoucle As Integer
 
         ' Remplir le menu d'export
-        For Each intBoucle In [Enum].GetValues(GetType(eTypeExportFichier))
+        For Each intBoucle In [Enum].GetValues(GetType(eTypeExportFichier)).Cast(Of eTypeExportFichier).Distinct
             estFormatExport = CType(intBoucle, eTypeExportFichier)
             strLibExport = claEnumAcces.GetDescription(estFormatExport)
             strExportCodeLoc = claEnumAcces.GetCodeLocalisation(estFormatExport)

@@ -164,7 +164,8 @@ Partial Public Class frmFichiersRecents
     ''' Any close made by the user reports Cancel, whatever DialogResult held before.
     ''' </summary>
     Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' Mono signale aussi la fermeture par DialogResult (Ouvrir) comme UserClosing
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End If
         MyBase.OnFormClosing(e)

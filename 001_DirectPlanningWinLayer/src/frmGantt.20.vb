@@ -198,6 +198,7 @@ Partial Public Class frmGantt
         If _Formulaire_Charge Then
 
             ' parcourir tous les noeuds du gantt
+            _obj_Gantt.NodeCollection.SelectNodes(VcSelectionType.vcAll)
             For Each v_node As VcNode In _obj_Gantt.NodeCollection
 
                 ' Récupérer la Date de début de tache

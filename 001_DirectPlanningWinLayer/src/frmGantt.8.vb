@@ -403,7 +403,7 @@ Partial Public Class frmGantt
                     enuModeSaisie = eModeSaisie.STANDARD
                 End If
             Else
-                enuModeSaisie = eModeSaisie.LECTURE_SEULE
+                enuModeSaisie = eModeSaisie.Modification
             End If
 
             objFrmDetailMarqueur = New frmDetailMarqueur(_oBag, _oPlanning, Nothing)

@@ -32,7 +32,7 @@ Partial Public Class frmHistogrammeCharge
 
         ' Every entry shares the click handler f_Exporte. What tells the entries apart is the enum
         ' value kept in Tag and the enum name kept in Name.
-        For Each oEnum In [Enum].GetValues(GetType(eTypeExportFichier))
+        For Each oEnum In [Enum].GetValues(GetType(eTypeExportFichier)).Cast(Of eTypeExportFichier).Distinct
             sTexte = claEnumAcces.GetDescription(oEnum)
             sCodeLocalisation = claEnumAcces.GetCodeLocalisation(oEnum)
             iSourceLocalisation = claEnumAcces.GetSourceLocalisation(oEnum, 0)

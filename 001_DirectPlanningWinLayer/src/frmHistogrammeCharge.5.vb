@@ -298,17 +298,17 @@ Partial Public Class frmHistogrammeCharge
                 'sinon laisse l'application sans changer l'état
             End Try
 
-            If Not ExcelSheet Is Nothing Then
+            If Not ExcelSheet Is Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(ExcelSheet) Then
                 ' Only the .NET references are released, and the workbook stays open in Excel.
                 ' The sheet is released first, then the book, then the application.
                 Runtime.InteropServices.Marshal.ReleaseComObject(ExcelSheet)
                 ExcelSheet = Nothing
             End If
-            If Not ExcelBook Is Nothing Then
+            If Not ExcelBook Is Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(ExcelBook) Then
                 Runtime.InteropServices.Marshal.ReleaseComObject(ExcelBook)
                 ExcelBook = Nothing
             End If
-            If Not ExcelApp Is Nothing Then
+            If Not ExcelApp Is Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(ExcelApp) Then
                 Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApp)
                 ExcelApp = Nothing
             End If

@@ -10,7 +10,8 @@ Partial Class frmMDIRoot
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            CType(_oAppDonnee, claAppRoot).Dispose()
+            ' Mono libère deux fois une fenêtre MDI fermée (MdiClient puis WmClose)
+            CType(_oAppDonnee, claAppRoot)?.Dispose()
             _oAppDonnee = Nothing
 
             _oLocal = Nothing

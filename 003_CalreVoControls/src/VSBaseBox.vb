@@ -451,6 +451,21 @@ Public MustInherit Class VSBaseBox
         Return True
     End Function
 
+    ''' <summary>
+    ''' Une boîte qu'on ne peut pas modifier (désactivée ou en lecture seule) ne lève ni Validating
+    ''' ni Validated : rien n'y a été saisi (Mono valide tous les contrôles d'une fenêtre qui se
+    ''' ferme, .NET le seul contrôle actif).
+    ''' </summary>
+    Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+        If Not Me.Enabled OrElse Me.ReadOnly Then Return
+        MyBase.OnValidating(e)
+    End Sub
+
+    Protected Overrides Sub OnValidated(ByVal e As EventArgs)
+        If Not Me.Enabled OrElse Me.ReadOnly Then Return
+        MyBase.OnValidated(e)
+    End Sub
+
     Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles TextBox1.Validating
         Dim w_blnAnnule As Boolean
         ' Une saisie refusée garde le focus dans la boîte.

@@ -268,6 +268,8 @@ Public Class VSDataGrid
     ''' <summary>Selects the row and makes it current; it joins the selection of rows.</summary>
     Public Overloads Sub [Select](ByVal row As Integer)
         If row < 0 OrElse row >= f_Nb_Lignes() Then Return
+        ' Mono ne change la cellule courante que d'une grille dont la fenêtre existe
+        If Not Me.IsHandleCreated Then Me.CreateHandle()
         If _blnRowSelectionEnabled AndAlso Not _lstSelection.Contains(row) Then
             _lstSelection.Add(row)
             _lstSelection.Sort()
@@ -408,6 +410,15 @@ Public Class VSDataGrid
         MyBase.OnDataSourceChanged(e)
     End Sub
 
+    ''' <summary>
+    ''' Entering a read-only grid with no row edits nothing (Mono's DataGrid would open an editor on
+    ''' the new-row line, which a read-only grid doesn't show, and fail).
+    ''' </summary>
+    Protected Overrides Sub OnEnter(ByVal e As EventArgs)
+        If Me.ReadOnly AndAlso f_Nb_Lignes() = 0 Then Return
+        MyBase.OnEnter(e)
+    End Sub
+
     Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
         MyBase.OnCurrentCellChanged(e)
         f_Signaler_Selection()
@@ -537,6 +548,10 @@ Public Class VSDataGrid
         Next
 
         If oSource Is Nothing Then Return oTableau
+        ' Colonnes que la grille n'a pas encore liées à la source (jamais affichée) : liées ici
+        For Each oColonne As DataGridColumnStyle In lstColonnes
+            If oColonne.PropertyDescriptor Is Nothing Then oColonne.PropertyDescriptor = oSource.GetItemProperties.Find(oColonne.MappingName, True)
+        Next
         For intLigne As Integer = 0 To oSource.Count - 1
             Dim aoValeurs(lstColonnes.Count - 1) As Object
             Dim astrTextes(lstColonnes.Count - 1) As String

@@ -75,7 +75,8 @@ Public Class VSDateTimeBox
     End Property
 
     ''' <summary>
-    ''' Date de la boîte ; MinDate quand elle est nulle. Affecter Nothing la rend nulle.
+    ''' Date de la boîte ; MinDate quand elle est nulle. Affecter Nothing, ou une date avant
+    ''' MinDate (la date « sans contrainte » 31/12/1899 du programme), la rend nulle.
     ''' </summary>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property BoxDate() As Date
@@ -84,7 +85,7 @@ Public Class VSDateTimeBox
             Return _dteDate
         End Get
         Set(ByVal Value As Date)
-            If Value = Date.MinValue Then
+            If Value < Me.MinDate Then
                 Me.SetNullDate()
             Else
                 Me.f_Changer_Date(Value, False)

@@ -202,6 +202,7 @@ Namespace DirectPlanning.AppLayer
             Dim l_oMode As dsModeAffichage.MODE_AFFICHAGERow = _dsModeAffichage.MODE_AFFICHAGE.NewMODE_AFFICHAGERow
             For Each l_oColonne As DataColumn In _dsModeAffichage.MODE_AFFICHAGE.Columns
                 If l_oColonne.DataType Is GetType(Boolean) Then l_oMode(l_oColonne) = False
+                If l_oColonne.DataType Is GetType(String) Then l_oMode(l_oColonne) = String.Empty
             Next
             l_oMode.ID_MODE_AFFICHAGE = 1
             l_oMode.LIB_MODE_AFFICHAGE = "Standard"
@@ -210,11 +211,11 @@ Namespace DirectPlanning.AppLayer
             l_oMode.NB_LIGNE_PAR_TACHE = 1
             l_oMode.TAILLE_TEXTE = 8
             l_oMode.NUM_ECHELLE_TEMPS = 3
-            l_oMode.COEFF_ECHELLE_1 = 1
-            l_oMode.RAPPORT_ZOOM_ECHELLE_2 = 1
-            l_oMode.RAPPORT_ZOOM_ECHELLE_3 = 1
-            l_oMode.RAPPORT_ZOOM_ECHELLE_4 = 1
-            l_oMode.RAPPORT_ZOOM_ECHELLE_5 = 1
+            l_oMode.COEFF_ECHELLE_1 = 22
+            l_oMode.RAPPORT_ZOOM_ECHELLE_2 = 2
+            l_oMode.RAPPORT_ZOOM_ECHELLE_3 = 3
+            l_oMode.RAPPORT_ZOOM_ECHELLE_4 = 2
+            l_oMode.RAPPORT_ZOOM_ECHELLE_5 = 2
             l_oMode.ZONE_GROUPEMENT = "COD_GROUPE_RESSOURCE_1"
             l_oMode.ZONE_GROUPEMENT_AFFICHAGE = "COD_GROUPE_RESSOURCE_1"
             l_oMode.ZONE_GROUPEMENT_TRI = "ORDRE_GROUPE_RESSOURCE_1"

@@ -32,7 +32,9 @@ Namespace DirectPlanning
             Creation = 3
             Duplication = 4
             Suppression = 5
-            Selection = 6
+            ' Liste ouverte comme sélecteur : les sélecteurs sont configurés en consultation et y
+            ' reconnaissent la sélection (frmListeJoursTypeV2, frmListeJoursType)
+            Selection = Consultation
             ' Autres orthographes des appelants
             msAucun = Aucun
             SYS_Saisie_Aucune = Aucun
@@ -774,11 +776,12 @@ Namespace DirectPlanning
     ''' (MODE_AFFICHAGE_RESSOURCE.TYPE_GROUPE_OU_RESSOURCE).
     ''' </summary>
     Public Enum ePorteeRessource
-        Aucune = 0
-        Globale = 1
-        Groupe = 2
-        Ressource = 3
-        ' Autres orthographes des appelants (dont eTypeGroupeOuRessource)
+        Globale = 0
+        Groupe = 1
+        Ressource = 2
+        ' Autres orthographes des appelants (dont eTypeGroupeOuRessource) ; aucune restriction :
+        ' toutes les ressources
+        Aucune = Globale
         Aucun = Aucune
         TAUCUNE = Aucune
         Tous = Globale

@@ -25,7 +25,7 @@ Namespace DirectPlanning
             Do
                 Dim l_oLigne As dsSYS_REGISTRE.SYS_REGISTRERow = f_Ligne(eChapitreSysRegistre.Ordonnancement, f_SousChapitre_Niveau(p_intNiveau), PREFIXE_CLE_COEFF & l_intPosition.ToString, False)
                 If l_oLigne Is Nothing OrElse l_oLigne.IsVALEURNull Then Exit Do
-                l_oListe.Add(f_Lire_Coefficient(l_oLigne.VALEUR))
+                l_oListe.Add(f_Lire_Coefficient(l_oLigne.VALEUR, l_intPosition))
                 l_intPosition += 1
             Loop
             Return l_oListe
@@ -57,7 +57,7 @@ Namespace DirectPlanning
         Public Function Get_Coefficient_Ordo_V3(ByVal p_intNiveau As Integer, ByVal p_intPosition As Integer) As COEFF_ORDO_V3
             Dim l_oLigne As dsSYS_REGISTRE.SYS_REGISTRERow = f_Ligne(eChapitreSysRegistre.Ordonnancement, f_SousChapitre_Niveau(p_intNiveau), PREFIXE_CLE_COEFF & p_intPosition.ToString, False)
             If l_oLigne Is Nothing OrElse l_oLigne.IsVALEURNull Then Return Nothing
-            Return f_Lire_Coefficient(l_oLigne.VALEUR)
+            Return f_Lire_Coefficient(l_oLigne.VALEUR, p_intPosition)
         End Function
 
         ' Sous-chapitre du niveau de qualité 1 à 5 (les sous-chapitres Faible à TresEleve).
@@ -75,10 +75,12 @@ Namespace DirectPlanning
                 Convert.ToString(p_oCoeff.COEFF_EUI, CultureInfo.InvariantCulture)})
         End Function
 
-        Private Shared Function f_Lire_Coefficient(ByVal p_strValeur As String) As COEFF_ORDO_V3
+        ' Un jeu lu porte sa position dans la liste (à partir de 1) : c'est par elle que les
+        ' fenêtres de l'ordonnancement le modifient ou le suppriment.
+        Private Shared Function f_Lire_Coefficient(ByVal p_strValeur As String, ByVal p_intPosition As Integer) As COEFF_ORDO_V3
             Dim l_tab As String() = p_strValeur.Split(SEPARATEUR_COEFF)
             Dim l_oCoeff As New COEFF_ORDO_V3
-            l_oCoeff.ID_LIGNE = Integer.Parse(l_tab(0), CultureInfo.InvariantCulture)
+            l_oCoeff.ID_LIGNE = p_intPosition
             l_oCoeff.COEFF_CMAX = Decimal.Parse(l_tab(1), NumberStyles.Float, CultureInfo.InvariantCulture)
             l_oCoeff.COEFF_LMAX = Decimal.Parse(l_tab(2), NumberStyles.Float, CultureInfo.InvariantCulture)
             l_oCoeff.COEFF_ETI = Decimal.Parse(l_tab(3), NumberStyles.Float, CultureInfo.InvariantCulture)

@@ -86,7 +86,7 @@ Namespace DirectPlanning
         <Description("AFFICHE_VALEUR_CHARGE"), DefaultValue(False)> AfficheValeurCharge = 6
         <Description("AFFICHE_VALEUR_CHARGE_A_PLANIFIER"), DefaultValue(False)> AfficheValeurChargeAplanif = 7
         <Description("AFFICHE_VALEUR_DISPONIBILITE"), DefaultValue(False)> AfficheValeurDispo = 8
-        <Description("PORTEE"), DefaultValue(1)> ModeVisualisation = 9
+        <Description("PORTEE"), DefaultValue(0)> ModeVisualisation = 9
         <Description("SELECTION"), DefaultValue("")> RessourceSelection = 10
         ' Autres orthographes des appelants (même clé)
         <Description("ECHELLE")> Histo_Echelle = Echelle

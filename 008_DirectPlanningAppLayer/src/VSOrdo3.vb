@@ -70,6 +70,23 @@ Namespace DirectPlanning.VSOrdo3
 
 #End Region
 
+#Region "Comparaison"
+
+        ''' <summary>
+        ''' Deux jeux lus du registre sont le même jeu quand ils ont la même position (ID_LIGNE) :
+        ''' la fenêtre expert retire de la liste relue le jeu choisi dans sa grille.
+        ''' </summary>
+        Public Overrides Function Equals(ByVal obj As Object) As Boolean
+            Dim l_oAutre As COEFF_ORDO_V3 = TryCast(obj, COEFF_ORDO_V3)
+            Return l_oAutre IsNot Nothing AndAlso l_oAutre.ID_LIGNE = _intID_LIGNE
+        End Function
+
+        Public Overrides Function GetHashCode() As Integer
+            Return _intID_LIGNE
+        End Function
+
+#End Region
+
     End Class
 
     ''' <summary>

@@ -43,8 +43,16 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Chargement"
 
+        ''' <summary>
+        ''' Charge la configuration du numéro donné ; False, sans message, s'il n'est pas configuré.
+        ''' </summary>
         Public Overrides Function Charger(ByVal ParamArray p_tabCle() As Object) As Boolean
-            f_Normaliser(f_Trouver(p_tabCle))
+            Dim l_oRow As DataRow = f_Trouver(p_tabCle)
+            If l_oRow Is Nothing Then
+                Decharger()
+                Return False
+            End If
+            f_Normaliser(l_oRow)
             Return MyBase.Charger(p_tabCle)
         End Function
 

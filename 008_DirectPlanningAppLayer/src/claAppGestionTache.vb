@@ -105,6 +105,7 @@ Namespace DirectPlanning.AppLayer
             l_oTache.SUP_A_CONTROLER = 0
             l_oTache.DUREE_PASSAGE_PREVUE = CInt(_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.DUREE_TACHE_CREEE_DEFAUT))
             l_oTache.DATE_DEBUT_TACHE = Now.AddSeconds(-Now.Second).AddMilliseconds(-Now.Millisecond)
+            f_Initialiser_Valeurs(l_oTache)
             f_Charger_Enregistrement(l_oTache)
             f_Initialiser_Chargement()
             Dim l_strRessource As String = f_Ressource_Par_Defaut()

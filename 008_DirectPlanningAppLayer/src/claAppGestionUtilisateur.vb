@@ -63,8 +63,9 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Protected Overrides Sub f_Initialiser_Nouveau(ByVal p_oRow As DataRow, ByVal p_tabParametres() As Object)
             Dim l_oUser As dsSysUser.SYS_USERRow = CType(p_oRow, dsSysUser.SYS_USERRow)
-            ' Une copie (Dupliquer) garde les droits de l'utilisateur copié
-            Dim l_blnVierge As Boolean = l_oUser.IsNull("ID_USER")
+            ' Une copie (Dupliquer) garde les droits de l'utilisateur copié (l'identifiant,
+            ' auto-incrémenté, n'est jamais vide : c'est le login qui distingue la ligne vierge)
+            Dim l_blnVierge As Boolean = l_oUser.IsNull("LOGIN")
             Dim l_oMax As Object = _oPlanning.dsSysUser.SYS_USER.Compute("MAX(ID_USER)", "")
             l_oUser.ID_USER = If(IsDBNull(l_oMax), 1, CInt(l_oMax) + 1)
             If l_blnVierge Then
@@ -73,6 +74,8 @@ Namespace DirectPlanning.AppLayer
                 l_oUser.PRIVILEGES = 0
                 l_oUser.ID_MODE_AFFICHAGE_DEFAUT = 1
             End If
+            ' Les zones non remplies (identifiant, nom...) sont vides, pour la fiche qui les affiche
+            f_Initialiser_Valeurs(p_oRow)
         End Sub
 
 #End Region

@@ -782,7 +782,8 @@ Public Class VcTimeScaleSection
 End Class
 
 ''' <summary>
-''' Échelle de temps : son unité de base (minutes) et l'unité de ses libellés.
+''' Échelle de temps : son unité de base (minutes), l'unité de ses libellés, et la durée
+''' (minutes) dont la largeur d'unité (UnitWidth, en centièmes de millimètre) est la largeur.
 ''' </summary>
 Public Class VcTimeScale
     Inherits VcObjetConfiguration
@@ -791,11 +792,13 @@ Public Class VcTimeScale
     Private ReadOnly _lstSections As New List(Of VcTimeScaleSection)
     Friend MinutesUnite As Integer
     Friend MinutesLibelle As Integer
+    Friend MinutesLargeur As Integer
 
-    Friend Sub New(ByVal p_strNom As String, ByVal p_intMinutesUnite As Integer, ByVal p_intMinutesLibelle As Integer, ByVal p_intLargeurUnite As Integer)
+    Friend Sub New(ByVal p_strNom As String, ByVal p_intMinutesUnite As Integer, ByVal p_intMinutesLibelle As Integer, ByVal p_intMinutesLargeur As Integer, ByVal p_intLargeurUnite As Integer)
         _strNom = p_strNom
         MinutesUnite = p_intMinutesUnite
         MinutesLibelle = p_intMinutesLibelle
+        MinutesLargeur = p_intMinutesLargeur
         Section(0).UnitWidth = p_intLargeurUnite
     End Sub
 
@@ -863,7 +866,7 @@ Public Class VcTimeScaleCollection
     ''' </summary>
     Public Function TimeScaleByName(ByVal p_strNom As String) As VcTimeScale
         Dim oEchelle As VcTimeScale = Liste.Find(Function(t) t.Name = p_strNom)
-        If oEchelle Is Nothing Then oEchelle = Ajouter(New VcTimeScale(p_strNom, 60, 1440, 20))
+        If oEchelle Is Nothing Then oEchelle = Ajouter(New VcTimeScale(p_strNom, 60, 1440, 60, 660))
         Return oEchelle
     End Function
 

@@ -600,7 +600,7 @@ Partial Public Class VcGantt
     ''' </summary>
     Private Sub f_Terminer_Echelle()
         Dim oSection As VcTimeScaleSection = _oEchelles.Active.Section(0)
-        Dim intLargeur As Integer = Math.Max(0, oSection.UnitWidth + (_oPointCourant.X - _oPointDepart.X) \ 4)
+        Dim intLargeur As Integer = Math.Max(0, oSection.UnitWidth + CInt((_oPointCourant.X - _oPointDepart.X) / 4 / PIXELS_PAR_CENTIEME_MM))
         Dim oArgs As New VcTimeScaleSectionRescalingEventArgs(intLargeur)
         RaiseEvent VcTimeScaleSectionRescaling(Me, oArgs)
         If oArgs.Refuse OrElse intLargeur <= 0 Then Return

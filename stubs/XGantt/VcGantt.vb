@@ -25,6 +25,8 @@ Public Class VcGantt
     Private Const HAUTEUR_ENTETE_GROUPE As Integer = 18
     Private Const HAUTEUR_LIGNE_MINI As Integer = 20
     Private Const LARGEUR_TABLE_BASE As Integer = 190
+    ' Pixels d'un centième de millimètre (écran à 96 points par pouce)
+    Private Const PIXELS_PAR_CENTIEME_MM As Double = 96 / 2540
 
 #End Region
 
@@ -299,12 +301,15 @@ Public Class VcGantt
         _oMaps.MapByName("Map Couleur")
         _oMaps.MapByName("Map Pattern Marqueur")
 
-        ' Échelles : unité de base et unité des libellés, en minutes (43200 : le mois)
-        _oEchelles.Ajouter(New VcTimeScale("Minutes", 15, 60, 20))
-        _oEchelles.Ajouter(New VcTimeScale("Hours", 60, 1440, 30))
-        _oEchelles.Ajouter(New VcTimeScale("Days", 360, 1440, 30))
-        _oEchelles.Ajouter(New VcTimeScale("Weeks", 1440, 10080, 20))
-        _oEchelles.Ajouter(New VcTimeScale("Months", 10080, 43200, 40))
+        ' Échelles : unité de base et unité des libellés, en minutes (43200 : le mois), puis la
+        ' durée que mesure la largeur d'unité (la minute, l'heure, puis le jour : le rapport de
+        ' zoom de deux échelles voisines est celui de leurs largeurs, comme le calculent les
+        ' coefficients des modes d'affichage) et la largeur par défaut du programme
+        _oEchelles.Ajouter(New VcTimeScale("Minutes", 15, 60, 1, 22))
+        _oEchelles.Ajouter(New VcTimeScale("Hours", 60, 1440, 60, 660))
+        _oEchelles.Ajouter(New VcTimeScale("Days", 360, 1440, 1440, 5280))
+        _oEchelles.Ajouter(New VcTimeScale("Weeks", 1440, 10080, 1440, 2640))
+        _oEchelles.Ajouter(New VcTimeScale("Months", 10080, 43200, 1440, 1320))
         _oEchelles.Active = _oEchelles.TimeScaleByName("Days")
 
         ' Table de gauche : libellé des groupes et des sous-groupes
@@ -960,9 +965,9 @@ Public Class VcGantt
             Dim dblPixels As Double
             Select Case p_eAction
                 Case VcScrollAction.saSmallStep
-                    dblPixels = Math.Max(1, _oEchelles.Active.Section(0).UnitWidth * _shtZoom / 100.0)
+                    dblPixels = Math.Max(1, _oEchelles.Active.MinutesUnite * Pixels_Par_Minute())
                 Case VcScrollAction.saSmallStepBack
-                    dblPixels = -Math.Max(1, _oEchelles.Active.Section(0).UnitWidth * _shtZoom / 100.0)
+                    dblPixels = -Math.Max(1, _oEchelles.Active.MinutesUnite * Pixels_Par_Minute())
                 Case VcScrollAction.saLargeStep
                     dblPixels = dblLargeur / 2
                 Case VcScrollAction.saLargeStepBack
@@ -1047,7 +1052,7 @@ Public Class VcGantt
     Friend Function Pixels_Par_Minute() As Double
         Dim oEchelle As VcTimeScale = _oEchelles.Active
         If oEchelle Is Nothing Then Return 1
-        Return oEchelle.Section(0).UnitWidth * _shtZoom / 100.0 / oEchelle.MinutesUnite
+        Return oEchelle.Section(0).UnitWidth * PIXELS_PAR_CENTIEME_MM * _shtZoom / 100.0 / oEchelle.MinutesLargeur
     End Function
 
     ''' <summary>
