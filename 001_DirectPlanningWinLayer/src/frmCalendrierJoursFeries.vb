@@ -2081,7 +2081,7 @@ Public Class frmCalendrierJoursFeries
 
         ' Example: code "GB" and year 2024 give
         ' StartupPath\xml\Holidays\2024\Holidays_GB_2024.xml.
-        Dim v_strFichier As String = Application.StartupPath & "\xml\Holidays\" & p_intAnnee & "\Holidays_" & p_strCodePays & "_" & p_intAnnee & ".xml"
+        Dim v_strFichier As String = IO.Path.Combine(Application.StartupPath, "Xml", "Holidays", CStr(p_intAnnee), "Holidays_" & p_strCodePays & "_" & p_intAnnee & ".xml")
 
         Return v_strFichier
 

@@ -39,7 +39,10 @@ Public Class frmConfigRoot
             Formulaire_Saisie_Abandonner()
             Return True
         End If
-        Return Formulaire_Saisie_Enregistrer(_blnConfirmerEnregistrement)
+        ' Une configuration enregistrée ferme la fenêtre avec OK (frmConfigGenerale ne le note pas)
+        If Not Formulaire_Saisie_Enregistrer(_blnConfirmerEnregistrement) Then Return False
+        _SaisieEnregistree = True
+        Return True
     End Function
 #End Region
 

@@ -18,6 +18,8 @@ Public Class frmDetailRoot
     Protected _IdModif As Integer
     ' Table de libellés de la fiche ouverte par Formulaire_Configurer_Libelle
     Protected _TableLibelles As eTableLibelles
+    ' Élément de Formulaire_Configurer_Identifiant à charger à l'ouverture de la fiche
+    Private _blnChargementEnAttente As Boolean = False
 #End Region
 
 #Region "Constructeurs"
@@ -45,25 +47,34 @@ Public Class frmDetailRoot
     End Function
 
     ''' <summary>
-    ''' Configure la fiche puis l'ouvre sur l'élément p_Identifiant : nouvelle saisie en
-    ''' création, copie en duplication, chargement sinon.
+    ''' Configure la fiche pour l'élément p_Identifiant, sans toucher à ses champs ; elle s'ouvre
+    ''' sur lui (nouvelle saisie en création, copie en duplication, chargement sinon), sauf si la
+    ''' fiche dérivée l'a chargé elle-même entre-temps (frmDetailListeParametrable).
     ''' </summary>
     Public Overridable Function Formulaire_Configurer_Identifiant(ByVal p_Mode As eModeSaisie, ByVal p_Identifiant As Integer) As Boolean
         If Not Formulaire_Configurer(p_Mode) Then Return False
         _IdModif = p_Identifiant
         Formulaire_Agencer()
         Formulaire_Localiser()
-        Select Case _ModeSaisie
-            Case eModeSaisie.Creation
-                Formulaire_Saisie_Initialiser()
-            Case eModeSaisie.Duplication
-                Formulaire_Saisie_Dupliquer(p_Identifiant)
-            Case Else
-                Formulaire_Saisie_Charger(p_Identifiant)
-        End Select
-        _FormulaireCharge = True
+        _blnChargementEnAttente = True
         Return True
     End Function
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        If _blnChargementEnAttente AndAlso Not _FormulaireCharge Then
+            Select Case _ModeSaisie
+                Case eModeSaisie.Creation
+                    Formulaire_Saisie_Initialiser()
+                Case eModeSaisie.Duplication
+                    Formulaire_Saisie_Dupliquer(_IdModif)
+                Case Else
+                    Formulaire_Saisie_Charger(_IdModif)
+            End Select
+            _FormulaireCharge = True
+        End If
+        _blnChargementEnAttente = False
+        MyBase.OnLoad(e)
+    End Sub
 
     ''' <summary>
     ''' Fiche de saisie du libellé d'un élément d'une table : ouverte sur l'élément p_Id.

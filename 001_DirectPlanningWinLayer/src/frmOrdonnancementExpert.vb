@@ -643,15 +643,16 @@ Public Class frmOrdonnancementExpert
     End Sub
 
     Private Sub btn_fermer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_fermer.Click
-        Action_fermerFormulaire()
+        Me.Close()
     End Sub
 
     Private Sub frmOrdonnancementExpert_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing is always cancelled and routed through the same validation as the Fermer button.
-        ' The form is only hidden, so the same instance and its state stay alive for the next
-        ' display.
-        e.Cancel = True
+        ' Closing is routed through the validation, which hides the form when it passes; it is
+        ' cancelled while the form stays shown. A modal display is not disposed on closing, so the
+        ' same instance and its state stay alive for the next display (a modal form that is only
+        ' hidden never ends its dialog on Mono, and leaves the other windows disabled).
         Me.Action_fermerFormulaire()
+        e.Cancel = Me.Visible
     End Sub
 
 

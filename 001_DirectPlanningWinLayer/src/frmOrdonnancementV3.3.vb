@@ -476,7 +476,7 @@ Partial Public Class frmOrdonnancementV3
         ' i+1 restored, then is saved as a session while trb_qualite shows that level.
         For i = 0 To 4
 
-            _frmConfigExpert.Action_RestoreParametres(i)
+            _frmConfigExpert.Action_RestoreParametres(i + 1)
             Action_Coefficient_Par_Defaut(i + 1)
             ' ajout manuel ici. se produit sur le changement du trackbar
             Me.trb_qualite.Value = i

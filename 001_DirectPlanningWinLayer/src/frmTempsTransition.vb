@@ -112,7 +112,7 @@ Public Class frmTempsTransition
 
         'modif 2584 si l'utilisateur n'a pas les droits alors en lecture seule
         If Not _oPlanning.Utilisateur_Courant.Test_Role(ePrivilegesUtilisateur.Saisie_Donnees_Techniques) _
-       Or _oPlanning.ModeSaisie = eModeSaisie.Modification _
+       Or _oPlanning.ModeSaisie = eModeSaisie.Consultation _
        Or _oPlanning.Utilisateur_Courant.Niveau_Acces = DirectPlanning.eNiveauAccesUtilisateur.LectureSeule Then
 
             _blnModification = False

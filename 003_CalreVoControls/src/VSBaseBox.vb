@@ -468,6 +468,8 @@ Public MustInherit Class VSBaseBox
 
     Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles TextBox1.Validating
         Dim w_blnAnnule As Boolean
+        ' Rien à contrôler dans une boîte qu'on ne peut pas modifier (voir OnValidating)
+        If Not Me.Enabled OrElse Me.ReadOnly Then Return
         ' Une saisie refusée garde le focus dans la boîte.
         If Not Me.f_Valider(w_blnAnnule) Then e.Cancel = True
     End Sub

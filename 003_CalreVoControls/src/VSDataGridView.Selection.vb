@@ -316,13 +316,15 @@ Partial Public Class VSDataGridView
             _intLigneAncre = oTest.RowIndex
         End If
 
+        ' Cellule déjà sélectionnée avant le clic (la grille de Mono sélectionne aussi au clic droit)
+        Dim blnSelectionnee As Boolean = oTest.Type = DataGridViewHitTestType.Cell AndAlso Me.Rows(oTest.RowIndex).Cells(oTest.ColumnIndex).Selected
         f_Debut_Selection()
         Try
             MyBase.OnMouseDown(e)
             If e.Button = MouseButtons.Left Then
                 f_Selection_Clic(oTest, blnAjout, blnEtendre)
             ElseIf e.Button = MouseButtons.Right AndAlso _blnAutomaticSelectionOnRightClick AndAlso oTest.Type = DataGridViewHitTestType.Cell Then
-                If Not Me.Rows(oTest.RowIndex).Cells(oTest.ColumnIndex).Selected Then
+                If Not blnSelectionnee Then
                     If f_Est_Selectionnable(oTest.ColumnIndex) Then
                         _eTypeDemande = eDataGridViewTypeSelection.Cells
                         Me.ClearSelection()

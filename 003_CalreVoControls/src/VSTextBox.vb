@@ -127,8 +127,8 @@ Public Class VSTextBox
 #Region "Validation"
 
     ''' <summary>
-    ''' Type texte : toute saisie est valable. Type numérique : une saisie vide vaut 0 (refusée si
-    ''' ZeroValue interdit zéro) ; sinon le nombre doit se lire, être entier pour le type Entier,
+    ''' Type texte : toute saisie est valable. Type numérique : une saisie vide vaut 0 (et reste
+    ''' vide si ZeroValue interdit zéro) ; sinon le nombre doit se lire, être entier pour le type Entier,
     ''' tenir entre MinValue et MaxValue et ne pas être un zéro interdit. La boîte reprend le
     ''' nombre mis en forme ; p_Value reçoit la valeur (Decimal).
     ''' </summary>
@@ -137,9 +137,10 @@ Public Class VSTextBox
         Dim w_strTexte As String = p_Text.Trim
         Dim w_decValeur As Decimal = 0
         If w_strTexte.Length = 0 Then
+            ' Zéro interdit : seul un zéro saisi est refusé, la boîte peut rester vide
             If Me.ZeroValue = eTextBoxZero.VSZERO_INTERDIT Then
-                Me.f_Afficher_Message(Msg_IncorrectValue)
-                Return False
+                p_Value = w_decValeur
+                Return True
             End If
         Else
             If Not VSNombre.f_Lire(w_strTexte, w_decValeur) _

@@ -232,8 +232,8 @@ Public Class VSUniteTextBox
 #Region "Validation"
 
     ''' <summary>
-    ''' Texte : toute saisie est valable. Sinon une saisie vide vaut 0 (refusée si ZeroValue
-    ''' interdit zéro) ; une durée doit suivre un des formats de durée, un nombre se lire (entier
+    ''' Texte : toute saisie est valable. Sinon une saisie vide vaut 0 (et reste vide, sans
+    ''' valeur, si ZeroValue interdit zéro) ; une durée doit suivre un des formats de durée, un nombre se lire (entier
     ''' pour le type Entier) ; la valeur doit tenir entre 0 et MaxValue. La boîte reprend la valeur
     ''' mise en forme ; p_Value la reçoit (Long, ou Decimal pour le type décimal).
     ''' </summary>
@@ -261,6 +261,11 @@ Public Class VSUniteTextBox
             End If
         End If
         If w_decValeur = 0 AndAlso Me.ZeroValue = eTextBoxZero.VSZERO_INTERDIT Then
+            ' Zéro interdit : seul un zéro saisi est refusé, la boîte peut rester vide
+            If w_strTexte.Length = 0 Then
+                p_Value = Nothing
+                Return True
+            End If
             Me.f_Afficher_Message(Msg_IncorrectValue)
             Return False
         End If

@@ -16,7 +16,7 @@ Namespace DirectPlanning.AppLayer
 
         Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
-        ' Codes déjà retrouvés à partir d'un libellé : "clé de zone|libellé" -> code
+        ' Codes déjà retrouvés à partir d'un nom de groupe : "clé de zone|nom" -> code
         Private _dicCodes As New Dictionary(Of String, String)
 
 #End Region
@@ -146,13 +146,16 @@ Namespace DirectPlanning.AppLayer
 #Region "Eléments désignés par un nom de groupe"
 
         ''' <summary>
-        ''' Code de l'élément désigné par le nom d'un groupe du Gantt : le nom est le code, sauf
-        ''' pour une zone de libellé où le code est retrouvé par le libellé (ou entre crochets
-        ''' après lui : "libellé [code]").
+        ''' Code de l'élément désigné par le nom d'un groupe du Gantt. Le nom suit la zone de tri
+        ''' de la projection : le code, le libellé (ou "libellé [code]") ou le numéro d'ordre
+        ''' ("000001") de l'élément, suivi de " [*]" sur la ligne des tâches à planifier. Pour une
+        ''' zone de libellé, un libellé inconnu ne donne aucun code ; sinon le nom reste le code.
         ''' </summary>
         Public Function GetCode_ByZone(ByVal p_oZone As claZoneDonnee, ByVal p_strNom As String) As String
             Dim l_strNom As String = If(p_strNom, String.Empty).Trim
-            If p_oZone Is Nothing OrElse p_oZone.Prefixe <> "LIB" Then Return l_strNom
+            If l_strNom.EndsWith(" [*]", StringComparison.Ordinal) Then l_strNom = l_strNom.Substring(0, l_strNom.Length - 4).Trim
+            If p_oZone Is Nothing Then Return l_strNom
+            If p_oZone.Prefixe <> "LIB" AndAlso f_Element_Par_Code(p_oZone, l_strNom) IsNot Nothing Then Return l_strNom
 
             Dim l_intCrochet As Integer = l_strNom.LastIndexOf(" [", StringComparison.Ordinal)
             If l_intCrochet >= 0 AndAlso l_strNom.EndsWith("]", StringComparison.Ordinal) Then
@@ -167,12 +170,14 @@ Namespace DirectPlanning.AppLayer
             If l_oTable.Key IsNot Nothing Then
                 For Each l_oRow As DataRow In l_oTable.Key.Select("", "", DataViewRowState.CurrentRows)
                     If l_oRow.Table.Columns.Contains("NUM_" & l_oTable.Value) AndAlso CInt(l_oRow("NUM_" & l_oTable.Value)) <> p_oZone.NumDonnee Then Continue For
-                    If f_Texte(l_oRow("LIB_" & l_oTable.Value)) = l_strNom Then
+                    If f_Texte(l_oRow("LIB_" & l_oTable.Value)) = l_strNom OrElse (l_oRow.Table.Columns.Contains("ORDRE") AndAlso Not IsDBNull(l_oRow("ORDRE")) _
+                       AndAlso CInt(l_oRow("ORDRE")).ToString("000000", CultureInfo.InvariantCulture) = l_strNom) Then
                         l_strCode = f_Texte(l_oRow("COD_" & l_oTable.Value))
                         Exit For
                     End If
                 Next
             End If
+            If l_strCode.Length = 0 AndAlso p_oZone.Prefixe <> "LIB" Then l_strCode = l_strNom
             _dicCodes(l_strCleCache) = l_strCode
             Return l_strCode
         End Function

@@ -153,10 +153,13 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         ''' <summary>
-        ''' Valeur par défaut du membre (lue par .Value) ; à défaut, la valeur numérique du membre.
+        ''' Valeur par défaut du membre (lue par .Value), ou celle de son attribut DefaultValue (code
+        ''' pays des jours fériés) ; à défaut, la valeur numérique du membre.
         ''' </summary>
         Public Shared Function GetTypeValeurDefaut(ByVal p_eValeur As [Enum]) As AttributValeurDefaut
             Dim l_oAttribut As AttributValeurDefaut = f_Attribut(Of AttributValeurDefaut)(p_eValeur)
+            Dim l_oDefaut As DefaultValueAttribute = f_Attribut(Of DefaultValueAttribute)(p_eValeur)
+            If l_oAttribut Is Nothing AndAlso l_oDefaut IsNot Nothing Then Return New AttributValeurDefaut(l_oDefaut.Value)
             If l_oAttribut Is Nothing Then Return New AttributValeurDefaut(Convert.ToInt32(p_eValeur))
             Return l_oAttribut
         End Function

@@ -548,7 +548,11 @@ Partial Public Class VcGantt
         If _oLigneDepart.Groupe IsNot Nothing Then f_Poser_Groupe(oNoeud, _oLigneDepart.Groupe)
 
         Noeud_Ajouter(oNoeud)
-        Marquer_Seul(oNoeud)
+        ' Le noeud créé est seul marqué, sans VcNodesMarked : l'application n'a pas encore sa
+        ' tâche (VcNodeCreating la crée).
+        For Each oAutre As VcNode In Noeuds
+            oAutre.Marked = oAutre Is oNoeud
+        Next
         Dim oArgs As New VcNodeCreatingEventArgs(oNoeud)
         RaiseEvent VcNodeCreating(Me, oArgs)
         If oArgs.Refuse Then Noeud_Supprimer(oNoeud)

@@ -136,8 +136,8 @@ Public Class VSSaisieTests
     End Sub
 
     ''' <summary>
-    ''' ZeroValue: shown as "0" (an empty entry becomes 0), shown empty, or refused together with
-    ''' an empty entry.
+    ''' ZeroValue: shown as "0" (an empty entry becomes 0), shown empty, or refused when typed (the
+    ''' box may stay empty: ctlConfigImportExport clears its purge box to turn purging off).
     ''' </summary>
     <Fact>
     Public Sub Numerique_Traitement_Du_Zero()
@@ -154,7 +154,8 @@ Public Class VSSaisieTests
 
         Dim oInterdit As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.Integer, .ZeroValue = eTextBoxZero.vsDenied})
         Assert.Single(f_Saisir(oInterdit, "0"))
-        Assert.Single(f_Saisir(oInterdit, ""))
+        Assert.Empty(f_Saisir(oInterdit, ""))
+        Assert.Equal("", oInterdit.BoxText)
     End Sub
 
     ''' <summary>

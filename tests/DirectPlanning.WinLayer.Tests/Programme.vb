@@ -91,17 +91,30 @@ Public MustInherit Class ProgrammeTests
     Protected Sub f_Repondre(ByVal p_oAction As Action, Optional ByVal p_oDialogue As Action(Of Form) = Nothing)
         Dim l_colAvant As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Dim l_colNotees As New Dictionary(Of Form, Integer)
+        Dim l_colEnSaisie As New HashSet(Of Form)
         Dim l_oMinuteur As New Timer
         l_oMinuteur.Interval = 300
         AddHandler l_oMinuteur.Tick, Sub()
                                          For Each l_oForm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                             If l_colAvant.Contains(l_oForm) OrElse Not l_oForm.Modal Then Continue For
+                                             If l_colAvant.Contains(l_oForm) OrElse Not l_oForm.Modal OrElse l_colEnSaisie.Contains(l_oForm) Then Continue For
                                              If Not l_colNotees.ContainsKey(l_oForm) Then
                                                  l_colNotees(l_oForm) = 0
                                                  _colFenetres.Add(l_oForm.GetType.Name)
-                                                 ' La saisie du test dans le dialogue (valeurs, bouton) d'abord
+                                                 ' La saisie du test dans le dialogue (valeurs, bouton) d'abord,
+                                                 ' hors du tic : un dialogue qu'elle ouvre est servi à son tour
+                                                 ' (le minuteur ne tique pas pendant son propre tic)
                                                  If p_oDialogue IsNot Nothing Then
-                                                     p_oDialogue(l_oForm)
+                                                     Dim l_oDialogue As Form = l_oForm
+                                                     l_colEnSaisie.Add(l_oDialogue)
+                                                     l_oDialogue.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                  Try
+                                                                                                      p_oDialogue(l_oDialogue)
+                                                                                                  Catch ex As Exception
+                                                                                                      _colErreurs.Add(ex)
+                                                                                                  Finally
+                                                                                                      l_colEnSaisie.Remove(l_oDialogue)
+                                                                                                  End Try
+                                                                                              End Sub))
                                                      Continue For
                                                  End If
                                              End If
@@ -138,8 +151,55 @@ Public MustInherit Class ProgrammeTests
 
     ''' <summary>Clic de l'utilisateur sur le bouton p_strBouton du ruban.</summary>
     Protected Sub f_Cliquer(ByVal p_strBouton As String)
-        Dim l_oBouton As RibbonItem = f_Membre(Of RibbonItem)(_frmMain, p_strBouton)
-        GetType(RibbonItem).GetMethod("f_Cliquer", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oBouton, New Object() {Nothing})
+        f_Cliquer_Element(f_Membre(Of RibbonItem)(_frmMain, p_strBouton))
+    End Sub
+
+    ''' <summary>Clic sur un élément du ruban (bouton, élément d'une liste déroulante...).</summary>
+    Protected Shared Sub f_Cliquer_Element(ByVal p_oElement As RibbonItem)
+        GetType(RibbonItem).GetMethod("f_Cliquer", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oElement, New Object() {Nothing})
+    End Sub
+
+    ''' <summary>Clic sur le bouton ou l'élément de barre d'outils p_strBouton d'une fenêtre.</summary>
+    Protected Shared Sub f_Cliquer_Bouton(ByVal p_oForm As Form, ByVal p_strBouton As String)
+        Dim l_oBouton As Object = f_Membre(Of Object)(p_oForm, p_strBouton)
+        If TypeOf l_oBouton Is ToolStripItem Then
+            CType(l_oBouton, ToolStripItem).PerformClick()
+        Else
+            CType(l_oBouton, Button).PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>Réponse à une boîte de message par son bouton de texte p_strTexte (Yes, No...).</summary>
+    Protected Shared Sub f_Repondre_Message(ByVal p_oForm As Form, ByVal p_strTexte As String)
+        For Each l_oBouton As Button In p_oForm.Controls.OfType(Of Button).ToList
+            If l_oBouton.Text.Replace("&", "") = p_strTexte Then
+                l_oBouton.PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Le programme lit les fichiers livrés avec lui (modèles, jours fériés...) à côté du programme
+    ''' lancé (Application.StartupPath), ici le lanceur des tests : le dossier p_strDossier livré
+    ''' avec le programme y est copié le temps de l'action, s'il n'y est pas.
+    ''' </summary>
+    Protected Shared Sub f_Avec_Dossier_Programme(ByVal p_strDossier As String, ByVal p_oAction As Action)
+        Dim l_strSource As String = Path.Combine(Path.GetDirectoryName(GetType(ProgrammeTests).Assembly.Location), p_strDossier)
+        Dim l_strCible As String = Path.Combine(Application.StartupPath, p_strDossier)
+        Dim l_blnCopie As Boolean = Not Directory.Exists(l_strCible)
+        If l_blnCopie Then
+            For Each l_strFichier As String In Directory.GetFiles(l_strSource, "*", SearchOption.AllDirectories)
+                Dim l_strCopie As String = Path.Combine(l_strCible, l_strFichier.Substring(l_strSource.Length + 1))
+                Directory.CreateDirectory(Path.GetDirectoryName(l_strCopie))
+                File.Copy(l_strFichier, l_strCopie)
+            Next
+        End If
+        Try
+            p_oAction()
+        Finally
+            If l_blnCopie Then Directory.Delete(l_strCible, True)
+        End Try
     End Sub
 
 #End Region

@@ -1266,7 +1266,7 @@ Namespace DirectPlanning
                 Me.columnID_MODE_AFFICHAGE.AllowDBNull = false
                 Me.columnID_MODE_AFFICHAGE.Unique = true
                 Me.columnORDRE.DefaultValue = 0
-                Me.columnFLAG_ACTIF.DefaultValue = false
+                Me.columnFLAG_ACTIF.DefaultValue = true
                 Me.columnNB_LIGNE_PAR_TACHE.DefaultValue = 0
                 Me.columnAFFICHE_MARQUEUR.DefaultValue = false
                 Me.columnTAILLE_TEXTE.DefaultValue = 0

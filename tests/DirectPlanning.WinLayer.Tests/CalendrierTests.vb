@@ -1,0 +1,419 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports CalreVo.Controls
+Imports DirectPlanning
+Imports DirectPlanning.AppLayer
+Imports DirectPlanning.WinLayer
+
+''' <summary>
+''' Les travaux du ruban Calendrier, conduits par leurs fenêtres sur le planning de démonstration
+''' de l'atelier (une semaine type STANDARD, les jours types TRAVAIL et CHOME, un calendrier par
+''' machine ; la tâche 2 de TOUR1, commencée, est du lundi 5 janvier 2026).
+''' </summary>
+Public Class CalendrierTests
+    Inherits ProgrammeTests
+
+    Private Shared ReadOnly LUNDI As New Date(2026, 1, 5)
+
+    Public Sub New()
+        ' Le planning en modification, comme une base passée en modification (le fichier
+        ' .dpl2 s'ouvre en consultation)
+        _frmMain.Planning.ModeSaisie = eModeSaisie.Modification
+        _colFenetres.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub J51_Semaine_Type_D_Une_Machine_Replanifie_Ses_Taches()
+        f_Ajouter_Semaine_Fermee()
+        Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
+        Assert.True(f_Travaille("TOUR1", LUNDI.AddHours(15)))
+
+        ' La semaine du 5 janvier de TOUR1 passe en semaine fermée par le menu de sa cellule
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Generale"),
+                   Sub(l_oForm As Form)
+                       Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                       Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "TOUR1_SEM")).
+                           Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Semaine Type")
+                       l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "FERMEE").PerformClick()
+                       f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal("FERMEE", _frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE.Select("COD_CALENDRIER = 'TOUR1'").Cast(Of dsCalendrier.CALENDRIER_SEMAINERow).Single.COD_SEMAINE_TYPE_HEBDO)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
+        Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        ' Replanifiée : la tâche commencée de TOUR1 passe à la semaine suivante
+        Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
+    End Sub
+
+    <Fact>
+    Public Sub J52_Jour_Type_Impose_Dans_Le_Calendrier_D_Une_Machine()
+        Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
+
+        ' Liste des calendriers, calendrier de TOUR1 : le lundi 5 janvier devient chômé
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Detail"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeCalendriers Then
+                           f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "TOUR1")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
+                           Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                           Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).
+                               Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Jour Type")
+                           l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "CHOME").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmListeCalendriers", "frmCalendrierUnique"}, _colFenetres.Take(2))
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
+        Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(1).AddHours(15)))
+        Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
+    End Sub
+
+    <Fact>
+    Public Sub J53_Calendrier_De_L_Echelle_Condensee()
+        Dim l_dteSamedi As Date = LUNDI.AddDays(5).AddHours(10)
+        Assert.True(f_Travaille(claAppChronoDP.CALENDRIER_BASE, l_dteSamedi))
+
+        ' Le calendrier de l'échelle reçoit la semaine standard pour l'année
+        f_Repondre(Sub() f_Cliquer("rbtCalendrier_Echelle"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierUnique Then
+                           f_Bouton_Droit(f_Membre(Of VSTextBox)(l_oForm, "txt_SemaineAnnuelle"))
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmListeSemainesType Then
+                           f_Selectionner_Ligne(l_oForm, "COD_SEMAINE_TYPE", "STANDARD")
+                           f_Membre(Of Button)(l_oForm, "btn_Selectionner").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmCalendrierUnique", "frmListeSemainesType"}, _colFenetres.Take(2))
+        Assert.Equal("STANDARD", _frmMain.Planning.dsCalendrier.CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE(claAppChronoDP.CALENDRIER_BASE, 2026).COD_SEMAINE_TYPE_ANNUELLE)
+        ' Le samedi chômé de la semaine standard est masqué par l'échelle condensée
+        Assert.False(f_Travaille(claAppChronoDP.CALENDRIER_BASE, l_dteSamedi))
+        Assert.True(f_Travaille(claAppChronoDP.CALENDRIER_BASE, LUNDI.AddHours(10)))
+    End Sub
+
+    <Fact>
+    Public Sub J54_Jour_Type_Cree_Avec_Sa_Faction_Du_Matin()
+        Dim l_oJours As dsCalendrier.JOUR_TYPEDataTable = _frmMain.Planning.dsCalendrier.JOUR_TYPE
+
+        ' Liste des jours types, nouveau jour type travaillé le matin seulement
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Jour_Type"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeJoursTypeV2 Then
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Liste_Nouveau").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmDetailJourTypeV2 Then
+                           f_Membre(Of VSTextBox)(l_oForm, "txt_Designation").BoxText = "Matin seul"
+                           f_Membre(Of VSCheckBox)(l_oForm, "chk_Matin").Checked = True
+                           f_Membre(Of Button)(l_oForm, "btn_OK").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmListeJoursTypeV2", "frmDetailJourTypeV2"}, _colFenetres.Take(2))
+        Dim l_oJour As dsCalendrier.JOUR_TYPERow = l_oJours.Select("LIB_JOUR_TYPE = 'Matin seul'").Cast(Of dsCalendrier.JOUR_TYPERow).Single
+        Assert.Equal(CInt(eJourType.Standard), CInt(l_oJour.CATEGORIE_JOUR_TYPE))
+        Assert.True(l_oJour.FLAG_FACTION_MATIN_ACTIVE)
+        Assert.False(l_oJour.FLAG_FACTION_JOUR_ACTIVE)
+        Dim l_oMatin As dsCalendrier.JOUR_TYPE_DETAILRow = _frmMain.Planning.dsCalendrier.JOUR_TYPE_DETAIL.Select("COD_JOUR_TYPE = '" & l_oJour.COD_JOUR_TYPE & "'").Cast(Of dsCalendrier.JOUR_TYPE_DETAILRow).Single
+        Assert.Equal(CInt(eFaction.Matin), CInt(l_oMatin.FACTION))
+        Assert.True(l_oMatin.FIN_FACTION > l_oMatin.DEBUT_FACTION)
+    End Sub
+
+    <Fact>
+    Public Sub J55_Semaine_Type_Modifiee_Replanifie_Les_Machines()
+        Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
+
+        ' Semaine standard : le lundi devient chômé, choisi dans la liste des jours types
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Semaines_Type"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeSemainesType Then
+                           f_Selectionner_Ligne(l_oForm, "COD_SEMAINE_TYPE", "STANDARD")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Liste_Modifier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmDetailSemaineTypeV2 Then
+                           f_Bouton_Droit(f_Membre(Of VSTextBox)(l_oForm, "txt_JourType0"))
+                           f_Membre(Of Button)(l_oForm, "btn_OK").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmListeJoursTypeV2 Then
+                           f_Selectionner_Ligne(l_oForm, "COD_JOUR_TYPE", "CHOME")
+                           f_Membre(Of Button)(l_oForm, "btn_Selectionner").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmListeSemainesType", "frmDetailSemaineTypeV2", "frmListeJoursTypeV2"}, _colFenetres.Take(3))
+        Assert.Equal("CHOME", _frmMain.Planning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD").J1_COD_JOUR_TYPE)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
+        Assert.False(f_Travaille("FRAISE1", LUNDI.AddDays(7).AddHours(15)))
+        ' Replanifiée : la tâche du lundi passe au mardi
+        Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
+    End Sub
+
+    <Fact>
+    Public Sub J56_Jour_Type_Impose_Par_Lot_Aux_Calendriers_Choisis()
+        ' TOUR1 et FRAISE1 (POSTE1 décoché) : le lundi 5 janvier chômé
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Lots"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierTraitementLot Then
+                           Dim l_oArbre As VSTriStateTreeview = f_Membre(Of VSTriStateTreeview)(l_oForm, "trv_List")
+                           l_oArbre.UncheckNode(l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CStr(n.Tag) = "POSTE1"))
+                           f_Membre(Of RadioButton)(l_oForm, "rdo_Action_Modif_Jour_Type").Checked = True
+                           f_Saisir_Date(f_Membre(Of VSDateTimeBox)(l_oForm, "dat_debut"), LUNDI)
+                           f_Saisir_Date(f_Membre(Of VSDateTimeBox)(l_oForm, "dat_fin"), LUNDI)
+                           f_Bouton_Droit(f_Membre(Of VSTextBox)(l_oForm, "txt_Selection"))
+                           f_Membre(Of Button)(l_oForm, "btn_Execute").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmListeJoursTypeV2 Then
+                           f_Selectionner_Ligne(l_oForm, "COD_JOUR_TYPE", "CHOME")
+                           f_Membre(Of Button)(l_oForm, "btn_Selectionner").PerformClick()
+                       End If
+                   End Sub)
+
+        ' Opération terminée, sans rapport d'échec
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmCalendrierTraitementLot", "frmListeJoursTypeV2"}, _colFenetres.Take(2))
+        Assert.DoesNotContain("frmRapportFinal", _colFenetres)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(10)))
+        Assert.False(f_Travaille("FRAISE1", LUNDI.AddHours(10)))
+        Assert.True(f_Travaille("POSTE1", LUNDI.AddHours(10)))
+        Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(1).AddHours(10)))
+    End Sub
+
+    <Fact>
+    Public Sub J57_Jours_Feries_Du_Pays_Ajoutes_Au_Calendrier_D_Une_Machine()
+        Dim l_dteNouvelAn As New Date(2026, 1, 1, 10, 0, 0)
+        Assert.True(f_Travaille("TOUR1", l_dteNouvelAn))
+
+        ' Les jours fériés français de 2026 (fichier de l'année), pour la seule machine TOUR1
+        f_Avec_Dossier_Programme("Xml", Sub() f_Repondre(Sub() f_Cliquer("rbtCalendriers_JF"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierJoursFeries Then
+                           Assert.Equal("2026", f_Membre(Of TextBox)(l_oForm, "txt_Annee").Text)
+                           Assert.Equal("FR", CType(f_Membre(Of VSComboBox)(l_oForm, "cbo_Pays").SelectedItem, cboItem).Valeur)
+                           Dim l_oArbre As VSTriStateTreeview = f_Membre(Of VSTriStateTreeview)(l_oForm, "trv_List")
+                           For Each l_oNoeud As TreeNode In l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode))
+                               If CStr(l_oNoeud.Tag) <> "TOUR1" Then l_oArbre.UncheckNode(l_oNoeud)
+                           Next
+                           f_Membre(Of Button)(l_oForm, "btn_Ajouter").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub))
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal("frmCalendrierJoursFeries", _colFenetres.First)
+        Assert.False(f_Travaille("TOUR1", l_dteNouvelAn))
+        Assert.False(f_Travaille("TOUR1", New Date(2026, 5, 1, 10, 0, 0)))
+        Assert.True(f_Travaille("TOUR1", l_dteNouvelAn.AddDays(1)))
+        Assert.True(f_Travaille("FRAISE1", l_dteNouvelAn))
+    End Sub
+
+    <Fact>
+    Public Sub J58_Vue_Annuelle_Des_Semaines_Types_Par_Machine()
+        Dim l_tabLignes As Object()() = Nothing
+
+        ' TOUR1 a la semaine fermée imposée la semaine du 5 janvier
+        f_Ajouter_Semaine_Fermee()
+        With _frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE
+            Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = .NewCALENDRIER_SEMAINERow
+            l_oSemaine.COD_CALENDRIER = "TOUR1"
+            l_oSemaine.DATE_DEBUT_SEMAINE = LUNDI
+            l_oSemaine.COD_SEMAINE_TYPE_HEBDO = "FERMEE"
+            l_oSemaine.FLAG_SEMAINE_TYPE_HEBDO_ACTIVE = True
+            l_oSemaine.FLAG_SEMAINE_EXCEPTIONNELLE_ACTIVE = False
+            .AddCALENDRIER_SEMAINERow(l_oSemaine)
+        End With
+
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Divers"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrier Then
+                           l_tabLignes = f_Membre(Of VSDataGridView)(l_oForm, "Grille_Semaine").Rows.Cast(Of DataGridViewRow).
+                               Select(Function(r) New Object() {r.Cells("Date").Value, r.Cells("TOUR1").Value, r.Cells("FRAISE1").Value}).ToArray
+                           l_oForm.Close()
+                       End If
+                   End Sub)
+
+        ' Une ligne par semaine de l'année 2026 (53), la semaine type de chaque machine
+        Assert.Empty(_colErreurs)
+        Assert.Equal(53, l_tabLignes.Length)
+        Assert.Equal({CObj(LUNDI), "FERMEE", "STANDARD"}, l_tabLignes(1))
+        Assert.Equal({CObj(LUNDI.AddDays(7)), "STANDARD", "STANDARD"}, l_tabLignes(2))
+        ' La table de la vue ne reste pas dans les calendriers du planning
+        Assert.False(_frmMain.Planning.dsCalendrier.Tables.Contains("Liste_Semaine"))
+    End Sub
+
+    <Fact>
+    Public Sub S10_Calendrier_D_Une_Machine_Depuis_La_Liste_Des_Machines()
+        f_Ajouter_Semaine_Fermee()
+
+        ' Liste des machines, référence Calendrier de TOUR1 : la semaine du 5 janvier fermée par le
+        ' menu de sa ligne
+        f_Repondre(Sub() f_Cliquer("rbtDonnees_Ressources"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeRessources Then
+                           f_Selectionner_Ligne(l_oForm, "COD_RESSOURCE", "TOUR1")
+                           f_Membre(Of ToolStrip)(l_oForm, "ts_bar_Liste").Items.OfType(Of ToolStripButton).First(Function(b) b.Text = "Calendrier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
+                           Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                           Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "Du")).
+                               Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text.StartsWith("Modifier semaine type"))
+                           l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "FERMEE").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"frmListeRessources", "frmCalendrierUnique"}, _colFenetres.Take(2))
+        Assert.Equal("FERMEE", _frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE("TOUR1", LUNDI).COD_SEMAINE_TYPE_HEBDO)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddDays(2).AddHours(10)))
+        Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(9).AddHours(10)))
+        Assert.True(f_Travaille("FRAISE1", LUNDI.AddDays(2).AddHours(10)))
+    End Sub
+
+    <Fact>
+    Public Sub S11_Cas_D_Emploi_D_Un_Jour_Type_Et_D_Une_Semaine_Type()
+        Dim l_colNoeuds As New List(Of String)
+        Dim l_strCalendrierOuvert As String = Nothing
+        Dim l_strMessage As String = Nothing
+
+        ' Jour type NUIT (supprimable) utilisé le lundi de la semaine fermée
+        f_Ajouter_Semaine_Fermee()
+        With _frmMain.Planning.dsCalendrier.JOUR_TYPE
+            Dim l_oJour As dsCalendrier.JOUR_TYPERow = .NewJOUR_TYPERow
+            l_oJour.ItemArray = .FindByCOD_JOUR_TYPE("TRAVAIL").ItemArray
+            l_oJour.COD_JOUR_TYPE = "NUIT"
+            l_oJour.LIB_JOUR_TYPE = "Nuit"
+            l_oJour.FLAG_SUPPRIMABLE = True
+            .AddJOUR_TYPERow(l_oJour)
+        End With
+        _frmMain.Planning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("FERMEE").J1_COD_JOUR_TYPE = "NUIT"
+
+        ' Cas d'emploi du jour type, puis sa suppression, refusée
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Jour_Type"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeJoursTypeV2 Then
+                           f_Selectionner_Ligne(l_oForm, "COD_JOUR_TYPE", "NUIT")
+                           f_Membre(Of ToolStripItem)(l_oForm, "_tsEmploi").PerformClick()
+                           Assert.True(f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Liste_Supprimer").Enabled)
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Liste_Supprimer").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCasEmploiCalendrier Then
+                           l_colNoeuds.AddRange(f_Noeuds(f_Membre(Of TreeView)(l_oForm, "trv_Emploi").Nodes))
+                           f_Membre(Of Button)(l_oForm, "btn_Terminer").PerformClick()
+                       ElseIf l_oForm.GetType.Name = "MessageBoxForm" Then
+                           l_strMessage = f_Membre(Of String)(l_oForm, "msgbox_text")
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"Dans la semaine type :", "Semaine fermée"}, l_colNoeuds)
+        Assert.NotNull(_frmMain.Planning.dsCalendrier.JOUR_TYPE.FindByCOD_JOUR_TYPE("NUIT"))
+        Assert.Contains("ne peut pas être supprimé : il est utilisé par", l_strMessage)
+
+        ' Cas d'emploi de la semaine standard : les calendriers des trois machines, année par
+        ' année ; l'année 2026 de TOUR1 ouvre son calendrier
+        l_colNoeuds.Clear()
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Semaines_Type"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeSemainesType Then
+                           f_Selectionner_Ligne(l_oForm, "COD_SEMAINE_TYPE", "STANDARD")
+                           f_Membre(Of ToolStripItem)(l_oForm, "_tsEmploi").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCasEmploiCalendrier Then
+                           Dim l_oArbre As TreeView = f_Membre(Of TreeView)(l_oForm, "trv_Emploi")
+                           l_colNoeuds.AddRange(f_Noeuds(l_oArbre.Nodes))
+                           l_oArbre.SelectedNode = l_oArbre.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Contains("Tour CN 1")).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.EndsWith("2026"))
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Modifier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Terminer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
+                           l_strCalendrierOuvert = f_Membre(Of claControleurCalendriers)(l_oForm, "_oCtrlCalendriers").Code_Calendrier_Unique
+                           l_oForm.Close()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        For Each l_strMachine As String In {"Tour CN 1", "Fraiseuse 1", "Poste de montage 1"}
+            Dim l_intNoeud As Integer = l_colNoeuds.IndexOf("Dans le calendrier de « " & l_strMachine & " » :")
+            Assert.Equal({"Pour l'année 2025", "Pour l'année 2026", "Pour l'année 2027", "Pour l'année 2028"}, l_colNoeuds.Skip(l_intNoeud + 1).Take(4))
+        Next
+        Assert.Equal("TOUR1", l_strCalendrierOuvert)
+    End Sub
+
+#Region "Outils"
+
+    ''' <summary>Semaine type FERMEE : les sept jours chômés.</summary>
+    Private Sub f_Ajouter_Semaine_Fermee()
+        With _frmMain.Planning.dsCalendrier.SEMAINE_TYPE
+            Dim l_oSemaine As dsCalendrier.SEMAINE_TYPERow = .NewSEMAINE_TYPERow
+            l_oSemaine.ItemArray = .FindByCOD_SEMAINE_TYPE("STANDARD").ItemArray
+            l_oSemaine.COD_SEMAINE_TYPE = "FERMEE"
+            l_oSemaine.LIB_SEMAINE_TYPE = "Semaine fermée"
+            For l_intJour As Integer = 1 To 7
+                l_oSemaine("J" & l_intJour & "_COD_JOUR_TYPE") = "CHOME"
+            Next
+            .AddSEMAINE_TYPERow(l_oSemaine)
+        End With
+    End Sub
+
+    ''' <summary>Ligne courante de la liste : celle dont la colonne p_strColonne vaut p_strValeur.</summary>
+    Private Shared Sub f_Selectionner_Ligne(ByVal p_oListe As Form, ByVal p_strColonne As String, ByVal p_strValeur As String)
+        Dim l_dv As DataView = f_Membre(Of DataView)(p_oListe, "_dv_Liste")
+        Dim l_intLigne As Integer = Enumerable.Range(0, l_dv.Count).First(Function(i) CStr(l_dv(i)(p_strColonne)) = p_strValeur)
+        f_Membre(Of DataGrid)(p_oListe, "gri_Liste").CurrentRowIndex = l_intLigne
+    End Sub
+
+    ''' <summary>Clic de l'utilisateur sur le bouton de droite d'une zone de saisie.</summary>
+    Private Shared Sub f_Bouton_Droit(ByVal p_oZone As VSBaseBox)
+        Assert.True(p_oZone.Enabled AndAlso p_oZone.RbtnEnabled)
+        GetType(VSBaseBox).GetMethod("OnRightButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Date tapée par l'utilisateur dans une zone de date, qu'il quitte ensuite.</summary>
+    Private Shared Sub f_Saisir_Date(ByVal p_oZone As VSDateTimeBox, ByVal p_dte As Date)
+        p_oZone.BoxDate = p_dte
+        GetType(Control).GetMethod("OnValidated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Textes des noeuds d'un arbre, chaque noeud suivi des siens.</summary>
+    Private Shared Function f_Noeuds(ByVal p_colNoeuds As TreeNodeCollection) As IEnumerable(Of String)
+        Return p_colNoeuds.Cast(Of TreeNode).SelectMany(Function(n) {n.Text}.Concat(f_Noeuds(n.Nodes)))
+    End Function
+
+    Private Function f_Travaille(ByVal p_strCalendrier As String, ByVal p_dte As Date) As Boolean
+        Return _frmMain.Planning.Chrono.Calendrier_IsWorktime(p_dte, p_strCalendrier)
+    End Function
+
+    Private Shared Function f_Ligne(ByVal p_oGrille As DataGridView, ByVal p_dte As Date) As Integer
+        Return p_oGrille.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells(0).Value) = p_dte).Index
+    End Function
+
+    Private Shared Function f_Colonne(ByVal p_oGrille As DataGridView, ByVal p_strNom As String) As Integer
+        Return p_oGrille.Columns(p_strNom).Index
+    End Function
+
+    ''' <summary>Clic droit de l'utilisateur sur une cellule : le menu que la grille ouvre.</summary>
+    Private Shared Function f_Menu_Cellule(ByVal p_oGrille As VSDataGridView, ByVal p_intLigne As Integer, ByVal p_intColonne As Integer) As ContextMenuStrip
+        ' La molette amène la ligne à l'écran (vers le haut, puis vers le bas)
+        For l_intCrans As Integer = 0 To 2 * p_oGrille.RowCount
+            If p_oGrille.GetCellDisplayRectangle(p_intColonne, p_intLigne, False).Height > 0 Then Exit For
+            GetType(Control).GetMethod("OnMouseWheel", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oGrille, New Object() {New MouseEventArgs(MouseButtons.None, 0, 1, 1, If(l_intCrans < p_oGrille.RowCount, 120, -120))})
+            Application.DoEvents()
+        Next
+        Dim l_rect As Rectangle = p_oGrille.GetCellDisplayRectangle(p_intColonne, p_intLigne, False)
+        Dim l_oClic As New MouseEventArgs(MouseButtons.Right, 1, l_rect.Left + l_rect.Width \ 2, l_rect.Top + l_rect.Height \ 2, 0)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oGrille, New Object() {l_oClic})
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oGrille, New Object() {l_oClic})
+        Return f_Membre(Of ContextMenuStrip)(p_oGrille, "_oMenu")
+    End Function
+
+#End Region
+
+End Class

@@ -1,0 +1,512 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports DirectPlanning
+Imports DirectPlanning.AppLayer
+Imports DirectPlanning.WinLayer
+
+''' <summary>
+''' Les données de base (onglet Données du ruban) : machines, sections, unités d'œuvre,
+''' opérations, machines compatibles, temps de transition, éléments techniques, entités et
+''' épuration, conduites par leurs listes et leurs fiches comme le fait l'utilisateur.
+''' </summary>
+Public Class DonneesTests
+    Inherits ProgrammeTests
+
+    ' Textes des boîtes de message montrées pendant l'action
+    Private _colMessages As New List(Of String)
+
+    Public Sub New()
+        MyBase.New()
+        ' Un fichier s'ouvre en consultation ; le planning passe en modification comme après
+        ' son enregistrement dans une base (la licence refuse la création d'un planning)
+        _frmMain.Planning.ModeSaisie = eModeSaisie.Modification
+        _frmMain.Configuration_Menu()
+        _frmMain.Configuration_Menu_Charger()
+    End Sub
+
+#Region "Outils"
+
+    ''' <summary>
+    ''' Clic sur le bouton p_strBouton du ruban (sur l'entrée de valeur p_oValeur de son menu) ;
+    ''' chaque fenêtre modale qui s'ouvre reçoit la saisie p_colSaisies(nom de son type). Le texte
+    ''' des boîtes de message est noté.
+    ''' </summary>
+    Private Sub f_Conduire(ByVal p_strBouton As String, ByVal p_colSaisies As Dictionary(Of String, Action(Of Form)), Optional ByVal p_oValeur As Object = Nothing)
+        _colFenetres.Clear()
+        f_Repondre(Sub()
+                       If p_oValeur Is Nothing Then
+                           f_Cliquer(p_strBouton)
+                       Else
+                           ' L'entrée de valeur p_oValeur du menu du bouton
+                           Dim l_oEntree As RibbonItem = f_Membre(Of RibbonButton)(_frmMain, p_strBouton).DropDownItems.Cast(Of RibbonItem).First(Function(i) CStr(i.Value) = CStr(p_oValeur))
+                           GetType(RibbonItem).GetMethod("f_Cliquer", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oEntree, New Object() {Nothing})
+                       End If
+                   End Sub,
+                   Sub(l_oForm)
+                       Dim l_oSaisie As Action(Of Form) = Nothing
+                       If l_oForm.GetType.Name = "MessageBoxForm" Then
+                           Dim l_oTexte As FieldInfo = l_oForm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                           _colMessages.Add(If(l_oTexte Is Nothing, l_oForm.Text, CStr(l_oTexte.GetValue(l_oForm))))
+                       End If
+                       If p_colSaisies.TryGetValue(l_oForm.GetType.Name, l_oSaisie) Then l_oSaisie(l_oForm)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+    End Sub
+
+    ''' <summary>
+    ''' Liste de données p_strListe ouverte par le bouton p_strBouton : Nouveau, la fiche
+    ''' p_strFiche reçoit le code et le libellé p_tabNouveau (puis p_oSaisieNouveau) ; Modifier sur
+    ''' l'élément p_tabRenomme(0), sa fiche reçoit le libellé p_tabRenomme(1) ; Supprimer sur
+    ''' p_strSupprime, confirmé ; la liste fermée par son bouton.
+    ''' </summary>
+    Private Sub f_Creer_Renommer_Supprimer(ByVal p_strBouton As String, ByVal p_strListe As String, ByVal p_strFiche As String, ByVal p_strColonne As String, _
+                                           ByVal p_tabNouveau() As String, ByVal p_tabRenomme() As String, ByVal p_strSupprime As String, _
+                                           Optional ByVal p_oValeur As Object = Nothing, Optional ByVal p_oSaisieNouveau As Action(Of Form) = Nothing)
+        f_Conduire(p_strBouton, New Dictionary(Of String, Action(Of Form)) From {
+            {p_strListe, Sub(f)
+                             f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                             f_Selectionner(f, p_strColonne, p_tabRenomme(0))
+                             f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
+                             f_Selectionner(f, p_strColonne, p_strSupprime)
+                             f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
+                             f_Cliquer_Bouton(f, "btn_Fermer")
+                         End Sub},
+            {p_strFiche, Sub(f)
+                             If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
+                                 f_Saisir(f, "txt_Lib", p_tabRenomme(1))
+                             Else
+                                 f_Saisir(f, "txt_Cod", p_tabNouveau(0))
+                                 f_Saisir(f, "txt_Lib", p_tabNouveau(1))
+                                 If p_oSaisieNouveau IsNot Nothing Then p_oSaisieNouveau(f)
+                             End If
+                             f_Cliquer_Bouton(f, "btn_OK")
+                         End Sub},
+            {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, p_oValeur)
+    End Sub
+
+    ' Clic de l'utilisateur sur la ligne de la liste dont la colonne p_strColonne vaut p_strValeur
+    Private Shared Sub f_Selectionner(ByVal p_oForm As Form, ByVal p_strColonne As String, ByVal p_strValeur As String)
+        Dim l_dvListe As DataView = f_Membre(Of DataView)(p_oForm, "_dv_Liste")
+        Dim l_oGrille As DataGrid = f_Membre(Of DataGrid)(p_oForm, "gri_Liste")
+        For l_intLigne As Integer = 0 To l_dvListe.Count - 1
+            If CStr(l_dvListe(l_intLigne)(p_strColonne)) = p_strValeur Then
+                l_oGrille.CurrentRowIndex = l_intLigne
+                Exit Sub
+            End If
+        Next
+        Throw New ArgumentException(p_strValeur & " absent de la liste")
+    End Sub
+
+    ' Noeud de la machine p_strMachine dans un arbre de machines (sa ligne en Tag)
+    Private Shared Function f_Noeud(ByVal p_colNoeuds As TreeNodeCollection, ByVal p_strMachine As String) As TreeNode
+        For Each l_oNoeud As TreeNode In p_colNoeuds
+            Dim l_oRessource As dsRessource.RESSOURCERow = TryCast(l_oNoeud.Tag, dsRessource.RESSOURCERow)
+            If l_oRessource IsNot Nothing AndAlso l_oRessource.COD_RESSOURCE = p_strMachine Then Return l_oNoeud
+            Dim l_oTrouve As TreeNode = f_Noeud(l_oNoeud.Nodes, p_strMachine)
+            If l_oTrouve IsNot Nothing Then Return l_oTrouve
+        Next
+        Return Nothing
+    End Function
+
+    ' Machines compatibles : la machine disponible p_strMachine ajoutée à la première famille de
+    ' l'opération, puis choisie
+    Private Shared Sub f_Compatible(ByVal p_oForm As Form, ByVal p_strMachine As String)
+        Dim l_trvCompatibles As TreeView = f_Membre(Of TreeView)(p_oForm, "trv_Machines_Compatibles")
+        Dim l_trvDisponibles As TreeView = f_Membre(Of TreeView)(p_oForm, "trv_Machine_Disponibles")
+        l_trvCompatibles.SelectedNode = l_trvCompatibles.Nodes(0)
+        l_trvDisponibles.SelectedNode = f_Noeud(l_trvDisponibles.Nodes, p_strMachine)
+        f_Cliquer_Bouton(p_oForm, "ts_btn_Ajouter_Machine")
+    End Sub
+
+    ' Machines compatibles : la cadence ou le réglage (p_strQuoi) imposé à p_strValeur pour la
+    ' machine choisie, saisi puis validé comme à la sortie de la zone
+    Private Shared Sub f_Imposer(ByVal p_oForm As Form, ByVal p_strQuoi As String, ByVal p_strValeur As String)
+        f_Membre(Of CheckBox)(p_oForm, "chk_" & p_strQuoi & "_Impose").Checked = True
+        With f_Membre(Of CalreVo.Controls.VSUniteTextBox)(p_oForm, "txt_" & p_strQuoi & "_Impose")
+            .BoxText = p_strValeur
+            .Validate()
+        End With
+    End Sub
+
+    Private Shared Sub f_Saisir(ByVal p_oForm As Form, ByVal p_strZone As String, ByVal p_strTexte As String)
+        f_Membre(Of CalreVo.Controls.VSTextBox)(p_oForm, p_strZone).BoxText = p_strTexte
+    End Sub
+
+    ' Le planning configuré avec l'élément technique n° 1 (la matière : acier, aluminium), comme
+    ' par sa configuration (J62), et les temps de transition
+    Private Sub f_Elements_Techniques()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        P.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(1, "Matière", "Code matière", "Libellé matière", True)
+        P.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ACIER", "Acier", Color.Gray.ToArgb, 1)
+        P.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ALU", "Aluminium", Color.Silver.ToArgb, 2)
+        P.SysRegistre.Mode_Temps_Transition = True
+        _frmMain.Configuration_Menu()
+        _frmMain.Configuration_Menu_Charger()
+    End Sub
+
+    ' Le planning configuré avec l'entité n° 1, les clients, comme par sa configuration (J63)
+    Private Sub f_Entite_Client()
+        Dim l_oConfig As New claAppGestionConfigEntite(_oBag, _frmMain.Planning)
+        l_oConfig.Ajouter(1)
+        l_oConfig.Enregistrement("LABEL_ENTITE") = "Client"
+        l_oConfig.Enregistrement("LABEL_COD_ENTITE") = "Code client"
+        l_oConfig.Enregistrement("LABEL_LIB_ENTITE") = "Nom du client"
+        Assert.True(l_oConfig.Valider() AndAlso l_oConfig.Enregistrer())
+        _frmMain.Configuration_Menu_Charger()
+    End Sub
+
+    ' L'entité n° 2, les commandes, liées chacune à un client
+    Private Sub f_Entite_Commande()
+        Dim l_oConfig As New claAppGestionConfigEntite(_oBag, _frmMain.Planning)
+        l_oConfig.Ajouter(2)
+        l_oConfig.Enregistrement("LABEL_ENTITE") = "Commande"
+        l_oConfig.Enregistrement("LABEL_COD_ENTITE") = "N° de commande"
+        l_oConfig.Enregistrement("LABEL_LIB_ENTITE") = "Objet de la commande"
+        l_oConfig.Enregistrement("FLAG_LIAISON_ENTITE_1") = True
+        Assert.True(l_oConfig.Valider() AndAlso l_oConfig.Enregistrer())
+        _frmMain.Configuration_Menu_Charger()
+    End Sub
+
+    ' Temps de transition : sur la machine p_strMachine, la matrice de la matière activée, le
+    ' passage de l'acier (ligne) à l'aluminium (colonne) saisi dans sa cellule
+    Private Shared Sub f_Transition(ByVal p_oForm As Form, ByVal p_strMachine As String, ByVal p_strDuree As String)
+        Dim l_trvRessources As TreeView = f_Membre(Of TreeView)(p_oForm, "trv_ressource")
+        Dim l_oMatrice As DataGridView = f_Membre(Of DataGridView)(p_oForm, "gri_matrice")
+        l_trvRessources.SelectedNode = f_Noeud(l_trvRessources.Nodes, p_strMachine)
+        f_Membre(Of ListBox)(p_oForm, "lst_elementTechnique").SelectedIndex = 0
+        f_Membre(Of CheckBox)(p_oForm, "chk_activerMatrice").Checked = True
+        l_oMatrice.CurrentCell = l_oMatrice.Rows(0).Cells(1)
+        l_oMatrice.BeginEdit(False)
+        l_oMatrice.EditingControl.Text = p_strDuree
+        l_oMatrice.EndEdit()
+    End Sub
+
+    ' Clic de la souris sur le bouton de droite d'une zone de saisie
+    Private Shared Sub f_Cliquer_Bouton_Droit(ByVal p_oZone As CalreVo.Controls.VSTextBox)
+        Dim l_oBouton As Object = f_Membre(Of Object)(p_oZone, "_oRbtn")
+        Dim l_rctBouton As Rectangle = CType(l_oBouton.GetType.GetField("Bounds").GetValue(l_oBouton), Rectangle)
+        Dim l_oClic As New MouseEventArgs(MouseButtons.Left, 1, l_rctBouton.X + l_rctBouton.Width \ 2, l_rctBouton.Y + l_rctBouton.Height \ 2, 0)
+        For Each l_strEvenement As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(l_strEvenement, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {l_oClic})
+        Next
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' J42 : une machine créée dans sa section ; une machine qu'une tâche utilise n'est pas
+    ''' supprimée ; la nouvelle l'est, après confirmation.
+    ''' </summary>
+    <Fact>
+    Public Sub J42_Machine_Creee_Puis_Supprimee_Celle_D_Une_Tache_Refusee()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strSection As String = P.dsGroupeRessource.GROUPE_RESSOURCE(0).COD_GROUPE_RESSOURCE
+        Dim l_strUtilisee As String = P.dsTache.TACHE(0).COD_RESSOURCE
+        Dim l_strCreee As String = Nothing
+
+        f_Conduire("rbtDonnees_Ressources", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmListeRessources", Sub(f)
+                                       f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                       With P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST")
+                                           l_strCreee = .LIB_RESSOURCE & "/" & .COD_GROUPE_RESSOURCE
+                                       End With
+                                       f_Selectionner(f, "COD_RESSOURCE", l_strUtilisee)
+                                       f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
+                                       f_Selectionner(f, "COD_RESSOURCE", "M_TEST")
+                                       f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
+                                       f_Cliquer_Bouton(f, "btn_Fermer")
+                                   End Sub},
+            {"frmDetailRessource", Sub(f)
+                                       f_Saisir(f, "txt_Cod", "M_TEST")
+                                       f_Saisir(f, "txt_Lib", "Machine d'essai")
+                                       f_Saisir(f, "txt_Cod_Groupe", l_strSection)
+                                       f_Cliquer_Bouton(f, "btn_OK")
+                                   End Sub},
+            {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}})
+
+        Assert.Equal("Machine d'essai/" & l_strSection, l_strCreee)
+        Assert.Null(P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST"))
+        Assert.NotNull(P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee))
+        Assert.Equal(2, _colMessages.Count)
+        Assert.Contains(l_strUtilisee, _colMessages(0))
+    End Sub
+
+    ''' <summary>
+    ''' J43 : une section créée, une autre renommée, celle de machines pas supprimée ; la liste
+    ''' fermée, les sections sont reprises dans le dataset des machines.
+    ''' </summary>
+    <Fact>
+    Public Sub J43_Section_Creee_Et_Renommee_Reprise_Par_Les_Machines()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strSection As String = P.dsRessource.RESSOURCE(0).COD_GROUPE_RESSOURCE
+
+        f_Creer_Renommer_Supprimer("rbtDonnees_GroupeRessource", "frmListeGroupes_Ressources", "frmDetailGroupe_Ressource", "COD_GROUPE_RESSOURCE", _
+                                   {"S_TEST", "Section d'essai"}, {l_strSection, "Section renommée"}, l_strSection)
+
+        Assert.Equal("Section d'essai", P.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE("S_TEST").LIB_GROUPE_RESSOURCE)
+        Assert.Equal("Section renommée", P.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection).LIB_GROUPE_RESSOURCE)
+        Assert.NotNull(P.dsGroupeRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection))
+        Assert.Single(_colMessages)
+    End Sub
+
+    ''' <summary>
+    ''' J44 : une unité d'œuvre créée, celle des opérations renommée et pas supprimée ; la liste
+    ''' fermée, les unités sont recopiées dans le dataset des opérations.
+    ''' </summary>
+    <Fact>
+    Public Sub J44_Unite_Oeuvre_Creee_Et_Renommee_Recopiee_Aux_Operations()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strUnite As String = P.dsActivite.ACTIVITE(0).COD_UNITE_OEUVRE
+
+        f_Creer_Renommer_Supprimer("rbtDonnees_UniteOeuvres", "frmListeUnites_Oeuvre", "frmDetailUnite_Oeuvre", "COD_UNITE_OEUVRE", _
+                                   {"PCE", "Pièce"}, {l_strUnite, "Heure machine"}, l_strUnite)
+
+        Assert.Equal("Pièce", P.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE("PCE").LIB_UNITE_OEUVRE)
+        Assert.Equal("Heure machine", P.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite).LIB_UNITE_OEUVRE)
+        Assert.NotNull(P.dsUniteOeuvre.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite))
+        Assert.Single(_colMessages)
+    End Sub
+
+    ''' <summary>
+    ''' J45 : une opération créée dans son unité d'œuvre, celle d'une tâche renommée et pas
+    ''' supprimée ; le planning est replanifié et le choix des couleurs propose les opérations.
+    ''' </summary>
+    <Fact>
+    Public Sub J45_Operation_Creee_Et_Renommee_Planning_Actualise()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strOperation As String = P.dsTache.TACHE(0).COD_ACTIVITE
+        Dim l_strUnite As String = P.dsUniteOeuvre.UNITE_OEUVRE(0).COD_UNITE_OEUVRE
+
+        f_Creer_Renommer_Supprimer("rbtDonnees_Operations", "frmListeOperations", "frmDetailOperation", "COD_ACTIVITE", _
+                                   {"PERCAGE", "Perçage"}, {l_strOperation, "Opération renommée"}, l_strOperation, _
+                                   p_oSaisieNouveau:=Sub(f) f_Saisir(f, "txt_Cod_Unite", l_strUnite))
+
+        Assert.Equal(l_strUnite, P.dsActivite.ACTIVITE.FindByCOD_ACTIVITE("PERCAGE").COD_UNITE_OEUVRE)
+        Assert.Equal("Opération renommée", P.dsRessource.ACTIVITE.FindByCOD_ACTIVITE(l_strOperation).LIB_ACTIVITE)
+        Assert.Single(_colMessages)
+        Assert.Contains(f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Couleur").DropDownItems.Cast(Of RibbonItem), Function(i) i.Value = "OPERATION")
+    End Sub
+
+    ''' <summary>
+    ''' J46 : une machine rendue compatible avec l'opération de la première de la liste, sa
+    ''' cadence et son temps de réglage imposés ; le tout enregistré à la fermeture et repris par
+    ''' le dataset des opérations avant le lissage du planning.
+    ''' </summary>
+    <Fact>
+    Public Sub J46_Machine_Compatible_Avec_Cadence_Et_Reglage_Imposes()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strOperation As String = Nothing
+
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           l_strOperation = CStr(CType(f_Membre(Of ListBox)(f, "lst_Operation").SelectedItem, cboItem).Valeur)
+                                           f_Compatible(f, "TOUR1")
+                                           f_Imposer(f, "Cadence", "120")
+                                           f_Imposer(f, "Reglage", "00:30")
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub}})
+
+        Dim l_oLien As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1")
+        Assert.Equal({1, 120, 1, 30}, {l_oLien.TYPE_IMPOSITION_CADENCE, l_oLien.CADENCE, l_oLien.TYPE_IMPOSITION_DUREE_REGLAGE, l_oLien.DUREE_REGLAGE})
+        Assert.NotNull(P.dsActivite.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1"))
+    End Sub
+
+    ''' <summary>
+    ''' S13 : la cadence et le réglage imposés à une machine compatible copiés, par la fenêtre de
+    ''' choix des machines, vers l'autre machine compatible de l'opération.
+    ''' </summary>
+    <Fact>
+    Public Sub S13_Cadence_Et_Reglage_Copies_Vers_Une_Autre_Machine()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strOperation As String = Nothing
+
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           l_strOperation = CStr(CType(f_Membre(Of ListBox)(f, "lst_Operation").SelectedItem, cboItem).Valeur)
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Compatible(f, "TOUR1")
+                                           f_Imposer(f, "Cadence", "120")
+                                           f_Imposer(f, "Reglage", "00:30")
+                                           f_Cliquer_Bouton(f, "btn_Copier_Vers")
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub},
+            {"frmPopUpRessource", Sub(f)
+                                      f_Cliquer_Bouton(f, "btn_AjouterTout")
+                                      f_Membre(Of RadioButton)(f, "rdo_Tout").Checked = True
+                                      f_Cliquer_Bouton(f, "btn_copier")
+                                  End Sub}})
+
+        Dim l_oCopie As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
+        Assert.Equal({1, 120, 1, 30}, {l_oCopie.TYPE_IMPOSITION_CADENCE, l_oCopie.CADENCE, l_oCopie.TYPE_IMPOSITION_DUREE_REGLAGE, l_oCopie.DUREE_REGLAGE})
+    End Sub
+
+    ''' <summary>
+    ''' J47 : la matrice de transition de la matière activée sur une machine, le temps de passage
+    ''' de l'acier à l'aluminium saisi dans sa cellule.
+    ''' </summary>
+    <Fact>
+    Public Sub J47_Temps_De_Transition_Saisi_Dans_La_Matrice()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmTempsTransition", Sub(f)
+                                       f_Transition(f, "TOUR1", "0:45")
+                                       f_Cliquer_Bouton(f, "btn_terminer")
+                                   End Sub}})
+
+        Assert.Equal(45, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
+        Assert.True(P.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE("TOUR1", 1).FLAG_ACTIVE_MATRICE_TRANSITION)
+    End Sub
+
+    ''' <summary>
+    ''' J48 : par l'entrée de la matière du bouton Technique, une valeur créée, une renommée, une
+    ''' supprimée après confirmation.
+    ''' </summary>
+    <Fact>
+    Public Sub J48_Valeurs_D_Un_Element_Technique()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Creer_Renommer_Supprimer("rbtDonnees_Technique", "frmListeElementTechniques", "frmDetailElementTech", "COD_ELEMENT_TECHNIQUE", _
+                                   {"INOX", "Inox"}, {"ACIER", "Acier doux"}, "ALU", 1)
+
+        With P.dsElementTechnique.ELEMENT_TECHNIQUE
+            Assert.Equal("Inox", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "INOX").LIB_ELEMENT_TECHNIQUE)
+            Assert.Equal("Acier doux", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ACIER").LIB_ELEMENT_TECHNIQUE)
+            Assert.Null(.FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ALU"))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' J49 : par l'entrée « Client » du bouton des entités, une valeur créée, une renommée, la
+    ''' liste fermée sur OK.
+    ''' </summary>
+    <Fact>
+    Public Sub J49_Valeurs_D_Une_Entite()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Entite_Client()
+
+        f_Conduire("rbtEntites_Entites", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmListeEntites", Sub(f)
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                    f_Selectionner(f, "COD_ENTITE", "C1")
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
+                                    f_Cliquer_Bouton(f, "btn_Fermer")
+                                End Sub},
+            {"frmDetailEntite", Sub(f)
+                                    If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
+                                        f_Saisir(f, "txt_Lib", "Client renommé")
+                                    Else
+                                        Dim l_strCode As String = "C" & (P.dsEntite.ENTITE.Rows.Count + 1).ToString
+                                        f_Saisir(f, "txt_Cod", l_strCode)
+                                        f_Saisir(f, "txt_Lib", "Client " & l_strCode)
+                                    End If
+                                    f_Cliquer_Bouton(f, "btn_OK")
+                                End Sub},
+            {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, 1)
+
+        With P.dsEntite.ENTITE
+            Assert.Equal(2, .Rows.Count)
+            Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
+            Assert.Equal("Client C2", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' J50 : l'épuration des tâches finies avant le 6 janvier, des millésimes inutilisés des
+    ''' calendriers et des clients qu'aucune tâche n'utilise ; le Gantt ne montre plus la tâche.
+    ''' </summary>
+    <Fact>
+    Public Sub J50_Epuration_Des_Taches_Calendriers_Et_Entites()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt
+        f_Entite_Client()
+        Dim l_oClient As New claAppGestionEntite(_oBag, P)
+        l_oClient.Ajouter(1, "C9")
+        l_oClient.Enregistrement("LIB_ENTITE") = "Client inutilisé"
+        Assert.True(l_oClient.Valider() AndAlso l_oClient.Enregistrer())
+
+        f_Conduire("rbtDonnees_Epuration", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmEpurerPlanning", Sub(f)
+                                      f_Membre(Of CalreVo.Controls.VSDateTimeBox)(f, "dte_Taches").BoxDate = #1/6/2026#
+                                      f_Membre(Of CalreVo.Controls.VSCheckBox)(f, "chk_Taches").Checked = True
+                                      f_Membre(Of CalreVo.Controls.VSCheckBox)(f, "chk_Calendriers").Checked = True
+                                      f_Membre(Of CalreVo.Controls.VSCheckBox)(f, "chk_Entite_1").Checked = True
+                                      f_Cliquer_Bouton(f, "btn_Epuration")
+                                      f_Cliquer_Bouton(f, "btn_Fermer")
+                                  End Sub}})
+
+        ' Seule la tâche 1 finit avant le 6 ; les millésimes 2025 sont avant la première tâche
+        Assert.Null(P.dsTache.TACHE.FindByID_TACHE(1))
+        Assert.Equal(4, P.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length)
+        Assert.Empty(P.dsCalendrier.CALENDRIER_ANNEE.Select("ANNEE = 2025", "", DataViewRowState.CurrentRows))
+        Assert.Equal(12, P.dsCalendrier.CALENDRIER_ANNEE.Select("", "", DataViewRowState.CurrentRows).Length)
+        Assert.Null(P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C9"))
+        l_oGantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
+        Assert.Equal(4, l_oGantt.NodeCollection.Count)
+    End Sub
+
+    ''' <summary>
+    ''' S12 : dans la fiche d'une nouvelle commande, le choix de son client ouvre la liste des
+    ''' clients, d'où un nouveau client est créé par sa fiche ; il devient le client de la commande.
+    ''' </summary>
+    <Fact>
+    Public Sub S12_Client_Cree_Depuis_La_Fiche_D_Une_Commande()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_intFiche As Integer = 0
+        f_Entite_Client()
+        f_Entite_Commande()
+
+        f_Conduire("rbtEntites_Entites", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmListeEntites", Sub(f)
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                    f_Cliquer_Bouton(f, "btn_Fermer")
+                                End Sub},
+            {"frmDetailEntite", Sub(f)
+                                    l_intFiche += 1
+                                    If l_intFiche = 1 Then
+                                        f_Saisir(f, "txt_Cod", "CMD1")
+                                        f_Saisir(f, "txt_Lib", "Commande 1")
+                                        f_Cliquer_Bouton_Droit(f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Lib_Liaison_1"))
+                                    Else
+                                        f_Saisir(f, "txt_Cod", "C5")
+                                        f_Saisir(f, "txt_Lib", "Nouveau client")
+                                    End If
+                                    f_Cliquer_Bouton(f, "btn_OK")
+                                End Sub},
+            {"frmPickerCodeLib", Sub(f) f_Cliquer_Bouton(f, "btn_Ajouter_Nouveau")}}, 2)
+
+        Assert.Equal("Nouveau client", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C5").LIB_ENTITE)
+        Assert.Equal("C5", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(2, "CMD1").COD_ENTITE_LIEE_1)
+    End Sub
+
+    ''' <summary>
+    ''' S13 : la matrice de transition de la matière d'une machine copiée, par la fenêtre de choix
+    ''' des machines, vers les autres machines.
+    ''' </summary>
+    <Fact>
+    Public Sub S13_Matrice_De_Transition_Copiee_Vers_Les_Autres_Machines()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmTempsTransition", Sub(f)
+                                       f_Transition(f, "TOUR1", "0:45")
+                                       f_Cliquer_Bouton(f, "btn_copier")
+                                       f_Cliquer_Bouton(f, "btn_terminer")
+                                   End Sub},
+            {"frmPopUpRessource", Sub(f)
+                                      f_Cliquer_Bouton(f, "btn_AjouterTout")
+                                      f_Cliquer_Bouton(f, "btn_copier")
+                                  End Sub}})
+
+        For Each l_strMachine As String In {"FRAISE1", "POSTE1"}
+            Assert.Equal(45, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV(l_strMachine, 1, "ACIER", "ALU").DUREE_TRANSITION)
+            Assert.True(P.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE(l_strMachine, 1).FLAG_ACTIVE_MATRICE_TRANSITION)
+        Next
+    End Sub
+
+End Class

@@ -1,0 +1,383 @@
+Imports System.Reflection
+Imports Xunit
+Imports DirectPlanning
+Imports DirectPlanning.AppLayer
+Imports DirectPlanning.WinLayer
+
+''' <summary>
+''' Les travaux d'édition des tâches (J24 à J34, S01 à S03), conduits depuis le ruban et le Gantt
+''' sur le planning de démonstration de l'atelier, mis en saisie comme le laisse l'assistant de
+''' création.
+''' </summary>
+Public Class EditionTests
+    Inherits ProgrammeTests
+
+    Private _oPlanning As ClaAppPlanning
+    Private _frmGantt As frmGanttIndus
+
+    Public Sub New()
+        MyBase.New()
+        ' Le planning en saisie et son Gantt ouvert au dessin, comme après l'assistant de création
+        ' (le fichier de démonstration s'ouvre en lecture seule)
+        _oPlanning = _frmMain.Planning
+        _oPlanning.ModeSaisie = eModeSaisie.EnCours
+        _frmMain.Configuration_Menu()
+        _frmGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        _frmGantt.Gantt.NodeCreationAllowed = True
+    End Sub
+
+#Region "Outils"
+
+    Private Function f_Tache(ByVal p_intId As Integer) As dsTache.TACHERow
+        Return _oPlanning.dsTache.TACHE.FindByID_TACHE(p_intId)
+    End Function
+
+    Private Function f_Nb_Taches() As Integer
+        Return _oPlanning.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length
+    End Function
+
+    ''' <summary>Liens du planning, "source>destination", dans l'ordre des sources.</summary>
+    Private Function f_Liens() As String()
+        Return _oPlanning.dsLien.LIEN.Select("", "ID_TACHE_SOURCE, ID_TACHE_DESTINATION", DataViewRowState.CurrentRows) _
+            .Select(Function(l) l("ID_TACHE_SOURCE").ToString & ">" & l("ID_TACHE_DESTINATION").ToString).ToArray
+    End Function
+
+    ''' <summary>Geste de la souris p_strGeste (MouseDown, MouseMove...) au point p_oPoint du Gantt.</summary>
+    Private Sub f_Souris(ByVal p_strGeste As String, ByVal p_oPoint As Point, Optional ByVal p_intClics As Integer = 1)
+        GetType(Control).GetMethod("On" & p_strGeste, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {New MouseEventArgs(MouseButtons.Left, p_intClics, p_oPoint.X, p_oPoint.Y, 0)})
+    End Sub
+
+    ''' <summary>Le bouton gauche tiré de p_oDe à p_oA sur le Gantt.</summary>
+    Private Sub f_Glisser(ByVal p_oDe As Point, ByVal p_oA As Point)
+        f_Souris("MouseDown", p_oDe)
+        f_Souris("MouseMove", p_oA)
+        f_Souris("MouseUp", p_oA)
+    End Sub
+
+    ''' <summary>Barre de la tâche p_intId sur le Gantt (pixels du Gantt).</summary>
+    Private Function f_Barre(ByVal p_intId As Integer) As Rectangle
+        Return CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {_frmGantt.Gantt.GetNodeByID(p_intId)}), Rectangle)
+    End Function
+
+    ''' <summary>Abscisse de p_dte sur le Gantt.</summary>
+    Private Function f_X(ByVal p_dte As Date) As Integer
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = _frmGantt.Gantt
+        Dim l_intX As Integer = 0
+        While l_oGantt.GetDate(l_intX) < p_dte
+            l_intX += 1
+        End While
+        Return l_intX
+    End Function
+
+    ''' <summary>La tâche p_intId seule sélectionnée sur le Gantt.</summary>
+    Private Sub f_Selectionner(ByVal p_intId As Integer)
+        _frmGantt.Action_SelectionnerNoeud(p_intId, False)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Saisie de p_strTexte dans la boîte p_oBoite, validée comme à la sortie du contrôle.</summary>
+    Private Shared Sub f_Saisir(ByVal p_oBoite As Object, ByVal p_strTexte As String)
+        f_Membre(Of TextBox)(p_oBoite, "TextBox1").Text = p_strTexte
+        p_oBoite.Validate()
+    End Sub
+
+    ''' <summary>
+    ''' Clic sur OK de la fiche, noté avec son résultat (nom:OK quand elle s'est fermée sur OK) ;
+    ''' une fiche qui refuse de se fermer est abandonnée par Annuler.
+    ''' </summary>
+    Private Sub f_OK(ByVal p_oForm As Form)
+        f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+        _colFenetres.Add(p_oForm.GetType.Name & ":" & p_oForm.DialogResult.ToString)
+        If p_oForm.DialogResult = DialogResult.None Then f_Membre(Of Button)(p_oForm, "btn_Annuler").PerformClick()
+    End Sub
+
+    ''' <summary>Clic sur le bouton p_strBouton (Yes, No...) d'une boîte de message.</summary>
+    Private Shadows Sub f_Repondre_Message(ByVal p_oForm As Form, ByVal p_strBouton As String)
+        _colFenetres.Add(p_oForm.GetType.Name & ":" & p_strBouton)
+        f_Controles(p_oForm).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = p_strBouton).PerformClick()
+    End Sub
+
+    Private Shared Function f_Controles(ByVal p_oControle As Control) As IEnumerable(Of Control)
+        Return p_oControle.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(f_Controles(c)))
+    End Function
+
+#End Region
+
+    <Fact>
+    Public Sub J24_Creer_Une_Tache()
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Nouvelle pièce")
+                       f_OK(f)
+                   End Sub)
+
+        ' Une tâche de plus, sur la première machine, sur le Gantt, en un pas d'historique
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailTache:OK", _colFenetres)
+        Assert.Equal(6, f_Nb_Taches())
+        Dim l_oTache As dsTache.TACHERow = f_Tache(6)
+        Assert.Equal("Nouvelle pièce", l_oTache.LIB_TACHE)
+        Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
+        Assert.NotNull(_frmGantt.Gantt.GetNodeByID(6))
+        Assert.Equal("Ajout d'une tache", _oPlanning.Historique.Designation_Defaire)
+    End Sub
+
+    <Fact>
+    Public Sub J25_Detail_D_Une_Tache()
+        ' La fiche de la tâche 1 se ferme sur OK et garde le libellé saisi
+        f_Selectionner(1)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Arbre A12 - reprise")
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailTache:OK", _colFenetres)
+        Assert.Equal("Arbre A12 - reprise", f_Tache(1).LIB_TACHE)
+    End Sub
+
+    <Fact>
+    Public Sub J26_Copier_Couper_Coller()
+        ' Tout copié et collé : une copie de chaque tâche, et les liens entre les copies
+        _frmGantt.Action_SelectionnerTout(True)
+        f_Repondre(Sub()
+                       f_Cliquer("rbtEdition_Copier")
+                       f_Cliquer("rbtEdition_Coller")
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(10, f_Nb_Taches())
+        Dim l_fLibelles As Func(Of DataRow, String) = Function(l) f_Tache(CInt(l("ID_TACHE_SOURCE"))).LIB_TACHE & ">" & f_Tache(CInt(l("ID_TACHE_DESTINATION"))).LIB_TACHE
+        Dim l_tabLiens() As DataRow = _oPlanning.dsLien.LIEN.Select("", "", DataViewRowState.CurrentRows)
+        Assert.Equal(4, l_tabLiens.Length)
+        Assert.Equal(l_tabLiens.Where(Function(l) CInt(l("ID_TACHE_SOURCE")) <= 5).Select(l_fLibelles).OrderBy(Function(x) x),
+                     l_tabLiens.Where(Function(l) CInt(l("ID_TACHE_SOURCE")) > 5 AndAlso CInt(l("ID_TACHE_DESTINATION")) > 5).Select(l_fLibelles).OrderBy(Function(x) x))
+
+        ' Tâche 5 coupée (après confirmation) puis collée : elle revient sous un autre numéro
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Couper"), Sub(f) f_Repondre_Message(f, "Yes"))
+        Assert.Null(f_Tache(5))
+        Assert.Equal(9, f_Nb_Taches())
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Coller"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(10, f_Nb_Taches())
+        Assert.Equal(2, _oPlanning.dsTache.TACHE.Select("LIB_TACHE = 'Réducteur R5 - montage'").Length)
+    End Sub
+
+    <Fact>
+    Public Sub J27_Supprimer_Une_Tache()
+        ' La tâche 2 suit la tâche 1 : son lien part avec elle, après confirmation
+        f_Selectionner(2)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Supprimer"), Sub(f) f_Repondre_Message(f, "Yes"))
+        Assert.Empty(_colErreurs)
+        Assert.Null(f_Tache(2))
+        Assert.Equal(4, f_Nb_Taches())
+        Assert.Equal({"3>4"}, f_Liens())
+        Assert.Null(_frmGantt.Gantt.GetNodeByID(2))
+    End Sub
+
+    <Fact>
+    Public Sub J28_Changer_L_Etat_Des_Taches()
+        ' Tâche 4 à planifier puis planifiée, terminée puis non commencée, verrouillée puis non
+        f_Selectionner(4)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_A_Planifier"))
+        Assert.True(f_Tache(4).FLAG_TACHE_A_PLANIFIER)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Planifier"))
+        Assert.False(f_Tache(4).FLAG_TACHE_A_PLANIFIER)
+
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Terminer"))
+        Assert.Equal(100, f_Tache(4).DEGRE_AVANCEMENT)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Non_Commencer"))
+        Assert.Equal(0, f_Tache(4).DEGRE_AVANCEMENT)
+
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Verrrouiller"))
+        Assert.True(f_Tache(4).FLAG_TACHE_VERROUILLEE)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Non_Verrouiller"))
+        Assert.False(f_Tache(4).FLAG_TACHE_VERROUILLEE)
+        Assert.Empty(_colErreurs)
+    End Sub
+
+    <Fact>
+    Public Sub J29_Marqueur_D_Une_Tache()
+        ' Un marqueur à états configuré et montré par l'affichage courant
+        Dim l_oConfig As New claAppgestionConfigMarqueur(_oBag, _oPlanning)
+        l_oConfig.Ajouter(1)
+        l_oConfig.Enregistrement.LABEL_MARQUEUR = "Matière"
+        l_oConfig.Enregistrement.TYPE_MARQUEUR = 2
+        l_oConfig.Enregistrement.LABEL_ETAT_1 = "Commandée"
+        l_oConfig.Enregistrement.LABEL_ETAT_2 = "Reçue"
+        Assert.True(l_oConfig.Enregistrer())
+        _frmGantt.FormStatus.AffichageActif.Enregistrement.FLAG_AFFICHE_MARQUEUR_1 = True
+        _frmMain.Configuration_Menu_Charger_Marqueurs()
+
+        ' Tâche 3 : le marqueur activé à l'état "Reçue" par sa fiche
+        f_Selectionner(3)
+        f_Repondre(Sub() f_Cliquer_Element(f_Membre(Of RibbonButton)(_frmMain, "rbtEdition_Marqueurs").DropDownItems.OfType(Of RibbonButton).Single),
+                   Sub(f)
+                       f_Membre(Of CheckBox)(f, "chk_ActiveMarqueur").Checked = True
+                       CType(f_Controles(f).Single(Function(c) c.Name = "rad_Etat_2"), RadioButton).Checked = True
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailMarqueur:OK", _colFenetres)
+        Dim l_oMarqueur As dsTacheMarqueur.TACHE_MARQUEURRow = _oPlanning.dsTacheMarqueur.TACHE_MARQUEUR.FindByID_TACHENUM_MARQUEUR(3, 1)
+        Assert.True(l_oMarqueur.FLAG_ACTIF)
+        Assert.Equal(2, l_oMarqueur.NUM_ETAT)
+    End Sub
+
+    <Fact>
+    Public Sub J30_Subdiviser_Une_Tache()
+        ' Tâche 3 (suivie de la tâche 4) coupée en série sur sa machine
+        f_Selectionner(3)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Subdiviser"),
+                   Sub(f)
+                       f_Membre(Of TrackBar)(f, "trk_Repartition").Value = 25
+                       f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       _colFenetres.Add(f.GetType.Name & ":" & f.DialogResult.ToString)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDialogSubdiviserTache:OK", _colFenetres)
+
+        ' La seconde partie (tâche 6) suit la tâche 3 et précède la tâche 4
+        Dim l_oPartie As dsTache.TACHERow = f_Tache(6)
+        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(f_Tache(3).LIB_TACHE, l_oPartie.LIB_TACHE)
+        Assert.Equal("FRAISE1", l_oPartie.COD_RESSOURCE)
+        Assert.Equal({"1>2", "3>6", "6>4"}, f_Liens())
+        Assert.True(l_oPartie.DATE_DEBUT_TACHE >= f_Tache(3).DATE_FIN_TACHE)
+        Assert.Equal("Subdivision d'une tâche", _oPlanning.Historique.Designation_Defaire)
+    End Sub
+
+    <Fact>
+    Public Sub J31_Reporter_Une_Tache()
+        Dim l_dteDebut As Date = f_Tache(5).DATE_DEBUT_TACHE
+
+        ' De deux semaines par le ruban, puis de trois jours par la boîte de report
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Reporter_A_2_Sem"))
+        Assert.Equal(l_dteDebut.AddDays(14), f_Tache(5).DATE_DEBUT_TACHE)
+
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Reporter_A_Plusieurs_Jours"),
+                   Sub(f)
+                       f_Membre(Of Object)(f, "txt_Report").Value = 3
+                       f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDialogReporterTache", _colFenetres)
+        Assert.Equal(l_dteDebut.AddDays(17), f_Tache(5).DATE_DEBUT_TACHE)
+        Assert.Equal(5, f_Nb_Taches())
+    End Sub
+
+    <Fact>
+    Public Sub J32_Dupliquer_Une_Tache()
+        Dim l_dteDebut As Date = f_Tache(5).DATE_DEBUT_TACHE
+
+        ' Copie 24 h plus tard : la tâche reste, sa copie est décalée
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_24h00"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(l_dteDebut, f_Tache(5).DATE_DEBUT_TACHE)
+        Assert.Equal(f_Tache(5).LIB_TACHE, f_Tache(6).LIB_TACHE)
+        Assert.Equal(l_dteDebut.AddHours(24), f_Tache(6).DATE_DEBUT_TACHE)
+    End Sub
+
+    <Fact>
+    Public Sub J33_Deplacer_Vers_Une_Machine()
+        ' Tâche 4 de la fraiseuse vers le tour, choisi dans la liste des machines, l'avertissement
+        ' (opération non prévue sur le tour) accepté
+        f_Selectionner(4)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
+                   Sub(f)
+                       If TypeOf f Is frmPickerRessource Then
+                           Dim l_oArbre As TreeView = f_Membre(Of TreeView)(f, "trv_List")
+                           l_oArbre.SelectedNode = l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CStr(n.Tag) = "TOUR1")
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       Else
+                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmAvertissementTache", _colFenetres)
+        Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
+        ' Replanifiée sans chevaucher les tâches du tour
+        Assert.True(f_Tache(4).DATE_DEBUT_TACHE >= f_Tache(2).DATE_FIN_TACHE)
+    End Sub
+
+    <Fact>
+    Public Sub J34_Etendre_La_Selection()
+        ' Depuis la tâche 1 : toutes les tâches de sa machine (le tour)
+        f_Selectionner(1)
+        f_Cliquer_Element(f_Membre(Of RibbonButton)(_frmMain, "rbtEdition_Etendre_selection").DropDownItems.OfType(Of RibbonButton) _
+                          .First(Function(b) CInt(b.Value) = eCleCriteresRapides.Même_Ressource_Créneau_time))
+        Application.DoEvents()
+        Assert.Empty(_colErreurs)
+        Assert.Equal({1, 2}, _frmGantt.Gantt.NodeCollection.Cast(Of NETRONIC.XGantt.VcNode).Where(Function(n) n.Marked).Select(Function(n) CInt(n.ID)).OrderBy(Function(i) i))
+    End Sub
+
+    <Fact>
+    Public Sub S01_Dessiner_Une_Tache()
+        ' En mode création de tâches, une barre tirée sur la ligne du tour le 7 janvier de 8 h à 12 h
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        f_Cliquer("rbtAccueil_ModeCreation_Tache")
+        Dim l_intY As Integer = f_Barre(1).Top + f_Barre(1).Height \ 2
+        f_Repondre(Sub() f_Glisser(New Point(f_X(#1/7/2026 8:00:00 AM#), l_intY), New Point(f_X(#1/7/2026 12:00:00 PM#), l_intY)),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Arbre C01 - tournage")
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailTache:OK", _colFenetres)
+        Assert.Equal(6, f_Nb_Taches())
+        Dim l_oTache As dsTache.TACHERow = f_Tache(6)
+        Assert.Equal("Arbre C01 - tournage", l_oTache.LIB_TACHE)
+        Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
+        Assert.Equal(#1/7/2026 8:00:00 AM#, l_oTache.DATE_DEBUT_TACHE)
+    End Sub
+
+    <Fact>
+    Public Sub S02_Glisser_Une_Tache()
+        ' La barre de la tâche 5 glissée d'un jour vers la droite
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        Dim l_dteDebut As Date = f_Tache(5).DATE_DEBUT_TACHE
+        Dim l_oBarre As Rectangle = f_Barre(5)
+        Dim l_oPoint As New Point(l_oBarre.Left + l_oBarre.Width \ 2, l_oBarre.Top + l_oBarre.Height \ 2)
+        f_Repondre(Sub() f_Glisser(l_oPoint, New Point(l_oPoint.X + f_X(l_dteDebut.AddDays(1)) - f_X(l_dteDebut), l_oPoint.Y)))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(l_dteDebut.AddDays(1), f_Tache(5).DATE_DEBUT_TACHE)
+    End Sub
+
+    <Fact>
+    Public Sub S03_Creer_Et_Modifier_Un_Lien()
+        ' En mode création de liens, un lien tiré de la tâche 4 à la tâche 5, avec 2 h de décalage
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        f_Cliquer("rbtAccueil_ModeCreation_Lien")
+        Dim l_oDe As Rectangle = f_Barre(4)
+        Dim l_oA As Rectangle = f_Barre(5)
+        f_Repondre(Sub() f_Glisser(New Point(l_oDe.Left + l_oDe.Width \ 2, l_oDe.Top + l_oDe.Height \ 2), New Point(l_oA.Left + l_oA.Width \ 2, l_oA.Top + l_oA.Height \ 2)),
+                   Sub(f)
+                       f_Membre(Of Object)(f, "txt_Duree_Decalage").Valeur = 120
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailLien2:OK", _colFenetres)
+        Assert.Equal({"1>2", "3>4", "4>5"}, f_Liens())
+        Dim l_oLien As dsLien.LIENRow = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(4, 5, 1)
+        Assert.Equal(120, l_oLien.DUREE_LIEN)
+        ' Replanifiée sans aide à la planification, la tâche 5 reste et passe en alerte "trop tôt"
+        Assert.Equal(1, f_Tache(5).NUM_ALERTE_TACHE)
+
+        ' Double clic sur le lien : sa fiche, le décalage ramené à 30 min
+        Dim l_tabTrace() As PointF = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Trace_Lien", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {_frmGantt.Gantt.GetLinkByID("4-5")}), PointF())
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Souris("MouseDoubleClick", New Point(CInt((l_tabTrace(0).X + l_tabTrace(1).X) / 2), CInt((l_tabTrace(0).Y + l_tabTrace(1).Y) / 2)), 2),
+                   Sub(f)
+                       f_Membre(Of Object)(f, "txt_Duree_Decalage").Valeur = 30
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailLien2:OK", _colFenetres)
+        Assert.Equal(30, l_oLien.DUREE_LIEN)
+    End Sub
+
+End Class

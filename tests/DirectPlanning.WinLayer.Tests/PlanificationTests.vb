@@ -1,0 +1,228 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports DirectPlanning
+Imports DirectPlanning.AppLayer
+Imports DirectPlanning.WinLayer
+Imports DirectPlanning.VSOrdo3
+Imports System.Windows.Forms.DataVisualization.Charting
+
+''' <summary>
+''' L'onglet Planification du ruban : aide à la planification et calages, dates limites de l'aide
+''' et de l'ordonnancement, ordonnancement par recherche tabou (fenêtre, avancement, graphiques),
+''' réglages experts de l'ordonnanceur, histogramme de charge (export, aperçu). Le planning de
+''' démonstration de l'atelier (tâches de janvier 2026 sur TOUR1, FRAISE1, POSTE1 ; la tâche 1
+''' est terminée ; liens 1→2 et 3→4) passe en modification comme après son enregistrement dans
+''' une base.
+''' </summary>
+Public Class PlanificationTests
+    Inherits ProgrammeTests
+
+    ' Dates limites de l'aide qui couvrent les tâches de la démonstration
+    Private Shared ReadOnly s_dteDebutAide As Date = #1/1/2026#
+    Private Shared ReadOnly s_dteFinAide As Date = #1/31/2026#
+
+    Public Sub New()
+        MyBase.New()
+        _frmMain.Planning.ModeSaisie = eModeSaisie.Modification
+        _frmMain.Configuration_Menu()
+    End Sub
+
+#Region "Outils"
+
+    Private ReadOnly Property Planning As ClaAppPlanning
+        Get
+            Return _frmMain.Planning
+        End Get
+    End Property
+
+    Private Function f_Tache(ByVal p_intId As Integer) As dsTache.TACHERow
+        Return Planning.dsTache.TACHE.FindByID_TACHE(p_intId)
+    End Function
+
+    ' Dates (début, fin) de chaque tâche
+    Private Function f_Dates() As Dictionary(Of Integer, Date())
+        Return Planning.dsTache.TACHE.Cast(Of dsTache.TACHERow).ToDictionary(Function(t) t.ID_TACHE, Function(t) New Date() {t.DATE_DEBUT_TACHE, t.DATE_FIN_TACHE})
+    End Function
+
+    ''' <summary>
+    ''' Fenêtre d'ordonnancement ouverte depuis le ruban ; avec p_blnValeursDefaut, ses réglages
+    ''' reçoivent les valeurs par défaut (onglet Paramètres) puis elle est rouverte, comme le fait
+    ''' l'utilisateur d'un planning qui n'a encore aucun jeu de coefficients.
+    ''' </summary>
+    Private Function f_Ouvrir_Ordonnancement(ByVal p_blnValeursDefaut As Boolean) As frmOrdonnancementV3
+        f_Cliquer("rbtPlanification_Ordonnancement")
+        Dim l_frmOrdo As frmOrdonnancementV3 = frmOrdonnancementV3.DefInstance
+        If p_blnValeursDefaut Then
+            f_Membre(Of TabControl)(l_frmOrdo, "Tab_Resultats").SelectedTab = f_Membre(Of TabPage)(l_frmOrdo, "tab_parametre")
+            Application.DoEvents()
+            f_Cliquer_Bouton(l_frmOrdo, "btn_RAZ_Configuration")
+            f_Cliquer_Bouton(l_frmOrdo, "btn_fermer")
+            Application.DoEvents()
+            f_Cliquer("rbtPlanification_Ordonnancement")
+            l_frmOrdo = frmOrdonnancementV3.DefInstance
+        End If
+        Return l_frmOrdo
+    End Function
+
+#End Region
+
+    <Fact>
+    Public Sub J38_Aide_Et_Calages_Replanifient_Le_Planning()
+        Planning.IndusTache_ChangeDates(s_dteDebutAide, s_dteFinAide)
+        Dim l_dicAvant As Dictionary(Of Integer, Date()) = f_Dates()
+
+        ' L'aide seule : les tâches ne se chevauchent pas, rien ne bouge ; les calages s'ouvrent
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Aide_Planification"))
+        Assert.True(Planning.SysRegistre.Mode_Aide_Planification)
+        Assert.True(f_Membre(Of RibbonButton)(_frmMain, "rbtPlanification_Calage_Gauche").Enabled)
+
+        ' Calage à gauche : FRAISE1 et POSTE1 commencent au début de l'aide, la tâche 4 suit la 3
+        ' (lien), la tâche terminée et celle qui la suit ne bougent pas
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Calage_Gauche"))
+        Assert.True(Planning.SysRegistre.Mode_Calage_Gauche)
+        Assert.Equal(#1/1/2026 8:00:00 AM#, f_Tache(3).DATE_DEBUT_TACHE)
+        Assert.Equal(#1/1/2026 8:00:00 AM#, f_Tache(5).DATE_DEBUT_TACHE)
+        Assert.True(f_Tache(4).DATE_DEBUT_TACHE >= f_Tache(3).DATE_FIN_TACHE)
+        Assert.True(f_Tache(4).DATE_DEBUT_TACHE < l_dicAvant(4)(0))
+        Assert.Equal(l_dicAvant(1)(0), f_Tache(1).DATE_DEBUT_TACHE)
+        Assert.Equal(l_dicAvant(2)(0), f_Tache(2).DATE_DEBUT_TACHE)
+
+        ' Une seule action à défaire rend les dates et le mode
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.False(Planning.SysRegistre.Mode_Calage_Gauche)
+        Assert.Equal(l_dicAvant.Values.Select(Function(d) d(0)), f_Dates().Values.Select(Function(d) d(0)))
+
+        ' Calage à droite : les tâches non terminées finissent au plus tard à la fin de l'aide,
+        ' la 3 avant la 4
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Calage_Droite"))
+        Assert.True(Planning.SysRegistre.Mode_Calage_Droite)
+        For Each l_intId As Integer In {2, 3, 4, 5}
+            Assert.True(f_Tache(l_intId).DATE_FIN_TACHE <= s_dteFinAide)
+            Assert.True(f_Tache(l_intId).DATE_FIN_TACHE > l_dicAvant(l_intId)(1))
+        Next
+        Assert.True(f_Tache(3).DATE_FIN_TACHE <= f_Tache(4).DATE_DEBUT_TACHE)
+        Assert.Empty(_colErreurs)
+    End Sub
+
+    <Fact>
+    Public Sub J39_Dates_Limites_De_L_Aide_Deplacent_Les_Lignes_Du_Gantt()
+        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+
+        ' Une fin saisie trop près du début est repoussée à l'écart minimum
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Configurer_Dates"),
+                   Sub(l_oForm)
+                       f_Membre(Of CalreVo.Controls.VSTextBox)(l_oForm, "txt_NbJours_Diff").Value = 10
+                       f_Membre(Of CalreVo.Controls.VSDateTimeBox)(l_oForm, "dte_Debut_Planif").BoxDate = #1/25/2026 8:00:00 AM#
+                       f_Membre(Of CalreVo.Controls.VSDateTimeBox)(l_oForm, "dte_Fin_Planif").BoxDate = #1/27/2026 8:00:00 AM#
+                       f_Cliquer_Bouton(l_oForm, "btn_OK")
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal(#1/25/2026 8:00:00 AM#, Planning.IndusTache_GetDatesPlanification(True))
+        Assert.Equal(#2/4/2026 8:00:00 AM#, Planning.IndusTache_GetDatesPlanification(False))
+        Assert.Equal(10, Planning.SysRegistre.Delta_Jours_Ordonancement)
+        Assert.Equal(#1/25/2026 8:00:00 AM#, l_frmGantt.Gantt.DateLineCollection.DateLineByName("LigneLimiteOrdo").Date)
+        Assert.Equal(#2/4/2026 8:00:00 AM#, l_frmGantt.Gantt.DateLineCollection.DateLineByName("LigneLimiteFinOrdo").Date)
+    End Sub
+
+    <Fact>
+    Public Sub J40_Ordonnancement_Projette_La_Meilleure_Solution_Sur_Les_Taches()
+        Planning.IndusTache_ChangeDates(s_dteDebutAide, s_dteFinAide)
+        Dim l_dicAvant As Dictionary(Of Integer, Date()) = f_Dates()
+        Dim l_frmOrdo As frmOrdonnancementV3 = f_Ouvrir_Ordonnancement(True)
+
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Cliquer_Bouton(l_frmOrdo, "btn_ordonnancer"))
+
+        ' La fenêtre d'avancement s'est ouverte ; les solutions sont classées, la solution
+        ' initiale parmi elles, la meilleure est reportée sur les tâches
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmOrdonnancementBPv3", _colFenetres)
+        Dim l_oQualite As DataGridView = f_Membre(Of DataGridView)(l_frmOrdo, "gri_qualite")
+        Assert.True(l_oQualite.Rows.Count >= 2)
+        Assert.DoesNotContain("init", CStr(l_oQualite.Rows(0).Cells(1).Value))
+        Assert.Contains(l_oQualite.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(1).Value).Contains("init"))
+        Assert.Equal(#1/1/2026 8:00:00 AM#, f_Tache(3).DATE_DEBUT_TACHE)
+        Assert.True(f_Tache(4).DATE_DEBUT_TACHE >= f_Tache(3).DATE_FIN_TACHE)
+        Assert.Equal(l_dicAvant(1)(0), f_Tache(1).DATE_DEBUT_TACHE)
+        ' Le Cmax affiché de la solution est la fin de la dernière tâche
+        Dim l_oResultats As DataGridView = f_Membre(Of DataGridView)(l_frmOrdo, "gri_Resultats")
+        Dim l_oLigne As DataGridViewRow = l_oResultats.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells(0).Value) = 1)
+        Assert.Equal(Planning.dsTache.TACHE.Cast(Of dsTache.TACHERow).Max(Function(t) t.DATE_FIN_TACHE), CDate(l_oLigne.Cells(l_oLigne.Cells.Count - 1).Value))
+        ' Le graphique de qualité a une colonne par solution
+        Dim l_oGraphique As CtlChart = f_Membre(Of Panel)(l_frmOrdo, "pan_graphique").Controls.OfType(Of CtlChart).Single
+        Assert.True(l_oGraphique.Series(0).Points.Count >= l_oQualite.Rows.Count)
+
+        ' Fermée, la fenêtre laisse une action à défaire qui rend les dates d'avant
+        f_Cliquer_Bouton(l_frmOrdo, "btn_fermer")
+        Assert.StartsWith("Ordonnancement du", Planning.Historique.Designation_Defaire)
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.Equal(l_dicAvant.Values.Select(Function(d) d(0)), f_Dates().Values.Select(Function(d) d(0)))
+    End Sub
+
+    <Fact>
+    Public Sub J41_Histogramme_De_Charge_Son_Export_Et_Son_Apercu()
+        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_colCharge As New List(Of Double)
+        Dim l_colCapacite As New List(Of Double)
+        Dim l_colDispo As New List(Of Double)
+        Dim l_dteDebut As Date = Date.UtcNow.AddSeconds(-1)
+        Dim l_strExport As String = Nothing
+
+        ' Les semaines visibles du Gantt sont celles des tâches
+        l_frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        Application.DoEvents()
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Histogramme"),
+                   Sub(l_oForm)
+                       If Not TypeOf l_oForm Is frmHistogrammeCharge Then Exit Sub
+                       Dim l_oChart As Chart = f_Membre(Of Control)(l_oForm, "flp_Graphique").Controls.OfType(Of Chart).First
+                       l_colCapacite.AddRange(l_oChart.Series(0).Points.Select(Function(p) p.YValues(0)))
+                       l_colCharge.AddRange(l_oChart.Series(1).Points.Select(Function(p) p.YValues(0)))
+                       l_colDispo.AddRange(l_oChart.Series(4).Points.Select(Function(p) p.YValues(0)))
+                       ' Export vers le tableur, puis aperçu avant impression
+                       f_Repondre(Sub() f_Membre(Of ToolStripSplitButton)(l_oForm, "btn_ts_Actions_Export").DropDownItems(0).PerformClick())
+                       l_strExport = Directory.GetFiles(Path.GetTempPath(), "Classeur*.xlsx").FirstOrDefault(Function(f) File.GetLastWriteTimeUtc(f) >= l_dteDebut)
+                       f_Repondre(Sub() f_Cliquer_Bouton(l_oForm, "btn_Apercu"))
+                       l_oForm.Close()
+                   End Sub)
+        If l_strExport IsNot Nothing Then File.Delete(l_strExport)
+
+        Assert.Empty(_colErreurs)
+        ' Charge des tâches sur la capacité des machines ; disponibilité = capacité - charge
+        Assert.True(l_colCharge.Sum > 0)
+        Assert.True(l_colCapacite.All(Function(c) c > 0))
+        Assert.Equal(l_colCapacite.Select(Function(c, i) c - l_colCharge(i)), l_colDispo)
+        Assert.NotNull(l_strExport)
+        Assert.Contains("PrintPreviewDialog", _colFenetres)
+    End Sub
+
+    <Fact>
+    Public Sub S09_Reglages_Experts_De_L_Ordonnanceur_Sont_Enregistres()
+        Dim l_frmOrdo As frmOrdonnancementV3 = f_Ouvrir_Ordonnancement(True)
+        Dim l_intNiveau As Integer = Planning.SysRegistre.QUALITE_RECHERCHE
+        Dim l_oDeuxieme As COEFF_ORDO_V3 = Planning.SysRegistre.Get_Coefficient_Ordo_V3(l_intNiveau, 2)
+
+        f_Membre(Of TabControl)(l_frmOrdo, "Tab_Resultats").SelectedTab = f_Membre(Of TabPage)(l_frmOrdo, "tab_parametre")
+        Application.DoEvents()
+        ' La fenêtre experte : nombre d'itérations changé, le premier jeu de coefficients supprimé
+        f_Repondre(Sub() f_Cliquer_Bouton(l_frmOrdo, "btn_configuration"),
+                   Sub(l_oForm)
+                       f_Membre(Of NumericUpDown)(l_oForm, "upd_nbIterMax").Value = 250
+                       f_Membre(Of DataGridView)(l_oForm, "gri_Coefficient").Rows(0).Selected = True
+                       f_Cliquer_Bouton(l_oForm, "ts_btn_Liste_Supprimer")
+                       f_Cliquer_Bouton(l_oForm, "btn_fermer")
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal(250, CInt(Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Ordonnancement, CType(l_intNiveau, eSousChapitreSysRegistre_Ordonnancement), eCleSysRegistre_Ordonnancement_V3_Niveau_Recherche.Nb_Iteration_Meme_Solution_Max)))
+        Dim l_colJeux As COL_COEFF_ORDO_V3 = Planning.SysRegistre.Get_Tous_Coefficient_Ordo_V3(l_intNiveau)
+        Assert.Equal(7, l_colJeux.Count)
+        Assert.Equal(l_oDeuxieme.COEFF_LMAX, l_colJeux(0).COEFF_LMAX)
+        Assert.Equal(l_oDeuxieme.COEFF_CMAX, l_colJeux(0).COEFF_CMAX)
+        ' La fenêtre experte fermée, celle de l'ordonnancement reprend la main
+        Assert.True(l_frmOrdo.Enabled)
+    End Sub
+
+End Class
