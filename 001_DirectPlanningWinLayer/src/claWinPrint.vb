@@ -49,13 +49,6 @@ Public Class claWinPrint
         End Set
     End Property
 
-    ''' <summary>Numéro de la page en cours d'impression.</summary>
-    Public ReadOnly Property Page() As Integer
-        Get
-            Return _intPage
-        End Get
-    End Property
-
     ''' <summary>Paragraphe de la page en cours (0 : le premier).</summary>
     Public ReadOnly Property Paragraph() As Integer
         Get

@@ -61,13 +61,6 @@ Public Class ctlConfigBase
             Return _strCode_Localisation
         End Get
     End Property
-
-    ''' <summary>Vrai une fois le contrôle chargé depuis un planning.</summary>
-    Public ReadOnly Property Controle_Charge() As Boolean
-        Get
-            Return _blnCharge
-        End Get
-    End Property
 #End Region
 
 #Region "Cycle du contrôle"

@@ -30,13 +30,6 @@ Public Class ctlMenuListe
             Return _lstElements
         End Get
     End Property
-
-    ''' <summary>Position de l'entrée active, -1 sans entrée active.</summary>
-    Public ReadOnly Property Index_Actif() As Integer
-        Get
-            Return _lstElements.FindIndex(Function(m) m.Actif)
-        End Get
-    End Property
 #End Region
 
 #Region "Méthodes"

@@ -19,7 +19,6 @@ Public Class ctlSaisieZoneParametrable
     Private _eType As eNumTypeZone = eNumTypeZone.TEXTE
     Private _strPaysTelephone As String = "FR"
     Private _strTexteLongueurChamp As String = String.Empty
-    Private _intLongueurMax As Integer = cst_LONGUEUR_STOCKAGE
 
     ' Longueur du champ de stockage d'une donnée paramétrable
     Private Const cst_LONGUEUR_STOCKAGE As Integer = 255
@@ -121,16 +120,6 @@ Public Class ctlSaisieZoneParametrable
         End Get
         Set(ByVal value As String)
             _strTexteLongueurChamp = If(value, String.Empty)
-        End Set
-    End Property
-
-    ''' <summary>Longueur maximale de la valeur rangée.</summary>
-    Public Property Longueur_Max() As Integer
-        Get
-            Return _intLongueurMax
-        End Get
-        Set(ByVal value As Integer)
-            _intLongueurMax = value
         End Set
     End Property
 
@@ -253,7 +242,7 @@ Public Class ctlSaisieZoneParametrable
 
 #Region "Evènements"
     Private Sub txt_Valeur_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_Valeur.Validating
-        If Me.ToString.Length <= _intLongueurMax Then Exit Sub
+        If Me.ToString.Length <= cst_LONGUEUR_STOCKAGE Then Exit Sub
         MessageBox.Show(Me.FindForm, _strTexteLongueurChamp.Replace("%/", Environment.NewLine), lbl_Label.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         e.Cancel = True
     End Sub

@@ -52,7 +52,6 @@ Partial Public Class frmAdvListeRoot
     Private _blnAfficheBoutonColonnes As Boolean = True
     Private _blnAfficheBoutonCouleur As Boolean = True
     Private _blnAfficheBoutonRechercheTaches As Boolean = True
-    Private _strCodeSelectionne As String = String.Empty
 
     ' Préfixe du nom des entrées de menu des références
     Private Const cst_PREFIXE_REFERENCE As String = "ts_pop_ref_"
@@ -116,13 +115,6 @@ Partial Public Class frmAdvListeRoot
         Set(ByVal value As Boolean)
             _blnModeSelection = value
         End Set
-    End Property
-
-    ''' <summary>Code choisi en mode sélection.</summary>
-    Public ReadOnly Property Code_Selectionne() As String
-        Get
-            Return _strCodeSelectionne
-        End Get
     End Property
 
     ''' <summary>Valeur de filtre de la colonne Colonne_Filtrage.</summary>
@@ -624,7 +616,6 @@ Partial Public Class frmAdvListeRoot
     ''' </summary>
     Protected Overridable Overloads Sub Action_Modifier(ByVal p_Dupliquer As Boolean, ByVal p_Code As Object)
         If _blnModeSelection AndAlso Not p_Dupliquer Then
-            _strCodeSelectionne = CStr(p_Code)
             Me.DialogResult = DialogResult.OK
             Me.Close()
             Exit Sub

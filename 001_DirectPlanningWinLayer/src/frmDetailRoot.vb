@@ -12,8 +12,6 @@ Public Class frmDetailRoot
 #Region "Déclarations"
     ' Liste qui a ouvert la fiche, rafraîchie après chaque enregistrement
     Protected _frmListeParent As frmListeRoot
-    ' Élément chargé dans la fiche
-    Protected _oCodeCourant As Object
     ' Identifiant de l'élément ouvert (Formulaire_Configurer_Identifiant / _Libelle)
     Protected _IdModif As Integer
     ' Table de libellés de la fiche ouverte par Formulaire_Configurer_Libelle
@@ -102,13 +100,11 @@ Public Class frmDetailRoot
     ''' Nouvelle saisie : le premier champ de la fiche prend le focus.
     ''' </summary>
     Protected Overridable Sub Formulaire_Saisie_Initialiser()
-        _oCodeCourant = Nothing
         Me.SelectNextControl(Me, True, True, True, True)
     End Sub
 
-    ''' <summary>Élément p_Code chargé dans la fiche.</summary>
+    ''' <summary>Élément p_Code chargé dans la fiche : la fiche dérivée lit elle-même ses données.</summary>
     Protected Overridable Sub Formulaire_Saisie_Charger(ByVal p_Code As Object)
-        _oCodeCourant = p_Code
     End Sub
 
     ''' <summary>
@@ -116,7 +112,6 @@ Public Class frmDetailRoot
     ''' </summary>
     Protected Overridable Sub Formulaire_Saisie_Dupliquer(ByVal p_Code As Object)
         Formulaire_Saisie_Charger(p_Code)
-        _oCodeCourant = Nothing
         _ModeSaisie = eModeSaisie.Duplication
     End Sub
 

@@ -41,15 +41,6 @@ Partial Public Class frmListeRoot
 
 #Region "Propriétés"
     ''' <summary>
-    ''' Vrai quand une saisie a été enregistrée depuis l'ouverture de la liste.
-    ''' </summary>
-    Public ReadOnly Property Saisie_Enregistree() As Boolean
-        Get
-            Return _SaisieEnregistree
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Index de la ligne courante de la grille dans la vue, -1 sans ligne courante.
     ''' </summary>
     Protected ReadOnly Property Ligne_Courante() As Integer

@@ -54,13 +54,6 @@ Partial Public MustInherit Class frmSaisieRoot
         End Set
     End Property
 
-    ''' <summary>Vrai quand une saisie a été enregistrée depuis l'ouverture de la fiche.</summary>
-    Public ReadOnly Property Saisie_Enregistree() As Boolean
-        Get
-            Return _SaisieEnregistree
-        End Get
-    End Property
-
     ''' <summary>Fiche en lecture seule.</summary>
     Protected ReadOnly Property Mode_Consultation() As Boolean
         Get

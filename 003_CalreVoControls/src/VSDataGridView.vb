@@ -164,7 +164,6 @@ Partial Public Class VSDataGridView
         End If
 
         f_Initialiser_Colonne(oColonne, p_strEntete, p_strChamp, p_eType, p_intLargeur)
-        oColonne.TypeSaisie = p_eSaisie
         oColonne.List = p_oListe
         oColonne.Groupe = p_intGroupe
         oColonne.ReadOnly = p_blnLectureSeule OrElse p_eSaisie = eDataGridViewTypeSaisie.lecture_seule

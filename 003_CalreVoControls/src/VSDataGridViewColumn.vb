@@ -7,7 +7,6 @@ Public Class VSDataGridViewColumn
     Inherits DataGridViewColumn
 
     Private _eColumnType As eTextBoxColumnType = eTextBoxColumnType.Texte
-    Private _eTypeSaisie As eDataGridViewTypeSaisie = eDataGridViewTypeSaisie.Standard
     Private _oDataColumnType As Type = GetType(String)
     Private _oListe As List(Of VSDataGridViewItemDataSource)
     Private _oListeImage As ImageList
@@ -83,16 +82,6 @@ Public Class VSDataGridViewColumn
         Get
             Return _oDataColumnType
         End Get
-    End Property
-
-    ''' <summary>How the column is edited (AddColumn).</summary>
-    Friend Property TypeSaisie() As eDataGridViewTypeSaisie
-        Get
-            Return _eTypeSaisie
-        End Get
-        Set(ByVal value As eDataGridViewTypeSaisie)
-            _eTypeSaisie = value
-        End Set
     End Property
 
     ''' <summary>Entries of a drop-down column (code, label, image).</summary>
@@ -267,7 +256,6 @@ Public Class VSDataGridViewColumn
     Public Overrides Function Clone() As Object
         Dim oColonne As VSDataGridViewColumn = CType(MyBase.Clone(), VSDataGridViewColumn)
         oColonne._eColumnType = _eColumnType
-        oColonne._eTypeSaisie = _eTypeSaisie
         oColonne._oDataColumnType = _oDataColumnType
         oColonne._oListe = _oListe
         oColonne._oListeImage = _oListeImage

@@ -217,7 +217,7 @@ Namespace DirectPlanning.AppLayer
                 ' Tâches à planifier données : leurs dates suivent le calendrier de base.
                 If p_oContexte.Activation = ePlanif_ActivationManuelle.NonPlanifies Then
                     For Each l_oTache As dsTache.TACHERow In p_colTaches
-                        If f_Est_Courante(l_oTache) AndAlso Not f_Planifiee(l_oTache) AndAlso Not l_oTache.IsDATE_DEBUT_TRANSITIONNull Then
+                        If claAppChrono.f_Present(l_oTache) AndAlso Not f_Planifiee(l_oTache) AndAlso Not l_oTache.IsDATE_DEBUT_TRANSITIONNull Then
                             f_Placer(p_oContexte, l_oTache, l_oTache.DATE_DEBUT_TRANSITION, f_Valeur(l_oTache, "DUREE_TRANSITION"))
                         End If
                     Next
@@ -297,7 +297,7 @@ Namespace DirectPlanning.AppLayer
                 Dim l_dteBorne As Date = Date.MinValue
                 If l_blnAide Then l_dteBorne = f_Max(f_Plus_Tot(p_oContexte, l_oTache), l_dteDebutAide)
                 Dim l_dteCandidat As Date = l_dteBorne
-                If Not ((l_blnCalageGauche OrElse f_Drapeau(l_oTache, "SUP_TACHE_A_CALER")) AndAlso l_blnAide AndAlso f_Peut_Avancer(p_oContexte, l_oTache)) Then
+                If Not ((l_blnCalageGauche OrElse claAppGestionCalendrier.f_Drapeau(l_oTache, "SUP_TACHE_A_CALER")) AndAlso l_blnAide AndAlso f_Peut_Avancer(p_oContexte, l_oTache)) Then
                     l_dteCandidat = f_Max(l_dteCandidat, f_Debut(l_oTache))
                 End If
                 l_dteCandidat = f_Max(l_dteCandidat, l_dteCurseur)
@@ -329,7 +329,7 @@ Namespace DirectPlanning.AppLayer
                 If p_oContexte.PlusTard.ContainsKey(l_oTache.ID_TACHE) Then l_dteLimite = f_Min(l_dteLimite, p_oContexte.PlusTard(l_oTache.ID_TACHE))
                 For Each l_oLien As dsLien.LIENRow In f_Liens(l_oTache.ID_TACHE, True)
                     Dim l_oSuccesseur As dsTache.TACHERow = _dsTache.TACHE.FindByID_TACHE(l_oLien.ID_TACHE_DESTINATION)
-                    If f_Est_Courante(l_oSuccesseur) AndAlso f_Planifiee(l_oSuccesseur) Then l_dteLimite = f_Min(l_dteLimite, f_Debut(l_oSuccesseur).AddMinutes(-f_Valeur(l_oLien, "DUREE_LIEN")))
+                    If claAppChrono.f_Present(l_oSuccesseur) AndAlso f_Planifiee(l_oSuccesseur) Then l_dteLimite = f_Min(l_dteLimite, f_Debut(l_oSuccesseur).AddMinutes(-f_Valeur(l_oLien, "DUREE_LIEN")))
                 Next
 
                 ' Dernier créneau qui finit avant la limite, hors des tâches fixes
@@ -433,7 +433,7 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Private Function f_Transition(ByVal p_oPrecedente As dsTache.TACHERow, ByVal p_oTache As dsTache.TACHERow, ByVal p_strRessource As String) As Integer
             Dim l_intActuelle As Integer = f_Valeur(p_oTache, "DUREE_TRANSITION")
-            If Not _oSysRegistre.Mode_Temps_Transition OrElse f_Drapeau(p_oTache, "FLAG_IMPOSE_DUREE_TRANSITION_IMPOSEE") Then Return l_intActuelle
+            If Not _oSysRegistre.Mode_Temps_Transition OrElse claAppGestionCalendrier.f_Drapeau(p_oTache, "FLAG_IMPOSE_DUREE_TRANSITION_IMPOSEE") Then Return l_intActuelle
             If p_oPrecedente Is Nothing Then Return 0
             Dim l_intTotal As Integer = 0
             For Each l_oElement As dsRessource.RESSOURCE_ELEMENT_TECHNIQUERow In _dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.Select("", "", DataViewRowState.CurrentRows)
@@ -441,11 +441,11 @@ Namespace DirectPlanning.AppLayer
                 Dim l_strAvant As String = f_Element_Technique(p_oPrecedente.ID_TACHE, l_oElement.NUM_ELEMENT_TECHNIQUE)
                 Dim l_strApres As String = f_Element_Technique(p_oTache.ID_TACHE, l_oElement.NUM_ELEMENT_TECHNIQUE)
                 If l_strAvant.Length = 0 AndAlso l_strApres.Length = 0 Then Continue For
-                If l_strAvant.Length > 0 AndAlso l_strApres.Length > 0 AndAlso f_Drapeau(l_oElement, "FLAG_ACTIVE_MATRICE_TRANSITION") Then
+                If l_strAvant.Length > 0 AndAlso l_strApres.Length > 0 AndAlso claAppGestionCalendrier.f_Drapeau(l_oElement, "FLAG_ACTIVE_MATRICE_TRANSITION") Then
                     Dim l_oMatrice As dsMatriceTransition.MATRICE_TRANSITIONRow = _dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV(p_strRessource, l_oElement.NUM_ELEMENT_TECHNIQUE, l_strAvant, l_strApres)
-                    If f_Est_Courante(l_oMatrice) Then l_intTotal += f_Valeur(l_oMatrice, "DUREE_TRANSITION")
+                    If claAppChrono.f_Present(l_oMatrice) Then l_intTotal += f_Valeur(l_oMatrice, "DUREE_TRANSITION")
                 End If
-                If l_strAvant <> l_strApres AndAlso f_Drapeau(l_oElement, "FLAG_ACTIVE_DUREE_TRANSITION_FIXE") Then l_intTotal += f_Valeur(l_oElement, "DUREE_TRANSITION_FIXE")
+                If l_strAvant <> l_strApres AndAlso claAppGestionCalendrier.f_Drapeau(l_oElement, "FLAG_ACTIVE_DUREE_TRANSITION_FIXE") Then l_intTotal += f_Valeur(l_oElement, "DUREE_TRANSITION_FIXE")
             Next
             Return l_intTotal
         End Function
@@ -455,7 +455,7 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Private Function f_Element_Technique(ByVal p_intIdTache As Integer, ByVal p_intNumero As Integer) As String
             Dim l_oElement As dsTache.TACHE_ELEMENT_TECHNIQUERow = _dsTache.TACHE_ELEMENT_TECHNIQUE.FindByID_TACHENUM_ELEMENT_TECHNIQUE(p_intIdTache, p_intNumero)
-            If Not f_Est_Courante(l_oElement) OrElse l_oElement.IsCOD_ELEMENT_TECHNIQUENull Then Return String.Empty
+            If Not claAppChrono.f_Present(l_oElement) OrElse l_oElement.IsCOD_ELEMENT_TECHNIQUENull Then Return String.Empty
             Return l_oElement.COD_ELEMENT_TECHNIQUE
         End Function
 
@@ -626,13 +626,13 @@ Namespace DirectPlanning.AppLayer
             If p_blnSuccesseurs Then
                 For Each l_oLien As dsLien.LIENRow In f_Liens(p_intIdTache, True)
                     Dim l_oTache As dsTache.TACHERow = _dsTache.TACHE.FindByID_TACHE(l_oLien.ID_TACHE_DESTINATION)
-                    If f_Est_Courante(l_oTache) Then l_col.Add(l_oTache)
+                    If claAppChrono.f_Present(l_oTache) Then l_col.Add(l_oTache)
                 Next
             End If
             If p_blnPredecesseurs Then
                 For Each l_oLien As dsLien.LIENRow In f_Liens(p_intIdTache, False)
                     Dim l_oTache As dsTache.TACHERow = _dsTache.TACHE.FindByID_TACHE(l_oLien.ID_TACHE_SOURCE)
-                    If f_Est_Courante(l_oTache) Then l_col.Add(l_oTache)
+                    If claAppChrono.f_Present(l_oTache) Then l_col.Add(l_oTache)
                 Next
             End If
             Return l_col
@@ -753,7 +753,7 @@ Namespace DirectPlanning.AppLayer
         Public Function IndusTache_isRessourceCompatible(ByVal p_oTache As dsTache.TACHERow, ByVal p_oRessource As dsRessource.RESSOURCERow) As Boolean
             If p_oTache Is Nothing OrElse p_oRessource Is Nothing Then Return False
             If p_oTache.IsCOD_ACTIVITENull OrElse p_oTache.COD_ACTIVITE.Length = 0 Then Return True
-            Return f_Est_Courante(_dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(p_oTache.COD_ACTIVITE, p_oRessource.COD_RESSOURCE))
+            Return claAppChrono.f_Present(_dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(p_oTache.COD_ACTIVITE, p_oRessource.COD_RESSOURCE))
         End Function
 
         ''' <summary>
@@ -767,7 +767,7 @@ Namespace DirectPlanning.AppLayer
             Dim l_intPassage As Integer = f_Valeur(p_oTache, "DUREE_TACHE_PLANIFIEE") - f_Valeur(p_oTache, "DUREE_REGLAGE_PLANIFIEE")
             If l_intPassage <= 0 Then l_intPassage = f_Valeur(p_oTache, "DUREE_PASSAGE_PREVUE")
 
-            If f_Drapeau(p_oTache, "FLAG_IMPOSE_DUREE_PASSAGE_PREVUE") AndAlso Not p_oTache.IsDUREE_PASSAGE_PREVUENull Then
+            If claAppGestionCalendrier.f_Drapeau(p_oTache, "FLAG_IMPOSE_DUREE_PASSAGE_PREVUE") AndAlso Not p_oTache.IsDUREE_PASSAGE_PREVUENull Then
                 l_intPassage = p_oTache.DUREE_PASSAGE_PREVUE
             ElseIf p_oNouvelle IsNot Nothing Then
                 Dim l_dblQuantite As Double = If(p_oTache.IsQTE_PREVUENull, 0, p_oTache.QTE_PREVUE)
@@ -790,7 +790,7 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Public Function IndusTache_getDureeReglage(ByVal p_oTache As dsTache.TACHERow, ByVal p_oAncienne As dsRessource.RESSOURCERow, ByVal p_oNouvelle As dsRessource.RESSOURCERow) As Integer
             Dim l_intActuelle As Integer = f_Valeur(p_oTache, "DUREE_REGLAGE_PLANIFIEE")
-            If f_Drapeau(p_oTache, "FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE") OrElse p_oNouvelle Is Nothing Then Return l_intActuelle
+            If claAppGestionCalendrier.f_Drapeau(p_oTache, "FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE") OrElse p_oNouvelle Is Nothing Then Return l_intActuelle
             If p_oAncienne IsNot Nothing AndAlso p_oAncienne.COD_RESSOURCE = p_oNouvelle.COD_RESSOURCE AndAlso Not p_oTache.IsDUREE_REGLAGE_PLANIFIEENull Then Return l_intActuelle
 
             Dim l_oActivite As dsActiviteRessource.ACTIVITE_RESSOURCERow = f_Activite_Ressource(p_oTache, p_oNouvelle)
@@ -851,7 +851,7 @@ Namespace DirectPlanning.AppLayer
         Private Function f_Activite_Ressource(ByVal p_oTache As dsTache.TACHERow, ByVal p_oRessource As dsRessource.RESSOURCERow) As dsActiviteRessource.ACTIVITE_RESSOURCERow
             If p_oTache.IsCOD_ACTIVITENull OrElse p_oRessource Is Nothing Then Return Nothing
             Dim l_oActivite As dsActiviteRessource.ACTIVITE_RESSOURCERow = _dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(p_oTache.COD_ACTIVITE, p_oRessource.COD_RESSOURCE)
-            If Not f_Est_Courante(l_oActivite) Then Return Nothing
+            If Not claAppChrono.f_Present(l_oActivite) Then Return Nothing
             Return l_oActivite
         End Function
 
@@ -911,7 +911,7 @@ Namespace DirectPlanning.AppLayer
                 End If
                 l_oTache = _dsTache.TACHE.FindByID_TACHE(l_intId)
             End If
-            If Not f_Est_Courante(l_oTache) Then Return Nothing
+            If Not claAppChrono.f_Present(l_oTache) Then Return Nothing
             Return l_oTache
         End Function
 
@@ -920,14 +920,9 @@ Namespace DirectPlanning.AppLayer
             Return p_oValeur.ToString.Trim
         End Function
 
-        ' Enregistrement présent (ni supprimé ni détaché)
-        Private Shared Function f_Est_Courante(ByVal p_oRow As DataRow) As Boolean
-            Return p_oRow IsNot Nothing AndAlso p_oRow.RowState <> DataRowState.Deleted AndAlso p_oRow.RowState <> DataRowState.Detached
-        End Function
-
         ' Tâche placée sur une ressource (ni à planifier ni sans ressource)
         Friend Shared Function f_Planifiee(ByVal p_oTache As dsTache.TACHERow) As Boolean
-            Return Not f_Drapeau(p_oTache, "FLAG_TACHE_A_PLANIFIER") AndAlso Not p_oTache.IsCOD_RESSOURCENull AndAlso p_oTache.COD_RESSOURCE.Length > 0
+            Return Not claAppGestionCalendrier.f_Drapeau(p_oTache, "FLAG_TACHE_A_PLANIFIER") AndAlso Not p_oTache.IsCOD_RESSOURCENull AndAlso p_oTache.COD_RESSOURCE.Length > 0
         End Function
 
         Private Shared Function f_Termine(ByVal p_oTache As dsTache.TACHERow) As Boolean
@@ -936,7 +931,7 @@ Namespace DirectPlanning.AppLayer
 
         ' Tâche que l'automate ne déplace pas
         Friend Shared Function f_Fixe(ByVal p_oTache As dsTache.TACHERow) As Boolean
-            Return f_Drapeau(p_oTache, "FLAG_TACHE_VERROUILLEE") OrElse f_Termine(p_oTache)
+            Return claAppGestionCalendrier.f_Drapeau(p_oTache, "FLAG_TACHE_VERROUILLEE") OrElse f_Termine(p_oTache)
         End Function
 
         ' Début de la tâche sur sa ressource (début de sa transition)
@@ -955,10 +950,6 @@ Namespace DirectPlanning.AppLayer
             Dim l_dte As Date
             If p_oContexte.PlusTot.TryGetValue(p_oTache.ID_TACHE, l_dte) Then Return l_dte
             Return Date.MinValue
-        End Function
-
-        Private Shared Function f_Drapeau(ByVal p_oRow As DataRow, ByVal p_strColonne As String) As Boolean
-            Return Not IsDBNull(p_oRow(p_strColonne)) AndAlso CBool(p_oRow(p_strColonne))
         End Function
 
         Private Shared Function f_Valeur(ByVal p_oRow As DataRow, ByVal p_strColonne As String) As Integer

@@ -355,7 +355,7 @@ Namespace DirectPlanning
 
         ' Texte rangé relu dans le type de la valeur par défaut ; la valeur par défaut si le texte
         ' ne s'y convertit pas (zone laissée vide par l'utilisateur...).
-        Private Shared Function f_Lire_Valeur(ByVal p_strValeur As String, ByVal p_oDefaut As Object) As Object
+        Friend Shared Function f_Lire_Valeur(ByVal p_strValeur As String, ByVal p_oDefaut As Object) As Object
             If p_oDefaut Is Nothing OrElse TypeOf p_oDefaut Is String Then Return p_strValeur
             Try
                 If TypeOf p_oDefaut Is Boolean() Then

@@ -15,9 +15,6 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Constantes"
 
-        Public Const JOUR_NON_TRAVAILLE As String = "JT_NT"
-        Public Const JOUR_FERIE As String = "JT_FERIE"
-
         Private Const MINUTES_JOUR As Integer = 1440
         ' Une équipe de nuit qui finit avant 7 h 20 passe minuit (comme dans le Gantt).
         Private Const FIN_NUIT_LENDEMAIN As Integer = 440
@@ -270,7 +267,7 @@ Namespace DirectPlanning.AppLayer
             Dim l_colTravail As New List(Of Double())
             Dim l_colPauses As New List(Of Double())
             Dim l_strJourType As String = f_Code_Jour_Type(p_strCode, p_dteJour)
-            If l_strJourType.Length = 0 OrElse l_strJourType = JOUR_NON_TRAVAILLE OrElse l_strJourType = JOUR_FERIE Then Return l_colTravail
+            If l_strJourType.Length = 0 OrElse l_strJourType = claAppGestionJour.JOUR_NON_TRAVAILLE OrElse l_strJourType = claAppGestionJour.JOUR_FERIE Then Return l_colTravail
 
             Dim l_oJour As dsCalendrier.JOUR_TYPERow = _dsCalendrier.JOUR_TYPE.FindByCOD_JOUR_TYPE(l_strJourType)
             If Not f_Present(l_oJour) Then
@@ -279,12 +276,12 @@ Namespace DirectPlanning.AppLayer
                 Return l_colTravail
             End If
 
-            If f_Drapeau(l_oJour, "FLAG_FACTION_JOUR_ACTIVE") Then
+            If claAppGestionCalendrier.f_Drapeau(l_oJour, "FLAG_FACTION_JOUR_ACTIVE") Then
                 f_Ajouter_Faction(l_strJourType, eFaction.Jour, l_colTravail, l_colPauses)
             Else
-                If f_Drapeau(l_oJour, "FLAG_FACTION_MATIN_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.Matin, l_colTravail, l_colPauses)
-                If f_Drapeau(l_oJour, "FLAG_FACTION_APRESMIDI_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.ApresMidi, l_colTravail, l_colPauses)
-                If f_Drapeau(l_oJour, "FLAG_FACTION_NUIT_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.Nuit, l_colTravail, l_colPauses)
+                If claAppGestionCalendrier.f_Drapeau(l_oJour, "FLAG_FACTION_MATIN_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.Matin, l_colTravail, l_colPauses)
+                If claAppGestionCalendrier.f_Drapeau(l_oJour, "FLAG_FACTION_APRESMIDI_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.ApresMidi, l_colTravail, l_colPauses)
+                If claAppGestionCalendrier.f_Drapeau(l_oJour, "FLAG_FACTION_NUIT_ACTIVE") Then f_Ajouter_Faction(l_strJourType, eFaction.Nuit, l_colTravail, l_colPauses)
             End If
             Return f_Retirer(l_colTravail, l_colPauses)
         End Function
@@ -306,7 +303,7 @@ Namespace DirectPlanning.AppLayer
             End If
 
             For l_intPause As Integer = 1 To 4
-                If Not f_Drapeau(l_oDetail, "FLAG_PAUSE_" & l_intPause & "_ACTIVE") Then Continue For
+                If Not claAppGestionCalendrier.f_Drapeau(l_oDetail, "FLAG_PAUSE_" & l_intPause & "_ACTIVE") Then Continue For
                 If IsDBNull(l_oDetail("DEBUT_PAUSE_" & l_intPause)) OrElse IsDBNull(l_oDetail("FIN_PAUSE_" & l_intPause)) Then Continue For
                 Dim l_intDebutPause As Integer = CInt(l_oDetail("DEBUT_PAUSE_" & l_intPause))
                 Dim l_intFinPause As Integer = CInt(l_oDetail("FIN_PAUSE_" & l_intPause))
@@ -328,13 +325,13 @@ Namespace DirectPlanning.AppLayer
             Dim l_oAnnee As dsCalendrier.CALENDRIER_ANNEERow = _dsCalendrier.CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE(p_strCodeCalendrier, f_Annee_Semaine(p_dte))
             If Not f_Present(l_oAnnee) Then Return String.Empty
 
-            Dim l_strJour As String = JOUR_NON_TRAVAILLE
+            Dim l_strJour As String = claAppGestionJour.JOUR_NON_TRAVAILLE
             If Not l_oAnnee.IsCOD_SEMAINE_TYPE_ANNUELLENull Then f_Jour_Semaine(l_oAnnee.COD_SEMAINE_TYPE_ANNUELLE, l_intNumJour, l_strJour)
 
             Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = _dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE(p_strCodeCalendrier, DateTimeTools.GetFirstDayOfWeek(p_dte))
             If f_Present(l_oSemaine) Then
                 If Not l_oSemaine.IsFLAG_SEMAINE_TYPE_HEBDO_ACTIVENull AndAlso l_oSemaine.FLAG_SEMAINE_TYPE_HEBDO_ACTIVE AndAlso Not l_oSemaine.IsCOD_SEMAINE_TYPE_HEBDONull Then
-                    If Not f_Jour_Semaine(l_oSemaine.COD_SEMAINE_TYPE_HEBDO, l_intNumJour, l_strJour) Then l_strJour = JOUR_NON_TRAVAILLE
+                    If Not f_Jour_Semaine(l_oSemaine.COD_SEMAINE_TYPE_HEBDO, l_intNumJour, l_strJour) Then l_strJour = claAppGestionJour.JOUR_NON_TRAVAILLE
                 End If
                 If Not l_oSemaine.IsFLAG_SEMAINE_EXCEPTIONNELLE_ACTIVENull AndAlso l_oSemaine.FLAG_SEMAINE_EXCEPTIONNELLE_ACTIVE AndAlso Not l_oSemaine.IsCOD_SEMAINE_EXCEPTIONNELLENull Then
                     f_Jour_Semaine(l_oSemaine.COD_SEMAINE_EXCEPTIONNELLE, l_intNumJour, l_strJour)
@@ -349,7 +346,7 @@ Namespace DirectPlanning.AppLayer
         Private Function f_Jour_Semaine(ByVal p_strSemaineType As String, ByVal p_intNumJour As Integer, ByRef p_strJour As String) As Boolean
             Dim l_oSemaineType As dsCalendrier.SEMAINE_TYPERow = _dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(p_strSemaineType)
             If Not f_Present(l_oSemaineType) Then Return False
-            If Not (f_Drapeau(l_oSemaineType, "FLAG_J" & p_intNumJour & "_JOUR_TYPE_ACTIF") OrElse f_Drapeau(l_oSemaineType, "FLAG_J" & p_intNumJour & "_HORAIRE_EXCEPTIONNEL_ACTIF")) Then Return False
+            If Not (claAppGestionCalendrier.f_Drapeau(l_oSemaineType, "FLAG_J" & p_intNumJour & "_JOUR_TYPE_ACTIF") OrElse claAppGestionCalendrier.f_Drapeau(l_oSemaineType, "FLAG_J" & p_intNumJour & "_HORAIRE_EXCEPTIONNEL_ACTIF")) Then Return False
             If IsDBNull(l_oSemaineType("J" & p_intNumJour & "_COD_JOUR_TYPE")) Then Return False
             p_strJour = CStr(l_oSemaineType("J" & p_intNumJour & "_COD_JOUR_TYPE"))
             Return True
@@ -370,12 +367,8 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         ' Enregistrement trouvé et non supprimé.
-        Private Shared Function f_Present(ByVal p_oRow As DataRow) As Boolean
+        Friend Shared Function f_Present(ByVal p_oRow As DataRow) As Boolean
             Return p_oRow IsNot Nothing AndAlso p_oRow.RowState <> DataRowState.Deleted AndAlso p_oRow.RowState <> DataRowState.Detached
-        End Function
-
-        Private Shared Function f_Drapeau(ByVal p_oRow As DataRow, ByVal p_strColonne As String) As Boolean
-            Return Not IsDBNull(p_oRow(p_strColonne)) AndAlso CBool(p_oRow(p_strColonne))
         End Function
 
         ''' <summary>
@@ -440,7 +433,6 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Variables"
 
-        Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
         Private _oCalendarCollection As Object
 
@@ -450,7 +442,6 @@ Namespace DirectPlanning.AppLayer
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
             MyBase.New(p_oPlanning.dsCalendrier)
-            _oBag = p_oBag
             _oPlanning = p_oPlanning
         End Sub
 

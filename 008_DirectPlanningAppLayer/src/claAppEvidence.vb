@@ -59,7 +59,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Variables"
 
         Private _oPlanning As ClaAppPlanning
-        Private _oBag As claBag
         Private _oFenetre As Object
         Private _eContexte As eCleCriteresRapides = eCleCriteresRapides.Aucun_critere
         Private _blnActif As Boolean
@@ -80,7 +79,6 @@ Namespace DirectPlanning.AppLayer
 
         Public Sub New(ByVal p_oPlanning As ClaAppPlanning, ByVal p_oBag As claBag, ByVal p_oFenetre As Object)
             _oPlanning = p_oPlanning
-            _oBag = p_oBag
             _oFenetre = p_oFenetre
         End Sub
 

@@ -466,21 +466,14 @@ Namespace DirectPlanning.AppLayer
         ''' Copie la semaine p_oSource (d'un calendrier quelconque, dont l'année a pour semaine
         ''' annuelle p_strAnnuelleSource) sur la semaine de p_dteDestination de ce calendrier (dont
         ''' l'année a pour semaine annuelle p_strAnnuelleDest), selon les options.
-        ''' </summary>
-        Public Function Copie(ByVal p_oSource As dsCalendrier.CALENDRIER_SEMAINERow, ByVal p_dteDestination As Date, ByVal p_Options As sOptionsCopie, _
-                              ByVal p_strAnnuelleSource As String, ByVal p_strAnnuelleDest As String) As Boolean
-            Return f_Copier(p_oSource, p_dteDestination, p_Options, p_strAnnuelleSource, p_strAnnuelleDest)
-        End Function
-
-        ''' <summary>
-        ''' Copie d'une semaine (p_oSource Nothing : semaine sans enregistrement, qui suit sa
-        ''' semaine annuelle). Avec l'option semaine hebdomadaire, la destination prend la semaine
+        ''' Une source Nothing est une semaine sans enregistrement, qui suit sa
+        ''' semaine annuelle. Avec l'option semaine hebdomadaire, la destination prend la semaine
         ''' hebdomadaire de la source ou, à défaut, sa semaine annuelle si elle diffère de la sienne ;
         ''' avec les options jours exceptionnels et jours fériés, elle prend les jours de la semaine
         ''' exceptionnelle de la source et perd les siens. Une semaine devenue vide est supprimée.
         ''' </summary>
-        Friend Function f_Copier(ByVal p_oSource As dsCalendrier.CALENDRIER_SEMAINERow, ByVal p_dteDestination As Date, ByVal p_Options As sOptionsCopie, _
-                                 ByVal p_strAnnuelleSource As String, ByVal p_strAnnuelleDest As String) As Boolean
+        Public Function Copie(ByVal p_oSource As dsCalendrier.CALENDRIER_SEMAINERow, ByVal p_dteDestination As Date, ByVal p_Options As sOptionsCopie, _
+                              ByVal p_strAnnuelleSource As String, ByVal p_strAnnuelleDest As String) As Boolean
             If _oCalendrier.Lecture_Seule Then Return False
             Dim l_dteDestination As Date = DateTimeTools.GetFirstDayOfWeek(p_dteDestination)
             If p_oSource IsNot Nothing AndAlso p_oSource.RowState <> DataRowState.Deleted AndAlso p_oSource.RowState <> DataRowState.Detached _

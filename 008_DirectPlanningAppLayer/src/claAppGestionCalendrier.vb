@@ -15,12 +15,6 @@ Namespace DirectPlanning.AppLayer
     Public Class claAppGestionCalendrier
         Inherits claAppGestionRoot
 
-#Region "Constantes"
-
-        Public Const CALENDRIER_BASE As String = "BaseCalendar"
-
-#End Region
-
 #Region "Variables"
 
         ' Identité du calendrier chargé (code, libellé) : les calendriers n'ont pas de table
@@ -148,7 +142,7 @@ Namespace DirectPlanning.AppLayer
         ''' décrit par une année ou une semaine.
         ''' </summary>
         Private Function f_Existe(ByVal p_strCode As String) As Boolean
-            If p_strCode = CALENDRIER_BASE Then Return True
+            If p_strCode = claAppChronoDP.CALENDRIER_BASE Then Return True
             If _oPlanning.dsRessource.RESSOURCE.FindByCodCalendrier(p_strCode).Length > 0 Then Return True
             Return f_Est_Decrit(p_strCode)
         End Function
@@ -163,7 +157,7 @@ Namespace DirectPlanning.AppLayer
         End Function
 
         Private Function f_Libelle(ByVal p_strCode As String) As String
-            If p_strCode = CALENDRIER_BASE Then Return "Echelle des temps condensée"
+            If p_strCode = claAppChronoDP.CALENDRIER_BASE Then Return "Echelle des temps condensée"
             Dim l_tabRessources() As dsRessource.RESSOURCERow = _oPlanning.dsRessource.RESSOURCE.FindByCodCalendrier(p_strCode)
             If l_tabRessources.Length > 0 AndAlso Not l_tabRessources(0).IsLIB_RESSOURCENull Then Return l_tabRessources(0).LIB_RESSOURCE
             Return p_strCode
@@ -309,7 +303,7 @@ Namespace DirectPlanning.AppLayer
             Dim l_dteFin As Date = Get1stDayOfYear(p_intAnnee + 1)
             While l_dteSemaine < l_dteFin
                 Dim l_oSemaineSource As dsCalendrier.CALENDRIER_SEMAINERow = _oPlanning.dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE(p_oSource.CodeCalendrier, l_dteSemaine)
-                If Not _oSemaines.f_Copier(l_oSemaineSource, l_dteSemaine, p_Options, l_strAnnuelleSource, l_strAnnuelleDest) Then Return False
+                If Not _oSemaines.Copie(l_oSemaineSource, l_dteSemaine, p_Options, l_strAnnuelleSource, l_strAnnuelleDest) Then Return False
                 l_dteSemaine = l_dteSemaine.AddDays(7)
             End While
             Return True

@@ -1,24 +1,16 @@
 Namespace DirectPlanning.AppLayer
 
     ''' <summary>
-    ''' Gestion des jours fériés d'une année et d'un pays, pour le planning : les listes de jours
-    ''' fériés sont les fichiers Xml\Holidays\&lt;année&gt;\Holidays_&lt;pays&gt;_&lt;année&gt;.xml du
-    ''' dossier du programme, que lisent et écrivent les formulaires des jours fériés.
+    ''' Gestion des jours fériés d'une année et d'un pays : les listes de jours fériés sont les
+    ''' fichiers Xml\Holidays\&lt;année&gt;\Holidays_&lt;pays&gt;_&lt;année&gt;.xml du dossier du
+    ''' programme, que lisent et écrivent les formulaires eux-mêmes ; ils ne demandent à cette
+    ''' classe que d'exister (ni le sac ni le planning n'y servent).
     ''' </summary>
     Public Class claAppGestionFeriesAnneePays
-
-#Region "Variables"
-
-        Private _oBag As claBag
-        Private _oPlanning As ClaAppPlanning
-
-#End Region
 
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
-            _oBag = p_oBag
-            _oPlanning = p_oPlanning
         End Sub
 
 #End Region

@@ -22,8 +22,6 @@ Namespace DirectPlanning.AppLayer
 
         ' Code d'un jour daté : <calendrier>-aaaa-mm-jj-JT (suivi de _n s'il est déjà pris)
         Private Shared ReadOnly _oRegexJourDate As New Regex("-(\d{4})-(\d{2})-(\d{2})-JT(_\d+)?$")
-        ' Code d'une semaine datée : <calendrier>-aaaa-mm-jj-ST (exceptionnelle) ou -SH (hebdomadaire)
-        Private Shared ReadOnly _oRegexSemaineDate As New Regex("^(.*)-(\d{4})-(\d{2})-(\d{2})-S[TH]$")
 
         Private Shared ReadOnly _tabFactions() As eFaction = {eFaction.Jour, eFaction.Matin, eFaction.ApresMidi, eFaction.Nuit}
 
@@ -372,7 +370,7 @@ Namespace DirectPlanning.AppLayer
         ''' </summary>
         Friend Shared Function f_Nouveau_Code(ByVal p_oTable As DataTable, ByVal p_strSemaine As String, ByVal p_oOption As Object) As String
             Dim l_strBase As String
-            Dim l_oMatch As Match = _oRegexSemaineDate.Match(If(p_strSemaine, String.Empty))
+            Dim l_oMatch As Match = claAppGestionSemaine._oRegexSemaineDate.Match(If(p_strSemaine, String.Empty))
             Dim l_dteJour As Date = Date.MinValue
 
             If TypeOf p_oOption Is Date Then

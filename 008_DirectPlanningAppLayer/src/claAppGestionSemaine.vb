@@ -16,7 +16,8 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Constantes"
 
-        Private Shared ReadOnly _oRegexSemaineDate As New Regex("^(.*)-(\d{4})-(\d{2})-(\d{2})-S[TH]$")
+        ' Code d'une semaine datée : <calendrier>-aaaa-mm-jj-ST (exceptionnelle) ou -SH (hebdomadaire)
+        Friend Shared ReadOnly _oRegexSemaineDate As New Regex("^(.*)-(\d{4})-(\d{2})-(\d{2})-S[TH]$")
 
 #End Region
 

@@ -44,7 +44,6 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Variables"
 
-        Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
         Private _dsListeConfig As New dsListeConfig
         ' Lecture de la valeur de chaque champ du catalogue pour une tâche
@@ -58,7 +57,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
-            _oBag = p_oBag
             _oPlanning = p_oPlanning
         End Sub
 

@@ -10,7 +10,6 @@ Namespace DirectPlanning.AppLayer
 
 #Region "Variables"
 
-        Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
         Private _strMessageRefus As String = String.Empty
 
@@ -19,7 +18,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
-            _oBag = p_oBag
             _oPlanning = p_oPlanning
         End Sub
 

@@ -20,7 +20,6 @@ Namespace DirectPlanning.AppLayer
         ' Marge ajoutée à l'horizon des fenêtres, en minutes (une semaine)
         Private Const MARGE_HORIZON As Integer = 7 * 1440
 
-        Private _oBag As claBag
         Private _oPlanning As ClaAppPlanning
         Private _oAtelier As cla_workshopFlexible
         Private _dteOrigine As Date
@@ -35,7 +34,6 @@ Namespace DirectPlanning.AppLayer
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
-            _oBag = p_oBag
             _oPlanning = p_oPlanning
         End Sub
 

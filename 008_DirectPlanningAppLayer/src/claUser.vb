@@ -272,28 +272,11 @@ Namespace DirectPlanning.AppLayer
             If _oPlanning Is Nothing Then Return p_oDefaut
             Dim l_strValeur As String = CStr(_oPlanning.SysRegistre.f_Get_Valeur_Registre(f_Chapitre, l_oCle.Key, l_oCle.Value, False))
             If l_strValeur.Length = 0 Then Return p_oDefaut
-            Return f_Convertir(l_strValeur, p_oDefaut)
-        End Function
-
-        ''' <summary>
-        ''' Valeur rangée en texte relue dans le type de la valeur par défaut (une date sans valeur
-        ''' par défaut est reconnue à son format).
-        ''' </summary>
-        Private Shared Function f_Convertir(ByVal p_strValeur As String, ByVal p_oDefaut As Object) As Object
+            If p_oDefaut IsNot Nothing Then Return SysRegistre.f_Lire_Valeur(l_strValeur, p_oDefaut)
+            ' Sans valeur par défaut, une date est reconnue à son format
             Dim l_dte As Date
-            Try
-                If p_oDefaut Is Nothing OrElse TypeOf p_oDefaut Is Date Then
-                    If Date.TryParseExact(p_strValeur, cst_FORMAT_DATE, CultureInfo.InvariantCulture, DateTimeStyles.None, l_dte) Then Return l_dte
-                    Return If(p_oDefaut, p_strValeur)
-                ElseIf TypeOf p_oDefaut Is Boolean Then
-                    Return p_strValeur = "1" OrElse String.Compare(p_strValeur, "True", StringComparison.OrdinalIgnoreCase) = 0
-                ElseIf TypeOf p_oDefaut Is String Then
-                    Return p_strValeur
-                End If
-                Return Convert.ChangeType(p_strValeur, p_oDefaut.GetType, CultureInfo.InvariantCulture)
-            Catch ex As FormatException
-                Return p_oDefaut
-            End Try
+            If Date.TryParseExact(l_strValeur, cst_FORMAT_DATE, CultureInfo.InvariantCulture, DateTimeStyles.None, l_dte) Then Return l_dte
+            Return l_strValeur
         End Function
 
         ''' <summary>

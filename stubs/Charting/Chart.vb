@@ -2,9 +2,8 @@
 ' which Mono ships as an empty shell whose members throw. It keeps the areas, series, titles,
 ' legends and annotations the program sets and draws them plainly: each area in its band, columns
 ' (side by side or stacked), lines, areas, points and pies, axes with their labels and titles, a
-' legend; it tells which point lies under the mouse, prints, previews and saves an image.
+' legend; it tells which point lies under the mouse, draws into a printed page and saves an image.
 Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
 Imports System.IO
 
 Namespace System.Windows.Forms.DataVisualization.Charting
@@ -66,12 +65,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                     Dessiner(l_oGraphics, New Rectangle(0, 0, l_oImage.Width, l_oImage.Height))
                 End Using
                 l_oImage.Save(p_oFlux, p_eFormat)
-            End Using
-        End Sub
-
-        Public Sub SaveImage(ByVal p_strFichier As String, ByVal p_eFormat As Imaging.ImageFormat)
-            Using l_oFlux As New FileStream(p_strFichier, FileMode.Create)
-                SaveImage(l_oFlux, p_eFormat)
             End Using
         End Sub
 
@@ -154,13 +147,11 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         End Function
 
         Private Shared Function f_Empile(ByVal p_eType As SeriesChartType) As Boolean
-            Return p_eType = SeriesChartType.StackedColumn OrElse p_eType = SeriesChartType.StackedColumn100 OrElse p_eType = SeriesChartType.StackedArea _
-                   OrElse p_eType = SeriesChartType.StackedArea100 OrElse p_eType = SeriesChartType.StackedBar OrElse p_eType = SeriesChartType.StackedBar100
+            Return p_eType = SeriesChartType.StackedColumn OrElse p_eType = SeriesChartType.StackedColumn100 OrElse p_eType = SeriesChartType.StackedArea
         End Function
 
         Private Shared Function f_Colonne(ByVal p_eType As SeriesChartType) As Boolean
-            Return p_eType = SeriesChartType.Column OrElse p_eType = SeriesChartType.StackedColumn OrElse p_eType = SeriesChartType.StackedColumn100 _
-                   OrElse p_eType = SeriesChartType.Bar OrElse p_eType = SeriesChartType.StackedBar OrElse p_eType = SeriesChartType.StackedBar100
+            Return p_eType = SeriesChartType.Column OrElse p_eType = SeriesChartType.StackedColumn OrElse p_eType = SeriesChartType.StackedColumn100
         End Function
 
         ''' <summary>
@@ -176,7 +167,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         ''' summed by X), from 0 for values; the X axis of columns keeps half a step on each side.
         ''' </summary>
         Private Sub f_Bornes(ByVal p_oAire As ChartArea, ByVal p_oAxe As Axis, ByVal p_eAxe As AxisType, ByRef p_dblMin As Double, ByRef p_dblMax As Double)
-            Dim l_colSeries As List(Of Series) = f_Series(p_oAire).Where(Function(s) If(p_oAxe.EstHorizontal, s.XAxisType, s.YAxisType) = p_eAxe).ToList
+            Dim l_colSeries As List(Of Series) = f_Series(p_oAire).Where(Function(s) p_oAxe.EstHorizontal OrElse s.YAxisType = p_eAxe).ToList
             Dim l_colValeurs As New List(Of Double)
             If p_oAxe.EstHorizontal Then
                 For Each l_oSerie As Series In l_colSeries
@@ -236,7 +227,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Next
                 Exit Sub
             End If
-            Dim l_blnDates As Boolean = f_Series(p_oAire).Any(Function(s) s.XValueType = ChartValueType.DateTime OrElse s.XValueType = ChartValueType.Date)
+            Dim l_blnDates As Boolean = f_Series(p_oAire).Any(Function(s) s.XValueType = ChartValueType.DateTime)
             Dim l_dblPas As Double = f_Pas(p_oAxe, l_dblMin, l_dblMax)
             Dim l_dblValeur As Double = Math.Ceiling(l_dblMin / l_dblPas) * l_dblPas
             While l_dblValeur <= l_dblMax + l_dblPas / 1000
@@ -299,7 +290,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Dim l_colPoints As New List(Of PointF)
                 For l_intIndex As Integer = 0 To l_oSerie.Points.Count - 1
                     Dim l_oPoint As DataPoint = l_oSerie.Points(l_intIndex)
-                    If l_oPoint.IsEmpty Then Continue For
                     Dim l_dblX As Double = f_X(l_oSerie, l_intIndex)
                     Dim l_dblY As Double = l_oPoint.YValues(0)
                     Dim l_rectPoint As RectangleF
@@ -358,10 +348,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         ''' <summary>
         ''' Label of a point: its Label, where #VALY, #VALX and #AXISLABEL (with an optional
-        ''' {format}) stand for its values; or its value when the series shows them.
+        ''' {format}) stand for its values; else its series' Label.
         ''' </summary>
         Private Sub f_Dessiner_Etiquette(ByVal g As Graphics, ByVal p_oSerie As Series, ByVal p_oPoint As DataPoint, ByVal p_rect As RectangleF)
-            Dim l_strTexte As String = If(p_oPoint.Label.Length > 0, p_oPoint.Label, If(p_oSerie.Label.Length > 0, p_oSerie.Label, If(p_oSerie.IsValueShownAsLabel, "#VALY", String.Empty)))
+            Dim l_strTexte As String = If(p_oPoint.Label.Length > 0, p_oPoint.Label, If(p_oSerie.Label.Length > 0, p_oSerie.Label, String.Empty))
             If l_strTexte.Length = 0 Then Exit Sub
             l_strTexte = System.Text.RegularExpressions.Regex.Replace(l_strTexte, "#(VALY|VALX|AXISLABEL)(\{([^}]*)\})?", _
                 Function(m)
@@ -431,20 +421,16 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         Private Shared Function f_Trait(ByVal p_eStyle As ChartDashStyle) As DashStyle
             Select Case p_eStyle
-                Case ChartDashStyle.Dash : Return DashStyle.Dash
-                Case ChartDashStyle.DashDot : Return DashStyle.DashDot
-                Case ChartDashStyle.DashDotDot : Return DashStyle.DashDotDot
                 Case ChartDashStyle.Dot : Return DashStyle.Dot
                 Case Else : Return DashStyle.Solid
             End Select
         End Function
 
         Private Function f_Dessiner_Legende(ByVal g As Graphics, ByVal p_oLegende As Legend, ByVal p_colSeries As List(Of Series), ByVal p_rect As RectangleF) As RectangleF
-            Dim l_colSeries As List(Of Series) = p_colSeries.Where(Function(s) s.IsVisibleInLegend).ToList
-            If l_colSeries.Count = 0 Then Return p_rect
+            If p_colSeries.Count = 0 Then Return p_rect
             Dim l_sngX As Single = p_rect.X + 60
             Dim l_sngHauteur As Single = p_oLegende.Font.Height + 6
-            For Each l_oSerie As Series In l_colSeries
+            For Each l_oSerie As Series In p_colSeries
                 Dim l_strTexte As String = If(l_oSerie.LegendText.Length > 0, l_oSerie.LegendText, l_oSerie.Name)
                 Using l_oPinceau As New SolidBrush(f_Couleur(l_oSerie, Nothing, 0))
                     g.FillRectangle(l_oPinceau, l_sngX, p_rect.Y + 3, 12, p_oLegende.Font.Height)
@@ -498,48 +484,17 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     End Class
 
     ''' <summary>
-    ''' Printing of a chart: draws it into a page, previews or prints it through its document.
+    ''' Printing of a chart: draws it into a page the caller prints.
     ''' </summary>
     Public Class PrintingManager
         Private ReadOnly _oChart As Chart
 
         Friend Sub New(ByVal p_oChart As Chart)
             _oChart = p_oChart
-            PrintDocument = New PrintDocument
-            AddHandler PrintDocument.PrintPage, Sub(s, e)
-                                                    PrintPaint(e.Graphics, e.MarginBounds)
-                                                    e.HasMorePages = False
-                                                End Sub
         End Sub
-
-        Public Property PrintDocument As PrintDocument
 
         Public Sub PrintPaint(ByVal p_oGraphics As Graphics, ByVal p_rect As Rectangle)
             _oChart.Dessiner(p_oGraphics, p_rect)
-        End Sub
-
-        Public Sub PrintPreview()
-            Using l_oApercu As New PrintPreviewDialog
-                l_oApercu.Document = PrintDocument
-                l_oApercu.ShowDialog()
-            End Using
-        End Sub
-
-        Public Sub Print(ByVal p_blnDialogue As Boolean)
-            If p_blnDialogue Then
-                Using l_oDialogue As New PrintDialog
-                    l_oDialogue.Document = PrintDocument
-                    If l_oDialogue.ShowDialog() <> DialogResult.OK Then Exit Sub
-                End Using
-            End If
-            PrintDocument.Print()
-        End Sub
-
-        Public Sub PageSetup()
-            Using l_oDialogue As New PageSetupDialog
-                l_oDialogue.Document = PrintDocument
-                l_oDialogue.ShowDialog()
-            End Using
         End Sub
     End Class
 

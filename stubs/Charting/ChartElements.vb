@@ -43,10 +43,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Return Me.FirstOrDefault(Function(e) e.Name = p_strNom)
         End Function
 
-        Public Overloads Function IndexOf(ByVal p_strNom As String) As Integer
-            Return IndexOf(FindByName(p_strNom))
-        End Function
-
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
             If String.IsNullOrEmpty(item.Name) Then
                 Dim l_intNumero As Integer = 1
@@ -99,13 +95,11 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Sub New()
             AxisX = New Axis(True)
             AxisY = New Axis(False)
-            AxisX2 = New Axis(True)
             AxisY2 = New Axis(False)
         End Sub
 
         Public ReadOnly Property AxisX As Axis
         Public ReadOnly Property AxisY As Axis
-        Public ReadOnly Property AxisX2 As Axis
         Public ReadOnly Property AxisY2 As Axis
         Public ReadOnly Property Area3DStyle As New ChartArea3DStyle
         Public Property BackColor As Color = Color.Empty
@@ -142,8 +136,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property Minimum As Double = Double.NaN
         Public ReadOnly Property LabelStyle As New LabelStyle
         Public ReadOnly Property MajorGrid As New Grid
-        Public ReadOnly Property MajorTickMark As New TickMark(True)
-        Public ReadOnly Property MinorTickMark As New TickMark(False)
+        Public ReadOnly Property MinorTickMark As New TickMark
         Public ReadOnly Property CustomLabels As New ChartNamedElementCollection(Of CustomLabel)("CustomLabel")
     End Class
 
@@ -157,15 +150,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Class Grid
         Public Property Enabled As Boolean = True
-        Public Property LineColor As Color = Color.Black
         Public Property LineDashStyle As ChartDashStyle = ChartDashStyle.Solid
     End Class
 
     Public Class TickMark
-        Friend Sub New(ByVal p_blnActif As Boolean)
-            Enabled = p_blnActif
-        End Sub
-
         Public Property Enabled As Boolean
         Public Property TickMarkStyle As TickMarkStyle = TickMarkStyle.OutsideArea
     End Class
@@ -202,7 +190,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Inherits DataPointCustomProperties
 
         Public Sub New()
-            Points = New DataPointCollection(Me)
+            Points = New DataPointCollection
         End Sub
 
         Public Sub New(ByVal p_strNom As String)
@@ -218,10 +206,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property MarkerStyle As MarkerStyle = MarkerStyle.None
         Public Property MarkerSize As Integer = 5
         Public Property LegendText As String = String.Empty
-        Public Property IsVisibleInLegend As Boolean = True
-        Public Property IsValueShownAsLabel As Boolean
         Public Property Enabled As Boolean = True
-        Public Property XAxisType As AxisType = AxisType.Primary
         Public Property YAxisType As AxisType = AxisType.Primary
         Public Property XValueType As ChartValueType = ChartValueType.Auto
         Public Property YValueType As ChartValueType = ChartValueType.Auto
@@ -240,7 +225,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         Public Property XValue As Double
         Public Property YValues As Double() = New Double() {0}
-        Public Property IsEmpty As Boolean
     End Class
 
     ''' <summary>
@@ -249,12 +233,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     ''' </summary>
     Public Class DataPointCollection
         Inherits Collection(Of DataPoint)
-
-        Private ReadOnly _oSerie As Series
-
-        Friend Sub New(ByVal p_oSerie As Series)
-            _oSerie = p_oSerie
-        End Sub
 
         Public Function AddXY(ByVal p_oX As Object, ByVal ParamArray p_tabY() As Object) As Integer
             Dim l_oPoint As New DataPoint
@@ -298,14 +276,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Y = p_sngY
             Width = p_sngLargeur
             Height = p_sngHauteur
-            Auto = False
         End Sub
 
         Public Property X As Single
         Public Property Y As Single
         Public Property Width As Single
         Public Property Height As Single
-        Public Property Auto As Boolean = True
     End Class
 
     Public Class Title
@@ -351,18 +327,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property ForeColor As Color = Color.Black
         Public Property ClipToChartArea As String = String.Empty
         Public Property AnchorDataPoint As DataPoint
-        Public Property X As Double = Double.NaN
         Public Property Y As Double = Double.NaN
-        Public Property AnchorOffsetX As Double
         Public Property AnchorOffsetY As Double
         Public Property Font As Font = New Font("Microsoft Sans Serif", 8)
     End Class
 
     Public Class RectangleAnnotation
-        Inherits Annotation
-    End Class
-
-    Public Class TextAnnotation
         Inherits Annotation
     End Class
 

@@ -9,7 +9,6 @@ Namespace LicenceClient
 
         Private _strServeur As String
         Private _strPoste As String
-        Private _blnSessionOuverte As Boolean = False
         Private _strMessage As String = String.Empty
 
 #End Region
@@ -47,7 +46,6 @@ Namespace LicenceClient
         ''' licence server is reachable, so the session stays closed and Message tells why.
         ''' </summary>
         Public Function Ouvrir_Session() As Boolean
-            _blnSessionOuverte = False
             If _strServeur.Trim.Length = 0 Then
                 _strMessage = "Aucun serveur de licences n'est configuré : session refusée."
             Else
@@ -57,13 +55,9 @@ Namespace LicenceClient
         End Function
 
         ''' <summary>
-        ''' Ends the session with the licence server, if one is open; afterwards none is open.
+        ''' Ends the session with the licence server: none is ever opened, so there is nothing to end.
         ''' </summary>
         Public Sub Arreter_Session()
-            If _blnSessionOuverte Then
-                _strMessage = String.Format("Session du poste '{0}' arrêtée.", _strPoste)
-            End If
-            _blnSessionOuverte = False
         End Sub
 
 #End Region

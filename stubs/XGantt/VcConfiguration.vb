@@ -15,17 +15,6 @@ Imports System.Globalization
 ''' </summary>
 <Serializable(), TypeConverter(GetType(VcConfigurationStorageConverter))> _
 Public Class VcConfigurationStorage
-
-    Private ReadOnly _strContenu As String
-
-    Public Sub New(ByVal p_strContenu As String)
-        _strContenu = If(p_strContenu, "")
-    End Sub
-
-    Public Overrides Function ToString() As String
-        Return _strContenu
-    End Function
-
 End Class
 
 ''' <summary>
@@ -39,13 +28,8 @@ Public Class VcConfigurationStorageConverter
     End Function
 
     Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object) As Object
-        If TypeOf value Is String Then Return New VcConfigurationStorage(CStr(value))
+        If TypeOf value Is String Then Return New VcConfigurationStorage()
         Return MyBase.ConvertFrom(context, culture, value)
-    End Function
-
-    Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
-        If destinationType Is GetType(String) AndAlso TypeOf value Is VcConfigurationStorage Then Return value.ToString()
-        Return MyBase.ConvertTo(context, culture, value, destinationType)
     End Function
 
 End Class

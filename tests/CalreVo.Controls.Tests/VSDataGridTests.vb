@@ -55,18 +55,11 @@ Public Class VSDataGridTests
         End Sub
     End Class
 
-    Private Shared Function f_Ouvrir() As frmListe
-        Dim oForm As New frmListe
-        oForm.Show()
-        Application.DoEvents()
-        Return oForm
-    End Function
-
 #End Region
 
     <Fact>
     Public Sub Barre_De_Filtre_Filtre_La_Liste_Pendant_La_Saisie()
-        Using oForm As frmListe = f_Ouvrir()
+        Using oForm As frmListe = f_Ouvrir(New frmListe)
             Dim intChangements As Integer = 0
             AddHandler oForm.Barre.FilterChanged, Sub()
                                                       intChangements += 1
@@ -93,7 +86,7 @@ Public Class VSDataGridTests
 
     <Fact>
     Public Sub Filtres_Selon_Le_Type_De_Colonne()
-        Using oForm As frmListe = f_Ouvrir()
+        Using oForm As frmListe = f_Ouvrir(New frmListe)
             Dim oBarre As VSDataGridFilterBar = oForm.Barre
             Dim lstCas As New List(Of String())
             lstCas.Add(New String() {"0", "P01;T01", "[COD] IN ('P01', 'T01')"})
@@ -156,7 +149,7 @@ Public Class VSDataGridTests
 
     <Fact>
     Public Sub Colonnes_Formatent_Nombres_Zeros_Et_Dates()
-        Using oForm As frmListe = f_Ouvrir()
+        Using oForm As frmListe = f_Ouvrir(New frmListe)
             With oForm.Colonnes(2)
                 .ThousandsVisible = True
                 .DecimalDigits = 2
@@ -186,7 +179,7 @@ Public Class VSDataGridTests
 
     <Fact>
     Public Sub Selection_De_Lignes_Et_Parcours()
-        Using oForm As frmListe = f_Ouvrir()
+        Using oForm As frmListe = f_Ouvrir(New frmListe)
             Dim oGrille As VSDataGrid = oForm.Grille
             Dim lstLignesDessinees As New List(Of Integer)
             AddHandler oForm.Colonnes(1).CellFormat, Sub(s As Object, e As VSFormatCellEventArgs)

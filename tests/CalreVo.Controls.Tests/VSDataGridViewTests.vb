@@ -74,18 +74,11 @@ Public Class VSDataGridViewTests
         End Sub
     End Class
 
-    Private Shared Function f_Ouvrir() As frmGrille
-        Dim oForm As New frmGrille
-        oForm.Show()
-        Application.DoEvents()
-        Return oForm
-    End Function
-
 #End Region
 
     <Fact>
     Public Sub Grille_Calendrier_Affiche_Les_Semaines_Et_Formate_Les_Entetes()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             Dim lstEntetes As New List(Of Integer)
             Dim lstCellules As New List(Of Integer)
             AddHandler oForm.Grille.CellHeaderFormating, Sub(ByRef s As Object, ByRef e As VSDataGridViewCellFormatEventArg) lstEntetes.Add(e.ColumnIndex)
@@ -111,7 +104,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Selection_Distingue_Cellules_Lignes_Et_Colonnes()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             Dim oGrille As VSDataGridView = oForm.Grille
             oGrille.ClearSelection()
             Assert.Equal(eDataGridViewTypeSelection.None, oGrille.CurrentSelectionType)
@@ -149,7 +142,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Clic_Droit_Selectionne_La_Cellule_Et_Construit_Le_Menu()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             Dim oGrille As GrilleTest = oForm.Grille
             Dim oMenu As VSDataGridViewContextMenuEventArg = Nothing
             Dim lstDefaut As New List(Of String)
@@ -171,7 +164,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Copie_Garde_Les_Decalages_Et_Colle_Au_Meme_Ecart()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             Dim oGrille As GrilleTest = oForm.Grille
             oGrille.ClearSelection()
             oGrille.Rows(0).Cells(4).Selected = True
@@ -205,7 +198,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Export_CSV_Ecrit_Les_Colonnes_Visibles_Et_Protege_Les_Separateurs()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             oForm.DataSet.Tables(0).Rows(0)("J2_LIB") = "Nuit; ""longue"""
             Dim strFichier As String = Path.GetTempFileName()
             Try
@@ -223,7 +216,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Impression_Passe_A_La_Page_Suivante_A_Chaque_Rupture()
-        Using oForm As frmGrille = f_Ouvrir(), oImage As New Bitmap(850, 1100), oGraphique As Graphics = Graphics.FromImage(oImage)
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille), oImage As New Bitmap(850, 1100), oGraphique As Graphics = Graphics.FromImage(oImage)
             Dim oMarges As New Rectangle(50, 50, 750, 1000)
             Dim intPages As Integer = 0
             Dim oPage As Printing.PrintPageEventArgs
@@ -250,7 +243,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Export_OpenXML_Ecrit_Un_Classeur_Type()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             oForm.Grille.Title = "Calendrier 2024"
             Dim strFichier As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xlsx")
             Try
@@ -274,7 +267,7 @@ Public Class VSDataGridViewTests
 
     <Fact>
     Public Sub Export_Arrete_Quand_ProcessingStep_Annule()
-        Using oForm As frmGrille = f_Ouvrir()
+        Using oForm As frmGrille = f_Ouvrir(New frmGrille)
             AddHandler oForm.Grille.ProcessingStep, Sub(s As Object, ByRef e As VSProcessingStepEventArgs) e.Cancel = True
             Dim strFichier As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xlsx")
             Assert.False(oForm.Grille.ExportOpenXML(strFichier))

@@ -115,18 +115,11 @@ Public Class VsCodeLibellePickerTests
         End Function
     End Class
 
-    Private Shared Function f_Ouvrir() As frmPicker
-        Dim oForm As New frmPicker
-        oForm.Show()
-        Application.DoEvents()
-        Return oForm
-    End Function
-
 #End Region
 
     <Fact>
     Public Sub Saisie_D_Un_Code_Cherche_Le_Libelle_Et_Previent_Le_Formulaire()
-        Using oForm As frmPicker = f_Ouvrir()
+        Using oForm As frmPicker = f_Ouvrir(New frmPicker)
             Dim lstEvenements As New List(Of String)
             Dim blnRefuser As Boolean = False
             AddHandler oForm.Picker.Avant_Changement_Code, Sub(ByRef s As Object, ByRef e As VsCodeLibellePicker.eventCancelCodeLibelle)
@@ -162,7 +155,7 @@ Public Class VsCodeLibellePickerTests
 
     <Fact>
     Public Sub Bouton_Ouvre_Le_Picker_Du_Formulaire_Avec_Options_Et_Filtres()
-        Using oForm As frmPicker = f_Ouvrir()
+        Using oForm As frmPicker = f_Ouvrir(New frmPicker)
             Dim oPicker As New PickerTest
             Dim blnFiltrage As Boolean = False
             AddHandler oForm.Picker.NouveauCodeLibellePicker, Sub(ByRef s As Object, e As EventArgs)
@@ -200,7 +193,7 @@ Public Class VsCodeLibellePickerTests
 
     <Fact>
     Public Sub Picker_Standard_Liste_La_Table_Filtree()
-        Using oForm As frmPicker = f_Ouvrir()
+        Using oForm As frmPicker = f_Ouvrir(New frmPicker)
             Dim lstLignes As New List(Of Integer)
             Dim oMinuterie As New Timer With {.Interval = 50}
             AddHandler oMinuterie.Tick, Sub()

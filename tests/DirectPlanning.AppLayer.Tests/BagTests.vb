@@ -8,17 +8,7 @@ Imports DirectPlanning.AppLayer
 ''' dans le fichier de l'utilisateur, licence qui refuse tout.
 ''' </summary>
 Public Class BagTests
-    Implements IDisposable
-
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "core2-bag-" & Guid.NewGuid.ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
-    End Sub
+    Inherits SacTests
 
     Private Function f_Fichier(ByVal p_strChemin As String) As claFileInfo
         Dim l_oInfo As New claFileInfo
@@ -29,10 +19,7 @@ Public Class BagTests
 
     <Fact>
     Public Sub Les_roles_et_niveaux_d_acces_suivent_la_ligne_SYS_USER_de_l_utilisateur_courant()
-        Dim l_oBag As New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        Dim l_oPlanning As New ClaAppPlanning(l_oBag)
-        l_oPlanning.Nouveau(eTypePlanning.Industrie)
-        l_oPlanning.Creation_Enregistrements_Base()
+        Dim l_oPlanning As ClaAppPlanning = f_Nouveau_Planning()
         Dim l_oMode As dsModeAffichage.MODE_AFFICHAGERow = l_oPlanning.dsModeAffichage.MODE_AFFICHAGE.NewMODE_AFFICHAGERow
         l_oMode.ID_MODE_AFFICHAGE = 2 : l_oMode.LIB_MODE_AFFICHAGE = "Charge" : l_oMode.FLAG_ACTIF = True
         l_oPlanning.dsModeAffichage.MODE_AFFICHAGE.AddMODE_AFFICHAGERow(l_oMode)
@@ -51,7 +38,7 @@ Public Class BagTests
         Assert.False(l_oPlanning.Acces_Restreint)
 
         ' Connexion de Durand (casse ignorée) : modification restreinte, deux rôles sur cinq
-        l_oBag.LoginUser = "DURAND"
+        _oBag.LoginUser = "DURAND"
         l_oPlanning.Initialisation_Memoire()
         With l_oPlanning.Utilisateur_Courant
             Assert.Equal(5, .Identifiant)
@@ -66,7 +53,7 @@ Public Class BagTests
         Assert.True(l_oPlanning.Acces_Restreint)
 
         ' Un utilisateur désactivé ne se connecte plus ; l'administrateur ne peut pas être désactivé
-        Dim l_oGestion As New claAppGestionUtilisateur(l_oBag, l_oPlanning)
+        Dim l_oGestion As New claAppGestionUtilisateur(_oBag, l_oPlanning)
         l_oGestion.Active_Evenement_Message = False
         Assert.True(l_oGestion.Charger(5))
         Assert.True(l_oGestion.Supprimer())
@@ -114,21 +101,20 @@ Public Class BagTests
 
     <Fact>
     Public Sub La_licence_n_est_jamais_valide_et_chaque_controle_refuse_en_disant_pourquoi()
-        Dim l_oBag As New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        l_oBag.Licence.Initialiser()
+        _oBag.Licence.Initialiser()
 
-        Assert.False(l_oBag.Licence.Valide)
-        Assert.NotEmpty(l_oBag.Licence.Message)
-        Assert.False(l_oBag.Licence.Charger_Nouveau())
-        Assert.False(l_oBag.Licence.Autoriser_TypePlanning(eTypePlanning.Industrie, True))
-        Assert.Contains("temps de transition", l_oBag.Licence.Message)
-        Assert.False(l_oBag.Licence.Autoriser_TypePlanning(eTypePlanning.Service, False))
-        Assert.False(l_oBag.Licence.Ordonnancement)
-        Assert.NotEqual(eModeAccesLicence.ModeImportEnregistrerSous, l_oBag.Licence.Local.ModeAcces)
-        Assert.False(l_oBag.Licence.LicenceManager.LicenceModifiee)
+        Assert.False(_oBag.Licence.Valide)
+        Assert.NotEmpty(_oBag.Licence.Message)
+        Assert.False(_oBag.Licence.Charger_Nouveau())
+        Assert.False(_oBag.Licence.Autoriser_TypePlanning(eTypePlanning.Industrie, True))
+        Assert.Contains("temps de transition", _oBag.Licence.Message)
+        Assert.False(_oBag.Licence.Autoriser_TypePlanning(eTypePlanning.Service, False))
+        Assert.False(_oBag.Licence.Ordonnancement)
+        Assert.NotEqual(eModeAccesLicence.ModeImportEnregistrerSous, _oBag.Licence.Local.ModeAcces)
+        Assert.False(_oBag.Licence.LicenceManager.LicenceModifiee)
 
         ' Le planning refuse l'enregistrement sous un autre nom et demande sa fermeture
-        Dim l_oPlanning As New ClaAppPlanning(l_oBag)
+        Dim l_oPlanning As New ClaAppPlanning(_oBag)
         l_oPlanning.Nouveau(eTypePlanning.Projet)
         Assert.False(l_oPlanning.Controler_Licence_EnregistrerSous())
         Assert.True(l_oPlanning.ForcerFermeture)

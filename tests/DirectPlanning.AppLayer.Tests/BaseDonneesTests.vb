@@ -13,19 +13,7 @@ Imports DirectPlanning.DataLayer
 ''' règles du verrou, et les refus d'un planning qui n'est pas dans une base.
 ''' </summary>
 Public Class BaseDonneesTests
-    Implements IDisposable
-
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "dblayer-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
-
-    Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
-    End Sub
+    Inherits SacTests
 
     Private Shared Function f_Base(ByVal p_strBase As String) As claDataBasePlanning
         Dim l_oInfo As New claFileInfo

@@ -9,30 +9,15 @@ Imports DirectPlanning.AppLayer
 ''' ressource, appelés comme les écrans les appellent.
 ''' </summary>
 Public Class CalculPlanningTests
-    Implements IDisposable
+    Inherits SacTests
 
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "compute-calcul-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
     ' Lundi d'une semaine de l'année (le calendrier STANDARD couvre l'année courante)
-    Private _dteLundi As Date
-
-    Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        _dteLundi = New Date(Today.Year, 3, 10)
-        _dteLundi = _dteLundi.AddDays(-((CInt(_dteLundi.DayOfWeek) + 6) Mod 7))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
-    End Sub
+    Private _dteLundi As Date = f_Lundi()
 
     ' Planning industriel avec le calendrier STANDARD (8 h - 17 h, pause 12 h - 13 h, lundi à
     ' vendredi) et deux machines M1, M2 qui le suivent.
     Private Function f_Planning() As ClaAppPlanning
-        Dim l_oPlanning As New ClaAppPlanning(_oBag)
-        l_oPlanning.Nouveau(eTypePlanning.Industrie)
-        Assert.True(l_oPlanning.Creation_Enregistrements_Base())
+        Dim l_oPlanning As ClaAppPlanning = f_Nouveau_Planning()
         For Each l_strCode As String In New String() {"M1", "M2"}
             Dim l_oRessource As dsRessource.RESSOURCERow = l_oPlanning.dsRessource.RESSOURCE.NewRESSOURCERow
             l_oRessource.COD_RESSOURCE = l_strCode
@@ -70,7 +55,7 @@ Public Class CalculPlanningTests
         With l_oPlanning.dsCalendrier
             Dim l_oFerie As dsCalendrier.SEMAINE_TYPERow = .SEMAINE_TYPE.NewSEMAINE_TYPERow
             l_oFerie.COD_SEMAINE_TYPE = "FERIES"
-            l_oFerie.J3_COD_JOUR_TYPE = claAppChrono.JOUR_FERIE
+            l_oFerie.J3_COD_JOUR_TYPE = claAppGestionJour.JOUR_FERIE
             l_oFerie.FLAG_J3_JOUR_TYPE_ACTIF = True
             .SEMAINE_TYPE.AddSEMAINE_TYPERow(l_oFerie)
             Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = .CALENDRIER_SEMAINE.NewCALENDRIER_SEMAINERow

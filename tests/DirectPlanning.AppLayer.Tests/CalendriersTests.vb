@@ -11,18 +11,12 @@ Imports DirectPlanning.AppData
 ''' 2026 par la semaine STANDARD. La semaine du lundi 12/01/2026 est la semaine 3 de 2026.
 ''' </summary>
 Public Class CalendriersTests
-    Implements IDisposable
+    Inherits SacTests
 
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "calendars-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
     Private _oPlanning As ClaAppPlanning
 
     Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        _oPlanning = New ClaAppPlanning(_oBag)
-        _oPlanning.Nouveau(eTypePlanning.Industrie)
-        Assert.True(_oPlanning.Creation_Enregistrements_Base())
+        _oPlanning = f_Nouveau_Planning()
         For Each l_strCode As String In New String() {"1", "2"}
             Dim l_oRessource As dsRessource.RESSOURCERow = _oPlanning.dsRessource.RESSOURCE.NewRESSOURCERow
             l_oRessource.COD_RESSOURCE = "M" & l_strCode
@@ -32,10 +26,6 @@ Public Class CalendriersTests
             _oPlanning.dsRessource.RESSOURCE.AddRESSOURCERow(l_oRessource)
         Next
         _oPlanning.dsCalendrier.CALENDRIER_ANNEE.AddCALENDRIER_ANNEERow("CA1", 2026, _oPlanning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
     End Sub
 
 #Region "Outils"

@@ -10,27 +10,17 @@ Imports DirectPlanning.AppLayer
 ''' Supprimer). Planning industriel vierge avec la section S1 créée par sa classe de gestion.
 ''' </summary>
 Public Class DonneesDeBaseTests
-    Implements IDisposable
+    Inherits SacTests
 
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "masterdata-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
     Private _oPlanning As ClaAppPlanning
     Private _dteLundi As New Date(2026, 3, 9)
 
     Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        _oPlanning = New ClaAppPlanning(_oBag)
-        _oPlanning.Nouveau(eTypePlanning.Industrie)
-        Assert.True(_oPlanning.Creation_Enregistrements_Base())
+        _oPlanning = f_Nouveau_Planning()
         Dim l_oSection As New claAppGestionGroupeRessource(_oBag, _oPlanning)
         Assert.True(l_oSection.Ajouter("S1"))
         l_oSection.Enregistrement.LIB_GROUPE_RESSOURCE = "Atelier"
         Assert.True(l_oSection.Valider() AndAlso l_oSection.Enregistrer())
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
     End Sub
 
 #Region "Outils"

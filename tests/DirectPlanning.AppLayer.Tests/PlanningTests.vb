@@ -11,25 +11,11 @@ Imports DirectPlanning.SysRegistre
 ''' refusé ; l'historique défait et refait les changements.
 ''' </summary>
 Public Class PlanningTests
-    Implements IDisposable
-
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "core2-planning-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
-
-    Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
-    End Sub
+    Inherits SacTests
 
     ' Planning vierge de type Projet : nom "Atelier", deux tâches liées.
     Private Function f_Planning() As ClaAppPlanning
-        Dim l_oPlanning As New ClaAppPlanning(_oBag)
-        l_oPlanning.Nouveau(eTypePlanning.Projet)
-        Assert.True(l_oPlanning.Creation_Enregistrements_Base())
+        Dim l_oPlanning As ClaAppPlanning = f_Nouveau_Planning(eTypePlanning.Projet)
         l_oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Information, eSousChapitreSysRegistre_Information.Base, eCleSysRegistre_Information_Base.Titre, "Atelier")
         With l_oPlanning.dsTache.TACHE
             Dim l_oTache As dsTache.TACHERow = .NewTACHERow

@@ -9,29 +9,15 @@ Imports DirectPlanning.SysRegistre
 ''' travaux de l'éditeur de tâches, appelées comme les écrans du Gantt les appellent.
 ''' </summary>
 Public Class TachesTests
-    Implements IDisposable
+    Inherits SacTests
 
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "tasks-" & Guid.NewGuid.ToString("N"))
-    Private _oBag As claBag
-    Private _dteLundi As Date
-
-    Public Sub New()
-        Directory.CreateDirectory(_strDossier)
-        _oBag = New claBag(Path.Combine(_strDossier, "reglages.xml"))
-        _dteLundi = New Date(Today.Year, 3, 10)
-        _dteLundi = _dteLundi.AddDays(-((CInt(_dteLundi.DayOfWeek) + 6) Mod 7))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(_strDossier, True)
-    End Sub
+    ' Lundi d'une semaine de l'année (le calendrier STANDARD couvre l'année courante)
+    Private _dteLundi As Date = f_Lundi()
 
     ' Planning industriel (calendrier STANDARD) : machine M1 en pièces, opération DEC faite sur
     ' M1 à 30 pièces/h avec 45 min de réglage, machine M2 sans unité d'oeuvre.
     Private Function f_Planning() As ClaAppPlanning
-        Dim l_oPlanning As New ClaAppPlanning(_oBag)
-        l_oPlanning.Nouveau(eTypePlanning.Industrie)
-        Assert.True(l_oPlanning.Creation_Enregistrements_Base())
+        Dim l_oPlanning As ClaAppPlanning = f_Nouveau_Planning()
         l_oPlanning.dsUniteOeuvre.UNITE_OEUVRE.AddUNITE_OEUVRERow("PCE", "Pièces", 0, 1)
         l_oPlanning.dsRessource.UNITE_OEUVRE.AddUNITE_OEUVRERow("PCE", "Pièces", 0, 1)
         For Each l_strCode As String In New String() {"M1", "M2"}

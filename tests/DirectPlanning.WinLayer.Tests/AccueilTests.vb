@@ -18,10 +18,6 @@ Public Class AccueilTests
 
 #Region "Outils"
 
-    Private Function f_Gantt() As frmGanttIndus
-        Return _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
-    End Function
-
     Private Function f_Ruban(Of T As RibbonItem)(ByVal p_strNom As String) As T
         Return f_Membre(Of T)(_frmMain, p_strNom)
     End Function
@@ -91,21 +87,6 @@ Public Class AccueilTests
                    End Sub)
         l_oFiltre.BoxText = p_strCode
         f_Membre(Of ToolStripButton)(p_frmListe, "btn_ts_Actions_Calculer").PerformClick()
-    End Sub
-
-    ''' <summary>Nom du fichier saisi dans la fenêtre d'enregistrement, puis « Save ».</summary>
-    Private Shared Sub f_Enregistrer_Sous(ByVal p_oForm As Form, ByVal p_strFichier As String)
-        Dim l_colControles As New List(Of Control)
-        Dim l_oAjouter As Action(Of Control) = Nothing
-        l_oAjouter = Sub(c)
-                         For Each l_oEnfant As Control In c.Controls
-                             l_colControles.Add(l_oEnfant)
-                             l_oAjouter(l_oEnfant)
-                         Next
-                     End Sub
-        l_oAjouter(p_oForm)
-        l_colControles.OfType(Of ComboBox).First(Function(c) c.Text.Contains(".")).Text = p_strFichier
-        l_colControles.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
     End Sub
 
 #End Region
@@ -373,7 +354,7 @@ Public Class AccueilTests
         ' CSV (point-virgule) : l'entête puis une ligne par tâche trouvée
         Dim l_strCsv As String = Path.Combine(_strDossier, "fraisage.csv")
         f_Repondre(Sub() l_oExport.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CInt(i.Tag) = eTypeExportFichier.CSV_PointVirgule).PerformClick(),
-                   Sub(f) If f.GetType.Name = "DialogForm" Then f_Enregistrer_Sous(f, l_strCsv))
+                   Sub(f) f_Choisir_Fichier(f, l_strCsv))
         Dim l_tabLignes() As String = File.ReadAllLines(l_strCsv).Where(Function(l) l.Length > 0).ToArray
         Assert.Equal(3, l_tabLignes.Length)
         Assert.StartsWith("3;Carter C3", l_tabLignes.Single(Function(l) l.StartsWith("3;")))
@@ -382,7 +363,7 @@ Public Class AccueilTests
         ' Excel 2007 : un classeur OpenXML
         Dim l_strXlsx As String = Path.Combine(_strDossier, "fraisage.xlsx")
         f_Repondre(Sub() l_oExport.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CInt(i.Tag) = eTypeExportFichier.XLSX).PerformClick(),
-                   Sub(f) If f.GetType.Name = "DialogForm" Then f_Enregistrer_Sous(f, l_strXlsx))
+                   Sub(f) f_Choisir_Fichier(f, l_strXlsx))
         Assert.True(New FileInfo(l_strXlsx).Length > 0)
 
         ' Tableur : le classeur ouvert dans le tableur (écrit par celui-ci dans le dossier temporaire)

@@ -363,23 +363,10 @@ Public Class CalendrierTests
         End With
     End Sub
 
-    ''' <summary>Ligne courante de la liste : celle dont la colonne p_strColonne vaut p_strValeur.</summary>
-    Private Shared Sub f_Selectionner_Ligne(ByVal p_oListe As Form, ByVal p_strColonne As String, ByVal p_strValeur As String)
-        Dim l_dv As DataView = f_Membre(Of DataView)(p_oListe, "_dv_Liste")
-        Dim l_intLigne As Integer = Enumerable.Range(0, l_dv.Count).First(Function(i) CStr(l_dv(i)(p_strColonne)) = p_strValeur)
-        f_Membre(Of DataGrid)(p_oListe, "gri_Liste").CurrentRowIndex = l_intLigne
-    End Sub
-
-    ''' <summary>Clic de l'utilisateur sur le bouton de droite d'une zone de saisie.</summary>
-    Private Shared Sub f_Bouton_Droit(ByVal p_oZone As VSBaseBox)
-        Assert.True(p_oZone.Enabled AndAlso p_oZone.RbtnEnabled)
-        GetType(VSBaseBox).GetMethod("OnRightButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Date tapée par l'utilisateur dans une zone de date, qu'il quitte ensuite.</summary>
     Private Shared Sub f_Saisir_Date(ByVal p_oZone As VSDateTimeBox, ByVal p_dte As Date)
         p_oZone.BoxDate = p_dte
-        GetType(Control).GetMethod("OnValidated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {EventArgs.Empty})
+        f_Declencher(p_oZone, "OnValidated")
     End Sub
 
     ''' <summary>Textes des noeuds d'un arbre, chaque noeud suivi des siens.</summary>

@@ -89,7 +89,7 @@ Public Class ConfigurationTests
                            ' Chaque rubrique du menu, une valeur changée dans cinq d'entre elles
                            Dim l_colLibelles As List(Of Label) = f_Membre(Of List(Of Label))(f_Membre(Of ctlMenuListe)(p_oForm, "_oMenuListe"), "_lstLibelles")
                            For l_intRubrique As Integer = 0 To l_colLibelles.Count - 1
-                               f_Clic(l_colLibelles(l_intRubrique))
+                               f_Declencher(l_colLibelles(l_intRubrique), "OnClick")
                                Dim l_ctlRubrique As ctlConfigBase = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique)
                                l_colRubriques.Add(l_ctlRubrique.GetType.Name)
                                Select Case True
@@ -123,7 +123,7 @@ Public Class ConfigurationTests
         Assert.True(l_oRegistre.Alerte_Trop_Tot)
         Assert.Equal(6, CInt(l_oRegistre.Delta_Alerte_Trop_Tot))
         ' La fenêtre du Gantt prend le nouveau nom du planning
-        Assert.StartsWith("Atelier B", _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Text)
+        Assert.StartsWith("Atelier B", f_Gantt().Text)
     End Sub
 
     <Fact>
@@ -137,7 +137,7 @@ Public Class ConfigurationTests
                            ' Un nom vide et la durée des tâches changée : refusé, puis abandonné
                            Dim l_colControles As SortedDictionary(Of Integer, ctlConfigBase) = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")
                            Dim l_colLibelles As List(Of Label) = f_Membre(Of List(Of Label))(f_Membre(Of ctlMenuListe)(p_oForm, "_oMenuListe"), "_lstLibelles")
-                           f_Clic(l_colLibelles(2))
+                           f_Declencher(l_colLibelles(2), "OnClick")
                            f_Membre(Of VSUniteTextBox)(l_colControles(2), "dte_Duree_Tache_Defaut").BoxText = "2:30"
                            f_Membre(Of VSTextBox)(l_colControles(0), "txt_Nom_Planning").BoxText = ""
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
@@ -162,8 +162,8 @@ Public Class ConfigurationTests
                            ' La rubrique des marqueurs, puis le marqueur 1
                            Dim l_oMenu As ctlMenuListe = f_Membre(Of ctlMenuListe)(p_oForm, "_oMenuListe")
                            Dim l_intRubrique As Integer = l_oMenu.ListeElement.FindIndex(Function(m) m.Text = "Marqueurs")
-                           f_Clic(f_Membre(Of List(Of Label))(l_oMenu, "_lstLibelles")(l_intRubrique))
-                           f_Clic(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_1"))
+                           f_Declencher(f_Membre(Of List(Of Label))(l_oMenu, "_lstLibelles")(l_intRubrique), "OnClick")
+                           f_Declencher(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_1"), "OnClick")
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
                        ElseIf TypeOf p_oForm Is frmConfigMarqueur Then
                            f_Membre(Of VSCheckBox)(p_oForm, "chk_ActiveMarqueur").Checked = True
@@ -307,7 +307,7 @@ Public Class ConfigurationTests
                            Dim l_colLibelles As List(Of Label) = f_Membre(Of List(Of Label))(f_Membre(Of ctlMenuListe)(p_oForm, "_oMenuListe"), "_lstLibelles")
                            Dim l_colControles As SortedDictionary(Of Integer, ctlConfigBase) = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")
                            For l_intRubrique As Integer = 0 To l_colLibelles.Count - 1
-                               f_Clic(l_colLibelles(l_intRubrique))
+                               f_Declencher(l_colLibelles(l_intRubrique), "OnClick")
                            Next
                            f_Membre(Of VSCheckBox)(l_colControles.Values.OfType(Of ctlConfigOptionsGeneral).Single, "chk_Dernier_Planning").Checked = True
                            f_Membre(Of RadioButton)(l_colControles.Values.OfType(Of ctlConfigOptionsExcel).Single, "rad_OpenOffice").Checked = True
@@ -395,14 +395,5 @@ Public Class ConfigurationTests
         Assert.Equal("La mise à jour disponible est en version 9.8.7.6.", l_strDisponible)
         Assert.False(CBool(_oBag.UserGlobalSettings.Get_Valeur(eUserGlobalSettings.AutoCheckUpdate)))
     End Sub
-
-#Region "Outils"
-
-    ''' <summary>Clic de l'utilisateur sur un contrôle (une rubrique du menu d'une configuration).</summary>
-    Private Shared Sub f_Clic(ByVal p_oControle As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oControle, New Object() {EventArgs.Empty})
-    End Sub
-
-#End Region
 
 End Class

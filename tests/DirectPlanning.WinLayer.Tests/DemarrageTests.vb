@@ -8,9 +8,9 @@ Imports DirectPlanning.WinLayer
 ''' <summary>
 ''' Le programme démarré derrière la licence comme le fait Main (le sac, la couche fenêtres,
 ''' frmMain, Formulaire_Initialiser), puis un planning de démonstration .dpl2 ouvert comme par la
-''' ligne de commande : la fenêtre principale montre son ruban et le Gantt du planning, et le
-''' premier écran de chaque onglet du ruban s'ouvre sans erreur. Les boîtes de dialogue sont
-''' fermées par un minuteur, comme le ferait l'utilisateur.
+''' ligne de commande : la fenêtre principale montre son ruban et le Gantt du planning ; le clic
+''' droit sur une tâche ouvre son menu. Les boîtes de dialogue sont fermées par un minuteur, comme
+''' le ferait l'utilisateur.
 ''' </summary>
 Public Class DemarrageTests
     Inherits ProgrammeTests
@@ -30,36 +30,15 @@ Public Class DemarrageTests
         Assert.NotNull(l_frmGantt)
         Assert.True(l_frmGantt.Visible)
         Assert.True(l_frmGantt.Gantt.Visible)
-        Dim l_intTaches As Integer = _frmMain.Planning.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length
+        Dim l_intTaches As Integer = f_Nb_Taches(Planning)
         Assert.True(l_intTaches > 0)
         l_frmGantt.Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
         Assert.Equal(l_intTaches, l_frmGantt.Gantt.NodeCollection.Count)
     End Sub
 
-    <Theory>
-    <InlineData("rbtAccueil_Recherche_Liste", "frmDetailListeParametrable")>
-    <InlineData("rbtEdition_Detail_Tache", "frmDetailTache")>
-    <InlineData("rbtPlanification_Histogramme", "frmHistogrammeCharge")>
-    <InlineData("rbtDonnees_GroupeRessource", "frmListeGroupes_Ressources")>
-    <InlineData("rbtConfiguration_Utilisateurs", "frmListeUtilisateur")>
-    <InlineData("rbtCalendriers_Calendrier_Generale", "frmCalendrierRessouces")>
-    <InlineData("rbt_APropos_Utilisateur", "frmConfigOptionsUtilisateur")>
-    Public Sub Premier_Ecran_De_L_Onglet_S_Ouvre(ByVal p_strBouton As String, ByVal p_strFenetre As String)
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
-
-        ' Une tâche sélectionnée, pour le détail de la tâche
-        _colFenetres.Clear()
-        l_frmGantt.Action_SelectionnerNoeud(_frmMain.Planning.dsTache.TACHE(0).ID_TACHE, False)
-        f_Repondre(Sub() f_Cliquer(p_strBouton))
-
-        ' La fenêtre s'ouvre la première, sans boîte de message ni erreur avant elle
-        Assert.Empty(_colErreurs)
-        Assert.Equal(p_strFenetre, _colFenetres.FirstOrDefault)
-    End Sub
-
     <Fact>
     Public Sub Clic_Droit_Sur_Une_Tache_Ouvre_Son_Menu_Puis_Son_Detail()
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_frmGantt As frmGanttIndus = f_Gantt()
         Dim l_oGantt As NETRONIC.XGantt.VcGantt = l_frmGantt.Gantt
         Dim l_oMenu As ContextMenuStrip = f_Membre(Of ContextMenuStrip)(l_frmGantt, "popr_Tache")
         Dim l_oNoeud As NETRONIC.XGantt.VcNode

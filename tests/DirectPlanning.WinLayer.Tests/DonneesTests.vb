@@ -45,10 +45,7 @@ Public Class DonneesTests
                    End Sub,
                    Sub(l_oForm)
                        Dim l_oSaisie As Action(Of Form) = Nothing
-                       If l_oForm.GetType.Name = "MessageBoxForm" Then
-                           Dim l_oTexte As FieldInfo = l_oForm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                           _colMessages.Add(If(l_oTexte Is Nothing, l_oForm.Text, CStr(l_oTexte.GetValue(l_oForm))))
-                       End If
+                       If l_oForm.GetType.Name = "MessageBoxForm" Then _colMessages.Add(f_Texte(l_oForm))
                        If p_colSaisies.TryGetValue(l_oForm.GetType.Name, l_oSaisie) Then l_oSaisie(l_oForm)
                    End Sub)
         Assert.Empty(_colErreurs)
@@ -66,9 +63,9 @@ Public Class DonneesTests
         f_Conduire(p_strBouton, New Dictionary(Of String, Action(Of Form)) From {
             {p_strListe, Sub(f)
                              f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
-                             f_Selectionner(f, p_strColonne, p_tabRenomme(0))
+                             f_Selectionner_Ligne(f, p_strColonne, p_tabRenomme(0))
                              f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
-                             f_Selectionner(f, p_strColonne, p_strSupprime)
+                             f_Selectionner_Ligne(f, p_strColonne, p_strSupprime)
                              f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
                              f_Cliquer_Bouton(f, "btn_Fermer")
                          End Sub},
@@ -83,19 +80,6 @@ Public Class DonneesTests
                              f_Cliquer_Bouton(f, "btn_OK")
                          End Sub},
             {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, p_oValeur)
-    End Sub
-
-    ' Clic de l'utilisateur sur la ligne de la liste dont la colonne p_strColonne vaut p_strValeur
-    Private Shared Sub f_Selectionner(ByVal p_oForm As Form, ByVal p_strColonne As String, ByVal p_strValeur As String)
-        Dim l_dvListe As DataView = f_Membre(Of DataView)(p_oForm, "_dv_Liste")
-        Dim l_oGrille As DataGrid = f_Membre(Of DataGrid)(p_oForm, "gri_Liste")
-        For l_intLigne As Integer = 0 To l_dvListe.Count - 1
-            If CStr(l_dvListe(l_intLigne)(p_strColonne)) = p_strValeur Then
-                l_oGrille.CurrentRowIndex = l_intLigne
-                Exit Sub
-            End If
-        Next
-        Throw New ArgumentException(p_strValeur & " absent de la liste")
     End Sub
 
     ' Noeud de la machine p_strMachine dans un arbre de machines (sa ligne en Tag)
@@ -182,16 +166,6 @@ Public Class DonneesTests
         l_oMatrice.EndEdit()
     End Sub
 
-    ' Clic de la souris sur le bouton de droite d'une zone de saisie
-    Private Shared Sub f_Cliquer_Bouton_Droit(ByVal p_oZone As CalreVo.Controls.VSTextBox)
-        Dim l_oBouton As Object = f_Membre(Of Object)(p_oZone, "_oRbtn")
-        Dim l_rctBouton As Rectangle = CType(l_oBouton.GetType.GetField("Bounds").GetValue(l_oBouton), Rectangle)
-        Dim l_oClic As New MouseEventArgs(MouseButtons.Left, 1, l_rctBouton.X + l_rctBouton.Width \ 2, l_rctBouton.Y + l_rctBouton.Height \ 2, 0)
-        For Each l_strEvenement As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(l_strEvenement, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {l_oClic})
-        Next
-    End Sub
-
 #End Region
 
     ''' <summary>
@@ -211,9 +185,9 @@ Public Class DonneesTests
                                        With P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST")
                                            l_strCreee = .LIB_RESSOURCE & "/" & .COD_GROUPE_RESSOURCE
                                        End With
-                                       f_Selectionner(f, "COD_RESSOURCE", l_strUtilisee)
+                                       f_Selectionner_Ligne(f, "COD_RESSOURCE", l_strUtilisee)
                                        f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
-                                       f_Selectionner(f, "COD_RESSOURCE", "M_TEST")
+                                       f_Selectionner_Ligne(f, "COD_RESSOURCE", "M_TEST")
                                        f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
                                        f_Cliquer_Bouton(f, "btn_Fermer")
                                    End Sub},
@@ -392,7 +366,7 @@ Public Class DonneesTests
             {"frmListeEntites", Sub(f)
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
-                                    f_Selectionner(f, "COD_ENTITE", "C1")
+                                    f_Selectionner_Ligne(f, "COD_ENTITE", "C1")
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
                                     f_Cliquer_Bouton(f, "btn_Fermer")
                                 End Sub},
@@ -422,7 +396,7 @@ Public Class DonneesTests
     <Fact>
     Public Sub J50_Epuration_Des_Taches_Calendriers_Et_Entites()
         Dim P As ClaAppPlanning = _frmMain.Planning
-        Dim l_oGantt As NETRONIC.XGantt.VcGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = f_Gantt().Gantt
         f_Entite_Client()
         Dim l_oClient As New claAppGestionEntite(_oBag, P)
         l_oClient.Ajouter(1, "C9")
@@ -441,7 +415,7 @@ Public Class DonneesTests
 
         ' Seule la tâche 1 finit avant le 6 ; les millésimes 2025 sont avant la première tâche
         Assert.Null(P.dsTache.TACHE.FindByID_TACHE(1))
-        Assert.Equal(4, P.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length)
+        Assert.Equal(4, f_Nb_Taches(P))
         Assert.Empty(P.dsCalendrier.CALENDRIER_ANNEE.Select("ANNEE = 2025", "", DataViewRowState.CurrentRows))
         Assert.Equal(12, P.dsCalendrier.CALENDRIER_ANNEE.Select("", "", DataViewRowState.CurrentRows).Length)
         Assert.Null(P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C9"))
@@ -470,7 +444,7 @@ Public Class DonneesTests
                                     If l_intFiche = 1 Then
                                         f_Saisir(f, "txt_Cod", "CMD1")
                                         f_Saisir(f, "txt_Lib", "Commande 1")
-                                        f_Cliquer_Bouton_Droit(f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Lib_Liaison_1"))
+                                        f_Bouton_Droit(f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Lib_Liaison_1"))
                                     Else
                                         f_Saisir(f, "txt_Cod", "C5")
                                         f_Saisir(f, "txt_Lib", "Nouveau client")

@@ -22,19 +22,11 @@ Public Class EditionTests
         _oPlanning = _frmMain.Planning
         _oPlanning.ModeSaisie = eModeSaisie.EnCours
         _frmMain.Configuration_Menu()
-        _frmGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        _frmGantt = f_Gantt()
         _frmGantt.Gantt.NodeCreationAllowed = True
     End Sub
 
 #Region "Outils"
-
-    Private Function f_Tache(ByVal p_intId As Integer) As dsTache.TACHERow
-        Return _oPlanning.dsTache.TACHE.FindByID_TACHE(p_intId)
-    End Function
-
-    Private Function f_Nb_Taches() As Integer
-        Return _oPlanning.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length
-    End Function
 
     ''' <summary>Liens du planning, "source>destination", dans l'ordre des sources.</summary>
     Private Function f_Liens() As String()
@@ -114,7 +106,7 @@ Public Class EditionTests
         ' Une tâche de plus, sur la première machine, sur le Gantt, en un pas d'historique
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
-        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Dim l_oTache As dsTache.TACHERow = f_Tache(6)
         Assert.Equal("Nouvelle pièce", l_oTache.LIB_TACHE)
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
@@ -145,7 +137,7 @@ Public Class EditionTests
                        f_Cliquer("rbtEdition_Coller")
                    End Sub)
         Assert.Empty(_colErreurs)
-        Assert.Equal(10, f_Nb_Taches())
+        Assert.Equal(10, f_Nb_Taches(_oPlanning))
         Dim l_fLibelles As Func(Of DataRow, String) = Function(l) f_Tache(CInt(l("ID_TACHE_SOURCE"))).LIB_TACHE & ">" & f_Tache(CInt(l("ID_TACHE_DESTINATION"))).LIB_TACHE
         Dim l_tabLiens() As DataRow = _oPlanning.dsLien.LIEN.Select("", "", DataViewRowState.CurrentRows)
         Assert.Equal(4, l_tabLiens.Length)
@@ -156,10 +148,10 @@ Public Class EditionTests
         f_Selectionner(5)
         f_Repondre(Sub() f_Cliquer("rbtEdition_Couper"), Sub(f) f_Repondre_Message(f, "Yes"))
         Assert.Null(f_Tache(5))
-        Assert.Equal(9, f_Nb_Taches())
+        Assert.Equal(9, f_Nb_Taches(_oPlanning))
         f_Repondre(Sub() f_Cliquer("rbtEdition_Coller"))
         Assert.Empty(_colErreurs)
-        Assert.Equal(10, f_Nb_Taches())
+        Assert.Equal(10, f_Nb_Taches(_oPlanning))
         Assert.Equal(2, _oPlanning.dsTache.TACHE.Select("LIB_TACHE = 'Réducteur R5 - montage'").Length)
     End Sub
 
@@ -170,7 +162,7 @@ Public Class EditionTests
         f_Repondre(Sub() f_Cliquer("rbtEdition_Supprimer"), Sub(f) f_Repondre_Message(f, "Yes"))
         Assert.Empty(_colErreurs)
         Assert.Null(f_Tache(2))
-        Assert.Equal(4, f_Nb_Taches())
+        Assert.Equal(4, f_Nb_Taches(_oPlanning))
         Assert.Equal({"3>4"}, f_Liens())
         Assert.Null(_frmGantt.Gantt.GetNodeByID(2))
     End Sub
@@ -239,7 +231,7 @@ Public Class EditionTests
 
         ' La seconde partie (tâche 6) suit la tâche 3 et précède la tâche 4
         Dim l_oPartie As dsTache.TACHERow = f_Tache(6)
-        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Assert.Equal(f_Tache(3).LIB_TACHE, l_oPartie.LIB_TACHE)
         Assert.Equal("FRAISE1", l_oPartie.COD_RESSOURCE)
         Assert.Equal({"1>2", "3>6", "6>4"}, f_Liens())
@@ -265,7 +257,7 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDialogReporterTache", _colFenetres)
         Assert.Equal(l_dteDebut.AddDays(17), f_Tache(5).DATE_DEBUT_TACHE)
-        Assert.Equal(5, f_Nb_Taches())
+        Assert.Equal(5, f_Nb_Taches(_oPlanning))
     End Sub
 
     <Fact>
@@ -276,7 +268,7 @@ Public Class EditionTests
         f_Selectionner(5)
         f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_24h00"))
         Assert.Empty(_colErreurs)
-        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Assert.Equal(l_dteDebut, f_Tache(5).DATE_DEBUT_TACHE)
         Assert.Equal(f_Tache(5).LIB_TACHE, f_Tache(6).LIB_TACHE)
         Assert.Equal(l_dteDebut.AddHours(24), f_Tache(6).DATE_DEBUT_TACHE)
@@ -328,7 +320,7 @@ Public Class EditionTests
                    End Sub)
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
-        Assert.Equal(6, f_Nb_Taches())
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Dim l_oTache As dsTache.TACHERow = f_Tache(6)
         Assert.Equal("Arbre C01 - tournage", l_oTache.LIB_TACHE)
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)

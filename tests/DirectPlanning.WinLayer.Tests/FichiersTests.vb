@@ -17,28 +17,6 @@ Public Class FichiersTests
 
 #Region "Outils"
 
-    ''' <summary>Texte d'une boîte de message (ou titre d'une autre fenêtre).</summary>
-    Private Shared Function f_Texte(ByVal p_oForm As Form) As String
-        Dim l_oChamp As FieldInfo = p_oForm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If l_oChamp Is Nothing Then Return p_oForm.Text
-        Return CStr(l_oChamp.GetValue(p_oForm))
-    End Function
-
-    ''' <summary>Choix d'un fichier dans une boîte d'ouverture ou d'enregistrement.</summary>
-    Private Shared Function f_Choisir_Fichier(ByVal p_oForm As Form, ByVal p_strFichier As String) As Boolean
-        Dim l_oChamp As FieldInfo = p_oForm.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
-        If l_oChamp Is Nothing OrElse Not TypeOf l_oChamp.GetValue(p_oForm) Is FileDialog Then Return False
-        ' Le nom saisi dans la zone du nom de fichier, puis le bouton Ouvrir (ou Enregistrer)
-        Dim l_oDialogue As FileDialog = CType(l_oChamp.GetValue(p_oForm), FileDialog)
-        f_Membre(Of ComboBox)(l_oDialogue, "fileNameComboBox").Text = p_strFichier
-        f_Membre(Of Button)(l_oDialogue, "openSaveButton").PerformClick()
-        Return True
-    End Function
-
-    Private Shared Sub f_Clic(ByVal p_oForm As Form, ByVal p_strBouton As String)
-        f_Membre(Of Button)(p_oForm, p_strBouton).PerformClick()
-    End Sub
-
     Private Shared Sub f_Cocher(ByVal p_oForm As Form, ByVal p_strBouton As String)
         f_Membre(Of RadioButton)(p_oForm, p_strBouton).Checked = True
     End Sub
@@ -49,20 +27,6 @@ Public Class FichiersTests
         File.Copy(f_Demonstration(p_strType), l_strFichier, True)
         Return l_strFichier
     End Function
-
-    Private ReadOnly Property Planning As ClaAppPlanning
-        Get
-            Return _frmMain.Planning
-        End Get
-    End Property
-
-    Private Function f_Nb_Taches(ByVal p_oPlanning As ClaAppPlanning) As Integer
-        Return p_oPlanning.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length
-    End Function
-
-    Private Shared Sub f_Declencher(ByVal p_oControle As Control, ByVal p_strMethode As String)
-        GetType(Control).GetMethod(p_strMethode, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oControle, New Object() {EventArgs.Empty})
-    End Sub
 
 #End Region
 
@@ -99,10 +63,10 @@ Public Class FichiersTests
                              Sub(f)
                                  If TypeOf f Is frmDialogAssistantOuvrir Then
                                      f_Cocher(f, "rdo_Ouvrir_Demo")
-                                     f_Clic(f, "btnSuivant")
+                                     f_Cliquer_Bouton(f, "btnSuivant")
                                      f_Cocher(f, "rdo_Option_Type_Projet")
-                                     f_Clic(f, "btnSuivant")
-                                     f_Clic(f, "btnOuvrir")
+                                     f_Cliquer_Bouton(f, "btnSuivant")
+                                     f_Cliquer_Bouton(f, "btnOuvrir")
                                  End If
                              End Sub))
         Assert.Empty(_colErreurs)
@@ -110,15 +74,15 @@ Public Class FichiersTests
         Assert.Equal(Path.GetFileName(f_Demonstration("projet")), Path.GetFileName(Planning.FileInfo.FilePath))
         Assert.Equal(eTypePlanning.Projet, Planning.Type_Planning)
         Assert.True(f_Nb_Taches(Planning) > 0)
-        _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
-        Assert.Equal(f_Nb_Taches(Planning), _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt.NodeCollection.Count)
+        f_Gantt().Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
+        Assert.Equal(f_Nb_Taches(Planning), f_Gantt().Gantt.NodeCollection.Count)
 
         ' Un modèle (.mdpl2) choisi comme fichier : la licence refuse de le charger
         f_Repondre(Sub() f_Cliquer("rbtMenu_Ouvrir"),
                    Sub(f)
                        If TypeOf f Is frmDialogAssistantOuvrir Then
                            f_Cocher(f, "rdo_Ouvrir_Export")
-                           f_Clic(f, "btnSuivant")
+                           f_Cliquer_Bouton(f, "btnSuivant")
                        ElseIf Not f_Choisir_Fichier(f, l_strModele) Then
                            l_colMessages.Add(f_Texte(f))
                        End If
@@ -230,7 +194,7 @@ Public Class FichiersTests
 
     <Fact>
     Public Sub Annuler_Puis_Retablir_Le_Verrouillage_D_Une_Tache()
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_frmGantt As frmGanttIndus = f_Gantt()
         Dim l_oTache As dsTache.TACHERow = Planning.dsTache.TACHE.Select().Cast(Of dsTache.TACHERow).First(Function(t) f_Planifiee(t.ID_TACHE))
         Dim l_blnAvant As Boolean = l_oTache.FLAG_TACHE_VERROUILLEE
 
@@ -277,17 +241,17 @@ Public Class FichiersTests
                                  l_frm.Show()
                                  Assert.True(f_Membre(Of RadioButton)(l_frm, "rdo_Option_Type_Service").Checked)
                                  Assert.False(f_Membre(Of RadioButton)(l_frm, "rdo_Option_Type_Industrie").Enabled)
-                                 f_Clic(l_frm, "btnSuivant")
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
                                  Dim l_lstModeles As ListBox = f_Membre(Of ListBox)(l_frm, "lst_Etape2")
                                  Assert.Equal(2, l_lstModeles.Items.Count)
                                  l_lstModeles.SelectedIndex = 1
-                                 f_Clic(l_frm, "btnSuivant")
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
                                  f_Membre(Of Object)(l_frm, "txt_Nom_Planning").BoxText = "Interventions de la semaine"
-                                 f_Clic(l_frm, "btnSuivant")
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
                                  f_Membre(Of Object)(l_frm, "txt_Definir_Pwd").BoxText = "secret"
                                  f_Membre(Of Object)(l_frm, "txt_Confirmer_Pwd").BoxText = "secret"
-                                 f_Clic(l_frm, "btnSuivant")
-                                 f_Clic(l_frm, "btnAnnuler")
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
+                                 f_Cliquer_Bouton(l_frm, "btnAnnuler")
                              End Sub))
 
         Dim l_oPlanning As ClaAppPlanning = l_frm.Planning
@@ -331,9 +295,9 @@ Public Class FichiersTests
                                f_Cocher(l_frm, "rdo_Option_Export_MDPL")
                                f_Membre(Of Object)(l_frm, "txt_Fichier_Export_Etape_3").BoxText = l_strCible
                            End If
-                           f_Clic(l_frm, "btnSuivant")
-                           f_Clic(l_frm, "btnSuivant")
-                           f_Clic(l_frm, "btnAnnuler")
+                           f_Cliquer_Bouton(l_frm, "btnSuivant")
+                           f_Cliquer_Bouton(l_frm, "btnSuivant")
+                           f_Cliquer_Bouton(l_frm, "btnAnnuler")
                            Assert.Equal(DialogResult.OK, l_frm.DialogResult)
                        End Sub))
         Next
@@ -384,14 +348,14 @@ Public Class FichiersTests
 
     <Fact>
     Public Sub Apercu_Avant_Impression_Du_Gantt()
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_frmGantt As frmGanttIndus = f_Gantt()
         Dim l_dteDebut As Date = l_frmGantt.Gantt.TimeScaleStart
         Dim l_colFenetres As New List(Of String)
 
         f_Repondre(Sub() f_Cliquer("rbtMenu_Impression_Apercu"),
                    Sub(f)
                        l_colFenetres.Add(f.GetType.Name & ":" & f_Texte(f))
-                       If TypeOf f Is frmDialogImpGantt Then f_Clic(f, "btn_OK")
+                       If TypeOf f Is frmDialogImpGantt Then f_Cliquer_Bouton(f, "btn_OK")
                    End Sub)
         Assert.Empty(_colErreurs)
         Assert.Equal("frmDialogImpGantt:Aperçu avant impression", l_colFenetres.First)
@@ -489,13 +453,13 @@ Public Class FichiersTests
                    Sub(f)
                        If TypeOf f Is frmDialogAssitantSelectionModeAfficheDefaut Then
                            f_Membre(Of Object)(f, "cbo_Affichages").SelectedIndex = 1
-                           f_Clic(f, "btnOuvrir")
+                           f_Cliquer_Bouton(f, "btnOuvrir")
                        End If
                    End Sub)
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDialogAssitantSelectionModeAfficheDefaut", _colFenetres)
         Assert.Equal(l_intMode, Planning.Utilisateur_Courant.ClasseGestion.Enregistrement.ID_MODE_AFFICHAGE_DEFAUT)
-        Assert.Equal(l_intMode, _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.FormStatus.AffichageActif.Enregistrement.ID_MODE_AFFICHAGE)
+        Assert.Equal(l_intMode, f_Gantt().FormStatus.AffichageActif.Enregistrement.ID_MODE_AFFICHAGE)
     End Sub
 
 #End Region
@@ -570,9 +534,9 @@ Public Class FichiersTests
         f_Repondre(Sub() l_frmErreur.ShowDialog(),
                    Sub(f)
                        If TypeOf f Is frmErreur Then
-                           f_Clic(f, "btn_Envoyer")
+                           f_Cliquer_Bouton(f, "btn_Envoyer")
                        ElseIf f.GetType.Name = "frmApercuMessage" Then
-                           f_Clic(f, "btn_Envoyer")
+                           f_Cliquer_Bouton(f, "btn_Envoyer")
                        End If
                    End Sub)
         l_frmErreur.Dispose()

@@ -30,16 +30,6 @@ Public Class PlanificationTests
 
 #Region "Outils"
 
-    Private ReadOnly Property Planning As ClaAppPlanning
-        Get
-            Return _frmMain.Planning
-        End Get
-    End Property
-
-    Private Function f_Tache(ByVal p_intId As Integer) As dsTache.TACHERow
-        Return Planning.dsTache.TACHE.FindByID_TACHE(p_intId)
-    End Function
-
     ' Dates (début, fin) de chaque tâche
     Private Function f_Dates() As Dictionary(Of Integer, Date())
         Return Planning.dsTache.TACHE.Cast(Of dsTache.TACHERow).ToDictionary(Function(t) t.ID_TACHE, Function(t) New Date() {t.DATE_DEBUT_TACHE, t.DATE_FIN_TACHE})
@@ -107,7 +97,7 @@ Public Class PlanificationTests
 
     <Fact>
     Public Sub J39_Dates_Limites_De_L_Aide_Deplacent_Les_Lignes_Du_Gantt()
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_frmGantt As frmGanttIndus = f_Gantt()
 
         ' Une fin saisie trop près du début est repoussée à l'écart minimum
         f_Repondre(Sub() f_Cliquer("rbtPlanification_Configurer_Dates"),
@@ -163,7 +153,7 @@ Public Class PlanificationTests
 
     <Fact>
     Public Sub J41_Histogramme_De_Charge_Son_Export_Et_Son_Apercu()
-        Dim l_frmGantt As frmGanttIndus = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+        Dim l_frmGantt As frmGanttIndus = f_Gantt()
         Dim l_colCharge As New List(Of Double)
         Dim l_colCapacite As New List(Of Double)
         Dim l_colDispo As New List(Of Double)

@@ -202,6 +202,60 @@ Public MustInherit Class ProgrammeTests
         End Try
     End Sub
 
+    Protected ReadOnly Property Planning As ClaAppPlanning
+        Get
+            Return _frmMain.Planning
+        End Get
+    End Property
+
+    Protected Function f_Gantt() As frmGanttIndus
+        Return _frmMain.MdiChildren.OfType(Of frmGanttIndus).First
+    End Function
+
+    Protected Function f_Tache(ByVal p_intId As Integer) As dsTache.TACHERow
+        Return Planning.dsTache.TACHE.FindByID_TACHE(p_intId)
+    End Function
+
+    Protected Shared Function f_Nb_Taches(ByVal p_oPlanning As ClaAppPlanning) As Integer
+        Return p_oPlanning.dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows).Length
+    End Function
+
+    ''' <summary>Texte d'une boîte de message (ou titre d'une autre fenêtre).</summary>
+    Protected Shared Function f_Texte(ByVal p_oForm As Form) As String
+        Dim l_oChamp As FieldInfo = p_oForm.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If l_oChamp Is Nothing Then Return p_oForm.Text
+        Return CStr(l_oChamp.GetValue(p_oForm))
+    End Function
+
+    ''' <summary>Choix d'un fichier dans une boîte d'ouverture ou d'enregistrement (False pour une autre fenêtre).</summary>
+    Protected Shared Function f_Choisir_Fichier(ByVal p_oForm As Form, ByVal p_strFichier As String) As Boolean
+        Dim l_oChamp As FieldInfo = p_oForm.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If l_oChamp Is Nothing OrElse Not TypeOf l_oChamp.GetValue(p_oForm) Is FileDialog Then Return False
+        ' Le nom saisi dans la zone du nom de fichier, puis le bouton Ouvrir (ou Enregistrer)
+        Dim l_oDialogue As FileDialog = CType(l_oChamp.GetValue(p_oForm), FileDialog)
+        f_Membre(Of ComboBox)(l_oDialogue, "fileNameComboBox").Text = p_strFichier
+        f_Membre(Of Button)(l_oDialogue, "openSaveButton").PerformClick()
+        Return True
+    End Function
+
+    ''' <summary>Ligne courante de la liste : celle dont la colonne p_strColonne vaut p_strValeur.</summary>
+    Protected Shared Sub f_Selectionner_Ligne(ByVal p_oListe As Form, ByVal p_strColonne As String, ByVal p_strValeur As String)
+        Dim l_dv As DataView = f_Membre(Of DataView)(p_oListe, "_dv_Liste")
+        Dim l_intLigne As Integer = Enumerable.Range(0, l_dv.Count).First(Function(i) CStr(l_dv(i)(p_strColonne)) = p_strValeur)
+        f_Membre(Of DataGrid)(p_oListe, "gri_Liste").CurrentRowIndex = l_intLigne
+    End Sub
+
+    ''' <summary>Clic de l'utilisateur sur le bouton de droite d'une zone de saisie.</summary>
+    Protected Shared Sub f_Bouton_Droit(ByVal p_oZone As CalreVo.Controls.VSBaseBox)
+        Assert.True(p_oZone.Enabled AndAlso p_oZone.RbtnEnabled)
+        GetType(CalreVo.Controls.VSBaseBox).GetMethod("OnRightButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oZone, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Événement p_strMethode (OnClick, OnDoubleClick...) d'un contrôle, comme au geste de l'utilisateur.</summary>
+    Protected Shared Sub f_Declencher(ByVal p_oControle As Control, ByVal p_strMethode As String)
+        GetType(Control).GetMethod(p_strMethode, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oControle, New Object() {EventArgs.Empty})
+    End Sub
+
 #End Region
 
 End Class

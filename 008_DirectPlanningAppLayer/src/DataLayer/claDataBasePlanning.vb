@@ -16,13 +16,13 @@ Namespace DirectPlanning.DataLayer
 
         ' Nom des bases de planning : le préfixe suivi du numéro (le groupe que
         ' claCollectionBasesSQLSERVER lit comme numéro de la base)
-        Public Const cst_PREFIXE_BASE As String = "directplanning"
-        Public Const cst_MOTIF_BASES As String = "(?i)^" & cst_PREFIXE_BASE & "(\d+)$"
+        Private Const cst_PREFIXE_BASE As String = "directplanning"
+        Private Const cst_MOTIF_BASES As String = "(?i)^" & cst_PREFIXE_BASE & "(\d+)$"
 
         ' Compte SQL des bases DirectPlanning (celui que les assistants donnent aux scripts) ; le
         ' mot de passe, retiré des sources, est la valeur de remplacement qu'elles portent
-        Public Const cst_LOGIN As String = "directplanning"
-        Public Const cst_MOT_DE_PASSE As String = "<db-password>"
+        Private Const cst_LOGIN As String = "directplanning"
+        Private Const cst_MOT_DE_PASSE As String = "<db-password>"
 
         ' Instances locales des serveurs DirectPlanning : celle des enregistrements sur le poste et
         ' celle des plannings partagés

@@ -15,7 +15,7 @@ Namespace DirectPlanning.DataLayer
 #Region "Variables"
 
         ' Structure des bases (tables, colonnes et clés), relative au dossier du programme
-        Public Shared ReadOnly cst_FICHIER_STRUCTURE As String = Path.DirectorySeparatorChar & Path.Combine("DataInitServer", "Structure", "DirectPlanning.xml")
+        Private Shared ReadOnly cst_FICHIER_STRUCTURE As String = Path.DirectorySeparatorChar & Path.Combine("DataInitServer", "Structure", "DirectPlanning.xml")
 
 #End Region
 

@@ -92,7 +92,7 @@ Namespace DirectPlanning.DataLayer
 #Region "Variables"
 
         ' Préfixe des paramètres qui portent la valeur d'origine d'une clé
-        Public Const cst_PREFIXE_ORIGINAL As String = "O_"
+        Private Const cst_PREFIXE_ORIGINAL As String = "O_"
 
         Private _strTexte As String
         Private _colParametres As New List(Of claParametreRequete)

@@ -26,7 +26,7 @@ Namespace My.Resources
         End Property
 
         ''' <summary>
-        ''' Numéro sous lequel Main.ca inscrit les textes "DirectPlanning 2" dans la localisation.
+        ''' Numéro sous lequel Main.Main inscrit les textes "DirectPlanning 2" dans la localisation.
         ''' </summary>
         Friend ReadOnly Property ID_RES() As String
             Get
