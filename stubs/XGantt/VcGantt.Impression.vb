@@ -49,13 +49,30 @@ Partial Public Class VcGantt
     End Sub
 
     Public Sub ShowPrintPreviewDialog()
+        ' L'aperçu de Mono prend une page au format du papier sans la tourner : en paysage, le
+        ' papier est tourné le temps de l'aperçu ; il laisse au document son contrôleur d'aperçu
+        ' (l'impression suivante n'irait pas à l'imprimante) : celui d'avant est remis
+        Dim oControleur As PrintController = f_Document().PrintController
+        Dim oReglages As PageSettings = f_Document().DefaultPageSettings
+        Dim oPapier As PaperSize = Nothing
         Try
+            If oReglages.PrinterSettings.IsValid AndAlso oReglages.Landscape Then
+                oPapier = oReglages.PaperSize
+                oReglages.PaperSize = New PaperSize(oPapier.PaperName, oPapier.Height, oPapier.Width)
+                oReglages.Landscape = False
+            End If
             Using oDialogue As New PrintPreviewDialog
                 oDialogue.Document = f_Document()
                 oDialogue.ShowDialog(FindForm())
             End Using
         Catch ex As Exception
             Signaler_Erreur(ex)
+        Finally
+            If oPapier IsNot Nothing Then
+                oReglages.PaperSize = oPapier
+                oReglages.Landscape = True
+            End If
+            f_Document().PrintController = oControleur
         End Try
     End Sub
 
@@ -78,11 +95,17 @@ Partial Public Class VcGantt
         Next
         Dim sngCartouche As Single = lstTextes.Sum(Function(t) t.Value.GetHeight(e.Graphics) + 2)
         Dim sngY As Single = oZone.Bottom - sngCartouche
-        For Each oTexte As KeyValuePair(Of String, Font) In lstTextes
-            Dim oTaille As SizeF = e.Graphics.MeasureString(oTexte.Key, oTexte.Value)
-            e.Graphics.DrawString(oTexte.Key, oTexte.Value, Brushes.Black, oZone.Left + (oZone.Width - oTaille.Width) / 2, sngY)
-            sngY += oTexte.Value.GetHeight(e.Graphics) + 2
-        Next
+        ' Chaque ligne centrée sur une origine déplacée : l'imprimante de Mono compte en points la
+        ' position et la mesure d'un texte donnés en 1/100 de pouce (le cartouche sortait de la page)
+        Using oCentre As New StringFormat With {.Alignment = StringAlignment.Center}
+            For Each oTexte As KeyValuePair(Of String, Font) In lstTextes
+                Dim oEtat As Drawing2D.GraphicsState = e.Graphics.Save()
+                e.Graphics.TranslateTransform(oZone.Left + oZone.Width / 2.0F, sngY)
+                e.Graphics.DrawString(oTexte.Key, oTexte.Value, Brushes.Black, 0, 0, oCentre)
+                e.Graphics.Restore(oEtat)
+                sngY += oTexte.Value.GetHeight(e.Graphics) + 2
+            Next
+        End Using
 
         ' Diagramme
         Using oImage As New Bitmap(Math.Max(1, ClientSize.Width), Math.Max(1, ClientSize.Height))

@@ -362,6 +362,8 @@ Public Class FichiersTests
         Assert.Contains(l_frmGantt.FormStatus.AffichageActif.Enregistrement.LIB_MODE_AFFICHAGE, l_frmGantt.Gantt.BorderArea.BorderBox(NETRONIC.XGantt.VcBorderBoxPosition.vcCenter).Text(1))
         Assert.Equal("PrintPreviewDialog", l_colFenetres(1).Split(":"c)(0))
         Assert.Equal(l_dteDebut, l_frmGantt.Gantt.TimeScaleStart)
+        ' L'impression qui suit va à l'imprimante, pas à l'aperçu
+        Assert.False(f_Membre(Of Printing.PrintDocument)(l_frmGantt.Gantt.Printer, "Document").PrintController.IsPreview)
     End Sub
 
 #End Region
