@@ -389,6 +389,7 @@ Partial Public Class frmGantt
                 _Reponsse = _oFrmAvertissement.Resultats(eChar.Y)
             Else
                 If _frmGeler Then Formulaire_Geler_Application(False)
+                _oPlanning.Historique.Annuler_Groupe()
                 Exit Sub
             End If
         Else

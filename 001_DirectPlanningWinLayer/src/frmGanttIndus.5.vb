@@ -86,7 +86,7 @@ Creer:
 
                 NewTacheNumero = -1
                 'Sur la projection type Ressources, on code automatiquement dans la row la ligne de la ressource
-                If Action_Node_Ajouter(e.Node, sCodRss, NewTacheNumero, Nothing) Then
+                If Action_Node_Ajouter(e.Node, sCodRss, NewTacheNumero, Nothing) AndAlso NewTacheNumero <> -1 Then
                     e.ReturnStatus = NETRONIC.XGantt.VcReturnStatus.vcReturnStatusSuccess
                 Else
                     e.ReturnStatus = NETRONIC.XGantt.VcReturnStatus.vcReturnStatusFailure

@@ -68,6 +68,8 @@ Partial Public Class frmGanttIndus
         f_Groupe_Courant(e.Node.SuperGroup)
 
         MenusPopup_Tache_Configurer()
+        ' Machines compatibles de la tâche (des tâches marquées), comme au menu du ruban
+        MenusRibbonsDeplacerVers_Configurer(popr_Tache, _NodeColMarked IsNot Nothing AndAlso _NodeColMarked.Count > 1, CInt(e.Node.ID))
         popr_Tache.Show(Me, _DiagramClicPoint)
     End Sub
 
@@ -78,7 +80,11 @@ Partial Public Class frmGanttIndus
         _DiagramClicPoint = New Point(e.X, e.Y)
         f_Groupe_Courant(f_Groupe_A_Hauteur(e.Y))
 
+        ' Le menu lit dans la collection du diagramme s'il a des tâches : toutes, le temps de le
+        ' configurer, puis de nouveau les tâches marquées (_NodeColMarked)
+        obj_gantt.NodeCollection.SelectNodes(VcSelectionType.vcAll)
         MenusPopup_Diagramme_Configurer()
+        obj_gantt.NodeCollection.SelectNodes(VcSelectionType.vcMarked)
         popr_Diagramme.Show(Me, _DiagramClicPoint)
     End Sub
 

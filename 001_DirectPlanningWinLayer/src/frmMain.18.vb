@@ -302,7 +302,7 @@ Partial Public Class frmMain
             .Formulaire_Configurer()
             .Location = New Point(0, 0)
             .Codes_Filtrer_Liste()
-            If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+            If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso .Code_Choisi.Length > 0 Then
                 ' Only the first chosen code is used, so the tasks move to a single machine.
                 Dim l_Machine As String = .Code_Choisi(0)
                 Me._frmGantt.Action_Nodes_Deplacer_vers_Machine(l_Machine)

@@ -89,6 +89,12 @@ Public Class TachesTests
         Assert.True(l_oTache.ChangeCodeRessource("M2", False, DialogResult.No))
         Assert.Equal(0.0, l_oTache.Quantite_Prevue)
         Assert.Equal(String.Empty, l_oTache.Code_Activite)
+
+        ' Sans machine, la tâche planifiée est refusée ; à planifier, elle peut attendre la sienne
+        Assert.True(l_oTache.ChangeCodeRessource(""))
+        Assert.False(l_oTache.Valider())
+        Assert.True(l_oTache.Non_Planifier())
+        Assert.True(l_oTache.Valider())
     End Sub
 
     <Fact>

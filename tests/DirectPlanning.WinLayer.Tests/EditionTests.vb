@@ -35,8 +35,8 @@ Public Class EditionTests
     End Function
 
     ''' <summary>Geste de la souris p_strGeste (MouseDown, MouseMove...) au point p_oPoint du Gantt.</summary>
-    Private Sub f_Souris(ByVal p_strGeste As String, ByVal p_oPoint As Point, Optional ByVal p_intClics As Integer = 1)
-        GetType(Control).GetMethod("On" & p_strGeste, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {New MouseEventArgs(MouseButtons.Left, p_intClics, p_oPoint.X, p_oPoint.Y, 0)})
+    Private Sub f_Souris(ByVal p_strGeste As String, ByVal p_oPoint As Point, Optional ByVal p_intClics As Integer = 1, Optional ByVal p_eBouton As MouseButtons = MouseButtons.Left)
+        GetType(Control).GetMethod("On" & p_strGeste, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {New MouseEventArgs(p_eBouton, p_intClics, p_oPoint.X, p_oPoint.Y, 0)})
     End Sub
 
     ''' <summary>Le bouton gauche tiré de p_oDe à p_oA sur le Gantt.</summary>
@@ -89,6 +89,17 @@ Public Class EditionTests
         f_Controles(p_oForm).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = p_strBouton).PerformClick()
     End Sub
 
+    ''' <summary>Dans la liste des machines, le noeud de la machine p_strCode (ou la première section) choisi par OK.</summary>
+    Private Shared Sub f_Choisir_Machine(ByVal p_oForm As Form, ByVal p_strCode As String)
+        Dim l_oArbre As TreeView = f_Membre(Of TreeView)(p_oForm, "trv_List")
+        If p_strCode.Length = 0 Then
+            l_oArbre.SelectedNode = l_oArbre.Nodes(0)
+        Else
+            l_oArbre.SelectedNode = l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CStr(n.Tag) = p_strCode)
+        End If
+        f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+    End Sub
+
     Private Shared Function f_Controles(ByVal p_oControle As Control) As IEnumerable(Of Control)
         Return p_oControle.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(f_Controles(c)))
     End Function
@@ -112,6 +123,42 @@ Public Class EditionTests
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
         Assert.NotNull(_frmGantt.Gantt.GetNodeByID(6))
         Assert.Equal("Ajout d'une tache", _oPlanning.Historique.Designation_Defaire)
+
+        ' La boîte de la machine vidée : la fiche refuse la tâche (message) et rien n'est créé
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
+                   Sub(f)
+                       If TypeOf f Is frmDetailTache Then
+                           Dim l_oMachine As Control = f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "ctl_Ressource")
+                           f_Membre(Of TextBox)(l_oMachine, "_txtCode").Text = ""
+                           l_oMachine.GetType.GetMethod("f_Valider_Saisie", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oMachine, Nothing)
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                           _colFenetres.Add("frmDetailTache:" & f.DialogResult.ToString)
+                           ' Abandonnée sans valider ses champs
+                           f_Sans_Validation(f)
+                           f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                       Else
+                           f_Repondre_Message(f, "OK")
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmDetailTache:None", _colFenetres)
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
+        Assert.Empty(_oPlanning.dsTache.TACHE.Select("COD_RESSOURCE IS NULL"))
+
+        ' Aucune tâche choisie, « Créer une tâche » du menu du diagramme ouvert sur la ligne de la
+        ' fraiseuse : la tâche est créée sur la fraiseuse
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        _frmGantt.Action_SelectionnerTout(False)
+        Dim l_oBarre As Rectangle = f_Barre(3)
+        f_Souris("MouseUp", New Point(f_X(#1/7/2026 10:00:00 AM#), l_oBarre.Top + l_oBarre.Height \ 2), 1, MouseButtons.Right)
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache").PerformClick(),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Platine P2 - fraisage")
+                       f_OK(f)
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(7, f_Nb_Taches(_oPlanning))
+        Assert.Equal("FRAISE1", CType(_oPlanning.dsTache.TACHE.Select("LIB_TACHE = 'Platine P2 - fraisage'").Single, dsTache.TACHERow).COD_RESSOURCE)
     End Sub
 
     <Fact>
@@ -258,6 +305,13 @@ Public Class EditionTests
         Assert.Contains("frmDialogReporterTache", _colFenetres)
         Assert.Equal(l_dteDebut.AddDays(17), f_Tache(5).DATE_DEBUT_TACHE)
         Assert.Equal(5, f_Nb_Taches(_oPlanning))
+
+        ' La boîte de report abandonnée : l'annulation défait encore le dernier report
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Reporter_A_Plusieurs_Jours"), Sub(f) f_Membre(Of Button)(f, "btn_Annuler").PerformClick())
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(l_dteDebut.AddDays(14), f_Tache(5).DATE_DEBUT_TACHE)
     End Sub
 
     <Fact>
@@ -272,6 +326,23 @@ Public Class EditionTests
         Assert.Equal(l_dteDebut, f_Tache(5).DATE_DEBUT_TACHE)
         Assert.Equal(f_Tache(5).LIB_TACHE, f_Tache(6).LIB_TACHE)
         Assert.Equal(l_dteDebut.AddHours(24), f_Tache(6).DATE_DEBUT_TACHE)
+
+        ' Une copie à plus d'un an, refusée : l'annulation défait encore la première copie
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_Une_Date"),
+                   Sub(f)
+                       If TypeOf f Is frmDialogReporterTache Then
+                           f_Membre(Of Object)(f, "dte_Date_Report").BoxDate = Today.AddYears(2)
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       Else
+                           f_Repondre_Message(f, "OK")
+                       End If
+                   End Sub)
+        Assert.Contains("MessageBoxForm:OK", _colFenetres)
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(5, f_Nb_Taches(_oPlanning))
     End Sub
 
     <Fact>
@@ -282,9 +353,7 @@ Public Class EditionTests
         f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
                    Sub(f)
                        If TypeOf f Is frmPickerRessource Then
-                           Dim l_oArbre As TreeView = f_Membre(Of TreeView)(f, "trv_List")
-                           l_oArbre.SelectedNode = l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CStr(n.Tag) = "TOUR1")
-                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                           f_Choisir_Machine(f, "TOUR1")
                        Else
                            f_Membre(Of Button)(f, "btn_Oui").PerformClick()
                        End If
@@ -294,6 +363,43 @@ Public Class EditionTests
         Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
         ' Replanifiée sans chevaucher les tâches du tour
         Assert.True(f_Tache(4).DATE_DEBUT_TACHE >= f_Tache(2).DATE_FIN_TACHE)
+
+        ' Une section (pas une machine) choisie dans la liste : rien ne bouge
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"), Sub(f) f_Choisir_Machine(f, ""))
+        Assert.Empty(_colErreurs)
+        Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
+
+        ' La tâche 3 vers le tour, l'avertissement annulé : elle reste, et l'annulation défait
+        ' encore le déplacement de la tâche 4
+        f_Selectionner(3)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
+                   Sub(f)
+                       If TypeOf f Is frmPickerRessource Then
+                           f_Choisir_Machine(f, "TOUR1")
+                       Else
+                           f_Membre(Of Button)(f, "btn_Non").PerformClick()
+                       End If
+                   End Sub)
+        Assert.Equal("FRAISE1", f_Tache(3).COD_RESSOURCE)
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.Equal("FRAISE1", f_Tache(4).COD_RESSOURCE)
+
+        ' Le fraisage fait aussi sur le tour : le menu de la tâche 4 (clic droit sur sa barre)
+        ' propose le tour parmi les machines compatibles, et l'y déplace
+        For Each l_strMachine As String In {"FRAISE1", "TOUR1"}
+            Dim l_oCompatible As dsActiviteRessource.ACTIVITE_RESSOURCERow = _oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.NewACTIVITE_RESSOURCERow
+            l_oCompatible.COD_ACTIVITE = "FRAISAGE"
+            l_oCompatible.COD_RESSOURCE = l_strMachine
+            _oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.AddACTIVITE_RESSOURCERow(l_oCompatible)
+        Next
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        Dim l_oBarre As Rectangle = f_Barre(4)
+        f_Souris("MouseUp", New Point(l_oBarre.Left + l_oBarre.Width \ 2, l_oBarre.Top + l_oBarre.Height \ 2), 1, MouseButtons.Right)
+        Dim l_oMenu As ToolStripMenuItem = f_Membre(Of ContextMenuStrip)(_frmGantt, "popr_Tache").Items.OfType(Of ToolStripMenuItem).Single(Function(m) m.Name = "pop_Tache_Deplacer_Vers_Machine_Compatible")
+        Dim l_oTour As ToolStripMenuItem = l_oMenu.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(m) CStr(m.Tag) = "TOUR1")
+        f_Repondre(Sub() l_oTour.PerformClick(), Sub(f) f_Membre(Of Button)(f, "btn_Oui").PerformClick())
+        Assert.Empty(_colErreurs)
+        Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
     End Sub
 
     <Fact>
@@ -325,6 +431,16 @@ Public Class EditionTests
         Assert.Equal("Arbre C01 - tournage", l_oTache.LIB_TACHE)
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
         Assert.Equal(#1/7/2026 8:00:00 AM#, l_oTache.DATE_DEBUT_TACHE)
+
+        ' Une autre barre tirée le lendemain, sa fiche abandonnée : ni tâche ni barre
+        f_Repondre(Sub() f_Glisser(New Point(f_X(#1/8/2026 8:00:00 AM#), l_intY), New Point(f_X(#1/8/2026 12:00:00 PM#), l_intY)),
+                   Sub(f)
+                       f_Sans_Validation(f)
+                       f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
+        Assert.Equal(6, _frmGantt.Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll))
     End Sub
 
     <Fact>
