@@ -21,8 +21,9 @@ Namespace DirectPlanning.AppLayer
     ''' gauche et à droite, non-chevauchement des tâches d'une ressource), les contraintes des
     ''' liens, les alertes, les durées d'une tâche sur une ressource et les dates limites de l'aide
     ''' à la planification.
-    ''' Sur une ressource, les tâches se suivent sans se chevaucher dans l'ordre de leurs dates,
-    ''' en temps travaillé du calendrier de la ressource ; les tâches verrouillées et terminées
+    ''' Sur une ressource, les tâches se suivent sans se chevaucher dans l'ordre de leurs dates
+    ''' (avec l'aide, chacune après ses prédécesseurs), en temps travaillé du calendrier de la
+    ''' ressource ; les tâches verrouillées et terminées
     ''' restent où elles sont. Avec l'aide à la planification, une tâche ne commence ni avant sa
     ''' date au plus tôt (saisie, ou fin de ses prédécesseurs plus le délai du lien) ni avant la
     ''' date de début de l'aide (les tâches qui commencent avant restent où elles sont) ; le calage
@@ -65,6 +66,8 @@ Namespace DirectPlanning.AppLayer
             Public GroupeOuvert As Boolean
             Public PlusTot As New Dictionary(Of Integer, Date)
             Public PlusTard As New Dictionary(Of Integer, Date)
+            ' Rang de chaque tâche dans l'ordre des liens, puis des dates
+            Public Rang As New Dictionary(Of Integer, Integer)
         End Class
 
         ' Nature d'une valeur écrite par le calcul : les dates sont toujours historisées, le reste
@@ -270,6 +273,8 @@ Namespace DirectPlanning.AppLayer
             Dim l_blnAide As Boolean = f_Aide_Active AndAlso Not p_oContexte.SansAide
             Dim l_dteDebutAide As Date = _oSysRegistre.Date_Debut_Ordonnancement
             Dim l_colOrdre As List(Of dsTache.TACHERow) = p_colTaches.OrderBy(Function(t) f_Debut(t)).ThenBy(Function(t) t.ID_TACHE).ToList
+            ' Avec l'aide, une tâche passe après ses prédécesseurs, même placée avant eux
+            If l_blnAide Then l_colOrdre = l_colOrdre.OrderBy(Function(t) p_oContexte.Rang(t.ID_TACHE)).ToList
 
             ' Tâches qui ne bougent pas : verrouillées, terminées, et avec l'aide celles d'avant la
             ' date de début de l'aide.
@@ -555,7 +560,8 @@ Namespace DirectPlanning.AppLayer
             Dim l_colSortants As ILookup(Of Integer, dsLien.LIENRow) = l_colLiens.ToLookup(Function(l) l.ID_TACHE_SOURCE)
             Dim l_colEntrants As ILookup(Of Integer, dsLien.LIENRow) = l_colLiens.ToLookup(Function(l) l.ID_TACHE_DESTINATION)
 
-            ' Ordre topologique ; les tâches d'un cycle restent à la fin
+            ' Ordre topologique, la tâche prête qui commence le plus tôt d'abord ; les tâches d'un
+            ' cycle restent à la fin
             Dim l_dicEntrants As New Dictionary(Of Integer, Integer)
             For Each l_oTache As dsTache.TACHERow In l_colTaches
                 l_dicEntrants(l_oTache.ID_TACHE) = 0
@@ -564,17 +570,22 @@ Namespace DirectPlanning.AppLayer
                 l_dicEntrants(l_oLien.ID_TACHE_DESTINATION) += 1
             Next
             Dim l_colOrdre As New List(Of Integer)
-            Dim l_colPretes As New Queue(Of Integer)(l_dicEntrants.Where(Function(k) k.Value = 0).Select(Function(k) k.Key))
+            Dim l_colPretes As New SortedSet(Of Tuple(Of Date, Integer))(l_dicEntrants.Where(Function(k) k.Value = 0).Select(Function(k) Tuple.Create(f_Debut(l_dicTaches(k.Key)), k.Key)))
             While l_colPretes.Count > 0
-                Dim l_intId As Integer = l_colPretes.Dequeue
+                Dim l_intId As Integer = l_colPretes.Min.Item2
+                l_colPretes.Remove(l_colPretes.Min)
                 l_colOrdre.Add(l_intId)
                 For Each l_oLien As dsLien.LIENRow In l_colSortants(l_intId)
                     l_dicEntrants(l_oLien.ID_TACHE_DESTINATION) -= 1
-                    If l_dicEntrants(l_oLien.ID_TACHE_DESTINATION) = 0 Then l_colPretes.Enqueue(l_oLien.ID_TACHE_DESTINATION)
+                    If l_dicEntrants(l_oLien.ID_TACHE_DESTINATION) = 0 Then l_colPretes.Add(Tuple.Create(f_Debut(l_dicTaches(l_oLien.ID_TACHE_DESTINATION)), l_oLien.ID_TACHE_DESTINATION))
                 Next
             End While
             Dim l_colCycle As New HashSet(Of Integer)(l_dicEntrants.Where(Function(k) k.Value > 0).Select(Function(k) k.Key))
-            l_colOrdre.AddRange(l_colCycle)
+            l_colOrdre.AddRange(l_colCycle.OrderBy(Function(i) f_Debut(l_dicTaches(i))).ThenBy(Function(i) i))
+            p_oContexte.Rang.Clear()
+            For l_intRang As Integer = 0 To l_colOrdre.Count - 1
+                p_oContexte.Rang(l_colOrdre(l_intRang)) = l_intRang
+            Next
 
             ' Au plus tôt : fin des prédécesseurs plus le délai
             p_oContexte.PlusTot.Clear()

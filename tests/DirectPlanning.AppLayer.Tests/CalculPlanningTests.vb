@@ -122,6 +122,16 @@ Public Class CalculPlanningTests
         l_oPlanning.IndusTache_AutomatePlanification(l_oPredecesseur)
         Assert.Equal(_dteLundi.AddHours(14), l_oPredecesseur.DATE_FIN_TACHE)
         Assert.Equal(_dteLundi.AddHours(15), l_oSuccesseur.DATE_DEBUT_TACHE)
+
+        ' Le prédécesseur placé mardi, après le successeur passé sur sa machine : le successeur
+        ' repasse après lui, et ils n'en bougent plus.
+        l_oSuccesseur.COD_RESSOURCE = "M1"
+        l_oPlanning.Chrono.Tache_Modifier_DateDebut(l_oPredecesseur, _dteLundi.AddDays(1).AddHours(8))
+        For l_intClic As Integer = 1 To 2
+            l_oPlanning.IndusTache_AutomatePlanification()
+            Assert.Equal(_dteLundi.AddDays(1).AddHours(8), l_oPredecesseur.DATE_DEBUT_TACHE)
+            Assert.Equal(_dteLundi.AddDays(1).AddHours(15), l_oSuccesseur.DATE_DEBUT_TACHE)
+        Next
     End Sub
 
     <Fact>

@@ -92,6 +92,17 @@ Public Class PlanificationTests
             Assert.True(f_Tache(l_intId).DATE_FIN_TACHE > l_dicAvant(l_intId)(1))
         Next
         Assert.True(f_Tache(3).DATE_FIN_TACHE <= f_Tache(4).DATE_DEBUT_TACHE)
+
+        ' La tâche 3 placée sans l'aide après la 4, son successeur sur la même machine : chaque
+        ' clic de l'aide ou d'un calage remet la 4 après la 3, dans les dates de l'aide
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        f_Repondre(Sub() f_Cliquer("rbtPlanification_Aide_Planification"))
+        Planning.Chrono.Tache_Modifier_DateDebut(f_Tache(3), f_Tache(4).DATE_FIN_TACHE)
+        For Each l_strBouton As String In {"rbtPlanification_Aide_Planification", "rbtPlanification_Calage_Gauche", "rbtPlanification_Calage_Gauche", "rbtPlanification_Calage_Droite"}
+            f_Repondre(Sub() f_Cliquer(l_strBouton))
+            Assert.True(f_Tache(3).DATE_FIN_TACHE <= f_Tache(4).DATE_DEBUT_TACHE)
+            Assert.True(f_Tache(3).DATE_DEBUT_TACHE >= s_dteDebutAide AndAlso f_Tache(4).DATE_FIN_TACHE <= s_dteFinAide)
+        Next
         Assert.Empty(_colErreurs)
     End Sub
 
