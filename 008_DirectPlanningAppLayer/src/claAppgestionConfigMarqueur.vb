@@ -73,12 +73,13 @@ Namespace DirectPlanning.AppLayer
         End Sub
 
         ''' <summary>
-        ''' Nouveau marqueur n° p_tabParametres(0) : simple, actif, sans libellé.
+        ''' Nouveau marqueur n° p_tabParametres(0) : simple, inactif (la fiche l'active en le
+        ''' nommant), sans libellé.
         ''' </summary>
         Protected Overrides Sub f_Initialiser_Nouveau(ByVal p_oRow As DataRow, ByVal p_tabParametres() As Object)
             p_oRow("NUM_MARQUEUR") = If(p_tabParametres.Length > 0, f_Entier(p_tabParametres(0)), 0)
             p_oRow("TYPE_MARQUEUR") = CInt(eTypeMarqueur.marqueur_simple)
-            p_oRow("FLAG_ACTIF") = True
+            p_oRow("FLAG_ACTIF") = False
             f_Initialiser_Valeurs(p_oRow)
         End Sub
 

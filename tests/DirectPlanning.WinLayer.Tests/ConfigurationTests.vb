@@ -164,7 +164,12 @@ Public Class ConfigurationTests
                            Dim l_intRubrique As Integer = l_oMenu.ListeElement.FindIndex(Function(m) m.Text = "Marqueurs")
                            f_Declencher(f_Membre(Of List(Of Label))(l_oMenu, "_lstLibelles")(l_intRubrique), "OnClick")
                            f_Declencher(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_1"), "OnClick")
+                           ' Le marqueur 2 ouvert puis annulé
+                           f_Declencher(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_2"), "OnClick")
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           _colFenetres.Add("frmConfigGenerale:" & p_oForm.DialogResult.ToString)
+                       ElseIf TypeOf p_oForm Is frmConfigMarqueur AndAlso f_Membre(Of Integer)(p_oForm, "_NumMarqueur") = 2 Then
+                           f_Membre(Of Button)(p_oForm, "btn_Annuler").PerformClick()
                        ElseIf TypeOf p_oForm Is frmConfigMarqueur Then
                            f_Membre(Of VSCheckBox)(p_oForm, "chk_ActiveMarqueur").Checked = True
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Label_Marqueur").BoxText = "Contrôle"
@@ -187,6 +192,9 @@ Public Class ConfigurationTests
         Assert.Equal("Contrôle", l_oMarqueur.LABEL_MARQUEUR)
         Assert.Equal(2, CInt(l_oMarqueur.TYPE_MARQUEUR))
         Assert.Equal({"A faire", "Fait", ""}, {l_oMarqueur.LABEL_ETAT(1), l_oMarqueur.LABEL_ETAT(2), l_oMarqueur.LABEL_ETAT(3)})
+        ' OK a fermé la configuration ; le marqueur 2, annulé, n'est pas créé
+        Assert.Contains("frmConfigGenerale:OK", _colFenetres)
+        Assert.Null(_frmMain.Planning.dsConfigMarqueur.CONFIG_MARQUEUR.FindByNUM_MARQUEUR(2))
     End Sub
 
     <Fact>

@@ -193,6 +193,7 @@ Public Class EditionTests
         ' Un marqueur à états configuré et montré par l'affichage courant
         Dim l_oConfig As New claAppgestionConfigMarqueur(_oBag, _oPlanning)
         l_oConfig.Ajouter(1)
+        l_oConfig.Enregistrement.FLAG_ACTIF = True
         l_oConfig.Enregistrement.LABEL_MARQUEUR = "Matière"
         l_oConfig.Enregistrement.TYPE_MARQUEUR = 2
         l_oConfig.Enregistrement.LABEL_ETAT_1 = "Commandée"
