@@ -60,8 +60,15 @@ Public Class claGanttAffichage
         End Get
     End Property
 
+    ''' <summary>
+    ''' Ligne du mode ; retrouvée par son identifiant quand sa table a été rechargée (Clear puis
+    ''' Merge, après un refus de la configuration des entités).
+    ''' </summary>
     Public ReadOnly Property Enregistrement() As dsModeAffichage.MODE_AFFICHAGERow
         Get
+            If _rowMode IsNot Nothing AndAlso _rowMode.RowState = DataRowState.Detached Then
+                _rowMode = _oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(CInt(_strCle))
+            End If
             Return _rowMode
         End Get
     End Property
@@ -86,9 +93,9 @@ Public Class claGanttAffichage
     ''' </summary>
     Public ReadOnly Property DateDebutHorizon() As Date
         Get
-            If _rowMode Is Nothing OrElse Not _rowMode.FLAG_ACTIVE_FILTRE_TEMPOREL_AVANT Then Return Date.MinValue
-            If Not _rowMode.IsDATE_FILTRE_TEMPOREL_AVANTNull Then Return _rowMode.DATE_FILTRE_TEMPOREL_AVANT
-            Return f_Debut_Periode(Today, _rowMode.TYPE_PERIODE_AVANT, -_rowMode.NB_PERIODE_AVANT)
+            If Enregistrement Is Nothing OrElse Not Enregistrement.FLAG_ACTIVE_FILTRE_TEMPOREL_AVANT Then Return Date.MinValue
+            If Not Enregistrement.IsDATE_FILTRE_TEMPOREL_AVANTNull Then Return Enregistrement.DATE_FILTRE_TEMPOREL_AVANT
+            Return f_Debut_Periode(Today, Enregistrement.TYPE_PERIODE_AVANT, -Enregistrement.NB_PERIODE_AVANT)
         End Get
     End Property
 
@@ -98,9 +105,9 @@ Public Class claGanttAffichage
     ''' </summary>
     Public ReadOnly Property DateFinHorizon() As Date
         Get
-            If _rowMode Is Nothing OrElse Not _rowMode.FLAG_ACTIVE_FILTRE_TEMPOREL_APRES Then Return Date.MaxValue
-            If Not _rowMode.IsDATE_FILTRE_TEMPOREL_APRESNull Then Return _rowMode.DATE_FILTRE_TEMPOREL_APRES
-            Return f_Debut_Periode(Today, _rowMode.TYPE_PERIODE_APRES, _rowMode.NB_PERIODE_APRES + 1).AddTicks(-1)
+            If Enregistrement Is Nothing OrElse Not Enregistrement.FLAG_ACTIVE_FILTRE_TEMPOREL_APRES Then Return Date.MaxValue
+            If Not Enregistrement.IsDATE_FILTRE_TEMPOREL_APRESNull Then Return Enregistrement.DATE_FILTRE_TEMPOREL_APRES
+            Return f_Debut_Periode(Today, Enregistrement.TYPE_PERIODE_APRES, Enregistrement.NB_PERIODE_APRES + 1).AddTicks(-1)
         End Get
     End Property
 
@@ -144,10 +151,10 @@ Public Class claGanttAffichage
     Private Function f_Restrictions(ByVal p_eType As ePorteeRessource) As dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow()
         Dim l_lstLignes As New List(Of dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow)
 
-        If _rowMode IsNot Nothing Then
+        If Enregistrement IsNot Nothing Then
             For Each l_oLigne As dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow In _oPlanning.dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCE.Rows
                 If l_oLigne.RowState = DataRowState.Deleted Then Continue For
-                If l_oLigne.ID_MODE_AFFICHAGE = _rowMode.ID_MODE_AFFICHAGE AndAlso l_oLigne.TYPE_GROUPE_OU_RESSOURCE = p_eType Then l_lstLignes.Add(l_oLigne)
+                If l_oLigne.ID_MODE_AFFICHAGE = Enregistrement.ID_MODE_AFFICHAGE AndAlso l_oLigne.TYPE_GROUPE_OU_RESSOURCE = p_eType Then l_lstLignes.Add(l_oLigne)
             Next
         End If
         Return l_lstLignes.ToArray

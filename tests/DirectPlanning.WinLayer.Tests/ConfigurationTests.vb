@@ -231,25 +231,32 @@ Public Class ConfigurationTests
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Entites"),
                    Sub(p_oForm)
                        If TypeOf p_oForm Is frmConfigEntites Then
-                           ' L'entité 1 (affichée à l'ouverture) activée et nommée
-                           Dim l_ctlEntite As ctlConfigBase = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(1)
-                           f_Membre(Of VSCheckBox)(l_ctlEntite, "chk_Actif").Checked = True
-                           ' Le nom saisi, quitté : l'identifiant et la désignation en découlent
-                           f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").BoxText = "Client"
-                           f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").Validate()
-                           f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           ' L'entité 1 (affichée à l'ouverture) activée et nommée, l'entité 2
+                           ' nommée comme elle : refusé, la fiche est rechargée ; puis l'entité 2
+                           ' nommée autrement
+                           For Each l_strNom As String In {"Client", "Commande"}
+                               For Each l_intEntite As Integer In {1, 2}
+                                   Dim l_ctlEntite As ctlConfigBase = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intEntite)
+                                   f_Membre(Of VSCheckBox)(l_ctlEntite, "chk_Actif").Checked = True
+                                   ' Le nom saisi, quitté : l'identifiant et la désignation en découlent
+                                   f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").BoxText = If(l_intEntite = 1, "Client", l_strNom)
+                                   f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").Validate()
+                               Next
+                               f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           Next
                        ElseIf p_oForm.GetType.Name = "MessageBoxForm" Then
                            p_oForm.DialogResult = DialogResult.Yes
                        End If
                    End Sub)
 
-        ' La configuration de l'entité 1 (la confirmation seule demandée), et le menu des entités
-        ' qui la propose
+        ' La configuration des entités 1 et 2 (confirmée deux fois, refusée une fois), et le menu
+        ' des entités qui les propose
         Assert.Empty(_colErreurs)
-        Assert.Equal(1, _colFenetres.Where(Function(f) f = "MessageBoxForm").Count)
+        Assert.Equal(3, _colFenetres.Where(Function(f) f = "MessageBoxForm").Count)
         Dim l_oConfig As dsConfigEntite.CONFIG_ENTITERow = _frmMain.Planning.dsConfigEntite.CONFIG_ENTITE.FindByNUM_ENTITE(1)
         Assert.NotNull(l_oConfig)
         Assert.Equal({"Client", "Code client", "Libellé client"}, {l_oConfig.LABEL_ENTITE, l_oConfig.LABEL_COD_ENTITE, l_oConfig.LABEL_LIB_ENTITE})
+        Assert.Equal("Commande", _frmMain.Planning.dsConfigEntite.CONFIG_ENTITE.FindByNUM_ENTITE(2).LABEL_ENTITE)
         Assert.Contains("Client", f_Membre(Of RibbonButton)(_frmMain, "rbtEntites_Entites").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))
     End Sub
 
