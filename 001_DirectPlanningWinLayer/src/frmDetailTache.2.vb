@@ -209,7 +209,7 @@ Partial Public Class frmDetailTache
                 ' Verrouillage de la tache
                 f_Verrouiller_Tache(True)
 
-            Case eModeSaisie.Visualisation, eModeSaisie.Modification
+            Case eModeSaisie.Visualisation, eModeSaisie.Modification, eModeSaisie.eContraintes_Manuel_MFE
                 ' Chargement du controle de détail par rapport à un identifiant
                 Formulaire_Saisie_Charger(p_Code)
                 ' Verrouillage de la tache

@@ -32,6 +32,13 @@ Namespace DirectPlanning
             Creation = 3
             Duplication = 4
             Suppression = 5
+            ' Modes propres à leurs appelants : planning ouvert pour une sélection, où le Gantt ne
+            ' crée pas de tâche (frmGantt) ; détail d'une tâche existante ouvert depuis le Gantt hors
+            ' consultation (frmGantt, frmDetailTache) ; planning d'une base (frmInformationsPlanning)
+            eSelection = 6
+            eContraintes_Manuel_MFE = 7
+            VSP_MODE_SANS_PROJET = 8
+            VSP_MODE_BASE_DEMO = 9
             ' Liste ouverte comme sélecteur : les sélecteurs sont configurés en consultation et y
             ' reconnaissent la sélection (frmListeJoursTypeV2, frmListeJoursType)
             Selection = Consultation
@@ -57,20 +64,16 @@ Namespace DirectPlanning
             Visualiser = Consultation
             Consulting = Consultation
             en_consultation = Consultation
-            NormalLectureSeule = Consultation
             SAISIE_LECTURE = Consultation
             OUVERTURE_RECHERCHE = Consultation
             STANDARD = Consultation
             msRestreint = Consultation
-            eSelection = Consultation
             Agenda = Consultation
             Saisie_De_Mission = Consultation
             MoveSlot = Consultation
             Frequentille = Consultation
             eAffichage = Consultation
-            Demonstration = Consultation
             Mode_MultiUsers = Consultation
-            VSP_MODE_SANS_PROJET = Consultation
             ModeGestion = Consultation
             eContraintes_Automatique = Consultation
             InitialAvantMatu = Consultation
@@ -79,6 +82,7 @@ Namespace DirectPlanning
             eSaisieLogin = Consultation
             Password_Lecture = Consultation
             Modifier = Modification
+            NormalLectureSeule = Modification ' fiche d'entité modifiable du détail d'une tâche
             en_Modification = Modification
             intModification = Modification
             eMODIFICATION = Modification
@@ -101,8 +105,6 @@ Namespace DirectPlanning
             AvecDependance = Modification
             Indetermine = Modification
             Multiple = Modification
-            VSP_MODE_BASE_DEMO = Modification
-            eContraintes_Manuel_MFE = Modification
             eModificationMotPassword = Modification
             Creer = Creation
             Creating = Creation
@@ -121,6 +123,7 @@ Namespace DirectPlanning
             Initialiser = Creation
             CreationTransactionnelle = Creation
             EnCours = Creation
+            Demonstration = Creation ' planning jamais enregistré : sa fermeture l'enregistre sous
             MSA_INIT = Creation
             FirstConnexion = Creation
             eSaisieCreation = Creation

@@ -387,6 +387,24 @@ Public Class DonneesTests
             Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
             Assert.Equal("Client C2", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
         End With
+
+        ' Le client C2 donné à la tâche 1, existante, par sa fiche (J25), et renommé par la fiche
+        ' du client qu'elle ouvre
+        f_Gantt().Action_SelectionnerNoeud(1, False)
+        f_Conduire("rbtEdition_Detail_Tache", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmDetailTache", Sub(f)
+                                   Dim l_oClient As Control = f_Membre(Of FlowLayoutPanel)(f, "flp_Entites").Controls("ENTITE_1")
+                                   l_oClient.Controls.OfType(Of TextBox).First(Function(b) Not b.ReadOnly).Text = "C2"
+                                   f.ValidateChildren()
+                                   f_Membre(Of Button)(l_oClient, "_btnGauche").PerformClick()
+                                   f_Cliquer_Bouton(f, "btn_OK")
+                               End Sub},
+            {"frmDetailEntite", Sub(f)
+                                    f_Saisir(f, "txt_Lib", "Client C2 renommé")
+                                    f_Cliquer_Bouton(f, "btn_OK")
+                                End Sub}})
+        Assert.Equal("C2", P.dsTache.TACHE.FindByID_TACHE(1).COD_ENTITE(1))
+        Assert.Equal("Client C2 renommé", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
     End Sub
 
     ''' <summary>

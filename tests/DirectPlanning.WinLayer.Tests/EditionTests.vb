@@ -17,13 +17,12 @@ Public Class EditionTests
 
     Public Sub New()
         MyBase.New()
-        ' Le planning en saisie et son Gantt ouvert au dessin, comme après l'assistant de création
-        ' (le fichier de démonstration s'ouvre en lecture seule)
+        ' Le planning en saisie, comme après l'assistant de création (le fichier de démonstration
+        ' s'ouvre en lecture seule) : son Gantt, ouvert en consultation, permet ensuite le dessin
         _oPlanning = _frmMain.Planning
         _oPlanning.ModeSaisie = eModeSaisie.EnCours
         _frmMain.Configuration_Menu()
         _frmGantt = f_Gantt()
-        _frmGantt.Gantt.NodeCreationAllowed = True
     End Sub
 
 #Region "Outils"

@@ -46,6 +46,9 @@ Public Class FichiersTests
         Assert.Equal("Industrie", f_Membre(Of Object)(l_frm, "txt_TypePlanning").BoxText)
         Assert.Equal(New FileInfo(_oWin.Argument_Fichier).Length \ 1024, CLng(Val(f_Membre(Of Object)(l_frm, "txt_Taille").BoxText)))
         Assert.Contains(CStr(Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information, eSousChapitreSysRegistre_Information.Base, eCleSysRegistre_Information_Base.NomPlanning)), l_frm.Text)
+        ' Le fichier source, ouvert en consultation, n'est pas montré comme une base
+        Assert.Equal("Fichier source", f_Membre(Of Label)(l_frm, "lib_Version").Text)
+        Assert.Equal(Planning.FileInfo.FilePath, f_Membre(Of Object)(l_frm, "txt_BaseDonnees").BoxText)
     End Sub
 
 #End Region
@@ -159,6 +162,21 @@ Public Class FichiersTests
         Assert.All(l_colMessages, Sub(m) Assert.Equal("Voulez-vous enregistrer les modifications apportées au planning courant ?", m))
         Assert.Empty(_frmMain.MdiChildren)
         Assert.True(File.Exists(Path.Combine(_strDossier, "reglages.xml")))
+
+        ' Un nouveau planning jamais enregistré, comme le laisse l'assistant : Oui mène à
+        ' « Enregistrer sous », que la licence arrête
+        f_Repondre(Sub() _frmMain.Fichier_Ouvrir_Par_ArgumentLigneCommande())
+        Planning.ModeSaisie = eModeSaisie.EnCours
+        Planning.dsTache.TACHE(0).LIB_TACHE &= " (modifiée)"
+        l_colMessages.Clear()
+        f_Repondre(Sub() f_Cliquer("rbtMenu_Fermer"),
+                   Sub(f)
+                       l_colMessages.Add(f_Texte(f))
+                       f_Repondre_Message(f, If(l_colMessages.Count = 1, "Yes", "No"))
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(2, l_colMessages.Count)
+        Assert.EndsWith("Voulez-vous afficher les informations de licence ?", l_colMessages(1))
 
         ' Quitter ferme la fenêtre principale
         f_Repondre(Sub() f_Cliquer("rbtMenu_Quitter"))
