@@ -164,7 +164,12 @@ Public Class ConfigurationTests
                            Dim l_intRubrique As Integer = l_oMenu.ListeElement.FindIndex(Function(m) m.Text = "Marqueurs")
                            f_Declencher(f_Membre(Of List(Of Label))(l_oMenu, "_lstLibelles")(l_intRubrique), "OnClick")
                            f_Declencher(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_1"), "OnClick")
+                           ' Le marqueur 2 ouvert puis annulé
+                           f_Declencher(f_Membre(Of PictureBox)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "pic_Marqueur_2"), "OnClick")
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           _colFenetres.Add("frmConfigGenerale:" & p_oForm.DialogResult.ToString)
+                       ElseIf TypeOf p_oForm Is frmConfigMarqueur AndAlso f_Membre(Of Integer)(p_oForm, "_NumMarqueur") = 2 Then
+                           f_Membre(Of Button)(p_oForm, "btn_Annuler").PerformClick()
                        ElseIf TypeOf p_oForm Is frmConfigMarqueur Then
                            f_Membre(Of VSCheckBox)(p_oForm, "chk_ActiveMarqueur").Checked = True
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Label_Marqueur").BoxText = "Contrôle"
@@ -187,6 +192,9 @@ Public Class ConfigurationTests
         Assert.Equal("Contrôle", l_oMarqueur.LABEL_MARQUEUR)
         Assert.Equal(2, CInt(l_oMarqueur.TYPE_MARQUEUR))
         Assert.Equal({"A faire", "Fait", ""}, {l_oMarqueur.LABEL_ETAT(1), l_oMarqueur.LABEL_ETAT(2), l_oMarqueur.LABEL_ETAT(3)})
+        ' OK a fermé la configuration ; le marqueur 2, annulé, n'est pas créé
+        Assert.Contains("frmConfigGenerale:OK", _colFenetres)
+        Assert.Null(_frmMain.Planning.dsConfigMarqueur.CONFIG_MARQUEUR.FindByNUM_MARQUEUR(2))
     End Sub
 
     <Fact>
@@ -223,25 +231,32 @@ Public Class ConfigurationTests
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Entites"),
                    Sub(p_oForm)
                        If TypeOf p_oForm Is frmConfigEntites Then
-                           ' L'entité 1 (affichée à l'ouverture) activée et nommée
-                           Dim l_ctlEntite As ctlConfigBase = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(1)
-                           f_Membre(Of VSCheckBox)(l_ctlEntite, "chk_Actif").Checked = True
-                           ' Le nom saisi, quitté : l'identifiant et la désignation en découlent
-                           f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").BoxText = "Client"
-                           f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").Validate()
-                           f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           ' L'entité 1 (affichée à l'ouverture) activée et nommée, l'entité 2
+                           ' nommée comme elle : refusé, la fiche est rechargée ; puis l'entité 2
+                           ' nommée autrement
+                           For Each l_strNom As String In {"Client", "Commande"}
+                               For Each l_intEntite As Integer In {1, 2}
+                                   Dim l_ctlEntite As ctlConfigBase = f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intEntite)
+                                   f_Membre(Of VSCheckBox)(l_ctlEntite, "chk_Actif").Checked = True
+                                   ' Le nom saisi, quitté : l'identifiant et la désignation en découlent
+                                   f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").BoxText = If(l_intEntite = 1, "Client", l_strNom)
+                                   f_Membre(Of VSTextBox)(l_ctlEntite, "txt_Nom").Validate()
+                               Next
+                               f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           Next
                        ElseIf p_oForm.GetType.Name = "MessageBoxForm" Then
                            p_oForm.DialogResult = DialogResult.Yes
                        End If
                    End Sub)
 
-        ' La configuration de l'entité 1 (la confirmation seule demandée), et le menu des entités
-        ' qui la propose
+        ' La configuration des entités 1 et 2 (confirmée deux fois, refusée une fois), et le menu
+        ' des entités qui les propose
         Assert.Empty(_colErreurs)
-        Assert.Equal(1, _colFenetres.Where(Function(f) f = "MessageBoxForm").Count)
+        Assert.Equal(3, _colFenetres.Where(Function(f) f = "MessageBoxForm").Count)
         Dim l_oConfig As dsConfigEntite.CONFIG_ENTITERow = _frmMain.Planning.dsConfigEntite.CONFIG_ENTITE.FindByNUM_ENTITE(1)
         Assert.NotNull(l_oConfig)
         Assert.Equal({"Client", "Code client", "Libellé client"}, {l_oConfig.LABEL_ENTITE, l_oConfig.LABEL_COD_ENTITE, l_oConfig.LABEL_LIB_ENTITE})
+        Assert.Equal("Commande", _frmMain.Planning.dsConfigEntite.CONFIG_ENTITE.FindByNUM_ENTITE(2).LABEL_ENTITE)
         Assert.Contains("Client", f_Membre(Of RibbonButton)(_frmMain, "rbtEntites_Entites").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))
     End Sub
 

@@ -17,13 +17,12 @@ Public Class EditionTests
 
     Public Sub New()
         MyBase.New()
-        ' Le planning en saisie et son Gantt ouvert au dessin, comme après l'assistant de création
-        ' (le fichier de démonstration s'ouvre en lecture seule)
+        ' Le planning en saisie, comme après l'assistant de création (le fichier de démonstration
+        ' s'ouvre en lecture seule) : son Gantt, ouvert en consultation, permet ensuite le dessin
         _oPlanning = _frmMain.Planning
         _oPlanning.ModeSaisie = eModeSaisie.EnCours
         _frmMain.Configuration_Menu()
         _frmGantt = f_Gantt()
-        _frmGantt.Gantt.NodeCreationAllowed = True
     End Sub
 
 #Region "Outils"
@@ -240,6 +239,7 @@ Public Class EditionTests
         ' Un marqueur à états configuré et montré par l'affichage courant
         Dim l_oConfig As New claAppgestionConfigMarqueur(_oBag, _oPlanning)
         l_oConfig.Ajouter(1)
+        l_oConfig.Enregistrement.FLAG_ACTIF = True
         l_oConfig.Enregistrement.LABEL_MARQUEUR = "Matière"
         l_oConfig.Enregistrement.TYPE_MARQUEUR = 2
         l_oConfig.Enregistrement.LABEL_ETAT_1 = "Commandée"
