@@ -320,14 +320,14 @@ Public Class frmSaisieCadence
 
         Me.gri_Reglages.Columns(0).ValueType = GetType(System.String)
         Me.gri_Reglages.Columns(0).DataPropertyName = "Lib_Element"
-        Me.gri_Reglages.Columns(0).Width = 0
+        Me.gri_Reglages.Columns(0).Width = Me.gri_Reglages.Columns(0).MinimumWidth
         Me.gri_Reglages.Columns(0).HeaderText = ""
         Me.gri_Reglages.Columns(0).ReadOnly = True
         Me.gri_Reglages.Columns(0).Visible = False
 
         Me.gri_Reglages.Columns(1).ValueType = GetType(System.String)
         Me.gri_Reglages.Columns(1).DataPropertyName = "Code_Element"
-        Me.gri_Reglages.Columns(1).Width = 0
+        Me.gri_Reglages.Columns(1).Width = Me.gri_Reglages.Columns(1).MinimumWidth
         Me.gri_Reglages.Columns(1).Visible = False
         Me.gri_Reglages.Columns(1).HeaderText = Me.txt_Element_Technique_1.BoxText
         Me.gri_Reglages.Columns(1).ReadOnly = True
@@ -353,7 +353,7 @@ Public Class frmSaisieCadence
 
         Me.gri_Reglages.Columns(0).ValueType = GetType(System.String)
         Me.gri_Reglages.Columns(0).DataPropertyName = "Lib_Element"
-        Me.gri_Reglages.Columns(0).Width = 0
+        Me.gri_Reglages.Columns(0).Width = Me.gri_Reglages.Columns(0).MinimumWidth
         Me.gri_Reglages.Columns(0).HeaderText = ""
         Me.gri_Reglages.Columns(0).ReadOnly = True
         Me.gri_Reglages.Columns(0).Visible = False
@@ -361,7 +361,7 @@ Public Class frmSaisieCadence
 
         Me.gri_Reglages.Columns(1).ValueType = GetType(System.String)
         Me.gri_Reglages.Columns(1).DataPropertyName = "Code_Element"
-        Me.gri_Reglages.Columns(1).Width = 0
+        Me.gri_Reglages.Columns(1).Width = Me.gri_Reglages.Columns(1).MinimumWidth
         Me.gri_Reglages.Columns(1).Visible = False
         Me.gri_Reglages.Columns(1).HeaderText = Me.txt_Element_Technique_1.BoxText
         Me.gri_Reglages.Columns(1).ReadOnly = True

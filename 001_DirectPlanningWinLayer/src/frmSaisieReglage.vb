@@ -269,14 +269,14 @@ Public Class frmSaisieReglage
         ' Libelle de l'element
         Me.gri_Reglages.Columns(0).ValueType = GetType(String)
         Me.gri_Reglages.Columns(0).DataPropertyName = "Lib_Element"
-        Me.gri_Reglages.Columns(0).Width = 0
+        Me.gri_Reglages.Columns(0).Width = Me.gri_Reglages.Columns(0).MinimumWidth
         Me.gri_Reglages.Columns(0).HeaderText = ""
         Me.gri_Reglages.Columns(0).ReadOnly = True
         Me.gri_Reglages.Columns(0).Visible = False
         ' Code de l'element
         Me.gri_Reglages.Columns(1).ValueType = GetType(String)
         Me.gri_Reglages.Columns(1).DataPropertyName = "Code_Element"
-        Me.gri_Reglages.Columns(1).Width = 0
+        Me.gri_Reglages.Columns(1).Width = Me.gri_Reglages.Columns(1).MinimumWidth
         Me.gri_Reglages.Columns(1).Visible = False
         Me.gri_Reglages.Columns(1).HeaderText = txt_Element_Technique_1.BoxText
         Me.gri_Reglages.Columns(1).ReadOnly = True
@@ -297,14 +297,14 @@ Public Class frmSaisieReglage
         ' Libelle de l'element
         Me.gri_Reglages.Columns(0).ValueType = GetType(String)
         Me.gri_Reglages.Columns(0).DataPropertyName = "Lib_Element"
-        Me.gri_Reglages.Columns(0).Width = 0
+        Me.gri_Reglages.Columns(0).Width = Me.gri_Reglages.Columns(0).MinimumWidth
         Me.gri_Reglages.Columns(0).HeaderText = ""
         Me.gri_Reglages.Columns(0).ReadOnly = True
         Me.gri_Reglages.Columns(0).Visible = False
         ' Code de l'element
         Me.gri_Reglages.Columns(1).ValueType = GetType(String)
         Me.gri_Reglages.Columns(1).DataPropertyName = "Code_Element"
-        Me.gri_Reglages.Columns(1).Width = 0
+        Me.gri_Reglages.Columns(1).Width = Me.gri_Reglages.Columns(1).MinimumWidth
         Me.gri_Reglages.Columns(1).Visible = False
         Me.gri_Reglages.Columns(1).HeaderText = txt_Element_Technique_1.BoxText
         Me.gri_Reglages.Columns(1).ReadOnly = True

@@ -21,6 +21,8 @@ Public Class VSDataGrid
     Private _intLigneAncre As Integer = -1
     Private _intColonneDeplacee As Integer = -1
     Private _strSelectionSignalee As String = String.Empty
+    ' Liste liée suivie avant la liaison de la grille (voir DataSource)
+    Private _oListe As ComponentModel.IBindingList
 
     Private _blnExportColumnHeaders As Boolean = True
     Private _strExportStartStepMessage As String = "Ouverture du tableur"
@@ -52,6 +54,38 @@ Public Class VSDataGrid
 #End Region
 
 #Region "Propriétés"
+
+    ''' <summary>
+    ''' Liste de la grille. Mono garde les lignes sélectionnées de la liste remplacée, hors de la
+    ''' nouvelle : la sélection est vidée avant. La grille suit aussi les changements de la liste
+    ''' avant sa liaison (f_Liste_Changee).
+    ''' </summary>
+    Public Shadows Property DataSource() As Object
+        Get
+            Return MyBase.DataSource
+        End Get
+        Set(ByVal value As Object)
+            Me.ResetSelection()
+            Dim oListe As ComponentModel.IBindingList = TryCast(value, ComponentModel.IBindingList)
+            If Not oListe Is Nothing AndAlso Not oListe Is _oListe Then
+                If Not _oListe Is Nothing Then RemoveHandler _oListe.ListChanged, AddressOf f_Liste_Changee
+                _oListe = oListe
+                AddHandler _oListe.ListChanged, AddressOf f_Liste_Changee
+            End If
+            MyBase.DataSource = value
+        End Set
+    End Property
+
+    ''' <summary>Ligne courante, -1 quand la liste n'a pas de ligne (Mono donne alors 0).</summary>
+    Public Shadows Property CurrentRowIndex() As Integer
+        Get
+            If f_Nb_Lignes() = 0 Then Return -1
+            Return MyBase.CurrentRowIndex
+        End Get
+        Set(ByVal value As Integer)
+            MyBase.CurrentRowIndex = value
+        End Set
+    End Property
 
     ''' <summary>True lets the user select several rows (Ctrl and Shift clicks).</summary>
     Public Property RowSelectionEnabled() As Boolean
@@ -427,6 +461,19 @@ Public Class VSDataGrid
 #End Region
 
 #Region "Fonctions"
+
+    ''' <summary>
+    ''' Mono : la liste vide qui reçoit sa première ligne change la ligne courante de la grille avant
+    ''' que celle-ci ait créé ses lignes (sauf la ligne d'ajout d'une grille modifiable) ; l'erreur,
+    ''' que la DataView tait, laisse la grille bloquée sur la ligne 0. Abonné avant la liaison (voir
+    ''' DataSource), ce gestionnaire relie d'abord la grille à sa liste.
+    ''' </summary>
+    Private Sub f_Liste_Changee(ByVal sender As Object, ByVal e As ComponentModel.ListChangedEventArgs)
+        If Not sender Is MyBase.DataSource OrElse e.ListChangedType <> ComponentModel.ListChangedType.ItemAdded OrElse _oListe.Count <> 1 Then Return
+        If Not Me.ReadOnly AndAlso _oListe.AllowNew Then Return
+        MyBase.DataSource = Nothing
+        MyBase.DataSource = _oListe
+    End Sub
 
     ''' <summary>Bound list of the grid, Nothing before binding.</summary>
     Friend Function f_Source() As CurrencyManager

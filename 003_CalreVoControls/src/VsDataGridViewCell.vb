@@ -74,6 +74,17 @@ Public Class VsDataGridViewCell
         ControlPaint.DrawCheckBox(graphics, oCase, eEtat)
     End Sub
 
+    ''' <summary>
+    ''' Sous Mono, la cellule texte met sa propre zone de texte à la place du contrôle d'édition que
+    ''' la grille a créé d'après EditType : une cellule dont le contrôle n'est pas une zone de texte
+    ''' (liste, arbre) garde le sien.
+    ''' </summary>
+    Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+        If GetType(TextBox).IsAssignableFrom(Me.EditType) OrElse Type.GetType("Mono.Runtime") Is Nothing Then
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        End If
+    End Sub
+
 #End Region
 
 #Region "Fonctions"

@@ -175,6 +175,12 @@ Public Class AccueilTests
         f_Membre(Of ToolStripButton)(l_frmRecherche, "btn_ts_Actions_Calculer").PerformClick()
         Assert.Equal(_frmMain.Planning.dsTache.TACHE.Count, f_Lignes(l_frmRecherche).Count)
 
+        ' Une machine sans tâche, puis une autre : chaque recherche montre son résultat
+        f_Filtrer_Machine(l_frmRecherche, "INCONNUE")
+        Assert.Empty(f_Lignes(l_frmRecherche))
+        f_Filtrer_Machine(l_frmRecherche, "FRAISE1")
+        Assert.Equal({3, 4}, f_Lignes(l_frmRecherche).Select(Function(r) CInt(r("ID_TACHE"))).OrderBy(Function(i) i).ToArray)
+
         ' Code machine = TOUR1 : les tâches 1 et 2
         f_Filtrer_Machine(l_frmRecherche, "TOUR1")
         Assert.Equal({1, 2}, f_Lignes(l_frmRecherche).Select(Function(r) CInt(r("ID_TACHE"))).OrderBy(Function(i) i).ToArray)

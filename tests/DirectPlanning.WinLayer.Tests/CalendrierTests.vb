@@ -36,13 +36,20 @@ Public Class CalendrierTests
                        Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "TOUR1_SEM")).
                            Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Semaine Type")
                        l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "FERMEE").PerformClick()
+                       ' La même semaine de FRAISE1 par la liste de sa cellule, ouverte d'un second clic
+                       For l_intClic As Integer = 1 To 2
+                           f_Clic_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "FRAISE1_SEM"), MouseButtons.Left)
+                       Next
+                       CType(l_oGrille.EditingControl, ComboBox).SelectedValue = "FERMEE"
+                       l_oGrille.EndEdit()
                        f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                    End Sub)
 
         Assert.Empty(_colErreurs)
         Assert.Equal("FERMEE", _frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE.Select("COD_CALENDRIER = 'TOUR1'").Cast(Of dsCalendrier.CALENDRIER_SEMAINERow).Single.COD_SEMAINE_TYPE_HEBDO)
         Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
-        Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        Assert.False(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        Assert.True(f_Travaille("POSTE1", LUNDI.AddHours(15)))
         ' Replanifiée : la tâche commencée de TOUR1 passe à la semaine suivante
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
     End Sub
@@ -51,16 +58,20 @@ Public Class CalendrierTests
     Public Sub J52_Jour_Type_Impose_Dans_Le_Calendrier_D_Une_Machine()
         Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
 
-        ' Liste des calendriers, calendrier de TOUR1 : le lundi 5 janvier devient chômé
+        ' Liste des calendriers, calendrier de TOUR1 : le lundi 5 janvier devient chômé ; puis
+        ' celui de FRAISE1 : le mardi 6 janvier
+        Dim l_colJours As New Queue(Of String)({"J1_LIB", "J2_LIB"})
         f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Detail"),
                    Sub(l_oForm As Form)
                        If TypeOf l_oForm Is frmListeCalendriers Then
                            f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "TOUR1")
                            f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
+                           f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "FRAISE1")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
                            f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
                            Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
-                           Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).
+                           Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, l_colJours.Dequeue)).
                                Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Jour Type")
                            l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "CHOME").PerformClick()
                            f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
@@ -72,6 +83,7 @@ Public Class CalendrierTests
         Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
         Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(1).AddHours(15)))
         Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        Assert.False(f_Travaille("FRAISE1", LUNDI.AddDays(1).AddHours(15)))
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
     End Sub
 
@@ -388,6 +400,12 @@ Public Class CalendrierTests
 
     ''' <summary>Clic droit de l'utilisateur sur une cellule : le menu que la grille ouvre.</summary>
     Private Shared Function f_Menu_Cellule(ByVal p_oGrille As VSDataGridView, ByVal p_intLigne As Integer, ByVal p_intColonne As Integer) As ContextMenuStrip
+        f_Clic_Cellule(p_oGrille, p_intLigne, p_intColonne, MouseButtons.Right)
+        Return f_Membre(Of ContextMenuStrip)(p_oGrille, "_oMenu")
+    End Function
+
+    ''' <summary>Clic de l'utilisateur (bouton p_eBouton) sur une cellule.</summary>
+    Private Shared Sub f_Clic_Cellule(ByVal p_oGrille As VSDataGridView, ByVal p_intLigne As Integer, ByVal p_intColonne As Integer, ByVal p_eBouton As MouseButtons)
         ' La molette amène la ligne à l'écran (vers le haut, puis vers le bas)
         For l_intCrans As Integer = 0 To 2 * p_oGrille.RowCount
             If p_oGrille.GetCellDisplayRectangle(p_intColonne, p_intLigne, False).Height > 0 Then Exit For
@@ -395,11 +413,10 @@ Public Class CalendrierTests
             Application.DoEvents()
         Next
         Dim l_rect As Rectangle = p_oGrille.GetCellDisplayRectangle(p_intColonne, p_intLigne, False)
-        Dim l_oClic As New MouseEventArgs(MouseButtons.Right, 1, l_rect.Left + l_rect.Width \ 2, l_rect.Top + l_rect.Height \ 2, 0)
+        Dim l_oClic As New MouseEventArgs(p_eBouton, 1, l_rect.Left + l_rect.Width \ 2, l_rect.Top + l_rect.Height \ 2, 0)
         GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oGrille, New Object() {l_oClic})
         GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oGrille, New Object() {l_oClic})
-        Return f_Membre(Of ContextMenuStrip)(p_oGrille, "_oMenu")
-    End Function
+    End Sub
 
 #End Region
 

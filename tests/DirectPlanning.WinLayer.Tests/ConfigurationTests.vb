@@ -278,6 +278,10 @@ Public Class ConfigurationTests
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Listes"),
                    Sub(p_oForm)
                        If TypeOf p_oForm Is frmListeListesParametrables Then
+                           ' La liste encore vide : le double-clic, Modifier et Supprimer n'ouvrent rien
+                           f_Declencher(f_Membre(Of DataGrid)(p_oForm, "gri_Liste"), "OnDoubleClick")
+                           f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Modifier").PerformClick()
+                           f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Supprimer").PerformClick()
                            f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Nouveau").PerformClick()
                            f_Membre(Of Button)(p_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf p_oForm Is frmDetailListeParametrable Then
@@ -293,6 +297,7 @@ Public Class ConfigurationTests
 
         ' La liste enregistrée avec son critère, proposée par le menu des listes de l'accueil
         Assert.Empty(_colErreurs)
+        Assert.Single(_colFenetres, "frmDetailListeParametrable")
         Dim l_oListe As dsListeParametrable.LISTE_PARAMETRABLERow = _frmMain.Planning.dsListeParametrable.LISTE_PARAMETRABLE.Select("LIB_LISTE_PARAMETRABLE = 'En retard'").Cast(Of dsListeParametrable.LISTE_PARAMETRABLERow).Single
         Assert.Contains("<Uniq_Alerte_Retard>true</Uniq_Alerte_Retard>", l_oListe.SERIALIZE)
         Assert.Contains("En retard", f_Membre(Of RibbonButton)(_frmMain, "rbtAccueil_Recherche_Liste").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))

@@ -117,6 +117,16 @@ Public Class DonneesTests
         f_Membre(Of CalreVo.Controls.VSTextBox)(p_oForm, p_strZone).BoxText = p_strTexte
     End Sub
 
+    ' Réglages selon un élément technique : la valeur de l'élément p_strCode saisie dans sa
+    ' cellule, validée en quittant la saisie
+    Private Shared Sub f_Saisir_Element(ByVal p_oForm As Form, ByVal p_strCode As String, ByVal p_strValeur As String)
+        Dim l_oGrille As DataGridView = f_Membre(Of DataGridView)(p_oForm, "gri_Reglages")
+        l_oGrille.CurrentCell = l_oGrille.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = p_strCode).Cells(2)
+        l_oGrille.BeginEdit(False)
+        l_oGrille.EditingControl.Text = p_strValeur
+        l_oGrille.EndEdit()
+    End Sub
+
     ' Le planning configuré avec l'élément technique n° 1 (la matière : acier, aluminium), comme
     ' par sa configuration (J62), et les temps de transition
     Private Sub f_Elements_Techniques()
@@ -264,13 +274,15 @@ Public Class DonneesTests
 
     ''' <summary>
     ''' J46 : une machine rendue compatible avec l'opération de la première de la liste, sa
-    ''' cadence et son temps de réglage imposés ; le tout enregistré à la fermeture et repris par
-    ''' le dataset des opérations avant le lissage du planning.
+    ''' cadence et son temps de réglage imposés ; une autre, son temps de réglage selon la matière ;
+    ''' le tout enregistré à la fermeture et repris par le dataset des opérations avant le lissage
+    ''' du planning.
     ''' </summary>
     <Fact>
     Public Sub J46_Machine_Compatible_Avec_Cadence_Et_Reglage_Imposes()
         Dim P As ClaAppPlanning = _frmMain.Planning
         Dim l_strOperation As String = Nothing
+        f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
             {"frmMachinesCompatibles", Sub(f)
@@ -278,12 +290,23 @@ Public Class DonneesTests
                                            f_Compatible(f, "TOUR1")
                                            f_Imposer(f, "Cadence", "120")
                                            f_Imposer(f, "Reglage", "00:30")
+                                           ' FRAISE1 : le réglage selon la matière
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Membre(Of CheckBox)(f, "chk_Reglage_Impose").Checked = True
+                                           f_Membre(Of RadioButton)(f, "rdo_Reglage_1_Tech").Checked = True
                                            f_Cliquer_Bouton(f, "btn_terminer")
-                                       End Sub}})
+                                       End Sub},
+            {"frmSaisieReglage", Sub(f)
+                                     f_Saisir_Element(f, "ACIER", "0:20")
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub}})
 
         Dim l_oLien As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1")
         Assert.Equal({1, 120, 1, 30}, {l_oLien.TYPE_IMPOSITION_CADENCE, l_oLien.CADENCE, l_oLien.TYPE_IMPOSITION_DUREE_REGLAGE, l_oLien.DUREE_REGLAGE})
         Assert.NotNull(P.dsActivite.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1"))
+        Dim l_oFraise As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
+        Assert.Equal(2, l_oFraise.TYPE_IMPOSITION_DUREE_REGLAGE)
+        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
     End Sub
 
     ''' <summary>
@@ -336,7 +359,8 @@ Public Class DonneesTests
 
     ''' <summary>
     ''' J48 : par l'entrée de la matière du bouton Technique, une valeur créée, une renommée, une
-    ''' supprimée après confirmation.
+    ''' supprimée après confirmation ; puis, pour la couleur sans valeur à l'ouverture, trois
+    ''' valeurs créées, la deuxième renommée, la troisième supprimée.
     ''' </summary>
     <Fact>
     Public Sub J48_Valeurs_D_Un_Element_Technique()
@@ -351,11 +375,44 @@ Public Class DonneesTests
             Assert.Equal("Acier doux", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ACIER").LIB_ELEMENT_TECHNIQUE)
             Assert.Null(.FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ALU"))
         End With
+
+        ' La couleur, élément n° 2 sans valeur : dans sa liste vide à l'ouverture, trois valeurs
+        ' créées, la deuxième renommée, la troisième supprimée
+        P.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(2, "Couleur", "Code couleur", "Libellé couleur", True)
+        _frmMain.Configuration_Menu_Charger()
+        f_Conduire("rbtDonnees_Technique", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmListeElementTechniques", Sub(f)
+                                              For l_intValeur As Integer = 1 To 3
+                                                  f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                              Next
+                                              f_Selectionner_Ligne(f, "COD_ELEMENT_TECHNIQUE", "V2")
+                                              f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
+                                              f_Selectionner_Ligne(f, "COD_ELEMENT_TECHNIQUE", "V3")
+                                              f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
+                                              f_Cliquer_Bouton(f, "btn_Fermer")
+                                          End Sub},
+            {"frmDetailElementTech", Sub(f)
+                                         If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
+                                             f_Saisir(f, "txt_Lib", "Rouge")
+                                         Else
+                                             Dim l_strCode As String = "V" & (P.dsElementTechnique.ELEMENT_TECHNIQUE.Select("NUM_ELEMENT_TECHNIQUE = 2").Length + 1).ToString
+                                             f_Saisir(f, "txt_Cod", l_strCode)
+                                             f_Saisir(f, "txt_Lib", l_strCode)
+                                         End If
+                                         f_Cliquer_Bouton(f, "btn_OK")
+                                     End Sub},
+            {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, 2)
+
+        With P.dsElementTechnique.ELEMENT_TECHNIQUE
+            Assert.Equal("V1", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V1").LIB_ELEMENT_TECHNIQUE)
+            Assert.Equal("Rouge", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V2").LIB_ELEMENT_TECHNIQUE)
+            Assert.Null(.FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V3"))
+        End With
     End Sub
 
     ''' <summary>
-    ''' J49 : par l'entrée « Client » du bouton des entités, une valeur créée, une renommée, la
-    ''' liste fermée sur OK.
+    ''' J49 : par l'entrée « Client » du bouton des entités, dans la liste vide à l'ouverture,
+    ''' trois valeurs créées, la deuxième renommée, la troisième supprimée, la liste fermée sur OK.
     ''' </summary>
     <Fact>
     Public Sub J49_Valeurs_D_Une_Entite()
@@ -366,8 +423,12 @@ Public Class DonneesTests
             {"frmListeEntites", Sub(f)
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
-                                    f_Selectionner_Ligne(f, "COD_ENTITE", "C1")
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
+                                    ' La liste, vide à l'ouverture : la deuxième valeur renommée, la troisième supprimée
+                                    f_Selectionner_Ligne(f, "COD_ENTITE", "C2")
                                     f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
+                                    f_Selectionner_Ligne(f, "COD_ENTITE", "C3")
+                                    f_Cliquer_Bouton(f, "ts_btn_Liste_Supprimer")
                                     f_Cliquer_Bouton(f, "btn_Fermer")
                                 End Sub},
             {"frmDetailEntite", Sub(f)
@@ -384,8 +445,8 @@ Public Class DonneesTests
 
         With P.dsEntite.ENTITE
             Assert.Equal(2, .Rows.Count)
-            Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
-            Assert.Equal("Client C2", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
+            Assert.Equal("Client C1", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
+            Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
         End With
     End Sub
 
