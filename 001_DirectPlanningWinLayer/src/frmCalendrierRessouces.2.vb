@@ -546,6 +546,7 @@ Partial Public Class frmCalendrierRessouces
                     If strCodeCalendrier <> oColonneTag.strCodeCal Then
                         For Each dteDate In dteDatesDestination
                             If _oCtrlCalendriers.Copie_Semaines(strCodeCalendrier, dteDate, oColonneTag.strCodeCal, dteDate, frmSelection.Options) Then
+                                _blnActualisePlanning = True
                             End If
                         Next
                     End If

@@ -7,18 +7,20 @@
 
 ''' <summary>
 ''' Kind of the current selection of a grid (cells, whole rows or whole columns), also used as the
-''' kind of a copy. Weeks, WeeksByCalendar and Calendar are copy kinds of the calendar forms.
+''' kind of a copy. Weeks, WeeksByCalendar and Calendar are the copy kinds of the calendar forms,
+''' which compare them with the selection they were copied from: rows (weeks or dates), cells,
+''' columns (a whole calendar).
 ''' </summary>
 Public Enum eDataGridViewTypeSelection
     None = 0
     Cells = 1
     Rows = 2
     Columns = 3
-    Weeks = 4
-    WeeksByCalendar = 5
-    Calendar = 6
 
     ' Alias
+    Weeks = Rows
+    WeeksByCalendar = Cells
+    Calendar = Columns
     NoSelection = None
     VsDataGridSelectionNone = None
     Cell = Cells

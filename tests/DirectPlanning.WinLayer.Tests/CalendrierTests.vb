@@ -45,6 +45,39 @@ Public Class CalendrierTests
         Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
         ' Replanifiée : la tâche commencée de TOUR1 passe à la semaine suivante
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
+
+        ' La semaine de TOUR1 copiée, collée sur FRAISE1, puis copiée vers la machine POSTE1 :
+        ' leurs tâches de la semaine (3 sur FRAISE1, 5 sur POSTE1) passent à la suivante
+        For Each l_strMachine As String In {"FRAISE1", "POSTE1"}
+            Dim l_strCible As String = l_strMachine
+            f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Generale"),
+                       Sub(l_oForm As Form)
+                           If TypeOf l_oForm Is frmSelectionCopieVers Then
+                               Dim l_oArbre As VSTriStateTreeview = f_Membre(Of VSTriStateTreeview)(l_oForm, "trv_List")
+                               For Each l_oNoeud As TreeNode In l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode))
+                                   If CStr(l_oNoeud.Tag) = "POSTE1" Then l_oArbre.CheckNode(l_oNoeud) Else l_oArbre.UncheckNode(l_oNoeud)
+                               Next
+                               f_Membre(Of Button)(l_oForm, "btn_OK").PerformClick()
+                               Exit Sub
+                           End If
+                           Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                           Dim l_intLigne As Integer = f_Ligne(l_oGrille, LUNDI)
+                           If l_strCible = "FRAISE1" Then
+                               f_Menu_Cellule(l_oGrille, l_intLigne, f_Colonne(l_oGrille, "TOUR1_SEM")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Copier sélection").PerformClick()
+                               f_Menu_Cellule(l_oGrille, l_intLigne, f_Colonne(l_oGrille, "FRAISE1_SEM")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Coller sélection").PerformClick()
+                           Else
+                               f_Menu_Cellule(l_oGrille, l_intLigne, f_Colonne(l_oGrille, "TOUR1_SEM")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Copier sélection vers machine ...").PerformClick()
+                           End If
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End Sub)
+        Next
+
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmSelectionCopieVers", _colFenetres)
+        Assert.False(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
+        Assert.False(f_Travaille("POSTE1", LUNDI.AddDays(1).AddHours(15)))
+        Assert.True(f_Tache(3).DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
+        Assert.True(f_Tache(5).DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
     End Sub
 
     <Fact>
@@ -73,6 +106,25 @@ Public Class CalendrierTests
         Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(1).AddHours(15)))
         Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
+
+        ' Le lundi chômé copié, puis collé sur le lundi suivant
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Detail"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeCalendriers Then
+                           f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "TOUR1")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
+                           Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                           f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Copier sélection").PerformClick()
+                           f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI.AddDays(7)), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Coller sélection").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddDays(7).AddHours(15)))
+        Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(8).AddHours(15)))
     End Sub
 
     <Fact>
