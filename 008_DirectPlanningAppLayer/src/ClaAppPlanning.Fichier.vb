@@ -209,7 +209,7 @@ Namespace DirectPlanning.AppLayer
             l_oMode.ORDRE = 1
             l_oMode.FLAG_ACTIF = True
             l_oMode.NB_LIGNE_PAR_TACHE = 1
-            l_oMode.TAILLE_TEXTE = 8
+            l_oMode.TAILLE_TEXTE = 220
             l_oMode.NUM_ECHELLE_TEMPS = 3
             l_oMode.COEFF_ECHELLE_1 = 22
             l_oMode.RAPPORT_ZOOM_ECHELLE_2 = 2

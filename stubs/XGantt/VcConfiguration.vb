@@ -150,13 +150,14 @@ End Class
 
 ''' <summary>
 ''' Couche : une barre dessinée pour chaque noeud, d'un champ date de début à un champ date de
-''' fin (ou début plus une durée en minutes), à VerticalOffset du milieu de la ligne.
+''' fin (ou début plus une durée en minutes), à VerticalOffset du milieu de la ligne ; hauteur et
+''' décalage en centièmes de millimètre, comme les largeurs des échelles.
 ''' </summary>
 Public Class VcLayer
     Inherits VcObjetConfiguration
 
     Private _strNom As String
-    Private _intHauteur As Integer = 12
+    Private _intHauteur As Integer = 320
     Private _dblDecalage As Double
     Private _blnVisible As Boolean = True
     Private _ePattern As VcFillPattern = VcFillPattern.vcPatternSolid

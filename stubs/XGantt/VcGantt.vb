@@ -269,22 +269,22 @@ Public Class VcGantt
         _oSemaines.CreateWorkweek("WorkWeek").AddWorkday(oJour, VcWeekday.vcMonday, VcWeekday.vcSunday)
 
         ' Couches, dans l'ordre du dessin
-        Dim oCouche As VcLayer = f_Couche("Tache", 2, 5, 16, 12, 0, Color.SteelBlue)
+        Dim oCouche As VcLayer = f_Couche("Tache", 2, 5, 16, 320, 0, Color.SteelBlue)
         oCouche.ChampDuree = 3
         oCouche.NomMapCouleur = "Map Couleur"
         oCouche.Format.Champs.Add(New VcFormatField() With {.Gantt = Me, .TextDataFieldIndex = 11})
-        oCouche = f_Couche("Transition", 1, 2, 22, 12, 0, Color.LightSteelBlue)
+        oCouche = f_Couche("Transition", 1, 2, 22, 320, 0, Color.LightSteelBlue)
         oCouche.NomMapCouleur = "Map Couleur"
-        oCouche = f_Couche("Avancement", 2, 5, -1, 4, -8, Color.ForestGreen)
+        oCouche = f_Couche("Avancement", 2, 5, -1, 110, -210, Color.ForestGreen)
         oCouche.ChampPourcentage = 27
-        oCouche = f_Couche("Verrou", 2, -1, -1, 6, -8, Color.DimGray)
+        oCouche = f_Couche("Verrou", 2, -1, -1, 160, -210, Color.DimGray)
         oCouche.ChampCondition = 25
-        oCouche = f_Couche("Marqueur_1", 2, -1, 35, 6, -9, Color.Empty)
+        oCouche = f_Couche("Marqueur_1", 2, -1, 35, 160, -240, Color.Empty)
         oCouche.ChampDuree = 33
         oCouche.ChampMotif = 45
         oCouche.NomMapMotif = "Map Pattern Marqueur"
         oCouche.Visible = False
-        oCouche = f_Couche("Alerte", 5, -1, -1, 8, 0, Color.Red)
+        oCouche = f_Couche("Alerte", 5, -1, -1, 210, 0, Color.Red)
         oCouche.ChampCondition = 23
 
         ' Lignes de dates
@@ -1017,12 +1017,13 @@ Public Class VcGantt
     End Function
 
     ''' <summary>
-    ''' Hauteur d'une ligne de noeuds : assez pour toutes les couches visibles.
+    ''' Hauteur d'une ligne de noeuds : assez pour toutes les couches visibles (leurs hauteurs et
+    ''' décalages sont en centièmes de millimètre).
     ''' </summary>
     Friend Function Hauteur_Ligne() As Integer
         Dim dblDemi As Double = HAUTEUR_LIGNE_MINI / 2.0
         For Each oCouche As VcLayer In _oCouches.Liste
-            If oCouche.Visible Then dblDemi = Math.Max(dblDemi, Math.Abs(oCouche.VerticalOffset) + oCouche.Height / 2.0 + 2)
+            If oCouche.Visible Then dblDemi = Math.Max(dblDemi, (Math.Abs(oCouche.VerticalOffset) + oCouche.Height / 2.0) * PIXELS_PAR_CENTIEME_MM + 2)
         Next
         Return CInt(Math.Ceiling(dblDemi * 2 * _shtZoom / 100))
     End Function
@@ -1272,7 +1273,8 @@ Public Class VcGantt
         Dim dteDebut As Date
         If oLigne Is Nothing OrElse p_oCouche Is Nothing OrElse Not LireDate(p_oNoeud.DataField(p_oCouche.ChampDebut), dteDebut) Then Return RectangleF.Empty
         Dim oDiagramme As Rectangle = Zone_Diagramme()
-        Dim dblZoom As Double = _shtZoom / 100.0
+        ' Pixels d'un centième de millimètre au zoom courant
+        Dim dblZoom As Double = _shtZoom / 100.0 * PIXELS_PAR_CENTIEME_MM
         Dim dblHauteur As Double = Math.Max(1, p_oCouche.Height * dblZoom)
         Dim dblMilieu As Double = oDiagramme.Top + oLigne.Y - _intDecalageVertical + oLigne.Hauteur / 2.0 + p_oCouche.VerticalOffset * dblZoom
         Dim dblX1 As Double = oDiagramme.Left + X_Date(dteDebut)

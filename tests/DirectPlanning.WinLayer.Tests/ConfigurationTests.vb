@@ -258,6 +258,7 @@ Public Class ConfigurationTests
                            f_Membre(Of Button)(p_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf p_oForm Is frmDetailModeAffichage Then
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Lib").BoxText = "Vue atelier"
+                           f_Membre(Of ComboBox)(p_oForm, "cbo_Taille_Texte").SelectedIndex = 4
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
                        End If
                    End Sub)
@@ -271,6 +272,19 @@ Public Class ConfigurationTests
         Assert.Equal(l_oStandard.NB_LIGNE_PAR_TACHE, l_oCopie.NB_LIGNE_PAR_TACHE)
         Assert.Equal(l_oStandard.ZONE_GROUPEMENT, l_oCopie.ZONE_GROUPEMENT)
         Assert.Contains("Vue atelier", f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Affichage").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))
+
+        ' Choisie dans le ruban, la vue montre ses barres à la hauteur du texte « Très grand »
+        ' (420 centièmes de millimètre, 16 points), et des lignes à peine plus hautes
+        Dim l_oListe As RibbonComboBox = f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Affichage")
+        f_Repondre(Sub() GetType(RibbonComboBox).GetMethod("f_Choisir", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oListe, New Object() {l_oListe.DropDownItems.First(Function(i) i.Text = "Vue atelier")}))
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt
+        Dim l_oNoeud As NETRONIC.XGantt.VcNode = l_oGantt.GetNodeByID(1)
+        Dim l_rectBarre As Rectangle = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, New Object() {l_oNoeud}), Rectangle)
+        Dim l_intLigne As Integer = CInt(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Hauteur_Ligne", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, Nothing))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(420, l_oCopie.TAILLE_TEXTE)
+        Assert.InRange(l_rectBarre.Height, 15, 17)
+        Assert.InRange(l_intLigne, l_rectBarre.Height, 3 * l_rectBarre.Height)
     End Sub
 
     <Fact>
