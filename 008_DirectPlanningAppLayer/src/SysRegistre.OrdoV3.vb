@@ -15,19 +15,40 @@ Namespace DirectPlanning
         Private Const PREFIXE_CLE_COEFF As String = "COEFF_"
         Private Const SEPARATEUR_COEFF As Char = ";"c
 
+        ' La liste de chaque niveau lu, la même à chaque lecture, et les valeurs d'où elle a été
+        ' lue : la grille de la fenêtre experte, liée une fois, suit ainsi les jeux rangés depuis
+        ' (valeurs par défaut...), et une ligne choisie dans la grille reste la sienne tant que
+        ' les jeux n'ont pas changé.
+        Private ReadOnly _dicCoeffOrdoV3 As New Dictionary(Of Integer, COL_COEFF_ORDO_V3)
+        Private ReadOnly _dicValeursCoeffOrdoV3 As New Dictionary(Of Integer, String)
+
         ''' <summary>
         ''' Tous les jeux de coefficients du niveau de qualité p_intNiveau (1 à 5), dans l'ordre où
-        ''' ils ont été rangés ; une liste vide si le niveau n'en a aucun.
+        ''' ils ont été rangés ; une liste vide si le niveau n'en a aucun. La liste du niveau est
+        ''' relue quand ses jeux rangés ont changé, et après chaque Set_Tous_Coefficient_Ordo_V3.
         ''' </summary>
         Public Function Get_Tous_Coefficient_Ordo_V3(ByVal p_intNiveau As Integer) As COL_COEFF_ORDO_V3
-            Dim l_oListe As New COL_COEFF_ORDO_V3
+            Dim l_colValeurs As New List(Of String)
             Dim l_intPosition As Integer = 1
             Do
                 Dim l_oLigne As dsSYS_REGISTRE.SYS_REGISTRERow = f_Ligne(eChapitreSysRegistre.Ordonnancement, f_SousChapitre_Niveau(p_intNiveau), PREFIXE_CLE_COEFF & l_intPosition.ToString, False)
                 If l_oLigne Is Nothing OrElse l_oLigne.IsVALEURNull Then Exit Do
-                l_oListe.Add(f_Lire_Coefficient(l_oLigne.VALEUR, l_intPosition))
+                l_colValeurs.Add(l_oLigne.VALEUR)
                 l_intPosition += 1
             Loop
+            Dim l_oListe As COL_COEFF_ORDO_V3 = Nothing
+            Dim l_strLues As String = Nothing
+            Dim l_strValeurs As String = String.Join(vbLf, l_colValeurs)
+            If _dicCoeffOrdoV3.TryGetValue(p_intNiveau, l_oListe) AndAlso _dicValeursCoeffOrdoV3.TryGetValue(p_intNiveau, l_strLues) AndAlso l_strLues = l_strValeurs Then Return l_oListe
+            If l_oListe Is Nothing Then
+                l_oListe = New COL_COEFF_ORDO_V3
+                _dicCoeffOrdoV3.Add(p_intNiveau, l_oListe)
+            End If
+            _dicValeursCoeffOrdoV3(p_intNiveau) = l_strValeurs
+            l_oListe.Clear()
+            For l_intPosition = 1 To l_colValeurs.Count
+                l_oListe.Add(f_Lire_Coefficient(l_colValeurs(l_intPosition - 1), l_intPosition))
+            Next
             Return l_oListe
         End Function
 
@@ -43,12 +64,14 @@ Namespace DirectPlanning
                 f_Set(eChapitreSysRegistre.Ordonnancement, l_eSousChapitre, PREFIXE_CLE_COEFF & l_intPosition.ToString, Nothing)
                 l_intPosition += 1
             End While
-            If p_oListe Is Nothing Then Return
             l_intPosition = 1
-            For Each l_oCoeff As COEFF_ORDO_V3 In p_oListe
+            For Each l_oCoeff As COEFF_ORDO_V3 In If(p_oListe, New COL_COEFF_ORDO_V3)
                 f_Set(eChapitreSysRegistre.Ordonnancement, l_eSousChapitre, PREFIXE_CLE_COEFF & l_intPosition.ToString, f_Ecrire_Coefficient(l_oCoeff))
                 l_intPosition += 1
             Next
+            ' La liste gardée du niveau est relue (chaque jeu porte sa nouvelle position)
+            _dicValeursCoeffOrdoV3.Remove(p_intNiveau)
+            If _dicCoeffOrdoV3.ContainsKey(p_intNiveau) Then Get_Tous_Coefficient_Ordo_V3(p_intNiveau)
         End Sub
 
         ''' <summary>

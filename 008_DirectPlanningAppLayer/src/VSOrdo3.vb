@@ -90,10 +90,11 @@ Namespace DirectPlanning.VSOrdo3
     End Class
 
     ''' <summary>
-    ''' Jeux de pondérations d'un niveau de qualité de la recherche, dans l'ordre des lancements.
+    ''' Jeux de pondérations d'un niveau de qualité de la recherche, dans l'ordre des lancements ;
+    ''' une grille liée à la liste suit ses changements.
     ''' </summary>
     Public Class COL_COEFF_ORDO_V3
-        Inherits List(Of COEFF_ORDO_V3)
+        Inherits ComponentModel.BindingList(Of COEFF_ORDO_V3)
     End Class
 
 End Namespace

@@ -37,8 +37,8 @@ Public Class PlanificationTests
 
     ''' <summary>
     ''' Fenêtre d'ordonnancement ouverte depuis le ruban ; avec p_blnValeursDefaut, ses réglages
-    ''' reçoivent les valeurs par défaut (onglet Paramètres) puis elle est rouverte, comme le fait
-    ''' l'utilisateur d'un planning qui n'a encore aucun jeu de coefficients.
+    ''' reçoivent les valeurs par défaut (onglet Paramètres), comme le fait l'utilisateur d'un
+    ''' planning qui n'a encore aucun jeu de coefficients.
     ''' </summary>
     Private Function f_Ouvrir_Ordonnancement(ByVal p_blnValeursDefaut As Boolean) As frmOrdonnancementV3
         f_Cliquer("rbtPlanification_Ordonnancement")
@@ -47,10 +47,7 @@ Public Class PlanificationTests
             f_Membre(Of TabControl)(l_frmOrdo, "Tab_Resultats").SelectedTab = f_Membre(Of TabPage)(l_frmOrdo, "tab_parametre")
             Application.DoEvents()
             f_Cliquer_Bouton(l_frmOrdo, "btn_RAZ_Configuration")
-            f_Cliquer_Bouton(l_frmOrdo, "btn_fermer")
             Application.DoEvents()
-            f_Cliquer("rbtPlanification_Ordonnancement")
-            l_frmOrdo = frmOrdonnancementV3.DefInstance
         End If
         Return l_frmOrdo
     End Function
@@ -125,9 +122,11 @@ Public Class PlanificationTests
         _colFenetres.Clear()
         f_Repondre(Sub() f_Cliquer_Bouton(l_frmOrdo, "btn_ordonnancer"))
 
-        ' La fenêtre d'avancement s'est ouverte ; les solutions sont classées, la solution
-        ' initiale parmi elles, la meilleure est reportée sur les tâches
+        ' Lancé juste après les valeurs par défaut : la fenêtre d'avancement s'est ouverte, sans
+        ' message ; les solutions sont classées, la solution initiale parmi elles, la meilleure est
+        ' reportée sur les tâches
         Assert.Empty(_colErreurs)
+        Assert.DoesNotContain("MessageBoxForm", _colFenetres)
         Assert.Contains("frmOrdonnancementBPv3", _colFenetres)
         Dim l_oQualite As DataGridView = f_Membre(Of DataGridView)(l_frmOrdo, "gri_qualite")
         Assert.True(l_oQualite.Rows.Count >= 2)
