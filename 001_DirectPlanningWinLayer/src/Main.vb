@@ -167,15 +167,14 @@ Module Main
           ' le premier argument est le nom du fichier
           If Win.Argument_Fichier.ToUpper.StartsWith("/P:") Then
             ' le fichier existe-t-il ?
-            If System.IO.File.Exists(Win.Argument_Fichier.ToUpper.Replace("/P:", "")) Then
-              ' ToUpper uppercases the whole path, which still resolves on a case-insensitive
-              ' Windows file system. Replace removes every "/P:", not only the prefix, so
-              ' "/p:c:\x.dp" becomes "C:\X.DP".
-              Win.Argument_Fichier = Win.Argument_Fichier.ToUpper.Replace("/P:", "")
+            If System.IO.File.Exists(Win.Argument_Fichier.Substring(3)) Then
+              ' Only the "/P:" prefix is dropped; the path keeps its case, as file systems
+              ' outside Windows tell capitals apart.
+              Win.Argument_Fichier = Win.Argument_Fichier.Substring(3)
               Win.Argument_Fichier = Win.Argument_Fichier.Replace("""", "")
               objfrmMain.Fichier_Ouvrir_Par_ArgumentLigneCommande()
             Else
-              Win.Argument_Fichier = Win.Argument_Fichier.ToUpper.Replace("/P:", "")
+              Win.Argument_Fichier = Win.Argument_Fichier.Substring(3)
               StrArgument_Fichier = Win.Argument_Fichier
               ' An argument such as "/P:SITE\PLAN1" splits into "SITE" and "PLAN1", which are
               ' looked up among recent documents. Any other number of parts falls back to the

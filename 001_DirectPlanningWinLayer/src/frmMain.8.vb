@@ -401,16 +401,15 @@ Partial Public Class frmMain
         If Not System.IO.File.Exists(_oWinMain.Argument_Fichier) Then
             MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#0600", "Le fichier '%1' est introuvable.", _oWinMain.Argument_Fichier), _oLocal.GetText(My.Resources.ID_RES, "_#2115", "Erreur d'ouverture"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
-            ' The path is lowercased so the extension test ignores case. The lowercased path is
-            ' also what gets passed on to open.
-            p_File.FilePath = _oWinMain.Argument_Fichier.ToLower
+            ' The path is opened as given; only the extension test ignores case.
+            p_File.FilePath = _oWinMain.Argument_Fichier
             ' ".dpl" does not match ".dpl2" or ".mdpl2", so each test selects its own extension.
-            If Not (p_File.FilePath.EndsWith(".dpl") Or p_File.FilePath.EndsWith(".dpl2") Or p_File.FilePath.EndsWith(".mdpl2")) Then
+            If Not (p_File.FilePath.ToLower.EndsWith(".dpl") Or p_File.FilePath.ToLower.EndsWith(".dpl2") Or p_File.FilePath.ToLower.EndsWith(".mdpl2")) Then
                 MessageBox.Show(Me, _oLocal.GetText(My.Resources.ID_RES, "_#2116", "Le fichier %1 n'est pas un fichier avec une extension valide", _oWinMain.Argument_Fichier), _oLocal.GetText(My.Resources.ID_RES, "_#2115", "Erreur d'ouverture"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
             ' IsConverted is true only for ".dpl" files.
-            p_File.IsConverted = p_File.FilePath.EndsWith(".dpl")
+            p_File.IsConverted = p_File.FilePath.ToLower.EndsWith(".dpl")
             p_File.Est_Fichier = True
             Planning_Ouvrir(p_File, 0)
         End If

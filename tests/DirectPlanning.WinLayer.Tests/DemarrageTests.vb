@@ -34,6 +34,18 @@ Public Class DemarrageTests
         Assert.True(l_intTaches > 0)
         l_frmGantt.Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
         Assert.Equal(l_intTaches, l_frmGantt.Gantt.NodeCollection.Count)
+
+        ' Un chemin qui a des majuscules s'ouvre tel qu'il est donné
+        Dim l_strFichier As String = Path.Combine(_strDossier, "Mes Plannings", "Atelier.DPL2")
+        Directory.CreateDirectory(Path.GetDirectoryName(l_strFichier))
+        File.Copy(f_Demonstration(), l_strFichier)
+        _oWin.Argument_Fichier = l_strFichier
+        _colFenetres.Clear()
+        f_Repondre(Sub() _frmMain.Fichier_Ouvrir_Par_ArgumentLigneCommande())
+        Assert.Empty(_colErreurs)
+        Assert.DoesNotContain("MessageBoxForm", _colFenetres)
+        Assert.True(_frmMain.Planning_Ouvert)
+        Assert.Equal(l_strFichier, Planning.FileInfo.FilePath)
     End Sub
 
     <Fact>
