@@ -140,6 +140,8 @@ Public Class claWinMain
             ' The timestamp goes down to the second. File.CreateText replaces an existing file of
             ' the same name, so two crashes within one second share one log.
             strDPLBackup = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Example Vendor\DirectPlanning 2\Crash-log." & Now.ToString("yyyy.MM.dd-HH.mm.ss") & ".txt"
+            ' Le dossier du journal manque sur un profil neuf
+            Directory.CreateDirectory(Path.GetDirectoryName(strDPLBackup))
             Dim w As StreamWriter = File.CreateText(strDPLBackup)
             w.Write(ex.ToString)
             w.Flush()
@@ -173,7 +175,8 @@ Public Class claWinMain
             FormErr.ShowDialog()
             If frmMain.DefInstance IsNot Nothing Then
                 frmMain.DefInstance.Close()
-                frmMain.DefInstance.Dispose()
+                ' Close a déjà libéré la fenêtre principale : DefInstance vaut alors Nothing
+                If frmMain.DefInstance IsNot Nothing Then frmMain.DefInstance.Dispose()
             End If
         Catch exInException As Exception
             Try
