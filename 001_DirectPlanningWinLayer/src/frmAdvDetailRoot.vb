@@ -106,6 +106,14 @@ Public Class frmAdvDetailRoot
         f_Positionne_Donnees_Formulaire()
         Formulaire_Agencer()
     End Sub
+
+    ''' <summary>
+    ''' Élément changé par sa classe de gestion (durées, dates d'une tâche...) : la fiche affichée
+    ''' montre ses nouvelles valeurs, hors d'un rafraîchissement déjà en cours.
+    ''' </summary>
+    Private Sub _oClassGestion_Actualise_Affichage(ByRef sender As Object, ByVal eType As eTypeActualisation) Handles _oClassGestion.Actualise_Affichage
+        If Me.Visible AndAlso Not _blnActionEnCours Then Formulaire_Actualise_Affichage(eType)
+    End Sub
 #End Region
 
 #Region "Saisie"

@@ -183,13 +183,15 @@ Partial Public Class frmDetailTache
     Private Sub frmDetailTache_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         Dim intNumIndex As Integer
-        If Me.tab_Technique.Visible And Not System.Windows.Forms.TabPage.GetTabPageOfComponent(Me.tab_Technique).Visible Then
+        ' L'onglet de tab_Technique est tab_Technique lui-même (GetTabPageOfComponent de Mono
+        ' part de son parent et ne trouve aucun onglet)
+        If Me.tab_Technique.Visible And Not CType(Me.tab_Technique, System.Windows.Forms.TabPage).Visible Then
             If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex) IsNot Nothing Then
                 If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex - 1).Name <> "tab_Technique" Then
                     If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex).Name <> "tab_Technique" Then
                         If CType(Me.ClasseGestion.Ressource, claAppGestionRessource).EstCharger Then
                             If Me.ClasseGestion.Ressource.Elements_Techniques_Actifs.Count > 0 Then
-                                System.Windows.Forms.TabPage.GetTabPageOfComponent(Me.tab_Technique).Visible = True
+                                CType(Me.tab_Technique, System.Windows.Forms.TabPage).Visible = True
                                 intNumIndex = Me.tab_Technique.OriginalIndex
                                 Me.ctl_Onglets.TabPages.Insert(intNumIndex, tab_Technique)
                             End If

@@ -30,6 +30,9 @@ Partial Public MustInherit Class frmSaisieRoot
     Public Sub New()
         ' Cet appel est requis par le Concepteur Windows Form.
         InitializeComponent()
+        ' CancelButton a donné le résultat Cancel au bouton Annuler : Mono fermerait la fiche dès
+        ' son clic, avant btn_Annuler_Click qui note l'abandon
+        btn_Annuler.DialogResult = DialogResult.None
     End Sub
 
     Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
@@ -138,7 +141,13 @@ Partial Public MustInherit Class frmSaisieRoot
 
     Private Sub btn_Annuler_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_Annuler.Click
         _Btn_Escape_clic = True
-        Me.Close()
+        ' Une fiche modale se ferme par son résultat, sans la validation de tous ses champs que
+        ' fait Mono à Close : la saisie est abandonnée
+        If Me.Modal Then
+            Me.DialogResult = DialogResult.Cancel
+        Else
+            Me.Close()
+        End If
     End Sub
 
     Private Sub btn_Suivant_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_Suivant.Click

@@ -39,6 +39,16 @@ Namespace DirectPlanning.AppLayer
         Public Event Message_Court(ByVal p_strMessage As String, ByVal p_strTitre As String, ByVal p_Boutons As MessageBoxButtons, _
                                    ByVal p_Icon As MessageBoxIcon, ByRef p_Args As AppGestionArg)
 
+        ''' <summary>
+        ''' Valeurs de l'enregistrement changées par la classe (durées, dates...) : les fiches et
+        ''' contrôles qui le montrent se redessinent (eType : parties concernées).
+        ''' </summary>
+        Public Event Actualise_Affichage(ByRef sender As Object, ByVal eType As eTypeActualisation)
+
+        Protected Sub f_Signaler(ByVal p_eType As eTypeActualisation)
+            RaiseEvent Actualise_Affichage(Me, p_eType)
+        End Sub
+
 #End Region
 
 #Region "Constructeur"

@@ -29,20 +29,6 @@ Namespace DirectPlanning.AppLayer
 
 #End Region
 
-#Region "Evénements"
-
-        ''' <summary>
-        ''' Durées, dates ou impositions de la tâche changées : les contrôles qui la montrent se
-        ''' redessinent (eType : parties concernées).
-        ''' </summary>
-        Public Event Actualise_Affichage(ByRef sender As Object, ByVal eType As eTypeActualisation)
-
-        Private Sub f_Signaler(ByVal p_eType As eTypeActualisation)
-            RaiseEvent Actualise_Affichage(Me, p_eType)
-        End Sub
-
-#End Region
-
 #Region "Constructeur"
 
         Public Sub New(ByVal p_oBag As claBag, ByVal p_oPlanning As ClaAppPlanning)
@@ -900,6 +886,8 @@ Namespace DirectPlanning.AppLayer
             End Get
             Set(ByVal value As Date)
                 If value <= Date_Debut_Tache Then Exit Property
+                ' La fin actuelle, à la minute que montre sa boîte, ne change rien
+                If value.Ticks \ TimeSpan.TicksPerMinute = Date_Fin_Tache.Ticks \ TimeSpan.TicksPerMinute Then Exit Property
                 Enregistrement.FLAG_IMPOSE_DUREE_PASSAGE_PREVUE = True
                 Enregistrement.DUREE_PASSAGE_PREVUE = Calcul_Duree(Date_Debut_Tache, value)
                 f_Actualiser_Durees()

@@ -204,6 +204,24 @@ Public Class DonneesTests
         Assert.NotNull(P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee))
         Assert.Equal(2, _colMessages.Count)
         Assert.Contains(l_strUtilisee, _colMessages(0))
+
+        ' La fiche d'une machine renommée puis quittée par Echap (Annuler) : fermée sans question,
+        ' rien n'est gardé
+        Dim l_strLibelle As String = P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE
+        _colMessages.Clear()
+        f_Conduire("rbtDonnees_Ressources", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmListeRessources", Sub(f)
+                                       f_Selectionner_Ligne(f, "COD_RESSOURCE", l_strUtilisee)
+                                       f_Cliquer_Bouton(f, "ts_btn_Liste_Modifier")
+                                       f_Cliquer_Bouton(f, "btn_Fermer")
+                                   End Sub},
+            {"frmDetailRessource", Sub(f)
+                                       f_Saisir(f, "txt_Lib", "Tour renommé")
+                                       f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Lib").Validate()
+                                       GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {Keys.Escape})
+                                   End Sub}})
+        Assert.Empty(_colMessages)
+        Assert.Equal(l_strLibelle, P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE)
     End Sub
 
     ''' <summary>

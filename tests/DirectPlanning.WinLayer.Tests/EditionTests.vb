@@ -89,6 +89,11 @@ Public Class EditionTests
         f_Controles(p_oForm).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = p_strBouton).PerformClick()
     End Sub
 
+    ''' <summary>La fiche activée, comme à son affichage par le gestionnaire de fenêtres (Xvfb n'en a pas).</summary>
+    Private Shared Sub f_Activer(ByVal p_oForm As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oForm, New Object() {EventArgs.Empty})
+    End Sub
+
     Private Shared Function f_Controles(ByVal p_oControle As Control) As IEnumerable(Of Control)
         Return p_oControle.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(f_Controles(c)))
     End Function
@@ -100,18 +105,45 @@ Public Class EditionTests
         f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
                    Sub(f)
                        f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Nouvelle pièce")
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "tps_Passage"), "3:00")
                        f_OK(f)
                    End Sub)
 
-        ' Une tâche de plus, sur la première machine, sur le Gantt, en un pas d'historique
+        ' Une tâche de plus, sur la première machine, de la durée saisie, sur le Gantt, en un pas
+        ' d'historique
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
         Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Dim l_oTache As dsTache.TACHERow = f_Tache(6)
         Assert.Equal("Nouvelle pièce", l_oTache.LIB_TACHE)
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
+        Assert.Equal(180, l_oTache.DUREE_PASSAGE_PREVUE)
         Assert.NotNull(_frmGantt.Gantt.GetNodeByID(6))
         Assert.Equal("Ajout d'une tache", _oPlanning.Historique.Designation_Defaire)
+
+        ' Une création abandonnée par Annuler : rien n'est créé, sans question ni erreur
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Abandonnée")
+                       f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.DoesNotContain("MessageBoxForm", _colFenetres)
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
+
+        ' "Créer une tâche" du menu du Gantt, cliqué un jour de semaine à une heure ouvrée qui a
+        ' des secondes : la tâche a la durée par défaut, non imposée
+        Dim l_fOuvree As Func(Of Date, Boolean) = Function(d) d.DayOfWeek <> DayOfWeek.Saturday AndAlso d.DayOfWeek <> DayOfWeek.Sunday _
+                                                              AndAlso d.Hour >= 9 AndAlso d.Hour <= 15 AndAlso d.Second >= 40
+        Dim l_intX As Integer = Enumerable.Range(0, _frmGantt.Gantt.Width).First(Function(x) l_fOuvree(_frmGantt.Gantt.GetDate(x)))
+        GetType(frmGanttIndus).GetField("_DiagramClicPoint", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(_frmGantt, New Point(l_intX, 0))
+        f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache").Tag = "TOUR1"
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache").PerformClick(), AddressOf f_OK)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(7, f_Nb_Taches(_oPlanning))
+        Assert.Equal(60, f_Tache(7).DUREE_PASSAGE_PREVUE)
+        Assert.False(f_Tache(7).FLAG_IMPOSE_DUREE_PASSAGE_PREVUE)
     End Sub
 
     <Fact>
@@ -126,6 +158,45 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
         Assert.Equal("Arbre A12 - reprise", f_Tache(1).LIB_TACHE)
+
+        ' La durée de passage saisie dans la fiche de la tâche 4 est la sienne après OK, puis
+        ' après une deuxième saisie
+        f_Selectionner(4)
+        For Each l_strDuree As String In {"3:00", "10:00"}
+            f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                       Sub(f)
+                           f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "tps_Passage"), l_strDuree)
+                           f_OK(f)
+                       End Sub)
+            Assert.Equal(CInt(TimeSpan.Parse(l_strDuree).TotalMinutes), f_Tache(4).DUREE_PASSAGE_PREVUE)
+        Next
+        Assert.Empty(_colErreurs)
+
+        ' La fiche affichée (activée) : des contraintes croisées donnent le message du programme et
+        ' la fiche reste ouverte ; Annuler la ferme sans question, rien n'est gardé
+        Dim l_colMessages As New List(Of String)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                   Sub(f)
+                       If TypeOf f Is frmDetailTache Then
+                           f_Activer(f)
+                           f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Abandonné")
+                           f_Membre(Of Object)(f, "chk_Contrainte_Debut_Manuelle").Checked = True
+                           f_Membre(Of Object)(f, "chk_Contrainte_Fin_Manuelle").Checked = True
+                           With f_Membre(Of Object)(f, "dte_Contrainte_Debut_Manuelle")
+                               .BoxDate = f_Tache(4).DATE_FIN_TACHE.AddDays(3)
+                               .Validate()
+                           End With
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                           f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                       Else
+                           l_colMessages.Add(f_Texte(f))
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Single(l_colMessages)
+        Assert.StartsWith("La date de début au plus tôt imposée", l_colMessages(0))
+        Assert.NotEqual("Abandonné", f_Tache(4).LIB_TACHE)
+        Assert.True(f_Tache(4).IsDATE_DEBUT_PLUS_TOT_SAISIENull AndAlso f_Tache(4).IsDATE_FIN_PLUS_TARD_SAISIENull)
     End Sub
 
     <Fact>
