@@ -389,6 +389,7 @@ Partial Public Class frmGantt
         If objTacheMarqueur.ConfigMarqueur.Enregistrement.TYPE_MARQUEUR = enuTypeMarqueur.MARQUEUR_SIMPLE Then
             'Ouverture en lecture seule pour Standard
             If _oPlanning.ModeSaisie = eModeSaisie.STANDARD And Not (_oPlanning.Utilisateur_Courant.Niveau_Acces = 2) Then
+                _oPlanning.Historique.Annuler_Groupe()
                 Exit Sub
             End If
             objTacheMarqueur.Basculer_Activation_Marqueur_Simple()
@@ -398,6 +399,7 @@ Partial Public Class frmGantt
                 ' In Standard mode, a user whose access level is not 2 can open the detail
                 ' only for an active marker.
                 If Not objTacheMarqueur.GetEtatMarqueur().Actif Then
+                    _oPlanning.Historique.Annuler_Groupe()
                     Exit Sub
                 Else
                     enuModeSaisie = eModeSaisie.STANDARD
@@ -411,6 +413,7 @@ Partial Public Class frmGantt
             ' If the dialog is cancelled, the task is unloaded and nothing is saved.
             If objFrmDetailMarqueur.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
                 objTache.Decharger()
+                _oPlanning.Historique.Annuler_Groupe()
                 Exit Sub
             End If
         End If
@@ -418,12 +421,14 @@ Partial Public Class frmGantt
         ' If validation fails, nothing is saved or rescheduled.
         If Not objTache.Valider() Then
             objTache.Decharger()
+            _oPlanning.Historique.Annuler_Groupe()
         Else
             'Ajout de la tâche en cours de modification
             objCol_Modif.Add(_TacheCurr)
 
             If Not objTache.Enregistrer Then
                 objTache.Decharger()
+                _oPlanning.Historique.Annuler_Groupe()
                 Exit Sub
             Else
 

@@ -99,6 +99,11 @@ Public Class EditionTests
         f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
     End Sub
 
+    ''' <summary>La fiche activée, comme à son affichage par le gestionnaire de fenêtres (Xvfb n'en a pas).</summary>
+    Private Shared Sub f_Activer(ByVal p_oForm As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oForm, New Object() {EventArgs.Empty})
+    End Sub
+
     Private Shared Function f_Controles(ByVal p_oControle As Control) As IEnumerable(Of Control)
         Return p_oControle.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(f_Controles(c)))
     End Function
@@ -110,16 +115,19 @@ Public Class EditionTests
         f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
                    Sub(f)
                        f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Nouvelle pièce")
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "tps_Passage"), "3:00")
                        f_OK(f)
                    End Sub)
 
-        ' Une tâche de plus, sur la première machine, sur le Gantt, en un pas d'historique
+        ' Une tâche de plus, sur la première machine, de la durée saisie, sur le Gantt, en un pas
+        ' d'historique
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
         Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Dim l_oTache As dsTache.TACHERow = f_Tache(6)
         Assert.Equal("Nouvelle pièce", l_oTache.LIB_TACHE)
         Assert.Equal("TOUR1", l_oTache.COD_RESSOURCE)
+        Assert.Equal(180, l_oTache.DUREE_PASSAGE_PREVUE)
         Assert.NotNull(_frmGantt.Gantt.GetNodeByID(6))
         Assert.Equal("Ajout d'une tache", _oPlanning.Historique.Designation_Defaire)
 
@@ -132,8 +140,6 @@ Public Class EditionTests
                            l_oMachine.GetType.GetMethod("f_Valider_Saisie", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oMachine, Nothing)
                            f_Membre(Of Button)(f, "btn_OK").PerformClick()
                            _colFenetres.Add("frmDetailTache:" & f.DialogResult.ToString)
-                           ' Abandonnée sans valider ses champs
-                           f_Sans_Validation(f)
                            f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
                        Else
                            f_Repondre_Message(f, "OK")
@@ -158,6 +164,30 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Equal(7, f_Nb_Taches(_oPlanning))
         Assert.Equal("FRAISE1", CType(_oPlanning.dsTache.TACHE.Select("LIB_TACHE = 'Platine P2 - fraisage'").Single, dsTache.TACHERow).COD_RESSOURCE)
+
+        ' Une création abandonnée par Annuler : rien n'est créé, sans question ni erreur
+        _colFenetres.Clear()
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
+                   Sub(f)
+                       f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Abandonnée")
+                       f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.DoesNotContain("MessageBoxForm", _colFenetres)
+        Assert.Equal(7, f_Nb_Taches(_oPlanning))
+
+        ' "Créer une tâche" du menu du Gantt, cliqué un jour de semaine à une heure ouvrée qui a
+        ' des secondes : la tâche a la durée par défaut, non imposée
+        Dim l_fOuvree As Func(Of Date, Boolean) = Function(d) d.DayOfWeek <> DayOfWeek.Saturday AndAlso d.DayOfWeek <> DayOfWeek.Sunday _
+                                                              AndAlso d.Hour >= 9 AndAlso d.Hour <= 15 AndAlso d.Second >= 40
+        Dim l_intX As Integer = Enumerable.Range(0, _frmGantt.Gantt.Width).First(Function(x) l_fOuvree(_frmGantt.Gantt.GetDate(x)))
+        GetType(frmGanttIndus).GetField("_DiagramClicPoint", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(_frmGantt, New Point(l_intX, 0))
+        f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache").Tag = "TOUR1"
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache").PerformClick(), AddressOf f_OK)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(8, f_Nb_Taches(_oPlanning))
+        Assert.Equal(60, f_Tache(8).DUREE_PASSAGE_PREVUE)
+        Assert.False(f_Tache(8).FLAG_IMPOSE_DUREE_PASSAGE_PREVUE)
     End Sub
 
     <Fact>
@@ -172,6 +202,45 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailTache:OK", _colFenetres)
         Assert.Equal("Arbre A12 - reprise", f_Tache(1).LIB_TACHE)
+
+        ' La durée de passage saisie dans la fiche de la tâche 4 est la sienne après OK, puis
+        ' après une deuxième saisie
+        f_Selectionner(4)
+        For Each l_strDuree As String In {"3:00", "10:00"}
+            f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                       Sub(f)
+                           f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "tps_Passage"), l_strDuree)
+                           f_OK(f)
+                       End Sub)
+            Assert.Equal(CInt(TimeSpan.Parse(l_strDuree).TotalMinutes), f_Tache(4).DUREE_PASSAGE_PREVUE)
+        Next
+        Assert.Empty(_colErreurs)
+
+        ' La fiche affichée (activée) : des contraintes croisées donnent le message du programme et
+        ' la fiche reste ouverte ; Annuler la ferme sans question, rien n'est gardé
+        Dim l_colMessages As New List(Of String)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                   Sub(f)
+                       If TypeOf f Is frmDetailTache Then
+                           f_Activer(f)
+                           f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Abandonné")
+                           f_Membre(Of Object)(f, "chk_Contrainte_Debut_Manuelle").Checked = True
+                           f_Membre(Of Object)(f, "chk_Contrainte_Fin_Manuelle").Checked = True
+                           With f_Membre(Of Object)(f, "dte_Contrainte_Debut_Manuelle")
+                               .BoxDate = f_Tache(4).DATE_FIN_TACHE.AddDays(3)
+                               .Validate()
+                           End With
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                           f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                       Else
+                           l_colMessages.Add(f_Texte(f))
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Single(l_colMessages)
+        Assert.StartsWith("La date de début au plus tôt imposée", l_colMessages(0))
+        Assert.NotEqual("Abandonné", f_Tache(4).LIB_TACHE)
+        Assert.True(f_Tache(4).IsDATE_DEBUT_PLUS_TOT_SAISIENull AndAlso f_Tache(4).IsDATE_FIN_PLUS_TARD_SAISIENull)
     End Sub
 
     <Fact>
@@ -261,6 +330,14 @@ Public Class EditionTests
         Dim l_oMarqueur As dsTacheMarqueur.TACHE_MARQUEURRow = _oPlanning.dsTacheMarqueur.TACHE_MARQUEUR.FindByID_TACHENUM_MARQUEUR(3, 1)
         Assert.True(l_oMarqueur.FLAG_ACTIF)
         Assert.Equal(2, l_oMarqueur.NUM_ETAT)
+
+        ' La fiche du marqueur de la tâche 4 abandonnée : l'annulation défait encore celui de la 3
+        f_Selectionner(4)
+        f_Repondre(Sub() f_Cliquer_Element(f_Membre(Of RibbonButton)(_frmMain, "rbtEdition_Marqueurs").DropDownItems.OfType(Of RibbonButton).Single),
+                   Sub(f) f_Membre(Of Button)(f, "btn_Annuler").PerformClick())
+        f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+        Assert.Empty(_colErreurs)
+        Assert.False(_oPlanning.dsTacheMarqueur.TACHE_MARQUEUR.IsActif(3, 1))
     End Sub
 
     <Fact>
@@ -434,10 +511,7 @@ Public Class EditionTests
 
         ' Une autre barre tirée le lendemain, sa fiche abandonnée : ni tâche ni barre
         f_Repondre(Sub() f_Glisser(New Point(f_X(#1/8/2026 8:00:00 AM#), l_intY), New Point(f_X(#1/8/2026 12:00:00 PM#), l_intY)),
-                   Sub(f)
-                       f_Sans_Validation(f)
-                       f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
-                   End Sub)
+                   Sub(f) f_Membre(Of Button)(f, "btn_Annuler").PerformClick())
         Assert.Empty(_colErreurs)
         Assert.Equal(6, f_Nb_Taches(_oPlanning))
         Assert.Equal(6, _frmGantt.Gantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll))
