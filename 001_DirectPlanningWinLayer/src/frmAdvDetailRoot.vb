@@ -204,7 +204,7 @@ Public Class frmAdvDetailRoot
     ''' <summary>
     ''' Enregistre la saisie. p_Confirmer : l'enregistrement d'une saisie modifiée est d'abord
     ''' proposé (No : rien n'est enregistré, Cancel : la saisie continue). Rend Ok une fois
-    ''' l'élément enregistré, Abort si la saisie est refusée.
+    ''' l'élément enregistré, Cancel si la saisie est refusée : la saisie continue.
     ''' </summary>
     Protected Overridable Function Formulaire_Saisie_Enregistrer(ByVal p_Confirmer As Boolean) As MsgBoxResult
         Dim l_strMessage As String = String.Empty
@@ -223,11 +223,11 @@ Public Class frmAdvDetailRoot
 
         If Not Formulaire_Saisie_Valider(l_strMessage) Then
             If l_strMessage.Length > 0 Then MessageBox.Show(Me, l_strMessage, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Return MsgBoxResult.Abort
+            Return MsgBoxResult.Cancel
         End If
         If Not _oClassGestion.Enregistrer() Then
             If _oClassGestion.Dernier_Message.Length > 0 Then MessageBox.Show(Me, _oClassGestion.Dernier_Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Return MsgBoxResult.Abort
+            Return MsgBoxResult.Cancel
         End If
 
         _SaisieEnregistree = True

@@ -17,6 +17,8 @@ Public Class ConfigurationTests
     <Fact>
     Public Sub J59_Utilisateur_Cree_Avec_Son_Niveau_Et_Ses_Privileges()
         Dim l_oUtilisateurs As dsSysUser.SYS_USERDataTable = _frmMain.Planning.dsSysUser.SYS_USER
+        Dim l_colMessages As New List(Of String)
+        Dim l_blnResteOuverte As Boolean = False
 
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Utilisateurs"),
                    Sub(p_oForm)
@@ -28,15 +30,23 @@ Public Class ConfigurationTests
                            ' Accès en modification, sans la gestion des données techniques
                            f_Membre(Of RadioButton)(p_oForm, "rdo_Niveau_2").Checked = True
                            f_Membre(Of VSCheckBox)(p_oForm, "chk_Privilege_3").Checked = False
+                           ' Des mots de passe qui diffèrent : refusés, la fiche reste ouverte avec la saisie
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Nouveau").BoxText = "secret"
+                           f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Confirme").BoxText = "secrte"
+                           f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                           l_blnResteOuverte = p_oForm.Visible AndAlso f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "Durand"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Confirme").BoxText = "secret"
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                       ElseIf p_oForm.GetType.Name = "MessageBoxForm" Then
+                           l_colMessages.Add(f_Texte(p_oForm))
                        End If
                    End Sub)
 
         ' Le nouvel utilisateur (login en minuscules, mot de passe chiffré), connu du planning
         ' avec son niveau et ses privilèges
         Assert.Empty(_colErreurs)
+        Assert.Equal({"Les mots de passe ne correspondent pas."}, l_colMessages)
+        Assert.True(l_blnResteOuverte)
         Assert.Contains("frmDetailUtilisateur", _colFenetres)
         Dim l_oLigne As dsSysUser.SYS_USERRow = l_oUtilisateurs.Select("LOGIN = 'durand'").Cast(Of dsSysUser.SYS_USERRow).Single
         Assert.True(l_oLigne.FLAG_ACTIF)
