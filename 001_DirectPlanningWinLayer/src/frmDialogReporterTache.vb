@@ -152,8 +152,8 @@ Public Class frmDialogReporterTache
         ' Contrôle avancement/Report = 0
         If Type_Report = eTypeReport.DATE_HEURE And dte_Date_Report.IsNullDate Then
             Return False
-        ElseIf Not (Type_Report = eTypeReport.DATE_HEURE) And String.IsNullOrEmpty(txt_Report.BoxText) Then
-            ' Only an empty entry is refused; a zero amount still passes.
+        ElseIf Not (Type_Report = eTypeReport.DATE_HEURE) And txt_Report.Value = 0 Then
+            ' An empty entry reads 0.
             Return False
         End If
 
@@ -167,11 +167,15 @@ Public Class frmDialogReporterTache
     ''' Clique sur le bouton OK
     ''' </summary>
     Private Sub btn_OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_OK.Click
+        ' Une quantité que sa zone refuse (avec son message) garde la fenêtre ouverte : Mono clique OK malgré le refus
+        If Not (Type_Report = eTypeReport.DATE_HEURE) AndAlso Not txt_Report.Validate() Then Exit Sub
         If Formulaire_Controler() = True Then
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
-        Else
+        ElseIf Type_Report = eTypeReport.DATE_HEURE Then
             MessageBox.Show(_oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#2888", "Le champs date doit être saisi."), _oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#2193", "Attention."), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Else
+            MessageBox.Show(_oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#1572", "Le champ '%1' doit être saisi", txt_Report.LabelText), _oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#2193", "Attention."), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
 

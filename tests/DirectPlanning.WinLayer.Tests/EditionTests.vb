@@ -272,6 +272,26 @@ Public Class EditionTests
         Assert.Equal(l_dteDebut, f_Tache(5).DATE_DEBUT_TACHE)
         Assert.Equal(f_Tache(5).LIB_TACHE, f_Tache(6).LIB_TACHE)
         Assert.Equal(l_dteDebut.AddHours(24), f_Tache(6).DATE_DEBUT_TACHE)
+
+        ' Par la boîte de report, en jours : 40 (au-delà du maximum) refusé par sa zone, une
+        ' quantité vide refusée, puis 2 jours
+        Dim l_colMessages As New List(Of String)
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_Plusieurs_Jours"),
+                   Sub(f)
+                       If f.GetType.Name = "MessageBoxForm" Then
+                           l_colMessages.Add(f_Texte(f))
+                           Exit Sub
+                       End If
+                       For Each l_strTexte As String In {"40", "", "2"}
+                           f_Membre(Of TextBox)(f_Membre(Of Object)(f, "txt_Report"), "TextBox1").Text = l_strTexte
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       Next
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"La valeur doit être comprise entre 0 et 31.", "Le champ 'Dans' doit être saisi"}, l_colMessages)
+        Assert.Equal(7, f_Nb_Taches(_oPlanning))
+        Assert.Equal(l_dteDebut.AddDays(2), f_Tache(7).DATE_DEBUT_TACHE)
     End Sub
 
     <Fact>
