@@ -52,6 +52,7 @@ Public Class frmDetailOrdoPoidsTabou
         _frmOrdo = p_frmOrdov3
         InitializeComponent()
         Formulaire_Localiser()
+        _valNulle = "0" & CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "00"
 
     End Sub
 #End Region

@@ -91,11 +91,11 @@ Public Class frmDialogDatesPlanning
     Private Function Formulaire_Valider() As Boolean
 
 
-        ' A box holding 31/12/1899 is treated as empty.
-        If dte_Debut_Planif.BoxDate = #12/31/1899# Then
+        ' A box left empty holds the null date.
+        If dte_Debut_Planif.IsNullDate Then
             MessageBox.Show(_oBag.Local.GetText(My.Resources.ID_RES, "_#2010", "La date de début ne peut pas être vide."), "DirectPlanning 2")
             Return False
-        ElseIf dte_Fin_Planif.BoxDate = #12/31/1899# Then
+        ElseIf dte_Fin_Planif.IsNullDate Then
             MessageBox.Show(_oBag.Local.GetText(My.Resources.ID_RES, "_#2011", "La date de fin ne peut pas être vide."), "DirectPlanning 2")
             Return False
         ElseIf dte_Debut_Planif.BoxDate >= dte_Fin_Planif.BoxDate Then

@@ -107,7 +107,10 @@ Partial Public MustInherit Class frmSaisieRoot
     ''' proposé.
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
-        If _Btn_OK_clic Then
+        If e.Cancel Then
+            ' Fermeture déjà refusée (Mono : une zone refuse sa saisie) : rien n'est enregistré
+            _Btn_OK_clic = False
+        ElseIf _Btn_OK_clic Then
             f_ValidateActiveControl()
             If Not f_Enregistrer_Saisie(False) Then
                 _Btn_OK_clic = False

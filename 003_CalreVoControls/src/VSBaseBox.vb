@@ -54,6 +54,10 @@ Public MustInherit Class VSBaseBox
     ''' </summary>
     Private _strBoxText As String = ""
     Private _blnValidationEnCours As Boolean = False
+    ' Vrai pendant Validated : un gestionnaire qui appelle Validate ne le relève pas
+    Private _blnValidatedEnCours As Boolean = False
+    ' Saisie contrôlée par la boîte avant sa zone de texte (Mono) : la zone ne la contrôle pas de nouveau
+    Private _strSaisieControlee As String = Nothing
 
     ''' <summary>
     ''' Images des boutons sans image propre, lues une fois dans resImages.
@@ -438,8 +442,8 @@ Public MustInherit Class VSBaseBox
 
     ''' <summary>
     ''' Valide le texte de la boîte comme à la sortie du contrôle : contrôle de la saisie,
-    ''' ValidatingValue, puis Validating et Validated du contrôle. Renvoie False si la saisie est
-    ''' refusée.
+    ''' ValidatingValue, puis Validating et Validated du contrôle (sauf depuis un gestionnaire de
+    ''' Validated). Renvoie False si la saisie est refusée.
     ''' </summary>
     Public Shadows Function Validate() As Boolean
         Dim w_blnAnnule As Boolean
@@ -454,22 +458,39 @@ Public MustInherit Class VSBaseBox
     ''' <summary>
     ''' Une boîte qu'on ne peut pas modifier (désactivée ou en lecture seule) ne lève ni Validating
     ''' ni Validated : rien n'y a été saisi (Mono valide tous les contrôles d'une fenêtre qui se
-    ''' ferme, .NET le seul contrôle actif).
+    ''' ferme, .NET le seul contrôle actif). Mono valide la boîte avant sa zone de texte : une
+    ''' saisie pas encore contrôlée l'est d'abord, et la zone de texte ne la contrôle plus ensuite.
     ''' </summary>
     Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+        Dim w_blnAnnule As Boolean
         If Not Me.Enabled OrElse Me.ReadOnly Then Return
+        If Me.TextBox1.Text <> _strBoxText Then
+            _strSaisieControlee = Me.TextBox1.Text
+            If Not Me.f_Valider(w_blnAnnule) Then
+                e.Cancel = True
+                Return
+            End If
+        End If
         MyBase.OnValidating(e)
     End Sub
 
     Protected Overrides Sub OnValidated(ByVal e As EventArgs)
-        If Not Me.Enabled OrElse Me.ReadOnly Then Return
-        MyBase.OnValidated(e)
+        If Not Me.Enabled OrElse Me.ReadOnly OrElse _blnValidatedEnCours Then Return
+        _blnValidatedEnCours = True
+        Try
+            MyBase.OnValidated(e)
+        Finally
+            _blnValidatedEnCours = False
+        End Try
     End Sub
 
     Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles TextBox1.Validating
         Dim w_blnAnnule As Boolean
-        ' Rien à contrôler dans une boîte qu'on ne peut pas modifier (voir OnValidating)
-        If Not Me.Enabled OrElse Me.ReadOnly Then Return
+        Dim w_strControlee As String = _strSaisieControlee
+        _strSaisieControlee = Nothing
+        ' Rien à contrôler dans une boîte qu'on ne peut pas modifier, ni dans un texte déjà accepté,
+        ' donné par le code ou que la boîte vient de contrôler (voir OnValidating)
+        If Not Me.Enabled OrElse Me.ReadOnly OrElse Me.TextBox1.Text = _strBoxText OrElse Me.TextBox1.Text = w_strControlee Then Return
         ' Une saisie refusée garde le focus dans la boîte.
         If Not Me.f_Valider(w_blnAnnule) Then e.Cancel = True
     End Sub

@@ -15,10 +15,10 @@ Public Enum eTextBoxDataType
     ''' <summary>Nombre entier.</summary>
     Entier = 2
 
-    ' Alias
-    TypeNumerique = Numerique
+    ' Alias (frmSaisieCadence lit ses boîtes TypeNumerique comme des entiers)
     Numeric = Numerique
     VSC_TPI_NUMMERIQUE = Numerique
+    TypeNumerique = Entier
     tTextboxDataLng = Entier
     VSDATATYPE_INTEGER = Entier
     [Integer] = Entier

@@ -44,8 +44,8 @@ Public Class VSTextBox
     <Category("Données"), DefaultValue(GetType(eTextBoxDataType), "Texte"), Description("Type de la valeur saisie.")> _
     Public Property BoxDataType As eTextBoxDataType = eTextBoxDataType.Texte
 
-    <Category("Données"), Description("Plus petite valeur acceptée (type numérique).")> _
-    Public Property MinValue As Long = Integer.MinValue
+    <Category("Données"), DefaultValue(0L), Description("Plus petite valeur acceptée (type numérique).")> _
+    Public Property MinValue As Long = 0
 
     <Category("Données"), Description("Plus grande valeur acceptée (type numérique).")> _
     Public Property MaxValue As Long = Integer.MaxValue

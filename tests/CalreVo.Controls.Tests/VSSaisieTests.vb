@@ -88,7 +88,7 @@ Public Class VSSaisieTests
     ''' </summary>
     <Fact>
     Public Sub Formulaire_Saisie_Par_Changement_De_Focus()
-        Dim oQuantite As VSTextBox = f_Placer(New VSTextBox With {.LabelText = "Quantité", .BoxDataType = eTextBoxDataType.TypeNumerique, .ThousandsVisible = True})
+        Dim oQuantite As VSTextBox = f_Placer(New VSTextBox With {.LabelText = "Quantité", .BoxDataType = eTextBoxDataType.Numerique, .ThousandsVisible = True})
         Dim oDuree As VSUniteTextBox = f_Placer(New VSUniteTextBox With {.LabelText = "Durée", .LabelUnite = "h"})
         Dim oOnglets As VSCustomTabControl = f_Placer(New VSCustomTabControl With {.TabStyle = VSCustomTabControl.eTabStyle.THEME_3})
         oOnglets.TabPages.Add(New VSCustomTabPage With {.Text = "Général"})
@@ -114,16 +114,18 @@ Public Class VSSaisieTests
 #Region "Boîtes numériques"
 
     ''' <summary>
-    ''' Decimal entry: either separator, rounded to DecimalDigits; MinValue/MaxValue refuse with
-    ''' Msg_MinMax (bounds filled in) and leave the text in the box for correction while BoxText
-    ''' keeps the last accepted value; an integer box refuses decimals.
+    ''' Decimal entry: either separator, rounded to DecimalDigits; MinValue (0 unless set) and
+    ''' MaxValue refuse with Msg_MinMax (bounds filled in) and leave the text in the box for
+    ''' correction while BoxText keeps the last accepted value; an integer box refuses decimals.
     ''' </summary>
     <Fact>
     Public Sub Numerique_Lecture_Arrondi_Et_Bornes()
-        Dim oPoids As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.Numeric, .MaxValue = 1, .MinValue = 0})
+        Dim oPoids As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.Numeric, .MaxValue = 1})
         Assert.Empty(f_Saisir(oPoids, "0.257"))
         Assert.Equal("0,26", oPoids.BoxText)
         Assert.Equal(0.26D, oPoids.Value)
+        Assert.Equal(New String() {"La valeur doit être comprise entre 0 et 1."}, f_Saisir(oPoids, "-0,5").ToArray)
+        Assert.Equal("0,26", oPoids.BoxText)
 
         Dim oMois As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.vsInteger, .MinValue = 1, .MaxValue = 12})
         oMois.SetValue(2)
@@ -156,6 +158,37 @@ Public Class VSSaisieTests
         Assert.Single(f_Saisir(oInterdit, "0"))
         Assert.Empty(f_Saisir(oInterdit, ""))
         Assert.Equal("", oInterdit.BoxText)
+    End Sub
+
+    ''' <summary>
+    ''' A Validated handler that validates its box again (frmSaisieCadence, whose TypeNumerique
+    ''' boxes hold whole numbers) is not raised a second time.
+    ''' </summary>
+    <Fact>
+    Public Sub Validated_Qui_Revalide_Sa_Boite()
+        Dim oCadence As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.TypeNumerique})
+        Dim intValidated As Integer = 0
+        AddHandler oCadence.Validated, Sub(s, e)
+                                           intValidated += 1
+                                           oCadence.Validate()
+                                       End Sub
+        Assert.Empty(f_Saisir(oCadence, "80"))
+        Assert.Equal(1, intValidated)
+        Assert.Equal("80", oCadence.BoxText)
+    End Sub
+
+    ''' <summary>
+    ''' The form validating every box (Mono: each box before its text box) checks a typed text
+    ''' once: what a Validated handler puts back stays (frmDetailOrdoPoidsTabou puts "0,00" in an
+    ''' emptied weight box).
+    ''' </summary>
+    <Fact>
+    Public Sub Validation_Du_Formulaire_Garde_Le_Texte_Remis()
+        Dim oPoids As VSTextBox = f_Placer(New VSTextBox With {.BoxDataType = eTextBoxDataType.Numeric, .MaxValue = 1, .ZeroValue = eTextBoxZero.Hide})
+        AddHandler oPoids.Validated, Sub(s, e) If oPoids.BoxText.Length = 0 Then oPoids.BoxText = "0,00"
+        f_Boite(oPoids).Text = "0"
+        Assert.Empty(f_Messages(Sub() _oForm.ValidateChildren()))
+        Assert.Equal("0,00", oPoids.BoxText)
     End Sub
 
     ''' <summary>

@@ -264,8 +264,9 @@ Public Class DonneesTests
 
     ''' <summary>
     ''' J46 : une machine rendue compatible avec l'opération de la première de la liste, sa
-    ''' cadence et son temps de réglage imposés ; le tout enregistré à la fermeture et repris par
-    ''' le dataset des opérations avant le lissage du planning.
+    ''' cadence et son temps de réglage imposés ; une seconde avec des cadences par plage de
+    ''' quantité ; le tout enregistré à la fermeture et repris par le dataset des opérations avant
+    ''' le lissage du planning.
     ''' </summary>
     <Fact>
     Public Sub J46_Machine_Compatible_Avec_Cadence_Et_Reglage_Imposes()
@@ -278,12 +279,26 @@ Public Class DonneesTests
                                            f_Compatible(f, "TOUR1")
                                            f_Imposer(f, "Cadence", "120")
                                            f_Imposer(f, "Reglage", "00:30")
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Membre(Of RadioButton)(f, "rdo_Cadence_Plage").Checked = True
                                            f_Cliquer_Bouton(f, "btn_terminer")
-                                       End Sub}})
+                                       End Sub},
+            {"frmSaisieCadence", Sub(f)
+                                     ' 100 pièces par heure, 80 à partir de 50 pièces : chaque zone quittée après sa saisie
+                                     For Each l_tabSaisie As String() In {New String() {"txt_Cadence_1", "100"}, New String() {"txt_Plage_2", "50"}, New String() {"txt_Cadence_2", "80"}}
+                                         With f_Membre(Of CalreVo.Controls.VSTextBox)(f, l_tabSaisie(0))
+                                             .BoxText = l_tabSaisie(1)
+                                             .Validate()
+                                         End With
+                                     Next
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub}})
 
         Dim l_oLien As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1")
         Assert.Equal({1, 120, 1, 30}, {l_oLien.TYPE_IMPOSITION_CADENCE, l_oLien.CADENCE, l_oLien.TYPE_IMPOSITION_DUREE_REGLAGE, l_oLien.DUREE_REGLAGE})
         Assert.NotNull(P.dsActivite.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1"))
+        Dim l_oPlages As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
+        Assert.Equal({2, 100, 50, 80}, {l_oPlages.TYPE_IMPOSITION_CADENCE, l_oPlages.CADENCE, l_oPlages.QUANTITE_2, l_oPlages.CADENCE_2})
     End Sub
 
     ''' <summary>

@@ -98,10 +98,22 @@ Public Class PlanificationTests
     <Fact>
     Public Sub J39_Dates_Limites_De_L_Aide_Deplacent_Les_Lignes_Du_Gantt()
         Dim l_frmGantt As frmGanttIndus = f_Gantt()
+        Dim l_colMessages As New List(Of String)
+        Dim l_blnResteOuverte As Boolean = False
 
-        ' Une fin saisie trop près du début est repoussée à l'écart minimum
+        ' Un début vidé est refusé, la fenêtre reste ouverte ; une fin saisie trop près du début
+        ' est repoussée à l'écart minimum
         f_Repondre(Sub() f_Cliquer("rbtPlanification_Configurer_Dates"),
                    Sub(l_oForm)
+                       If l_oForm.GetType.Name = "MessageBoxForm" Then
+                           l_colMessages.Add(f_Texte(l_oForm))
+                           Exit Sub
+                       End If
+                       Dim l_dteDebut As CalreVo.Controls.VSDateTimeBox = f_Membre(Of CalreVo.Controls.VSDateTimeBox)(l_oForm, "dte_Debut_Planif")
+                       f_Membre(Of TextBox)(l_dteDebut, "TextBox1").Text = ""
+                       l_dteDebut.Validate()
+                       f_Cliquer_Bouton(l_oForm, "btn_OK")
+                       l_blnResteOuverte = l_oForm.Visible
                        f_Membre(Of CalreVo.Controls.VSTextBox)(l_oForm, "txt_NbJours_Diff").Value = 10
                        f_Membre(Of CalreVo.Controls.VSDateTimeBox)(l_oForm, "dte_Debut_Planif").BoxDate = #1/25/2026 8:00:00 AM#
                        f_Membre(Of CalreVo.Controls.VSDateTimeBox)(l_oForm, "dte_Fin_Planif").BoxDate = #1/27/2026 8:00:00 AM#
@@ -109,6 +121,8 @@ Public Class PlanificationTests
                    End Sub)
 
         Assert.Empty(_colErreurs)
+        Assert.Equal({"La date de début ne peut pas être vide."}, l_colMessages)
+        Assert.True(l_blnResteOuverte)
         Assert.Equal(#1/25/2026 8:00:00 AM#, Planning.IndusTache_GetDatesPlanification(True))
         Assert.Equal(#2/4/2026 8:00:00 AM#, Planning.IndusTache_GetDatesPlanification(False))
         Assert.Equal(10, Planning.SysRegistre.Delta_Jours_Ordonancement)
@@ -193,24 +207,47 @@ Public Class PlanificationTests
         Dim l_frmOrdo As frmOrdonnancementV3 = f_Ouvrir_Ordonnancement(True)
         Dim l_intNiveau As Integer = Planning.SysRegistre.QUALITE_RECHERCHE
         Dim l_oDeuxieme As COEFF_ORDO_V3 = Planning.SysRegistre.Get_Coefficient_Ordo_V3(l_intNiveau, 2)
+        Dim l_colMessages As New List(Of String)
+        Dim l_blnExperteUtilisable As Boolean = False
 
         f_Membre(Of TabControl)(l_frmOrdo, "Tab_Resultats").SelectedTab = f_Membre(Of TabPage)(l_frmOrdo, "tab_parametre")
         Application.DoEvents()
-        ' La fenêtre experte : nombre d'itérations changé, le premier jeu de coefficients supprimé
+        ' La fenêtre experte : nombre d'itérations changé, le premier jeu de coefficients supprimé,
+        ' un jeu ajouté
         f_Repondre(Sub() f_Cliquer_Bouton(l_frmOrdo, "btn_configuration"),
                    Sub(l_oForm)
-                       f_Membre(Of NumericUpDown)(l_oForm, "upd_nbIterMax").Value = 250
-                       f_Membre(Of DataGridView)(l_oForm, "gri_Coefficient").Rows(0).Selected = True
-                       f_Cliquer_Bouton(l_oForm, "ts_btn_Liste_Supprimer")
-                       f_Cliquer_Bouton(l_oForm, "btn_fermer")
+                       If TypeOf l_oForm Is frmDetailOrdoPoidsTabou Then
+                           ' Un poids nul, un laissé vide, chaque zone quittée ; un négatif refusé à l'OK
+                           ' (rien n'est enregistré), puis corrigé
+                           For Each l_tabSaisie As String() In {New String() {"txt_Cmax", "0.5"}, New String() {"txt_Lmax", "0"}, New String() {"txt_ETi", ""}, _
+                                                                New String() {"txt_EUi", "-0.5"}, New String() {"txt_EUi", "0.25"}}
+                               Dim l_oZone As CalreVo.Controls.VSTextBox = f_Membre(Of CalreVo.Controls.VSTextBox)(l_oForm, l_tabSaisie(0))
+                               f_Membre(Of TextBox)(l_oZone, "TextBox1").Text = l_tabSaisie(1)
+                               If l_tabSaisie(1).StartsWith("-") Then f_Cliquer_Bouton(l_oForm, "btn_OK") Else l_oZone.Validate()
+                           Next
+                           f_Cliquer_Bouton(l_oForm, "btn_OK")
+                       ElseIf l_oForm.GetType.Name = "MessageBoxForm" Then
+                           l_colMessages.Add(f_Texte(l_oForm))
+                       Else
+                           f_Membre(Of NumericUpDown)(l_oForm, "upd_nbIterMax").Value = 250
+                           f_Membre(Of DataGridView)(l_oForm, "gri_Coefficient").Rows(0).Selected = True
+                           f_Cliquer_Bouton(l_oForm, "ts_btn_Liste_Supprimer")
+                           f_Cliquer_Bouton(l_oForm, "ts_btn_Liste_Nouveau")
+                           l_blnExperteUtilisable = l_oForm.Enabled
+                           f_Cliquer_Bouton(l_oForm, "btn_fermer")
+                       End If
                    End Sub)
 
         Assert.Empty(_colErreurs)
         Assert.Equal(250, CInt(Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Ordonnancement, CType(l_intNiveau, eSousChapitreSysRegistre_Ordonnancement), eCleSysRegistre_Ordonnancement_V3_Niveau_Recherche.Nb_Iteration_Meme_Solution_Max)))
         Dim l_colJeux As COL_COEFF_ORDO_V3 = Planning.SysRegistre.Get_Tous_Coefficient_Ordo_V3(l_intNiveau)
-        Assert.Equal(7, l_colJeux.Count)
+        Assert.Equal(8, l_colJeux.Count)
         Assert.Equal(l_oDeuxieme.COEFF_LMAX, l_colJeux(0).COEFF_LMAX)
         Assert.Equal(l_oDeuxieme.COEFF_CMAX, l_colJeux(0).COEFF_CMAX)
+        ' Le jeu ajouté, le poids négatif refusé par sa zone
+        Assert.Equal({0.5D, 0D, 0D, 0.25D}, {l_colJeux(7).COEFF_CMAX, l_colJeux(7).COEFF_LMAX, l_colJeux(7).COEFF_ETI, l_colJeux(7).COEFF_EUI})
+        Assert.Equal({"La valeur doit être comprise entre 0 et 1."}, l_colMessages)
+        Assert.True(l_blnExperteUtilisable)
         ' La fenêtre experte fermée, celle de l'ordonnancement reprend la main
         Assert.True(l_frmOrdo.Enabled)
     End Sub
