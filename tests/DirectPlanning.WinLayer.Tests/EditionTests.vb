@@ -420,6 +420,26 @@ Public Class EditionTests
         f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
         Assert.Empty(_colErreurs)
         Assert.Equal(5, f_Nb_Taches(_oPlanning))
+
+        ' Par la boîte de report, en jours : 40 (au-delà du maximum) refusé par sa zone, une
+        ' quantité vide refusée, puis 2 jours
+        Dim l_colMessages As New List(Of String)
+        f_Selectionner(5)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_Plusieurs_Jours"),
+                   Sub(f)
+                       If f.GetType.Name = "MessageBoxForm" Then
+                           l_colMessages.Add(f_Texte(f))
+                           Exit Sub
+                       End If
+                       For Each l_strTexte As String In {"40", "", "2"}
+                           f_Membre(Of TextBox)(f_Membre(Of Object)(f, "txt_Report"), "TextBox1").Text = l_strTexte
+                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       Next
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal({"La valeur doit être comprise entre 0 et 31.", "Le champ 'Dans' doit être saisi"}, l_colMessages)
+        Assert.Equal(6, f_Nb_Taches(_oPlanning))
+        Assert.Equal(l_dteDebut.AddDays(2), f_Tache(6).DATE_DEBUT_TACHE)
     End Sub
 
     <Fact>
