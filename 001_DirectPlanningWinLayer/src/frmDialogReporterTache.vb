@@ -167,7 +167,8 @@ Public Class frmDialogReporterTache
     ''' Clique sur le bouton OK
     ''' </summary>
     Private Sub btn_OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_OK.Click
-        ' Une quantité que sa zone refuse (avec son message) garde la fenêtre ouverte : Mono clique OK malgré le refus
+        ' Une quantité que sa zone refuse (avec son message) garde la fenêtre ouverte : Mono clique
+        ' OK malgré le refus
         If Not (Type_Report = eTypeReport.DATE_HEURE) AndAlso Not txt_Report.Validate() Then Exit Sub
         If Formulaire_Controler() = True Then
             Me.DialogResult = Windows.Forms.DialogResult.OK
