@@ -466,10 +466,14 @@ Public Class VSDataGrid
     ''' Mono : la liste vide qui reçoit sa première ligne change la ligne courante de la grille avant
     ''' que celle-ci ait créé ses lignes (sauf la ligne d'ajout d'une grille modifiable) ; l'erreur,
     ''' que la DataView tait, laisse la grille bloquée sur la ligne 0. Abonné avant la liaison (voir
-    ''' DataSource), ce gestionnaire relie d'abord la grille à sa liste.
+    ''' DataSource), ce gestionnaire relie d'abord la grille à sa liste. La dernière ligne, courante,
+    ''' supprimée, la liste ne signale pas sa nouvelle position : la grille garderait une ligne
+    ''' qu'elle n'a plus et le clic suivant la bloquerait. Refresh la signale.
     ''' </summary>
     Private Sub f_Liste_Changee(ByVal sender As Object, ByVal e As ComponentModel.ListChangedEventArgs)
-        If Not sender Is MyBase.DataSource OrElse e.ListChangedType <> ComponentModel.ListChangedType.ItemAdded OrElse _oListe.Count <> 1 Then Return
+        If Not sender Is MyBase.DataSource Then Return
+        If e.ListChangedType = ComponentModel.ListChangedType.ItemDeleted AndAlso MyBase.CurrentRowIndex >= _oListe.Count Then f_Source().Refresh()
+        If e.ListChangedType <> ComponentModel.ListChangedType.ItemAdded OrElse _oListe.Count <> 1 Then Return
         If Not Me.ReadOnly AndAlso _oListe.AllowNew Then Return
         MyBase.DataSource = Nothing
         MyBase.DataSource = _oListe

@@ -340,6 +340,34 @@ Public Class ConfigurationTests
         Dim l_oListe As dsListeParametrable.LISTE_PARAMETRABLERow = _frmMain.Planning.dsListeParametrable.LISTE_PARAMETRABLE.Select("LIB_LISTE_PARAMETRABLE = 'En retard'").Cast(Of dsListeParametrable.LISTE_PARAMETRABLERow).Single
         Assert.Contains("<Uniq_Alerte_Retard>true</Uniq_Alerte_Retard>", l_oListe.SERIALIZE)
         Assert.Contains("En retard", f_Membre(Of RibbonButton)(_frmMain, "rbtAccueil_Recherche_Liste").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))
+
+        ' Dupliquée deux fois, puis la dernière des trois supprimée : un clic et un double-clic sur
+        ' la première ligne ouvrent la première liste
+        Dim l_colOuvertes As New List(Of String)
+        _frmMain.Planning.ModeSaisie = eModeSaisie.Modification
+        f_Repondre(Sub() f_Cliquer("rbtConfiguration_Listes"),
+                   Sub(p_oForm)
+                       If TypeOf p_oForm Is frmListeListesParametrables Then
+                           Dim l_oGrille As DataGrid = f_Membre(Of DataGrid)(p_oForm, "gri_Liste")
+                           f_Cliquer_Bouton(p_oForm, "ts_btn_Liste_Dupliquer")
+                           f_Cliquer_Bouton(p_oForm, "ts_btn_Liste_Dupliquer")
+                           l_oGrille.CurrentRowIndex = 2
+                           f_Cliquer_Bouton(p_oForm, "ts_btn_Liste_Supprimer")
+                           Dim l_rect As Rectangle = l_oGrille.GetCellBounds(0, 1)
+                           GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGrille, New Object() {New MouseEventArgs(MouseButtons.Left, 1, l_rect.X + 5, l_rect.Y + 5, 0)})
+                           f_Declencher(l_oGrille, "OnDoubleClick")
+                           f_Cliquer_Bouton(p_oForm, "btn_Fermer")
+                       ElseIf TypeOf p_oForm Is frmDetailListeParametrable Then
+                           l_colOuvertes.Add(f_Membre(Of VSTextBox)(p_oForm, "txt_Nom_liste").BoxText)
+                           f_Cliquer_Bouton(p_oForm, "btn_ts_Actions_Enregistrer")
+                           f_Cliquer_Bouton(p_oForm, "btn_Fermer")
+                       ElseIf p_oForm.GetType.Name = "MessageBoxForm" Then
+                           p_oForm.DialogResult = DialogResult.Yes
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(2, _frmMain.Planning.dsListeParametrable.LISTE_PARAMETRABLE.Select.Length)
+        Assert.Equal({"En retard (2)", "En retard (3)", "En retard"}, l_colOuvertes)
     End Sub
 
     <Fact>
