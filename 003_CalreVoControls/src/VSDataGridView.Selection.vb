@@ -316,11 +316,20 @@ Partial Public Class VSDataGridView
             _intLigneAncre = oTest.RowIndex
         End If
 
-        ' Cellule déjà sélectionnée avant le clic (la grille de Mono sélectionne aussi au clic droit)
+        ' Cellule déjà sélectionnée avant le clic. Au clic droit, la grille de Mono sélectionne la
+        ' cellule (ou la ligne) seule et met la cellule courante en édition : la sélection d'avant
+        ' est rendue, l'édition annulée (la terminer enregistrerait la valeur vide de sa liste)
         Dim blnSelectionnee As Boolean = oTest.Type = DataGridViewHitTestType.Cell AndAlso Me.Rows(oTest.RowIndex).Cells(oTest.ColumnIndex).Selected
+        Dim lstLignes As List(Of DataGridViewRow) = Me.SelectedRows.Cast(Of DataGridViewRow).ToList
+        Dim lstCellules As List(Of DataGridViewCell) = Me.SelectedCells.Cast(Of DataGridViewCell).ToList
         f_Debut_Selection()
         Try
             MyBase.OnMouseDown(e)
+            If e.Button = MouseButtons.Right Then
+                If Me.IsCurrentCellInEditMode Then Me.CancelEdit()
+                Me.ClearSelection()
+                If Me.SelectionMode = DataGridViewSelectionMode.FullRowSelect Then lstLignes.ForEach(Sub(o) o.Selected = True) Else lstCellules.ForEach(Sub(o) o.Selected = True)
+            End If
             If e.Button = MouseButtons.Left Then
                 f_Selection_Clic(oTest, blnAjout, blnEtendre)
             ElseIf e.Button = MouseButtons.Right AndAlso _blnAutomaticSelectionOnRightClick AndAlso oTest.Type = DataGridViewHitTestType.Cell Then

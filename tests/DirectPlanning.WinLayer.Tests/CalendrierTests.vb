@@ -42,6 +42,13 @@ Public Class CalendrierTests
                        Next
                        CType(l_oGrille.EditingControl, ComboBox).SelectedValue = "FERMEE"
                        l_oGrille.EndEdit()
+                       ' La semaine suivante de FRAISE1, cliquée, et celle de POSTE1 (Ctrl+clic), fermées
+                       ' par le menu de la première
+                       Dim l_intSuivante As Integer = f_Ligne(l_oGrille, LUNDI.AddDays(7))
+                       f_Clic_Cellule(l_oGrille, l_intSuivante, f_Colonne(l_oGrille, "FRAISE1_SEM"), MouseButtons.Left)
+                       l_oGrille.Rows(l_intSuivante).Cells("POSTE1_SEM").Selected = True
+                       l_oMenu = f_Menu_Cellule(l_oGrille, l_intSuivante, f_Colonne(l_oGrille, "FRAISE1_SEM")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Semaine Type")
+                       l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "FERMEE").PerformClick()
                        f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                    End Sub)
 
@@ -50,6 +57,7 @@ Public Class CalendrierTests
         Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
         Assert.False(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
         Assert.True(f_Travaille("POSTE1", LUNDI.AddHours(15)))
+        Assert.False(f_Travaille("POSTE1", LUNDI.AddDays(7).AddHours(15)))
         ' Replanifiée : la tâche commencée de TOUR1 passe à la semaine suivante
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(7))
 
@@ -130,6 +138,12 @@ Public Class CalendrierTests
                            Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
                            f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Copier sélection").PerformClick()
                            f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI.AddDays(7)), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Coller sélection").PerformClick()
+                           ' Puis sa ligne, sélectionnée par son en-tête, copiée par le menu de sa cellule
+                           ' courante et collée sur la semaine du 19 janvier
+                           f_Clic_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), -1, MouseButtons.Left)
+                           f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Copier lignes").PerformClick()
+                           f_Clic_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI.AddDays(14)), -1, MouseButtons.Left)
+                           f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI.AddDays(14)), f_Colonne(l_oGrille, "J1_LIB")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Coller lignes").PerformClick()
                            f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                        End If
                    End Sub)
@@ -137,6 +151,7 @@ Public Class CalendrierTests
         Assert.Empty(_colErreurs)
         Assert.False(f_Travaille("TOUR1", LUNDI.AddDays(7).AddHours(15)))
         Assert.True(f_Travaille("TOUR1", LUNDI.AddDays(8).AddHours(15)))
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddDays(14).AddHours(15)))
     End Sub
 
     <Fact>
