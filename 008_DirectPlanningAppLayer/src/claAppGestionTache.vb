@@ -235,7 +235,7 @@ Namespace DirectPlanning.AppLayer
 #Region "Validation et enregistrement"
 
         ''' <summary>
-        ''' Contrôles d'une tâche : une ressource (hors tâche à planifier) et une opération connues,
+        ''' Contrôles d'une tâche : une ressource (à planifier ou non) et une opération connues,
         ''' contraintes saisies cohérentes (eTypeErreur.Contrainte), arrêts pas plus longs que le
         ''' passage réalisé (eTypeErreur.DureeRestante). Une nouvelle tâche dont l'identifiant est
         ''' pris en prend un libre quand la gestion automatique des identifiants est active.
@@ -251,9 +251,9 @@ Namespace DirectPlanning.AppLayer
         Protected Overrides Function f_Controler(ByRef p_intErreur As Integer) As Boolean
             If _blnASupprimer Then Return True
             With Enregistrement
-                If Not A_Planifier AndAlso Code_Ressource.Length = 0 Then
+                If Code_Ressource.Length = 0 Then
                     p_intErreur = eTypeErreur.aucune
-                    f_Message("Une tâche planifiée doit être placée sur une ressource.", MessageBoxIcon.Error)
+                    f_Message("Une tâche doit être placée sur une ressource.", MessageBoxIcon.Error)
                     Return False
                 End If
                 If Not .IsCOD_RESSOURCENull AndAlso .COD_RESSOURCE.Length > 0 AndAlso _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(.COD_RESSOURCE) Is Nothing Then

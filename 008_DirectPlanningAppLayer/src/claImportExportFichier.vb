@@ -15,8 +15,8 @@ Namespace DirectPlanning.AppLayer
     ''' DATE_DEBUT_PLUS_TOT_SAISIE, DATE_FIN_PLUS_TARD_SAISIE, FLAG_TACHE_A_PLANIFIER, MEMO_TACHE,
     ''' COD_ENTITE_1..10, DONNEE_PARAM_1..10, ELEMENT_TECHNIQUE_1..20 (dates yyyy-MM-dd HH:mm ou
     ''' dd/MM/yyyy HH:mm, nombres au point ou à la virgule). Une tâche inconnue est créée (à
-    ''' planifier sans ressource), une tâche connue mise à jour (sauf verrouillée) ; une zone
-    ''' invalide est ignorée et la tâche marquée à contrôler. Le fichier traité part dans
+    ''' planifier sur la première ressource), une tâche connue mise à jour (sauf verrouillée) ;
+    ''' une zone invalide est ignorée et la tâche marquée à contrôler. Le fichier traité part dans
     ''' histo\aaaa.MM.jj-HH.mm ; le déroulement est écrit dans journal.log (dossier du registre).
     ''' Export (à chaque enregistrement) : export_taches.csv (version 1), export_taches_detail.csv
     ''' et export_liens.csv (version 2), export_charge.csv et export_charge_hebdo.csv (charge par
@@ -205,7 +205,6 @@ Namespace DirectPlanning.AppLayer
             If l_blnNouvelle Then
                 l_oGestion.Ajouter()
                 l_oGestion.Identifiant_ERP = l_strCle
-                l_oGestion.ChangeCodeRessource(String.Empty)
                 l_oGestion.Non_Planifier()
             Else
                 l_oGestion.Charger(CType(l_tabExistantes(0), dsTache.TACHERow).ID_TACHE, False)

@@ -177,7 +177,7 @@ Partial Public Class VcGantt
 
     ''' <summary>
     ''' Couleur de la couche pour ce noeud : entrée de sa table de correspondance, sinon la valeur
-    ''' ARGB du champ, sinon sa couleur par défaut ; vide pour « sans couleur ».
+    ''' ARGB du champ, sinon sa couleur par défaut.
     ''' </summary>
     Friend Function Couleur_Couche(ByVal p_oNoeud As VcNode, ByVal p_oCouche As VcLayer) As Color
         If p_oCouche.ChampCouleur < 0 Then Return p_oCouche.CouleurParDefaut
@@ -190,7 +190,6 @@ Partial Public Class VcGantt
         End If
         Dim dblValeur As Double
         If LireNombre(strValeur, dblValeur) AndAlso dblValeur >= Integer.MinValue AndAlso dblValeur <= UInteger.MaxValue Then
-            If dblValeur = VALEUR_SANS_COULEUR Then Return Color.Empty
             Dim lngValeur As Long = CLng(dblValeur)
             If lngValeur > Integer.MaxValue Then lngValeur -= &H100000000L
             Return Color.FromArgb(CInt(lngValeur))

@@ -18,8 +18,6 @@ Public Class VcGantt
     Friend Const CHAMP_LIEN_VISIBLE As Integer = 5
     ''' <summary>Nombre de champs d'un noeud créé à la souris.</summary>
     Private Const NB_CHAMPS_NOEUD As Integer = 56
-    ''' <summary>Valeur de couleur « sans couleur » des champs de couleur.</summary>
-    Friend Const VALEUR_SANS_COULEUR As Integer = -99999999
 
     Private Const HAUTEUR_ECHELLE_BASE As Integer = 36
     Private Const HAUTEUR_ENTETE_GROUPE As Integer = 18

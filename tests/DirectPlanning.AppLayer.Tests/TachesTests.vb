@@ -90,11 +90,11 @@ Public Class TachesTests
         Assert.Equal(0.0, l_oTache.Quantite_Prevue)
         Assert.Equal(String.Empty, l_oTache.Code_Activite)
 
-        ' Sans machine, la tâche planifiée est refusée ; à planifier, elle peut attendre la sienne
+        ' Sans machine, la tâche est refusée, planifiée comme à planifier
         Assert.True(l_oTache.ChangeCodeRessource(""))
         Assert.False(l_oTache.Valider())
         Assert.True(l_oTache.Non_Planifier())
-        Assert.True(l_oTache.Valider())
+        Assert.False(l_oTache.Valider())
     End Sub
 
     <Fact>

@@ -268,6 +268,14 @@ Public Class ConfigurationTests
         Assert.Equal({"Client", "Code client", "Libellé client"}, {l_oConfig.LABEL_ENTITE, l_oConfig.LABEL_COD_ENTITE, l_oConfig.LABEL_LIB_ENTITE})
         Assert.Equal("Commande", _frmMain.Planning.dsConfigEntite.CONFIG_ENTITE.FindByNUM_ENTITE(2).LABEL_ENTITE)
         Assert.Contains("Client", f_Membre(Of RibbonButton)(_frmMain, "rbtEntites_Entites").DropDownItems.Cast(Of RibbonItem).Select(Function(b) b.Text))
+
+        ' Les tâches colorées par client (aucune n'en a) : la barre de la tâche 2 cliquée la choisit
+        Dim l_oCouleur As RibbonComboBox = f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Couleur")
+        l_oCouleur.GetType.GetMethod("f_Choisir", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oCouleur, {l_oCouleur.DropDownItems.First(Function(i) i.Value = "ENTITE_1")})
+        f_Gantt().Action_Aller_UneDate(#1/5/2026#)
+        Dim l_oBarre As Rectangle = f_Gantt().Gantt.GetType.GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f_Gantt().Gantt, {f_Gantt().Gantt.GetNodeByID(2)})
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f_Gantt().Gantt, {New MouseEventArgs(MouseButtons.Left, 1, l_oBarre.X + 5, l_oBarre.Y + l_oBarre.Height \ 2, 0)})
+        Assert.Equal(2, _frmMain.Planning.Tache_Courante.ID_TACHE)
     End Sub
 
     <Fact>

@@ -131,24 +131,29 @@ Public Class EditionTests
         Assert.NotNull(_frmGantt.Gantt.GetNodeByID(6))
         Assert.Equal("Ajout d'une tache", _oPlanning.Historique.Designation_Defaire)
 
-        ' La boîte de la machine vidée : la fiche refuse la tâche (message) et rien n'est créé
-        f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
-                   Sub(f)
-                       If TypeOf f Is frmDetailTache Then
-                           Dim l_oMachine As Control = f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "ctl_Ressource")
-                           f_Membre(Of TextBox)(l_oMachine, "_txtCode").Text = ""
-                           l_oMachine.GetType.GetMethod("f_Valider_Saisie", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oMachine, Nothing)
-                           f_Membre(Of Button)(f, "btn_OK").PerformClick()
-                           _colFenetres.Add("frmDetailTache:" & f.DialogResult.ToString)
-                           f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
-                       Else
-                           f_Repondre_Message(f, "OK")
-                       End If
-                   End Sub)
-        Assert.Empty(_colErreurs)
-        Assert.Contains("frmDetailTache:None", _colFenetres)
-        Assert.Equal(6, f_Nb_Taches(_oPlanning))
-        Assert.Empty(_oPlanning.dsTache.TACHE.Select("COD_RESSOURCE IS NULL"))
+        ' La boîte de la machine vidée, la tâche planifiée puis à planifier : la fiche refuse la
+        ' tâche (message) et rien n'est créé
+        For Each l_blnAPlanifier As Boolean In {False, True}
+            _colFenetres.Clear()
+            f_Repondre(Sub() f_Cliquer("rbtEdition_Creer_Tache"),
+                       Sub(f)
+                           If TypeOf f Is frmDetailTache Then
+                               Dim l_oMachine As Control = f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "ctl_Ressource")
+                               f_Membre(Of TextBox)(l_oMachine, "_txtCode").Text = ""
+                               l_oMachine.GetType.GetMethod("f_Valider_Saisie", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oMachine, Nothing)
+                               f_Membre(Of Object)(f_Membre(Of Object)(f, "_ctlDetailTache"), "chk_APlanifier").Checked = l_blnAPlanifier
+                               f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                               _colFenetres.Add("frmDetailTache:" & f.DialogResult.ToString)
+                               f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                           Else
+                               f_Repondre_Message(f, "OK")
+                           End If
+                       End Sub)
+            Assert.Empty(_colErreurs)
+            Assert.Contains("frmDetailTache:None", _colFenetres)
+            Assert.Equal(6, f_Nb_Taches(_oPlanning))
+            Assert.Empty(_oPlanning.dsTache.TACHE.Select("COD_RESSOURCE IS NULL"))
+        Next
 
         ' Aucune tâche choisie, « Créer une tâche » du menu du diagramme ouvert sur la ligne de la
         ' fraiseuse : la tâche est créée sur la fraiseuse
