@@ -58,6 +58,8 @@ Public MustInherit Class VSBaseBox
     Private _blnValidatedEnCours As Boolean = False
     ' Saisie contrôlée par la boîte avant sa zone de texte (Mono) : la zone ne la contrôle pas de nouveau
     Private _strSaisieControlee As String = Nothing
+    ' Saisie refusée avec son message : Mono la contrôle de nouveau sans qu'elle ait changé
+    Private _strSaisieRefusee As String = Nothing
 
     ''' <summary>
     ''' Images des boutons sans image propre, lues une fois dans resImages.
@@ -119,6 +121,7 @@ Public MustInherit Class VSBaseBox
         Set(ByVal Value As String)
             If Value Is Nothing Then Value = ""
             _strBoxText = Value
+            _strSaisieRefusee = Nothing
             Me.TextBox1.Text = Value
         End Set
     End Property
@@ -434,9 +437,12 @@ Public MustInherit Class VSBaseBox
     End Function
 
     ''' <summary>
-    ''' Montre un message de saisie refusée, titré du libellé du contrôle.
+    ''' Montre un message de saisie refusée, titré du libellé du contrôle, une fois par saisie, et
+    ''' aucun pour le texte accepté que personne n'a saisi (Validate d'une boîte remplie par le code).
     ''' </summary>
     Protected Sub f_Afficher_Message(ByVal p_strMessage As String)
+        If Me.TextBox1.Text = _strBoxText OrElse Me.TextBox1.Text = _strSaisieRefusee Then Exit Sub
+        _strSaisieRefusee = Me.TextBox1.Text
         MsgBox(p_strMessage, MsgBoxStyle.Exclamation, Me.LabelText)
     End Sub
 

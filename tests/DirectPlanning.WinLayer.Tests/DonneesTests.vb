@@ -336,6 +336,22 @@ Public Class DonneesTests
         Dim l_oFraise As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
         Assert.Equal({2, 100, 50, 80, 2}, {l_oFraise.TYPE_IMPOSITION_CADENCE, l_oFraise.CADENCE, l_oFraise.QUANTITE_2, l_oFraise.CADENCE_2, l_oFraise.TYPE_IMPOSITION_DUREE_REGLAGE})
         Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+
+        ' POSTE1, la cadence par élément technique : ses cadences fermées après la cadence par
+        ' défaut saisie, puis rouvertes et fermées sans changement, sans aucun message
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           f_Compatible(f, "POSTE1")
+                                           f_Membre(Of RadioButton)(f, "rdo_Cadence_Plage_1_Tech").Checked = True
+                                           f_Cliquer_Bouton(f, "btn_Cadence_Plage_1_Tech")
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub},
+            {"frmSaisieCadence", Sub(f)
+                                     f_Saisir(f, "txt_Cadence_1", "40")
+                                     f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cadence_1").Validate()
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub}})
+        Assert.DoesNotContain("MessageBoxForm", _colFenetres)
     End Sub
 
     ''' <summary>

@@ -421,8 +421,8 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Equal(5, f_Nb_Taches(_oPlanning))
 
-        ' Par la boîte de report, en jours : 40 (au-delà du maximum) refusé par sa zone, une
-        ' quantité vide refusée, puis 2 jours
+        ' Par la boîte de report, en jours : 40 (au-delà du maximum) refusé par sa zone quittée puis
+        ' à l'OK, d'un seul message, une quantité vide refusée, puis 2 jours
         Dim l_colMessages As New List(Of String)
         f_Selectionner(5)
         f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_Plusieurs_Jours"),
@@ -432,7 +432,7 @@ Public Class EditionTests
                            Exit Sub
                        End If
                        For Each l_strTexte As String In {"40", "", "2"}
-                           f_Membre(Of TextBox)(f_Membre(Of Object)(f, "txt_Report"), "TextBox1").Text = l_strTexte
+                           f_Saisir(f_Membre(Of Object)(f, "txt_Report"), l_strTexte)
                            f_Membre(Of Button)(f, "btn_OK").PerformClick()
                        Next
                    End Sub)

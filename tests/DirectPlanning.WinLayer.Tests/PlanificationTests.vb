@@ -227,13 +227,14 @@ Public Class PlanificationTests
         f_Repondre(Sub() f_Cliquer_Bouton(l_frmOrdo, "btn_configuration"),
                    Sub(l_oForm)
                        If TypeOf l_oForm Is frmDetailOrdoPoidsTabou Then
-                           ' Un poids nul, un laissé vide, chaque zone quittée ; un négatif refusé à l'OK
-                           ' (rien n'est enregistré), puis corrigé
+                           ' Un poids nul, un laissé vide, chaque zone quittée ; un négatif refusé en quittant
+                           ' sa zone puis à l'OK, d'un seul message (rien n'est enregistré), puis corrigé
                            For Each l_tabSaisie As String() In {New String() {"txt_Cmax", "0.5"}, New String() {"txt_Lmax", "0"}, New String() {"txt_ETi", ""}, _
                                                                 New String() {"txt_EUi", "-0.5"}, New String() {"txt_EUi", "0.25"}}
                                Dim l_oZone As CalreVo.Controls.VSTextBox = f_Membre(Of CalreVo.Controls.VSTextBox)(l_oForm, l_tabSaisie(0))
                                f_Membre(Of TextBox)(l_oZone, "TextBox1").Text = l_tabSaisie(1)
-                               If l_tabSaisie(1).StartsWith("-") Then f_Cliquer_Bouton(l_oForm, "btn_OK") Else l_oZone.Validate()
+                               l_oZone.Validate()
+                               If l_tabSaisie(1).StartsWith("-") Then f_Cliquer_Bouton(l_oForm, "btn_OK")
                            Next
                            f_Cliquer_Bouton(l_oForm, "btn_OK")
                        ElseIf l_oForm.GetType.Name = "MessageBoxForm" Then
