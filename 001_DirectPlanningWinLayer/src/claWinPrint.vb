@@ -151,21 +151,27 @@ Public Class claWinPrint
 
     ''' <summary>Aperçu avant impression du document.</summary>
     Public Sub Ouvrir_Apercu()
+        ' L'aperçu et le dialogue d'impression de Mono laissent au document leur contrôleur, que
+        ' l'impression ou l'aperçu qui suit reprendrait : celui d'avant est remis
+        Dim l_oControleur As PrintController = _oDocument.PrintController
         Using l_oApercu As New PrintPreviewDialog
             l_oApercu.Document = _oDocument
             l_oApercu.UseAntiAlias = True
             If Not _blnAjustementVisible Then l_oApercu.PrintPreviewControl.Zoom = 1
             l_oApercu.ShowDialog()
         End Using
+        _oDocument.PrintController = l_oControleur
     End Sub
 
     ''' <summary>Impression du document après le choix de l'imprimante.</summary>
     Public Sub Impression_Directe()
+        Dim l_oControleur As PrintController = _oDocument.PrintController
         Using l_oDialogue As New PrintDialog
             l_oDialogue.Document = _oDocument
             l_oDialogue.UseEXDialog = True
             If l_oDialogue.ShowDialog() = DialogResult.OK Then _oDocument.Print()
         End Using
+        _oDocument.PrintController = l_oControleur
     End Sub
 #End Region
 

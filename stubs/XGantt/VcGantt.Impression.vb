@@ -11,6 +11,8 @@ Partial Public Class VcGantt
 
     Private _intPageImprimee As Integer
     Private _blnImpressionPreparee As Boolean
+    ' Largeur du diagramme le temps du dessin d'une page (0 : celle du contrôle)
+    Private _intLargeurImpression As Integer
 
 #End Region
 
@@ -37,6 +39,9 @@ Partial Public Class VcGantt
     End Sub
 
     Public Sub ShowPrintDialog()
+        ' Le dialogue d'impression de Mono laisse au document son contrôleur à fenêtre d'état, que
+        ' l'aperçu ou l'impression qui suit reprendrait : celui d'avant est remis
+        Dim oControleur As PrintController = f_Document().PrintController
         Try
             Using oDialogue As New PrintDialog
                 oDialogue.Document = f_Document()
@@ -45,6 +50,8 @@ Partial Public Class VcGantt
             End Using
         Catch ex As Exception
             Signaler_Erreur(ex)
+        Finally
+            f_Document().PrintController = oControleur
         End Try
     End Sub
 
@@ -77,8 +84,8 @@ Partial Public Class VcGantt
     End Sub
 
     ''' <summary>
-    ''' Une page : une hauteur de diagramme (toutes les lignes page après page, la vue
-    ''' horizontale actuelle), réduite à la largeur de la page, et le cartouche en bas.
+    ''' Une page : une hauteur de diagramme (toutes les lignes page après page, toute l'échelle de
+    ''' temps : la période à imprimer), réduite à la largeur de la page, et le cartouche en bas.
     ''' </summary>
     Private Sub f_Imprimer_Page(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Disposer()
@@ -108,14 +115,20 @@ Partial Public Class VcGantt
         End Using
 
         ' Diagramme
-        Using oImage As New Bitmap(Math.Max(1, ClientSize.Width), Math.Max(1, ClientSize.Height))
+        Dim dteVue As Date = _dteVue
+        Dim intLargeur As Integer = Math.Max(1, CInt(X_Date(_dteEchelleFin, _dteEchelleDebut)))
+        Using oImage As New Bitmap(Largeur_Table() + intLargeur, Math.Max(1, ClientSize.Height))
             Try
                 _intDecalageVertical = _intPageImprimee * intHauteurPage
+                _dteVue = _dteEchelleDebut
+                _intLargeurImpression = intLargeur
                 Using g As Graphics = Graphics.FromImage(oImage)
                     Dessiner(g)
                 End Using
             Finally
                 _intDecalageVertical = intDecalage
+                _dteVue = dteVue
+                _intLargeurImpression = 0
             End Try
             Dim sngEchelle As Single = Math.Min(oZone.Width / CSng(oImage.Width), (oZone.Height - sngCartouche) / CSng(oImage.Height))
             e.Graphics.DrawImage(oImage, oZone.Left, oZone.Top, oImage.Width * sngEchelle, oImage.Height * sngEchelle)

@@ -1032,7 +1032,7 @@ Public Class VcGantt
         Dim intGauche As Integer = Largeur_Table()
         Dim intHaut As Integer = Hauteur_Echelle()
         Return New Rectangle(intGauche, intHaut, _
-                             Math.Max(1, ClientSize.Width - intGauche - SystemInformation.VerticalScrollBarWidth), _
+                             If(_intLargeurImpression > 0, _intLargeurImpression, Math.Max(1, ClientSize.Width - intGauche - SystemInformation.VerticalScrollBarWidth)), _
                              Math.Max(1, ClientSize.Height - intHaut - SystemInformation.HorizontalScrollBarHeight))
     End Function
 

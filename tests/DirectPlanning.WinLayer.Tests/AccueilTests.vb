@@ -376,6 +376,10 @@ Public Class AccueilTests
         Dim l_dteAvant As Date = Now.AddSeconds(-2)
         f_Repondre(Sub() l_oExport.DropDownItems(0).PerformClick())
         Assert.Contains(Directory.GetFiles(Path.GetTempPath(), "Classeur*.xlsx"), Function(f) File.GetLastWriteTime(f) >= l_dteAvant)
+
+        ' Aperçu de la liste : l'impression qui suit va à l'imprimante, pas à l'aperçu
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(l_frmRecherche, "mnu_Apercu").PerformClick())
+        Assert.False(f_Membre(Of Printing.PrintDocument)(l_frmRecherche, "PrintDocument1").PrintController.IsPreview)
         Assert.Empty(_colErreurs)
     End Sub
 

@@ -369,19 +369,40 @@ Public Class FichiersTests
         Dim l_frmGantt As frmGanttIndus = f_Gantt()
         Dim l_dteDebut As Date = l_frmGantt.Gantt.TimeScaleStart
         Dim l_colFenetres As New List(Of String)
+        Dim l_oDocument As Printing.PrintDocument = f_Membre(Of Printing.PrintDocument)(l_frmGantt.Gantt.Printer, "Document")
+        Dim l_colApercus As New List(Of Boolean)
+        Dim l_intSousLaPeriode As Integer = -1
 
+        ' Une impression (arrêtée à son début : aucune imprimante), puis l'aperçu, qui dessine pour
+        ' l'aperçu
+        AddHandler l_oDocument.BeginPrint, Sub(s, e)
+                                               l_colApercus.Add(l_oDocument.PrintController.IsPreview)
+                                               e.Cancel = Not l_colApercus.Last
+                                           End Sub
+        f_Repondre(Sub() f_Cliquer("rbtMenu_Imprimer"), Sub(f) If TypeOf f Is frmDialogImpGantt Then f_Cliquer_Bouton(f, "btn_OK") Else f_Membre(Of Button)(f_Membre(Of Object)(f, "owner"), "accept_button").PerformClick())
+        ' L'aperçu d'un mois : sa page le tient dans sa largeur (une bande basse), pas la vue de l'écran
         f_Repondre(Sub() f_Cliquer("rbtMenu_Impression_Apercu"),
                    Sub(f)
                        l_colFenetres.Add(f.GetType.Name & ":" & f_Texte(f))
-                       If TypeOf f Is frmDialogImpGantt Then f_Cliquer_Bouton(f, "btn_OK")
+                       If TypeOf f Is frmDialogImpGantt Then
+                           f_Membre(Of Object)(f, "dat_DateFIn").BoxDate = f_Membre(Of Object)(f, "dat_DateDebut").BoxDate.AddMonths(1)
+                           f_Cliquer_Bouton(f, "btn_OK")
+                       ElseIf TypeOf f Is PrintPreviewDialog Then
+                           Using l_oPage As New Bitmap(1100, 850), l_g As Graphics = Graphics.FromImage(l_oPage)
+                               GetType(Printing.PrintDocument).GetMethod("OnPrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oDocument, New Object() {New Printing.PrintPageEventArgs(l_g, New Rectangle(50, 50, 1000, 750), New Rectangle(0, 0, 1100, 850), Nothing)})
+                               l_intSousLaPeriode = l_oPage.GetPixel(60, 250).A
+                           End Using
+                       End If
                    End Sub)
         Assert.Empty(_colErreurs)
         Assert.Equal("frmDialogImpGantt:Aperçu avant impression", l_colFenetres.First)
         Assert.Contains(l_frmGantt.FormStatus.AffichageActif.Enregistrement.LIB_MODE_AFFICHAGE, l_frmGantt.Gantt.BorderArea.BorderBox(NETRONIC.XGantt.VcBorderBoxPosition.vcCenter).Text(1))
         Assert.Equal("PrintPreviewDialog", l_colFenetres(1).Split(":"c)(0))
         Assert.Equal(l_dteDebut, l_frmGantt.Gantt.TimeScaleStart)
+        Assert.Equal(New Boolean() {False, True}, l_colApercus.Distinct)
+        Assert.Equal(0, l_intSousLaPeriode)
         ' L'impression qui suit va à l'imprimante, pas à l'aperçu
-        Assert.False(f_Membre(Of Printing.PrintDocument)(l_frmGantt.Gantt.Printer, "Document").PrintController.IsPreview)
+        Assert.False(l_oDocument.PrintController.IsPreview)
     End Sub
 
 #End Region

@@ -183,6 +183,7 @@ Public Class PlanificationTests
         Dim l_colDispo As New List(Of Double)
         Dim l_dteDebut As Date = Date.UtcNow.AddSeconds(-1)
         Dim l_strExport As String = Nothing
+        Dim l_blnApercu As Boolean = True
 
         ' Les semaines visibles du Gantt sont celles des tâches
         l_frmGantt.Action_Aller_UneDate(#1/5/2026#)
@@ -199,6 +200,7 @@ Public Class PlanificationTests
                        f_Repondre(Sub() f_Membre(Of ToolStripSplitButton)(l_oForm, "btn_ts_Actions_Export").DropDownItems(0).PerformClick())
                        l_strExport = Directory.GetFiles(Path.GetTempPath(), "Classeur*.xlsx").FirstOrDefault(Function(f) File.GetLastWriteTimeUtc(f) >= l_dteDebut)
                        f_Repondre(Sub() f_Cliquer_Bouton(l_oForm, "btn_Apercu"))
+                       l_blnApercu = f_Membre(Of Printing.PrintDocument)(l_oForm, "PrintDocument1").PrintController.IsPreview
                        l_oForm.Close()
                    End Sub)
         If l_strExport IsNot Nothing Then File.Delete(l_strExport)
@@ -210,6 +212,8 @@ Public Class PlanificationTests
         Assert.Equal(l_colCapacite.Select(Function(c, i) c - l_colCharge(i)), l_colDispo)
         Assert.NotNull(l_strExport)
         Assert.Contains("PrintPreviewDialog", _colFenetres)
+        ' L'impression qui suit l'aperçu va à l'imprimante
+        Assert.False(l_blnApercu)
     End Sub
 
     <Fact>
