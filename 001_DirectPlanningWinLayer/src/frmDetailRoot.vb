@@ -52,8 +52,6 @@ Public Class frmDetailRoot
     Public Overridable Function Formulaire_Configurer_Identifiant(ByVal p_Mode As eModeSaisie, ByVal p_Identifiant As Integer) As Boolean
         If Not Formulaire_Configurer(p_Mode) Then Return False
         _IdModif = p_Identifiant
-        Formulaire_Agencer()
-        Formulaire_Localiser()
         _blnChargementEnAttente = True
         Return True
     End Function

@@ -85,6 +85,17 @@ Public Class VsDataGridViewCell
         End If
     End Sub
 
+    ''' <summary>
+    ''' Sous Mono, la grille reprend aussi la valeur d'une édition que l'utilisateur n'a pas changée
+    ''' (0 pour une liste où rien n'est choisi) : la cellule garde alors la sienne.
+    ''' </summary>
+    Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+        Dim oEdition As IDataGridViewEditingControl = TryCast(If(Me.IsInEditMode, Me.DataGridView.EditingControl, Nothing), IDataGridViewEditingControl)
+        If oEdition IsNot Nothing AndAlso Not oEdition.EditingControlValueChanged _
+            AndAlso Object.Equals(value, Me.ParseFormattedValue(Me.EditedFormattedValue, Me.InheritedStyle, Nothing, Nothing)) Then Return False
+        Return MyBase.SetValue(rowIndex, value)
+    End Function
+
 #End Region
 
 #Region "Fonctions"

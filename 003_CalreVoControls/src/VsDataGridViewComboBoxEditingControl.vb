@@ -128,6 +128,8 @@ Public Class VsDataGridViewComboBoxEditingControl
         End Get
         Set(ByVal value As Object)
             If value Is Nothing Then Me.Text = String.Empty Else Me.Text = value.ToString
+            ' Mono le donne après PrepareEditingControlForEdit : ce n'est pas un choix de l'utilisateur
+            _blnValeurModifiee = False
         End Set
     End Property
 

@@ -104,6 +104,10 @@ Public Class CalendrierTests
                            f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
                            Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                           ' La liste du lundi ouverte d'un second clic, puis laissée sans choix
+                           For l_intClic As Integer = 1 To 2
+                               f_Clic_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB"), MouseButtons.Left)
+                           Next
                            Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, l_colJours.Dequeue)).
                                Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Jour Type")
                            l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "CHOME").PerformClick()
@@ -118,6 +122,9 @@ Public Class CalendrierTests
         Assert.True(f_Travaille("FRAISE1", LUNDI.AddHours(15)))
         Assert.False(f_Travaille("FRAISE1", LUNDI.AddDays(1).AddHours(15)))
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
+        ' Le lundi de FRAISE1, dont la liste a été laissée sans choix, n'a pas de jour exceptionnel
+        Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = Planning.dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE("FRAISE1", LUNDI)
+        Assert.Equal("", Planning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(l_oSemaine.COD_SEMAINE_EXCEPTIONNELLE).J1_COD_JOUR_TYPE)
 
         ' Le lundi chômé copié, puis collé sur le lundi suivant
         f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Detail"),

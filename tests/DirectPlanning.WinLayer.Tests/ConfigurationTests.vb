@@ -274,6 +274,7 @@ Public Class ConfigurationTests
     Public Sub J64_Mode_Affichage_Duplique_Et_Renomme()
         Dim l_oModes As dsModeAffichage.MODE_AFFICHAGEDataTable = _frmMain.Planning.dsModeAffichage.MODE_AFFICHAGE
         Dim l_intModes As Integer = l_oModes.Rows.Count
+        Dim l_intTailles As Integer
 
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Affichage"),
                    Sub(p_oForm)
@@ -283,13 +284,16 @@ Public Class ConfigurationTests
                            f_Membre(Of Button)(p_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf p_oForm Is frmDetailModeAffichage Then
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Lib").BoxText = "Vue atelier"
+                           l_intTailles = f_Membre(Of ComboBox)(p_oForm, "cbo_Taille_Texte").Items.Count
                            f_Membre(Of ComboBox)(p_oForm, "cbo_Taille_Texte").SelectedIndex = 4
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
                        End If
                    End Sub)
 
-        ' Un mode de plus, copie du standard sous son nouveau nom, proposé par le ruban
+        ' Les cinq tailles de texte listées une fois ; un mode de plus, copie du standard sous son
+        ' nouveau nom, proposé par le ruban
         Assert.Empty(_colErreurs)
+        Assert.Equal(5, l_intTailles)
         Assert.Equal(l_intModes + 1, l_oModes.Rows.Count)
         Dim l_oCopie As dsModeAffichage.MODE_AFFICHAGERow = l_oModes.Select("LIB_MODE_AFFICHAGE = 'Vue atelier'").Cast(Of dsModeAffichage.MODE_AFFICHAGERow).Single
         Dim l_oStandard As dsModeAffichage.MODE_AFFICHAGERow = l_oModes.FindByID_MODE_AFFICHAGE(1)
