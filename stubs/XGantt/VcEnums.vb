@@ -197,8 +197,10 @@ Public Enum VcHorizontalAlignment
     Left = vcLeftAligned
     hrLeft = vcLeftAligned
     hrRight = 1
-    ''' <summary>Centré.</summary>
-    vcHorizontalAlignDefault = 2
+    ''' <summary>Centré (clic dans la vue globale).</summary>
+    vcCenterAligned = 2
+    ''' <summary>À gauche : une vue remise à la date de son début y reprend.</summary>
+    vcHorizontalAlignDefault = vcLeftAligned
     vcGANTTDefaultHorizontalAlign = vcHorizontalAlignDefault
 End Enum
 

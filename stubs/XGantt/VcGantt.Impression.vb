@@ -197,7 +197,7 @@ Partial Public Class VcGantt
     ''' </summary>
     Friend Sub Centrer_Apercu(ByVal p_oZone As Rectangle, ByVal p_oPoint As Point)
         Dim dblMinutes As Double = (_dteEchelleFin - _dteEchelleDebut).TotalMinutes
-        ScrollToDate(_dteEchelleDebut.AddMinutes(dblMinutes * (p_oPoint.X - p_oZone.Left) / Math.Max(1, p_oZone.Width)), VcHorizontalAlignment.vcHorizontalAlignDefault, 0)
+        ScrollToDate(_dteEchelleDebut.AddMinutes(dblMinutes * (p_oPoint.X - p_oZone.Left) / Math.Max(1, p_oZone.Width)), VcHorizontalAlignment.vcCenterAligned, 0)
         _intDecalageVertical = CInt(_intHauteurTotale * (p_oPoint.Y - p_oZone.Top) / Math.Max(1, p_oZone.Height)) - Zone_Diagramme().Height \ 2
         f_Synchroniser_Defilements()
         Rafraichir(False)

@@ -372,6 +372,8 @@ Public Class FichiersTests
         Dim l_oDocument As Printing.PrintDocument = f_Membre(Of Printing.PrintDocument)(l_frmGantt.Gantt.Printer, "Document")
         Dim l_colApercus As New List(Of Boolean)
         Dim l_intSousLaPeriode As Integer = -1
+        Dim l_dteVue As Date, l_dteVueApres As Date, l_dteFin As Date
+        l_frmGantt.Gantt.GetCurrentViewDates(l_dteVue, l_dteFin)
 
         ' Une impression (arrêtée à son début : aucune imprimante), puis l'aperçu, qui dessine pour
         ' l'aperçu
@@ -399,6 +401,9 @@ Public Class FichiersTests
         Assert.Contains(l_frmGantt.FormStatus.AffichageActif.Enregistrement.LIB_MODE_AFFICHAGE, l_frmGantt.Gantt.BorderArea.BorderBox(NETRONIC.XGantt.VcBorderBoxPosition.vcCenter).Text(1))
         Assert.Equal("PrintPreviewDialog", l_colFenetres(1).Split(":"c)(0))
         Assert.Equal(l_dteDebut, l_frmGantt.Gantt.TimeScaleStart)
+        ' La vue revient à son début d'avant l'impression et l'aperçu
+        l_frmGantt.Gantt.GetCurrentViewDates(l_dteVueApres, l_dteFin)
+        Assert.Equal(l_dteVue, l_dteVueApres)
         Assert.Equal(New Boolean() {False, True}, l_colApercus.Distinct)
         Assert.Equal(0, l_intSousLaPeriode)
         ' L'impression qui suit va à l'imprimante, pas à l'aperçu
