@@ -430,6 +430,8 @@ Public Class claTraitement : Implements IDisposable
             ' The local copy has a fixed name per planning, so each hourly autosave replaces the
             ' previous one. Only the copy in the backup folder is timestamped.
             strReponse = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TelviRia\DirectPlanning 2\Backup\" & strReponse & ".autosave.dpl2"
+            ' Le dossier de la sauvegarde automatique manque sur un profil neuf
+            Directory.CreateDirectory(Path.GetDirectoryName(strReponse))
             sender = New claFichierDP(_oPlanning)
             sender.Type_Fichier = CStr(2)
             sender.Titre_Document = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information, eSousChapitreSysRegistre_Information.Base, eCleSysRegistre_Information_Base.Libelle))

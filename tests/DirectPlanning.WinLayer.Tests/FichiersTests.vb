@@ -550,6 +550,27 @@ Public Class FichiersTests
         Assert.True(l_oTraitement.Systeme_Suspendu)
         l_oWndProc.Invoke(_frmMain, New Object() {System.Windows.Forms.Message.Create(_frmMain.Handle, &H218, New IntPtr(7), IntPtr.Zero)})
         Assert.False(l_oTraitement.Systeme_Suspendu)
+
+        ' Sauvegarde automatique d'un planning en base (FilePath porte le nom de la base), une
+        ' heure passée, sur un profil neuf (sous Mono, les données d'application suivent
+        ' XDG_CONFIG_HOME : ici le dossier du test, sans dossier Backup)
+        Dim l_strConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Dim l_strFichier As String = Planning.FileInfo.FilePath
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _strDossier)
+        Try
+            Planning.FileInfo.FilePath = "atelier_directplanning"
+            Planning.ModeSaisie = eModeSaisie.Planification
+            For Each l_oChamp As FieldInfo In GetType(claTraitement).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+                If l_oChamp.Name.EndsWith("$_dteBackup") Then l_oChamp.SetValue(l_oTraitement, Now.AddHours(-2))
+                If l_oChamp.Name.EndsWith("$_dteBackup$Init") Then l_oChamp.SetValue(l_oTraitement, New CompilerServices.StaticLocalInitFlag With {.State = 1})
+            Next
+            f_Repondre(Sub() GetType(claTraitement).GetMethod("f_ProcessusTraitement_Epurations", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oTraitement, Nothing))
+            Assert.Single(Directory.GetFiles(Path.Combine(_strDossier, "TelviRia", "DirectPlanning 2", "Backup"), "*.autosave.dpl2"))
+            Assert.DoesNotContain("MessageBoxForm", _colFenetres)
+        Finally
+            Planning.FileInfo.FilePath = l_strFichier
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", l_strConfig)
+        End Try
     End Sub
 
     <Fact>
