@@ -114,13 +114,16 @@ Public Class claWinPrint
         End If
     End Sub
 
-    ''' <summary>Titre centré en haut de la zone imprimable ; le contenu commence dessous.</summary>
+    ''' <summary>
+    ''' Titre centré au-dessus de la zone imprimable, comme le pied de page dessous : le contenu
+    ''' (une grille part du haut de la zone) commence en haut de la zone.
+    ''' </summary>
     Public Sub Imprimer_Titre(ByVal p_e As PrintPageEventArgs, ByVal p_strTitre As String)
         Dim l_oTaille As SizeF = p_e.Graphics.MeasureString(p_strTitre, _oPoliceTitre)
 
         _oMarges = p_e.MarginBounds
-        p_e.Graphics.DrawString(p_strTitre, _oPoliceTitre, Brushes.Black, _oMarges.Left + (_oMarges.Width - l_oTaille.Width) / 2, _oMarges.Top)
-        _intY = _oMarges.Top + CInt(l_oTaille.Height) + DPPrint_Marge_Bas_Ligne
+        p_e.Graphics.DrawString(p_strTitre, _oPoliceTitre, Brushes.Black, _oMarges.Left + (_oMarges.Width - l_oTaille.Width) / 2, _oMarges.Top - l_oTaille.Height - DPPrint_Marge_Bas_Ligne)
+        _intY = _oMarges.Top
     End Sub
 
     ''' <summary>
@@ -163,16 +166,67 @@ Public Class claWinPrint
         _oDocument.PrintController = l_oControleur
     End Sub
 
-    ''' <summary>Impression du document après le choix de l'imprimante.</summary>
+    ''' <summary>
+    ''' Impression du document après le choix de l'imprimante, ses pages dessinées sur une image
+    ''' comme dans l'aperçu (claControleurImage).
+    ''' </summary>
     Public Sub Impression_Directe()
         Dim l_oControleur As PrintController = _oDocument.PrintController
         Using l_oDialogue As New PrintDialog
             l_oDialogue.Document = _oDocument
             l_oDialogue.UseEXDialog = True
-            If l_oDialogue.ShowDialog() = DialogResult.OK Then _oDocument.Print()
+            If l_oDialogue.ShowDialog() = DialogResult.OK Then
+                _oDocument.PrintController = New claControleurImage(_oDocument.PrintController)
+                _oDocument.Print()
+            End If
         End Using
         _oDocument.PrintController = l_oControleur
     End Sub
+
+    ''' <summary>
+    ''' Contrôleur de l'impression directe : chaque page est dessinée, comme dans l'aperçu, sur une
+    ''' image d'un pixel par 1/100 de pouce, posée ensuite sur la page de l'imprimante. Celle de
+    ''' Mono place un texte donné en 1/100 de pouce comme s'il l'était en points et n'imprime pas
+    ''' un texte donné dans un rectangle ; traits et images y sont à leur place.
+    ''' </summary>
+    Private Class claControleurImage
+        Inherits PrintController
+
+        Private _oControleur As PrintController
+        Private _oPage As Graphics
+        Private _oImage As Bitmap
+        Private _oGraphique As Graphics
+
+        Public Sub New(ByVal p_oControleur As PrintController)
+            _oControleur = p_oControleur
+        End Sub
+
+        Public Overrides Sub OnStartPrint(ByVal p_oDocument As PrintDocument, ByVal p_e As PrintEventArgs)
+            _oControleur.OnStartPrint(p_oDocument, p_e)
+        End Sub
+
+        Public Overrides Function OnStartPage(ByVal p_oDocument As PrintDocument, ByVal p_e As PrintPageEventArgs) As Graphics
+            ' Un carré du grand côté du papier : la page y tient en portrait comme en paysage (les
+            ' limites de page que donne Mono sont celles du papier en portrait)
+            Dim l_intCote As Integer = Math.Max(p_e.PageBounds.Width, p_e.PageBounds.Height)
+            _oPage = _oControleur.OnStartPage(p_oDocument, p_e)
+            _oImage = New Bitmap(l_intCote, l_intCote, Imaging.PixelFormat.Format24bppRgb)
+            _oGraphique = Graphics.FromImage(_oImage)
+            _oGraphique.Clear(Color.White)
+            Return _oGraphique
+        End Function
+
+        Public Overrides Sub OnEndPage(ByVal p_oDocument As PrintDocument, ByVal p_e As PrintPageEventArgs)
+            _oGraphique.Dispose()
+            _oPage.DrawImage(_oImage, 0, 0, _oImage.Width, _oImage.Height)
+            _oImage.Dispose()
+            _oControleur.OnEndPage(p_oDocument, p_e)
+        End Sub
+
+        Public Overrides Sub OnEndPrint(ByVal p_oDocument As PrintDocument, ByVal p_e As PrintEventArgs)
+            _oControleur.OnEndPrint(p_oDocument, p_e)
+        End Sub
+    End Class
 #End Region
 
 #Region "Evènements"

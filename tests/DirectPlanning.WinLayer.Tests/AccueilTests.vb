@@ -56,6 +56,33 @@ Public Class AccueilTests
         Return Tuple.Create(l_dteDebut, l_dteFin)
     End Function
 
+    ''' <summary>
+    ''' Imprimante d'essai : sa page est une image du papier A4 (un pixel par 1/100 de pouce). Au
+    ''' début de l'impression, elle fait dessiner une page par le contrôleur du document (qui finit
+    ''' par elle), puis arrête l'impression : Mono n'imprime pas sans imprimante.
+    ''' </summary>
+    Private Class ImprimanteEssai
+        Inherits Printing.PrintController
+
+        Public ReadOnly Page As New Bitmap(827, 1169)
+        Public ReadOnly Graphique As Graphics = Graphics.FromImage(Page)
+        ' Le Graphics que reçoit le dessin de la page
+        Public Dessin As Graphics
+
+        Public Overrides Sub OnStartPrint(ByVal p_oDocument As Printing.PrintDocument, ByVal p_e As Printing.PrintEventArgs)
+            Dim l_oControleur As Printing.PrintController = p_oDocument.PrintController
+            Dessin = l_oControleur.OnStartPage(p_oDocument, New Printing.PrintPageEventArgs(Nothing, New Rectangle(100, 100, 627, 969), New Rectangle(0, 0, 827, 1169), Nothing))
+            Dim l_oPage As New Printing.PrintPageEventArgs(Dessin, New Rectangle(100, 100, 627, 969), New Rectangle(0, 0, 827, 1169), Nothing)
+            GetType(Printing.PrintDocument).GetMethod("OnPrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oDocument, New Object() {l_oPage})
+            l_oControleur.OnEndPage(p_oDocument, l_oPage)
+            p_e.Cancel = True
+        End Sub
+
+        Public Overrides Function OnStartPage(ByVal p_oDocument As Printing.PrintDocument, ByVal p_e As Printing.PrintPageEventArgs) As Graphics
+            Return Graphique
+        End Function
+    End Class
+
     ''' <summary>Clic sur la date p_dte du calendrier de la fenêtre « Aller au ».</summary>
     Private Shared Sub f_Choisir_Date(ByVal p_oForm As Form, ByVal p_dte As Date)
         Dim l_oCalendrier As MonthCalendar = f_Membre(Of MonthCalendar)(p_oForm, "Dat_Saisie")
@@ -380,6 +407,15 @@ Public Class AccueilTests
         ' Aperçu de la liste : l'impression qui suit va à l'imprimante, pas à l'aperçu
         f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(l_frmRecherche, "mnu_Apercu").PerformClick())
         Assert.False(f_Membre(Of Printing.PrintDocument)(l_frmRecherche, "PrintDocument1").PrintController.IsPreview)
+
+        ' Impression : la page est dessinée sur une image, comme dans l'aperçu, posée ensuite sur
+        ' celle de l'imprimante (qui placerait mal les textes) ; le titre au-dessus de la grille
+        Dim l_oImprimante As New ImprimanteEssai
+        f_Membre(Of Printing.PrintDocument)(l_frmRecherche, "PrintDocument1").PrintController = l_oImprimante
+        f_Repondre(Sub() f_Membre(Of ToolStripMenuItem)(l_frmRecherche, "mnu_Imprimer").PerformClick(), Sub(f) f_Membre(Of Button)(f_Membre(Of Object)(f, "owner"), "accept_button").PerformClick())
+        Assert.NotSame(l_oImprimante.Graphique, l_oImprimante.Dessin)
+        Assert.Equal(Color.LightGray.ToArgb, l_oImprimante.Page.GetPixel(110, 105).ToArgb)
+        Assert.Contains(Enumerable.Range(100, 627), Function(x) l_oImprimante.Page.GetPixel(x, 88).R < 128)
         Assert.Empty(_colErreurs)
     End Sub
 
