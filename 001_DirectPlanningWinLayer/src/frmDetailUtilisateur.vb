@@ -93,6 +93,7 @@ Public Class frmDetailUtilisateur
 
         End If
 
+        Formulaire_Agencer()
         Formulaire_Localiser()
         f_Chargement_Affichage_Autoriser()
         _FormulaireCharge = True

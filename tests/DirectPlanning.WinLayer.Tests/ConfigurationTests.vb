@@ -19,12 +19,15 @@ Public Class ConfigurationTests
         Dim l_oUtilisateurs As dsSysUser.SYS_USERDataTable = _frmMain.Planning.dsSysUser.SYS_USER
         Dim l_colMessages As New List(Of String)
         Dim l_blnResteOuverte As Boolean = False
+        Dim l_blnLoginSaisissable As Boolean = False
 
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Utilisateurs"),
                    Sub(p_oForm)
                        If TypeOf p_oForm Is frmListeUtilisateur Then
                            f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Nouveau").PerformClick()
                        ElseIf TypeOf p_oForm Is frmDetailUtilisateur Then
+                           ' Le login d'un nouvel utilisateur se saisit
+                           l_blnLoginSaisissable = Not f_Membre(Of VSTextBox)(p_oForm, "txt_Login").ReadOnly
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "Durand"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Nom").BoxText = "Durand"
                            ' Accès en modification, sans la gestion des données techniques
@@ -34,7 +37,7 @@ Public Class ConfigurationTests
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Nouveau").BoxText = "secret"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Confirme").BoxText = "secrte"
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
-                           l_blnResteOuverte = p_oForm.Visible AndAlso f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "Durand"
+                           l_blnResteOuverte = p_oForm.Visible AndAlso f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "durand"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Password_Confirme").BoxText = "secret"
                            f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
                        ElseIf p_oForm.GetType.Name = "MessageBoxForm" Then
@@ -47,6 +50,7 @@ Public Class ConfigurationTests
         Assert.Empty(_colErreurs)
         Assert.Equal({"Les mots de passe ne correspondent pas."}, l_colMessages)
         Assert.True(l_blnResteOuverte)
+        Assert.True(l_blnLoginSaisissable)
         Assert.Contains("frmDetailUtilisateur", _colFenetres)
         Dim l_oLigne As dsSysUser.SYS_USERRow = l_oUtilisateurs.Select("LOGIN = 'durand'").Cast(Of dsSysUser.SYS_USERRow).Single
         Assert.True(l_oLigne.FLAG_ACTIF)
