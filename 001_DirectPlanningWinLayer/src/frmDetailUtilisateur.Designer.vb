@@ -77,17 +77,17 @@ Partial Class frmDetailUtilisateur
         '
         'btn_Annuler
         '
-        Me.btn_Annuler.Location = New System.Drawing.Point(1401, 7)
+        Me.btn_Annuler.Location = New System.Drawing.Point(838, 7)
         Me.btn_Annuler.TabIndex = 2
         '
         'btn_OK
         '
-        Me.btn_OK.Location = New System.Drawing.Point(1264, 7)
+        Me.btn_OK.Location = New System.Drawing.Point(701, 7)
         Me.btn_OK.TabIndex = 1
         '
         'btn_Suivant
         '
-        Me.btn_Suivant.Location = New System.Drawing.Point(1127, 7)
+        Me.btn_Suivant.Location = New System.Drawing.Point(564, 7)
         Me.btn_Suivant.TabIndex = 0
         Me.btn_Suivant.Visible = False
         '

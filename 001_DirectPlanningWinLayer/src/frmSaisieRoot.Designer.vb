@@ -78,7 +78,8 @@ Partial Public MustInherit Class frmSaisieRoot
         'frmSaisieRoot
         '
         Me.AcceptButton = Me.btn_OK
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        ' Sans AutoScaleDimensions : la fiche dérivée donne la sienne, Mono mettrait sinon les
+        ' boutons deux fois à l'échelle
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btn_Annuler
         Me.ClientSize = New System.Drawing.Size(526, 130)

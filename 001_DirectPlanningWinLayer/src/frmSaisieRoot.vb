@@ -137,6 +137,13 @@ Partial Public MustInherit Class frmSaisieRoot
 #End Region
 
 #Region "Evènements"
+    ' Mono ne place pas les contrôles d'une fiche AutoSize qui ne grandit pas (fiche réduite par
+    ' son code) : le panneau du bas resterait sous la fiche
+    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+        MyBase.OnLayout(e)
+        If Me.AutoSize Then Me.LayoutEngine.Layout(Me, e)
+    End Sub
+
     Private Sub btn_OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_OK.Click
         _Btn_OK_clic = True
         Me.Close()

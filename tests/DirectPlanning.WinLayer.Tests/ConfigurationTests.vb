@@ -19,12 +19,14 @@ Public Class ConfigurationTests
         Dim l_oUtilisateurs As dsSysUser.SYS_USERDataTable = _frmMain.Planning.dsSysUser.SYS_USER
         Dim l_colMessages As New List(Of String)
         Dim l_blnResteOuverte As Boolean = False
+        Dim l_blnBoutonsAPortee As Boolean = False
 
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Utilisateurs"),
                    Sub(p_oForm)
                        If TypeOf p_oForm Is frmListeUtilisateur Then
                            f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Nouveau").PerformClick()
                        ElseIf TypeOf p_oForm Is frmDetailUtilisateur Then
+                           l_blnBoutonsAPortee = f_Boutons_A_Portee(p_oForm)
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "Durand"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Nom").BoxText = "Durand"
                            ' Accès en modification, sans la gestion des données techniques
@@ -47,6 +49,8 @@ Public Class ConfigurationTests
         Assert.Empty(_colErreurs)
         Assert.Equal({"Les mots de passe ne correspondent pas."}, l_colMessages)
         Assert.True(l_blnResteOuverte)
+        ' Ses boutons OK, Annuler, Suivant à portée de la souris, dans la fiche
+        Assert.True(l_blnBoutonsAPortee)
         Assert.Contains("frmDetailUtilisateur", _colFenetres)
         Dim l_oLigne As dsSysUser.SYS_USERRow = l_oUtilisateurs.Select("LOGIN = 'durand'").Cast(Of dsSysUser.SYS_USERRow).Single
         Assert.True(l_oLigne.FLAG_ACTIF)

@@ -462,6 +462,7 @@ Public Class DonneesTests
     <Fact>
     Public Sub J49_Valeurs_D_Une_Entite()
         Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_blnBoutonsAPortee As Boolean = True
         f_Entite_Client()
 
         f_Conduire("rbtEntites_Entites", New Dictionary(Of String, Action(Of Form)) From {
@@ -477,6 +478,7 @@ Public Class DonneesTests
                                     f_Cliquer_Bouton(f, "btn_Fermer")
                                 End Sub},
             {"frmDetailEntite", Sub(f)
+                                    l_blnBoutonsAPortee = l_blnBoutonsAPortee AndAlso f_Boutons_A_Portee(f)
                                     If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
                                         f_Saisir(f, "txt_Lib", "Client renommé")
                                     Else
@@ -493,6 +495,8 @@ Public Class DonneesTests
             Assert.Equal("Client C1", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
             Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
         End With
+        ' Ses boutons OK, Annuler, Suivant à portée de la souris, dans la fiche
+        Assert.True(l_blnBoutonsAPortee)
 
         ' Le client C2 donné à la tâche 1, existante, par sa fiche (J25), et renommé par la fiche
         ' du client qu'elle ouvre

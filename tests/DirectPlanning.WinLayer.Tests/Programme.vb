@@ -169,6 +169,25 @@ Public MustInherit Class ProgrammeTests
         End If
     End Sub
 
+    ''' <summary>
+    ''' Vrai si les boutons visibles du bas d'une fiche de saisie (Suivant, OK, Annuler) sont à
+    ''' portée de la souris : chacun dans la zone cliente de son panneau et de la fiche, aucun sur
+    ''' un autre.
+    ''' </summary>
+    Protected Shared Function f_Boutons_A_Portee(ByVal p_oForm As Form) As Boolean
+        Dim l_colBoutons As List(Of Button) = {"btn_Suivant", "btn_OK", "btn_Annuler"}.Select(Function(n) f_Membre(Of Button)(p_oForm, n)).Where(Function(b) b.Visible).ToList
+        For Each l_oBouton As Button In l_colBoutons
+            Dim l_rect As Rectangle = l_oBouton.RectangleToScreen(l_oBouton.ClientRectangle)
+            Dim l_oParent As Control = l_oBouton
+            Do
+                l_oParent = l_oParent.Parent
+                If Not l_oParent.RectangleToScreen(l_oParent.ClientRectangle).Contains(l_rect) Then Return False
+            Loop Until l_oParent Is p_oForm
+            If l_colBoutons.Any(Function(b) b IsNot l_oBouton AndAlso b.RectangleToScreen(b.ClientRectangle).IntersectsWith(l_rect)) Then Return False
+        Next
+        Return l_colBoutons.Count > 0
+    End Function
+
     ''' <summary>Réponse à une boîte de message par son bouton de texte p_strTexte (Yes, No...).</summary>
     Protected Shared Sub f_Repondre_Message(ByVal p_oForm As Form, ByVal p_strTexte As String)
         For Each l_oBouton As Button In p_oForm.Controls.OfType(Of Button).ToList
