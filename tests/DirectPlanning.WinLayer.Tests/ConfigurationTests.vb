@@ -20,6 +20,7 @@ Public Class ConfigurationTests
         Dim l_colMessages As New List(Of String)
         Dim l_blnResteOuverte As Boolean = False
         Dim l_blnLoginSaisissable As Boolean = False
+        Dim l_blnBoutonsAPortee As Boolean = False
 
         f_Repondre(Sub() f_Cliquer("rbtConfiguration_Utilisateurs"),
                    Sub(p_oForm)
@@ -28,6 +29,7 @@ Public Class ConfigurationTests
                        ElseIf TypeOf p_oForm Is frmDetailUtilisateur Then
                            ' Le login d'un nouvel utilisateur se saisit
                            l_blnLoginSaisissable = Not f_Membre(Of VSTextBox)(p_oForm, "txt_Login").ReadOnly
+                           l_blnBoutonsAPortee = f_Boutons_A_Portee(p_oForm)
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Login").BoxText = "Durand"
                            f_Membre(Of VSTextBox)(p_oForm, "txt_Nom").BoxText = "Durand"
                            ' Accès en modification, sans la gestion des données techniques
@@ -51,6 +53,8 @@ Public Class ConfigurationTests
         Assert.Equal({"Les mots de passe ne correspondent pas."}, l_colMessages)
         Assert.True(l_blnResteOuverte)
         Assert.True(l_blnLoginSaisissable)
+        ' Ses boutons OK et Annuler à portée de la souris, dans la fiche
+        Assert.True(l_blnBoutonsAPortee)
         Assert.Contains("frmDetailUtilisateur", _colFenetres)
         Dim l_oLigne As dsSysUser.SYS_USERRow = l_oUtilisateurs.Select("LOGIN = 'durand'").Cast(Of dsSysUser.SYS_USERRow).Single
         Assert.True(l_oLigne.FLAG_ACTIF)
