@@ -101,6 +101,7 @@ Public Class frmDetailSemaineTypeV2
 
         '---- Positionnement
         Me.Formulaire_Localiser()
+        Me.Formulaire_Agencer()
 
         ' ToolTip derives InitialDelay, ReshowDelay and AutoPopDelay from AutomaticDelay, so all
         ' three become zero.

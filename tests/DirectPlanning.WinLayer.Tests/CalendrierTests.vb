@@ -217,6 +217,7 @@ Public Class CalendrierTests
     <Fact>
     Public Sub J55_Semaine_Type_Modifiee_Replanifie_Les_Machines()
         Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
+        Dim l_blnImages As Boolean = False
 
         ' Semaine standard : le lundi devient chômé, choisi dans la liste des jours types
         f_Repondre(Sub() f_Cliquer("rbtCalendriers_Semaines_Type"),
@@ -226,6 +227,8 @@ Public Class CalendrierTests
                            f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Liste_Modifier").PerformClick()
                            f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
                        ElseIf TypeOf l_oForm Is frmDetailSemaineTypeV2 Then
+                           ' Les sept boutons d'horaire spécifique ont leur image
+                           l_blnImages = Enumerable.Range(0, 7).All(Function(i) f_Membre(Of Button)(l_oForm, "btn_HoraireX" & i).Image IsNot Nothing)
                            f_Bouton_Droit(f_Membre(Of VSTextBox)(l_oForm, "txt_JourType0"))
                            f_Membre(Of Button)(l_oForm, "btn_OK").PerformClick()
                        ElseIf TypeOf l_oForm Is frmListeJoursTypeV2 Then
@@ -236,6 +239,7 @@ Public Class CalendrierTests
 
         Assert.Empty(_colErreurs)
         Assert.Equal({"frmListeSemainesType", "frmDetailSemaineTypeV2", "frmListeJoursTypeV2"}, _colFenetres.Take(3))
+        Assert.True(l_blnImages)
         Assert.Equal("CHOME", _frmMain.Planning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD").J1_COD_JOUR_TYPE)
         Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
         Assert.False(f_Travaille("FRAISE1", LUNDI.AddDays(7).AddHours(15)))
