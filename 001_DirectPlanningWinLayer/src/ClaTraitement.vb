@@ -429,7 +429,7 @@ Public Class claTraitement : Implements IDisposable
             strReponse &= _oPlanning.FileInfo.FilePath.Replace("directplanning", ".")
             ' The local copy has a fixed name per planning, so each hourly autosave replaces the
             ' previous one. Only the copy in the backup folder is timestamped.
-            strReponse = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\TelviRia\DirectPlanning 2\Backup\" & strReponse & ".autosave.dpl2"
+            strReponse = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Labs\DirectPlanning 2\backup\" & strReponse & ".autosave.dpl2"
             ' Le dossier de la sauvegarde automatique manque sur un profil neuf
             Directory.CreateDirectory(Path.GetDirectoryName(strReponse))
             sender = New claFichierDP(_oPlanning)

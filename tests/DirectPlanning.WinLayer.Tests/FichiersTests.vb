@@ -558,11 +558,22 @@ Public Class FichiersTests
 
         ' Sauvegarde automatique d'un planning en base (FilePath porte le nom de la base), une
         ' heure passée, sur un profil neuf (sous Mono, les données d'application suivent
-        ' XDG_CONFIG_HOME : ici le dossier du test, sans dossier Backup)
+        ' XDG_CONFIG_HOME : ici le dossier du test, sans dossier de sauvegarde)
         Dim l_strConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Dim l_strFichier As String = Planning.FileInfo.FilePath
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _strDossier)
         Try
+            ' Le bouton de la page "Copies de sauvegarde" de la configuration crée le dossier qu'il ouvre
+            f_Repondre(Sub() f_Cliquer("rbtConfiguration_Generale"),
+                       Sub(p_oForm)
+                           If TypeOf p_oForm Is frmConfigGenerale Then
+                               Dim l_oMenu As ctlMenuListe = f_Membre(Of ctlMenuListe)(p_oForm, "_oMenuListe")
+                               Dim l_intRubrique As Integer = l_oMenu.ListeElement.FindIndex(Function(m) m.Text = "Copies de sauvegarde")
+                               f_Declencher(f_Membre(Of List(Of Label))(l_oMenu, "_lstLibelles")(l_intRubrique), "OnClick")
+                               f_Membre(Of Button)(f_Membre(Of SortedDictionary(Of Integer, ctlConfigBase))(p_oForm, "_olstConfigControles")(l_intRubrique), "btn_Automatique").PerformClick()
+                               f_Membre(Of Button)(p_oForm, "btn_Annuler").PerformClick()
+                           End If
+                       End Sub)
             Planning.FileInfo.FilePath = "atelier_directplanning"
             Planning.ModeSaisie = eModeSaisie.Planification
             For Each l_oChamp As FieldInfo In GetType(claTraitement).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
@@ -570,7 +581,9 @@ Public Class FichiersTests
                 If l_oChamp.Name.EndsWith("$_dteBackup$Init") Then l_oChamp.SetValue(l_oTraitement, New CompilerServices.StaticLocalInitFlag With {.State = 1})
             Next
             f_Repondre(Sub() GetType(claTraitement).GetMethod("f_ProcessusTraitement_Epurations", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oTraitement, Nothing))
-            Assert.Single(Directory.GetFiles(Path.Combine(_strDossier, "TelviRia", "DirectPlanning 2", "Backup"), "*.autosave.dpl2"))
+            ' Un seul dossier de sauvegarde locale : la sauvegarde automatique est dans celui du bouton
+            Assert.Equal({Path.Combine(_strDossier, "Fabrikam Labs")}, Directory.GetDirectories(_strDossier))
+            Assert.Single(Directory.GetFiles(Path.Combine(_strDossier, "Fabrikam Labs", "DirectPlanning 2", "backup"), "*.autosave.dpl2"))
             Assert.DoesNotContain("MessageBoxForm", _colFenetres)
         Finally
             Planning.FileInfo.FilePath = l_strFichier
