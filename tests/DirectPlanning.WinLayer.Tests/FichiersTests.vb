@@ -563,7 +563,14 @@ Public Class FichiersTests
         Dim l_strFichier As String = Planning.FileInfo.FilePath
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", _strDossier)
         Try
-            ' Le bouton de la page "Copies de sauvegarde" de la configuration crée le dossier qu'il ouvre
+            Planning.FileInfo.FilePath = "atelier_directplanning"
+            Planning.ModeSaisie = eModeSaisie.Planification
+            For Each l_oChamp As FieldInfo In GetType(claTraitement).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+                If l_oChamp.Name.EndsWith("$_dteBackup") Then l_oChamp.SetValue(l_oTraitement, Now.AddHours(-2))
+                If l_oChamp.Name.EndsWith("$_dteBackup$Init") Then l_oChamp.SetValue(l_oTraitement, New CompilerServices.StaticLocalInitFlag With {.State = 1})
+            Next
+            f_Repondre(Sub() GetType(claTraitement).GetMethod("f_ProcessusTraitement_Epurations", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oTraitement, Nothing))
+            ' Puis le bouton de la page "Copies de sauvegarde" de la configuration, qui ouvre son dossier
             f_Repondre(Sub() f_Cliquer("rbtConfiguration_Generale"),
                        Sub(p_oForm)
                            If TypeOf p_oForm Is frmConfigGenerale Then
@@ -574,13 +581,6 @@ Public Class FichiersTests
                                f_Membre(Of Button)(p_oForm, "btn_Annuler").PerformClick()
                            End If
                        End Sub)
-            Planning.FileInfo.FilePath = "atelier_directplanning"
-            Planning.ModeSaisie = eModeSaisie.Planification
-            For Each l_oChamp As FieldInfo In GetType(claTraitement).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
-                If l_oChamp.Name.EndsWith("$_dteBackup") Then l_oChamp.SetValue(l_oTraitement, Now.AddHours(-2))
-                If l_oChamp.Name.EndsWith("$_dteBackup$Init") Then l_oChamp.SetValue(l_oTraitement, New CompilerServices.StaticLocalInitFlag With {.State = 1})
-            Next
-            f_Repondre(Sub() GetType(claTraitement).GetMethod("f_ProcessusTraitement_Epurations", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oTraitement, Nothing))
             ' Un seul dossier de sauvegarde locale : la sauvegarde automatique est dans celui du bouton
             Assert.Equal({Path.Combine(_strDossier, "Fabrikam Labs")}, Directory.GetDirectories(_strDossier))
             Assert.Single(Directory.GetFiles(Path.Combine(_strDossier, "Fabrikam Labs", "DirectPlanning 2", "backup"), "*.autosave.dpl2"))
