@@ -313,6 +313,10 @@ namespace  Calrevo.Controls
 				{
 					index = 0;
 				}
+				else if (i < index)
+				{
+					index--;
+				}
 
 				Update(index);
 				break;
