@@ -132,12 +132,12 @@ namespace obvalio.vsordo3
             ope.temps_operationnel = temps_operationnel;
             ope.num_machine = num_machine;
             ope.succ = succ;
-            // The link arrays are created empty, sized to the source's counts; the caller has to
-            // fill them with operations from the copy.
-            ope.successeurs = new cla_operation[getNbSuccesseur()];
+            // The link arrays are created empty, sized to the source's counts, or left null when the
+            // source has none; the caller has to fill them with operations from the copy.
+            ope.successeurs = successeurs == null ? null : new cla_operation[getNbSuccesseur()];
             ope.tempsArcsSucc = tempsArcsSucc;
             ope.arc = arc;
-            ope.predecesseurs = new cla_operation[getNbPredecesseur()];
+            ope.predecesseurs = predecesseurs == null ? null : new cla_operation[getNbPredecesseur()];
             ope.tempsArcsPred = tempsArcsPred;
             ope.ordonancement = ordonancement;
             ope.visited = visited;
@@ -163,7 +163,8 @@ namespace obvalio.vsordo3
             ope.tmpstarttime2 = tmpstarttime2;
             ope.tmpfinishtime2 = tmpfinishtime2;
             ope.consopar = consopar;
-            // tmpfinishtime2 and consopar are copied, but consoperiode is not and stays 0.
+            ope.consoperiode = consoperiode;
+            // tmpfinishtime2, consopar and consoperiode are copied.
             ope.numero = numero;
             ope.indice = indice;
             ope.tempsOperations = tempsOperations;
