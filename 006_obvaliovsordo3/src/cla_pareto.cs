@@ -185,6 +185,11 @@ namespace obvalio.vsordo3
                             listesSousPb[j].RemoveAt(i);
                         }
                         listeObjectifs.RemoveAt(i);
+                        if (isForcer(i))
+                            solutionForcee = -1;
+                        else
+                            if (solutionForcee > i)
+                                solutionForcee--;
                         nbSolutions--;
                         // RemoveAt shifts the later entries down by one, so i is stepped back to
                         // test the element that now sits at this index.
