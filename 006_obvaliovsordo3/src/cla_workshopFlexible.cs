@@ -6,7 +6,7 @@ namespace obvalio.vsordo3
     public class cla_workshopFlexible
     {
         internal cla_job[] ca;
-        internal cla_operation[] Ⴃ;
+        internal cla_operation[] operations;
         internal cla_machine[] cb;
         internal string[][] cc;
 
@@ -25,7 +25,7 @@ namespace obvalio.vsordo3
         public cla_workshopFlexible()
         {
             cb = null;
-            Ⴃ = null;
+            operations = null;
             ca = null;
 
             initialiserElements();
@@ -50,7 +50,7 @@ namespace obvalio.vsordo3
 
         public int getNbOperations()
         {
-            return Ⴃ.Length;
+            return operations.Length;
         }
 
         public int getNbMachines()
@@ -196,42 +196,42 @@ namespace obvalio.vsordo3
                 operation.attributs[num] = num2;
             }
 
-            if (Ⴃ == null)
+            if (operations == null)
             {
-                Ⴃ = new cla_operation[1];
-                Ⴃ[0] = operation;
+                operations = new cla_operation[1];
+                operations[0] = operation;
             }
             else
             {
-                cla_operation[] array = new cla_operation[Ⴃ.Length + 1];
-                for (num = 0; num < Ⴃ.Length; num++)
+                cla_operation[] array = new cla_operation[operations.Length + 1];
+                for (num = 0; num < operations.Length; num++)
                 {
-                    array[num] = Ⴃ[num];
+                    array[num] = operations[num];
                 }
-                Ⴃ = array;
-                Ⴃ[Ⴃ.Length - 1] = operation;
+                operations = array;
+                operations[operations.Length - 1] = operation;
             }
 
-            operation.numero = Ⴃ.Length - 1;
+            operation.numero = operations.Length - 1;
             listeOperations.Add(p_idOperation);
             lierMachinesOperation(operation);
             interf.nbOperations++;
-            return Ⴃ.Length - 1;
+            return operations.Length - 1;
         }
 
         public int ajouterSequence(int p_idOperation, string p_nomMachine, int p_ti)
         {
             int num;
 
-            for (num = 0; num < Ⴃ.Length; num++)
+            for (num = 0; num < operations.Length; num++)
             {
-                if (Ⴃ[num].identifiant == p_idOperation)
+                if (operations[num].identifiant == p_idOperation)
                     break;
             }
-            if (num == Ⴃ.Length)
+            if (num == operations.Length)
                 throw new cla_ordoException(-2);
 
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             for (num = 0; num < cb.Length; num++)
             {
@@ -278,14 +278,14 @@ namespace obvalio.vsordo3
 
         public int ajouterLien(int p_indiceOperationDepart, int p_indiceOperationArrive, int p_duree)
         {
-            if (p_indiceOperationDepart < 0 || p_indiceOperationDepart >= Ⴃ.Length)
+            if (p_indiceOperationDepart < 0 || p_indiceOperationDepart >= operations.Length)
                 throw new cla_ordoException(-2);
 
-            if (p_indiceOperationArrive < 0 || p_indiceOperationArrive >= Ⴃ.Length)
+            if (p_indiceOperationArrive < 0 || p_indiceOperationArrive >= operations.Length)
                 throw new cla_ordoException(-2);
 
-            cla_operation depart = Ⴃ[p_indiceOperationDepart];
-            cla_operation arrivee = Ⴃ[p_indiceOperationArrive];
+            cla_operation depart = operations[p_indiceOperationDepart];
+            cla_operation arrivee = operations[p_indiceOperationArrive];
 
             // The link is stored on both ends, as a successor on depart and as a predecessor on
             // arrivee, each carrying the same delay.
@@ -581,10 +581,10 @@ namespace obvalio.vsordo3
                 problemeGlobal.ListeMachines[i] = cb[i].clone();
             }
 
-            problemeGlobal.ListeOperations = new cla_operation[Ⴃ.Length];
-            for (j = 0; j < Ⴃ.Length; j++)
+            problemeGlobal.ListeOperations = new cla_operation[operations.Length];
+            for (j = 0; j < operations.Length; j++)
             {
-                problemeGlobal.ListeOperations[j] = Ⴃ[j].clone(problemeGlobal);
+                problemeGlobal.ListeOperations[j] = operations[j].clone(problemeGlobal);
                 cla_operation operation = problemeGlobal.ListeOperations[j];
                 operation.indice = j;
                 operation.identifiant_machine = (int[])operation.identifiant_machine.Clone();
@@ -594,7 +594,7 @@ namespace obvalio.vsordo3
                     operation.succ = (int[])operation.succ.Clone();
             }
 
-            for (j = 0; j < Ⴃ.Length; j++)
+            for (j = 0; j < operations.Length; j++)
             {
                 cla_operation operation = problemeGlobal.ListeOperations[j];
                 for (k = 0; k < operation.getNbPredecesseur(); k++)
@@ -652,9 +652,9 @@ namespace obvalio.vsordo3
                 operationsParSousProbleme[j] = new ArrayList();
             }
 
-            for (j = 0; j < Ⴃ.Length; j++)
+            for (j = 0; j < operations.Length; j++)
             {
-                cla_operation operation = Ⴃ[j];
+                cla_operation operation = operations[j];
                 // Only the first alternative machine picks the group. This holds because
                 // lierMachinesOperation links all alternatives of one operation into the same
                 // group.
@@ -782,9 +782,9 @@ namespace obvalio.vsordo3
                 }
             }
 
-            for (num = 0; num < Ⴃ.Length; num++)
+            for (num = 0; num < operations.Length; num++)
             {
-                cla_operation operation = Ⴃ[num];
+                cla_operation operation = operations[num];
                 // Only operations with no job and no predecessor start a new job. Everything
                 // reachable from them through successor and predecessor links joins that same job.
                 if (operation.job == null && operation.predecesseurs == null)
@@ -797,7 +797,7 @@ namespace obvalio.vsordo3
 
             // The array is saved before setParetoCourant replaces it with the operations of a
             // chosen solution.
-            etat.operationsInitiales = Ⴃ;
+            etat.operationsInitiales = operations;
             decomposer();
 
             // Each machine gets a slot for every operation that may run on it. The count capacity is
@@ -968,9 +968,9 @@ namespace obvalio.vsordo3
             if (p_num >= etat.pareto.getNbSolutions())
                 return false;
 
-            // Ⴃ is refilled in sub-problem order from the chosen Pareto solution. The total count
+            // operations is refilled in sub-problem order from the chosen Pareto solution. The total count
             // is assumed to equal the number of operations registered.
-            Ⴃ = new cla_operation[Ⴃ.Length];
+            operations = new cla_operation[operations.Length];
             int num2 = 0;
 
             for (int num = 0; num < nbSousProblemes; num++)
@@ -978,7 +978,7 @@ namespace obvalio.vsordo3
                 cla_operation[] array = etat.pareto.getListeOperations(p_num, num) as cla_operation[];
                 for (int num3 = 0; num3 < array.Length; num3++)
                 {
-                    Ⴃ[num2] = array[num3];
+                    operations[num2] = array[num3];
                     num2++;
                 }
             }
@@ -1033,7 +1033,7 @@ namespace obvalio.vsordo3
         {
             int num;
 
-            if (Ⴃ == null)
+            if (operations == null)
             {
                 idOperationCourante = -1;
                 etat.indiceOperationCourante = -1;
@@ -1045,13 +1045,13 @@ namespace obvalio.vsordo3
             if (idOperationCourante == p_idOperation)
                 return etat.indiceOperationCourante;
 
-            for (num = 0; num < Ⴃ.Length; num++)
+            for (num = 0; num < operations.Length; num++)
             {
-                if (Ⴃ[num].identifiant == p_idOperation)
+                if (operations[num].identifiant == p_idOperation)
                     break;
             }
 
-            if (num == Ⴃ.Length)
+            if (num == operations.Length)
             {
                 idOperationCourante = -1;
                 etat.indiceOperationCourante = -1;
@@ -1065,7 +1065,7 @@ namespace obvalio.vsordo3
         public int getDebutSSD(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             return operation.debutReglage;
         }
@@ -1073,7 +1073,7 @@ namespace obvalio.vsordo3
         public int getDebutOperation(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             return operation.debut;
         }
@@ -1081,7 +1081,7 @@ namespace obvalio.vsordo3
         public int getFinOperation(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             return operation.fin;
         }
@@ -1089,7 +1089,7 @@ namespace obvalio.vsordo3
         public int getDureeOccupation(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             // Occupation is the processing duration plus tempsReglage.
             return operation.duree + operation.tempsReglage;
@@ -1098,7 +1098,7 @@ namespace obvalio.vsordo3
         public int getDuree(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             return operation.duree;
         }
@@ -1106,7 +1106,7 @@ namespace obvalio.vsordo3
         public string getNomMachineAssignee(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             return operation.affecte.name;
         }
@@ -1114,7 +1114,7 @@ namespace obvalio.vsordo3
         public string getNomMachineDefaut(int p_indiceXGantt)
         {
             int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = Ⴃ[num];
+            cla_operation operation = operations[num];
 
             int machineDefaut = operation.machine_assignee;
             return operation.identifiant_machine_string[machineDefaut];
@@ -1394,7 +1394,7 @@ namespace obvalio.vsordo3
         /// the result.
         /// </summary>
         [System.Security.SecuritySafeCritical]
-        internal static int ႳႥ<T0>(T0 generateur, short cle, char controle) where T0 : Random
+        internal static int tirageSuivant<T0>(T0 generateur, short cle, char controle) where T0 : Random
         {
             return generateur.Next();
         }
@@ -1403,7 +1403,7 @@ namespace obvalio.vsordo3
         /// Returns the span in milliseconds; the two extra parameters take no part in the result.
         /// </summary>
         [System.Security.SecuritySafeCritical]
-        internal static double ႳႳ(ref TimeSpan duree, short cle, char controle)
+        internal static double dureeEnMillisecondes(ref TimeSpan duree, short cle, char controle)
         {
             return duree.TotalMilliseconds;
         }
