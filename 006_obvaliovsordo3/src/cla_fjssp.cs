@@ -115,7 +115,7 @@ namespace obvalio.vsordo3
                 // its own machine's list; the solution is inconsistent, so the copy is abandoned.
                 if (j == machineInterne.operations.Length)
                 {
-                    throw new cla_ordoException(-2);
+                    throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
                 }
 
 
@@ -291,7 +291,7 @@ namespace obvalio.vsordo3
             // Fewer processed operations than exist means some never reached zero remaining arcs,
             // i.e. the precedence graph has a cycle.
             if (nbArcsTestes != nbOperations)
-                throw new cla_ordoException(-8);
+                throw new cla_ordoException(cla_ordoException.ERR_CYCLE);
 
             // Walking the order backwards guarantees each operation's deadline and queue are final
             // before they are pushed to its predecessors.
@@ -306,7 +306,7 @@ namespace obvalio.vsordo3
                     int fin = machine.GetEndTime(ope.debutAuPlusTot, ope.duree);
                     if (fin > ope.dateLimite)
                     {
-                        cla_ordoException erreur = new cla_ordoException(-7);
+                        cla_ordoException erreur = new cla_ordoException(cla_ordoException.ERR_INFAISABILITE_DETECTEE);
                         erreur.code_ope = ope.identifiant;
                         throw erreur;
                     }
@@ -496,7 +496,7 @@ namespace obvalio.vsordo3
                 // Returns immediately, leaving dates partly computed and the criteria and bounds
                 // untouched.
                 if (operationCourante.aDateLimiteInitiale && operationCourante.fin > operationCourante.dateLimiteInitiale)
-                    return -7;
+                    return cla_ordoException.ERR_INFAISABILITE_DETECTEE;
 
                 // The machine now holds this operation's attributes, so the next setup is computed
                 // from them.
@@ -572,7 +572,7 @@ namespace obvalio.vsordo3
 
             // Operations never released lie on a cycle of precedence and machine arcs.
             if (nbArcsTestes != nbOperations)
-                return -8;
+                return cla_ordoException.ERR_CYCLE;
 
             // Optional backward pass: queue is the longest remaining time from an operation's
             // start to the schedule end, used by estCritiqueCmax.
@@ -758,7 +758,7 @@ namespace obvalio.vsordo3
                         operationCourante.fin = machine.GetEndTime(operationCourante.debut, operationCourante.duree);
 
                         if (operationCourante.aDateLimite && operationCourante.fin > operationCourante.dateLimite)
-                            return -7;
+                            return cla_ordoException.ERR_INFAISABILITE_DETECTEE;
 
                         stable = false;
                     }
@@ -784,7 +784,7 @@ namespace obvalio.vsordo3
             // Also returns -8 when it becomes stable exactly on the last allowed sweep, since only
             // the counter is checked.
             if (nbIterations == nbOperations)
-                return -8;
+                return cla_ordoException.ERR_CYCLE;
 
 
             critereEfficacite[0] = plusGrandDateFin;
@@ -1021,7 +1021,7 @@ namespace obvalio.vsordo3
 
             if (i == operation1.machinesPossibles.Length)
             {
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
             }
 
             operation1.numMachine = i;

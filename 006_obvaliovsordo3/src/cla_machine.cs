@@ -386,7 +386,7 @@ namespace obvalio.vsordo3
             {
                 if (position <= 0)
                 {
-                    throw new cla_ordoException(-2);
+                    throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
                 }
 
                 // The match is by reference, not by equality.
@@ -428,7 +428,7 @@ namespace obvalio.vsordo3
 
             if (i == this.operations.Length)
             {
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
             }
 
             position = i;

@@ -226,7 +226,7 @@ namespace obvalio.vsordo3
             // This overload is valid only for an archive built with a single sub-problem. Any
             // other count throws a cla_ordoException with code -9.
             if (nbSousPb != 1)
-                throw new cla_ordoException(-9);
+                throw new cla_ordoException(cla_ordoException.ERR_CRITIQUE_COHERENCE_ALGO);
             object solutions = new cla_fjssp[1];
             (solutions as cla_fjssp[])[0] = (cla_fjssp)p_fjssp.clone();
          

@@ -289,7 +289,7 @@ namespace obvalio.vsordo3
                     // Code -7 means the critical machine had unplaced operations but none could
                     // start in time. Code -1 means it had none.
                     if (machineOccupee)
-                        erreur = new cla_ordoException(-7);
+                        erreur = new cla_ordoException(cla_ordoException.ERR_INFAISABILITE_DETECTEE);
                     else
                         erreur = new cla_ordoException(-1);
                     erreur.code_machine = ma.name;
@@ -658,7 +658,7 @@ namespace obvalio.vsordo3
                     }
                     if (ini > fin)
                     {
-                        throw new cla_ordoException(-9);
+                        throw new cla_ordoException(cla_ordoException.ERR_CRITIQUE_COHERENCE_ALGO);
                     }
                 }
             }
@@ -850,7 +850,7 @@ namespace obvalio.vsordo3
             // result here is raised as -9.
             if (resultat < 0)
             {
-                throw new cla_ordoException(-9);
+                throw new cla_ordoException(cla_ordoException.ERR_CRITIQUE_COHERENCE_ALGO);
             }
             // The move is made tabu only after it is applied, so its reverse is blocked in the
             // next iterations.

@@ -84,7 +84,7 @@ namespace obvalio.vsordo3
                 for (int i = 0; i < cb.Length; i++)
                 {
                     if (cb[i].name == p_nom)
-                        throw new cla_ordoException(-5);
+                        throw new cla_ordoException(cla_ordoException.ERR_MACHINE_DEJA_REFERENCE);
                     array[i] = cb[i];
                 }
                 cb = array;
@@ -144,7 +144,7 @@ namespace obvalio.vsordo3
                         break;
                 }
                 if (num2 == cb.Length)
-                    throw new cla_ordoException(-1);
+                    throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
                 operation.identifiant_machine[num] = num2;
                 operation.machinesPossibles[num] = cb[num2];
@@ -159,7 +159,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num2 == operation.identifiant_machine_string.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             operation.machine_assignee = num2;
             operation.numMachine = num2;
@@ -191,7 +191,7 @@ namespace obvalio.vsordo3
                         break;
                 }
                 if (num2 == cc[num].Length)
-                    throw new cla_ordoException(-6);
+                    throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
                 operation.attributs[num] = num2;
             }
@@ -229,7 +229,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == operations.Length)
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
 
             cla_operation operation = operations[num];
 
@@ -239,7 +239,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_machine machine = cb[num];
             // ordonancement is written on the operation itself. Calling this again for another machine
@@ -279,10 +279,10 @@ namespace obvalio.vsordo3
         public int ajouterLien(int p_indiceOperationDepart, int p_indiceOperationArrive, int p_duree)
         {
             if (p_indiceOperationDepart < 0 || p_indiceOperationDepart >= operations.Length)
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
 
             if (p_indiceOperationArrive < 0 || p_indiceOperationArrive >= operations.Length)
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
 
             cla_operation depart = operations[p_indiceOperationDepart];
             cla_operation arrivee = operations[p_indiceOperationArrive];
@@ -307,7 +307,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_fenetre fenetre = new cla_fenetre();
             fenetre.start = p_debut;
@@ -327,7 +327,7 @@ namespace obvalio.vsordo3
             // The test accepts 20, but cc has only 20 slots (0..19), so a level of 20 throws
             // IndexOutOfRange instead of -3.
             if (p_niveau < 0 || p_niveau > 20)
-                throw new cla_ordoException(-3);
+                throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
             if (cc[p_niveau] == null)
             {
@@ -362,7 +362,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_machine machine = cb[num];
 
@@ -379,7 +379,7 @@ namespace obvalio.vsordo3
                     // A duplicate element on the same machine throws -4, even though the global
                     // list accepts it silently.
                     if (machine.attributeValues[p_niveau][num] == p_nomElement)
-                        throw new cla_ordoException(-4);
+                        throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_DEJA_REFERENCE);
                     elements[num] = machine.attributeValues[p_niveau][num];
                 }
                 machine.attributeValues[p_niveau] = elements;
@@ -394,7 +394,7 @@ namespace obvalio.vsordo3
             int num;
 
             if (p_niveau < 0 || p_niveau > 20)
-                throw new cla_ordoException(-3);
+                throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
             for (num = 0; num < cb.Length; num++)
             {
@@ -402,7 +402,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_machine machine = cb[num];
 
@@ -430,7 +430,7 @@ namespace obvalio.vsordo3
             }
 
             if (indice1 == -1 || indice2 == -1)
-                throw new cla_ordoException(-6);
+                throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
             machine.setupMatrices[p_niveau][indice1][indice2] = p_duree;
             return 0;
@@ -441,7 +441,7 @@ namespace obvalio.vsordo3
             int num;
 
             if (p_niveau < 0 || p_niveau > 20)
-                throw new cla_ordoException(-3);
+                throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
             for (num = 0; num < cb.Length; num++)
             {
@@ -449,7 +449,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_machine machine = cb[num];
             machine.setupTimes[p_niveau] = p_duree;
@@ -699,7 +699,7 @@ namespace obvalio.vsordo3
                                 break;
                         }
                         if (m == sousProbleme.ListeMachines.Length)
-                            throw new cla_ordoException(-1);
+                            throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
                         operation.identifiant_machine[l] = m;
                         operation.machinesPossibles[l] = sousProbleme.ListeMachines[m];
@@ -874,7 +874,7 @@ namespace obvalio.vsordo3
                             break;
                     }
                     if (k == operation.machinesPossibles.Length)
-                        throw new cla_ordoException(-1);
+                        throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
                     operation.affecte = operation.machinesPossibles[k];
                     operation.numMachine = k;
@@ -907,7 +907,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cb[num].dateDispoInitiale = p_CInit;
         }
@@ -923,7 +923,7 @@ namespace obvalio.vsordo3
                     break;
             }
             if (num == cb.Length)
-                throw new cla_ordoException(-1);
+                throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_machine machine = cb[num];
 
@@ -941,7 +941,7 @@ namespace obvalio.vsordo3
                         break;
                 }
                 if (num2 == cc[num].Length)
-                    throw new cla_ordoException(-6);
+                    throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
                 machine.etatInitial[num] = num2;
             }
@@ -1037,7 +1037,7 @@ namespace obvalio.vsordo3
             {
                 idOperationCourante = -1;
                 etat.indiceOperationCourante = -1;
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
             }
 
             // A cached lookup for repeated Gantt queries on the same id. idOperationCourante is
@@ -1055,7 +1055,7 @@ namespace obvalio.vsordo3
             {
                 idOperationCourante = -1;
                 etat.indiceOperationCourante = -1;
-                throw new cla_ordoException(-2);
+                throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
             }
 
             etat.indiceOperationCourante = num;
