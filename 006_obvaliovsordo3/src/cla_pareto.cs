@@ -107,8 +107,8 @@ namespace obvalio.vsordo3
             int j;//sous pb actuel
             int somCmax = 0;//somme des dates de fin des machines
             int cmaxMachine;//date de fin de la machine actuelle
-            object nouvelleSolution = new object();
-            object solutionComparee = new object();
+            ValeursObjectifs nouvelleSolution;
+            ValeursObjectifs solutionComparee;
             bool estDominee;
             int numMachine;//machine actuelle
             int numOperation;//operation actuelle
@@ -144,11 +144,11 @@ namespace obvalio.vsordo3
 
             nouvelleSolution = new ValeursObjectifs(5);
 
-            (nouvelleSolution as ValeursObjectifs).valeurs[0] = cmax;
-            (nouvelleSolution as ValeursObjectifs).valeurs[1] = lmax;
-            (nouvelleSolution as ValeursObjectifs).valeurs[2] = somETi;
-            (nouvelleSolution as ValeursObjectifs).valeurs[3] = somEUi;
-            (nouvelleSolution as ValeursObjectifs).valeurs[4] = somCmax;
+            nouvelleSolution.valeurs[0] = cmax;
+            nouvelleSolution.valeurs[1] = lmax;
+            nouvelleSolution.valeurs[2] = somETi;
+            nouvelleSolution.valeurs[3] = somEUi;
+            nouvelleSolution.valeurs[4] = somCmax;
 
             estDominee = false;
 
@@ -159,7 +159,7 @@ namespace obvalio.vsordo3
             {
 
                 solutionComparee = (ValeursObjectifs)listeObjectifs[numSolEval];//on recupere la solution
-                if (domine((ValeursObjectifs)solutionComparee, (ValeursObjectifs)nouvelleSolution))//si la solution domine la solution actuelle
+                if (domine(solutionComparee, nouvelleSolution))//si la solution domine la solution actuelle
                 {
                     estDominee = true;
 
@@ -176,7 +176,7 @@ namespace obvalio.vsordo3
                 for (i = 0; i < nbSolutions; i++)
                 {
                     solutionComparee = (ValeursObjectifs)listeObjectifs[i];
-                    if (domine((ValeursObjectifs)nouvelleSolution, (ValeursObjectifs)solutionComparee))
+                    if (domine(nouvelleSolution, solutionComparee))
                     {
                         // Every sub-problem list and listeObjectifs share the same index for one
                         // solution, so each removal has to happen in all of them at once.
@@ -227,12 +227,12 @@ namespace obvalio.vsordo3
             // other count throws a cla_ordoException with code -9.
             if (nbSousPb != 1)
                 throw new cla_ordoException(cla_ordoException.ERR_CRITIQUE_COHERENCE_ALGO);
-            object solutions = new cla_fjssp[1];
-            (solutions as cla_fjssp[])[0] = (cla_fjssp)p_fjssp.clone();
+            cla_fjssp[] solutions = new cla_fjssp[1];
+            solutions[0] = p_fjssp.clone();
          
             // The archive keeps the object returned by clone, not the instance the caller passed
             // in.
-            return updateListePareto((cla_fjssp[])solutions);
+            return updateListePareto(solutions);
 
         }
 
@@ -255,7 +255,7 @@ namespace obvalio.vsordo3
             int numAjout = -1;
             int cmaxMachine = 0;
             int somCmax = 0;
-            object nouvelleSolution = new object();
+            ValeursObjectifs nouvelleSolution;
 
             for (j = 0; j < p_fjssp.Length; j++)//determination des solution max de chaque sous problemes
             {
@@ -282,11 +282,11 @@ namespace obvalio.vsordo3
             }
 
             nouvelleSolution = new ValeursObjectifs(5);
-            (nouvelleSolution as ValeursObjectifs).valeurs[0] = cmax;
-            (nouvelleSolution as ValeursObjectifs).valeurs[1] = lmax;
-            (nouvelleSolution as ValeursObjectifs).valeurs[2] = somETi;
-            (nouvelleSolution as ValeursObjectifs).valeurs[3] = somEUi;
-            (nouvelleSolution as ValeursObjectifs).valeurs[4] = somCmax;
+            nouvelleSolution.valeurs[0] = cmax;
+            nouvelleSolution.valeurs[1] = lmax;
+            nouvelleSolution.valeurs[2] = somETi;
+            nouvelleSolution.valeurs[3] = somEUi;
+            nouvelleSolution.valeurs[4] = somCmax;
             // No dominance test is made here, so the archive may afterwards hold dominated
             // solutions, and solutions this one dominates are kept.
             listeObjectifs.Add(nouvelleSolution);
@@ -479,14 +479,14 @@ namespace obvalio.vsordo3
                 sequence = new int[machine.nbOperations];
                 for (i = 0; i < machine.nbOperations; i++)
                 {
-                    (sequence as int[])[i] = machine.operations[i].numero;
+                    sequence[i] = machine.operations[i].numero;
                 }
             }
             else
                 sequence = null;
 
 
-            return sequence as int[];
+            return sequence;
         }
 
 
