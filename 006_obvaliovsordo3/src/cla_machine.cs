@@ -390,7 +390,7 @@ namespace obvalio.vsordo3
                 }
 
                 // The match is by reference, not by equality.
-                if ((object) this.operations[position - 1] == (object) previous)
+                if (this.operations[position - 1] == previous)
                 {
                     break;
                 }
@@ -415,7 +415,7 @@ namespace obvalio.vsordo3
             }
 
             int i = 0;
-            while (i < this.nbOperations && (object) this.operations[i] != (object) operation)
+            while (i < this.nbOperations && this.operations[i] != operation)
             {
                 i++;
             }

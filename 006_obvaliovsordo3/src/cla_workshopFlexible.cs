@@ -870,7 +870,7 @@ namespace obvalio.vsordo3
                     {
                         // The comparison is by reference, so the sequence machine must be the same
                         // object held in operation.machinesPossibles.
-                        if ((object)operation.machinesPossibles[k] == (object)machine)
+                        if (operation.machinesPossibles[k] == machine)
                             break;
                     }
                     if (k == operation.machinesPossibles.Length)
@@ -975,7 +975,7 @@ namespace obvalio.vsordo3
 
             for (int num = 0; num < nbSousProblemes; num++)
             {
-                cla_operation[] array = etat.pareto.getListeOperations(p_num, num) as cla_operation[];
+                cla_operation[] array = etat.pareto.getListeOperations(p_num, num);
                 for (int num3 = 0; num3 < array.Length; num3++)
                 {
                     operations[num2] = array[num3];
@@ -1218,7 +1218,7 @@ namespace obvalio.vsordo3
             etat.ag.lancerAG();
             // After the genetic algorithm runs, the Pareto set covers the whole problem as a
             // single block, so nbSousProblemes becomes 1.
-            etat.pareto = etat.ag.pareto as cla_pareto;
+            etat.pareto = etat.ag.pareto;
             nbSousProblemes = 1;
             majInterface();
             etat.ag = null;
@@ -1259,7 +1259,7 @@ namespace obvalio.vsordo3
         {
             for (int num = 0; num < nbSousProblemes; num++)
             {
-                cla_operation[] array = etat.pareto.getListeOperations(p_numSolution, num) as cla_operation[];
+                cla_operation[] array = etat.pareto.getListeOperations(p_numSolution, num);
 
                 for (int num2 = 0; num2 < array.Length; num2++)
                 {
