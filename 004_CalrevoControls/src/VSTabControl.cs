@@ -75,7 +75,7 @@ namespace  Calrevo.Controls
 
 			// Buttons stay in TabPages order, so buttons[i] belongs to pages[i]; separators only
 			// need the same count, since separators[index] is used by position.
-			this.buttons.Insert(i, button as ToolStripButton);
+			this.buttons.Insert(i, button);
 			this.separators.Add(new ToolStripSeparator());
 
 			return ++i;
@@ -89,7 +89,7 @@ namespace  Calrevo.Controls
 			i = 0;
 			foreach (TabPage page in this.TabPages)
 			{
-				i = UpdateButton(page as TabPage, i);
+				i = UpdateButton(page, i);
 			}
 		}
 
@@ -197,7 +197,7 @@ namespace  Calrevo.Controls
 						}
 
 						first = false;
-						this.sideBar.Items.Add(existingButton as ToolStripButton);
+						this.sideBar.Items.Add(existingButton);
 						bottomHeight += existingButton.Bounds.Height + existingButton.Padding.Size.Height;
 					}
 					else
@@ -210,7 +210,7 @@ namespace  Calrevo.Controls
 						}
 
 						second = false;
-						this.toolbar.Items.Add(existingButton as ToolStripButton);
+						this.toolbar.Items.Add(existingButton);
 						topHeight += existingButton.Bounds.Height + existingButton.Padding.Size.Height;
 					}
 
@@ -234,13 +234,13 @@ namespace  Calrevo.Controls
 
 		private void tabButton_Click(object sender, EventArgs e)
 		{
-			ToolStripItem button = sender as ToolStripButton;
+			ToolStripButton button = sender as ToolStripButton;
 
-			this.ActivateButton(button as ToolStripButton);
+			this.ActivateButton(button);
 			
 			if (VSTabControlClick != null)
 			{
-				this.VSTabControlClick(this, new VSTabControlEventArgs((int)(button as ToolStripButton).Tag, button as ToolStripButton));
+				this.VSTabControlClick(this, new VSTabControlEventArgs((int)button.Tag, button));
 			}
 		}
 
@@ -263,7 +263,7 @@ namespace  Calrevo.Controls
 				{
 					continue;
 				}
-				UpdateButton(panel as TabPage, i);
+				UpdateButton(panel, i);
 
 				int index = base.SelectedIndex;
 				// With no selection yet, the first page is shown.
