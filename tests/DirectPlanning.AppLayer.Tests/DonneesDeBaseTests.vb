@@ -5,7 +5,7 @@ Imports DirectPlanning
 Imports DirectPlanning.AppLayer
 
 ''' <summary>
-''' Données de base et configuration (issue 14) : les classes de gestion appelées comme les
+''' Données de base et configuration : les classes de gestion appelées comme les
 ''' appellent les écrans de liste et de détail (Ajouter / Charger, champs, Valider, Enregistrer,
 ''' Supprimer). Planning industriel vierge avec la section S1 créée par sa classe de gestion.
 ''' </summary>
