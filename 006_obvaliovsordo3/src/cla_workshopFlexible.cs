@@ -5,10 +5,10 @@ namespace obvalio.vsordo3
 {
     public class cla_workshopFlexible
     {
-        internal cla_job[] ca;
+        internal cla_job[] listeJobs;
         internal cla_operation[] operations;
-        internal cla_machine[] cb;
-        internal string[][] cc;
+        internal cla_machine[] listeMachines;
+        internal string[][] nomsElements;
 
         private int idOperationCourante;
         public ArrayList listeOperations;
@@ -24,9 +24,9 @@ namespace obvalio.vsordo3
 
         public cla_workshopFlexible()
         {
-            cb = null;
+            listeMachines = null;
             operations = null;
-            ca = null;
+            listeJobs = null;
 
             initialiserElements();
 
@@ -45,7 +45,7 @@ namespace obvalio.vsordo3
 
         public int getNbJobs()
         {
-            return ca.Length;
+            return listeJobs.Length;
         }
 
         public int getNbOperations()
@@ -55,16 +55,16 @@ namespace obvalio.vsordo3
 
         public int getNbMachines()
         {
-            return cb.Length;
+            return listeMachines.Length;
         }
 
         private void initialiserElements()
         {
             int i;
-            cc = new string[20][];
+            nomsElements = new string[20][];
             for (i = 0; i < 20; i++)
             {
-                cc[i] = null;
+                nomsElements[i] = null;
             }
         }
 
@@ -73,50 +73,50 @@ namespace obvalio.vsordo3
             cla_machine machine = new cla_machine();
             machine.name = p_nom;
 
-            if (cb == null)
+            if (listeMachines == null)
             {
-                cb = new cla_machine[1];
-                cb[0] = machine;
+                listeMachines = new cla_machine[1];
+                listeMachines[0] = machine;
             }
             else
             {
-                cla_machine[] array = new cla_machine[cb.Length + 1];
-                for (int i = 0; i < cb.Length; i++)
+                cla_machine[] array = new cla_machine[listeMachines.Length + 1];
+                for (int i = 0; i < listeMachines.Length; i++)
                 {
-                    if (cb[i].name == p_nom)
+                    if (listeMachines[i].name == p_nom)
                         throw new cla_ordoException(cla_ordoException.ERR_MACHINE_DEJA_REFERENCE);
-                    array[i] = cb[i];
+                    array[i] = listeMachines[i];
                 }
-                cb = array;
-                cb[cb.Length - 1] = machine;
+                listeMachines = array;
+                listeMachines[listeMachines.Length - 1] = machine;
             }
 
-            machine.id = cb.Length - 1;
-            return cb.Length - 1;
+            machine.id = listeMachines.Length - 1;
+            return listeMachines.Length - 1;
         }
 
         public int ajouterJob()
         {
             cla_job job = new cla_job();
 
-            if (ca == null)
+            if (listeJobs == null)
             {
-                ca = new cla_job[1];
-                ca[0] = job;
+                listeJobs = new cla_job[1];
+                listeJobs[0] = job;
             }
             else
             {
-                cla_job[] array = new cla_job[ca.Length + 1];
-                for (int i = 0; i < ca.Length; i++)
+                cla_job[] array = new cla_job[listeJobs.Length + 1];
+                for (int i = 0; i < listeJobs.Length; i++)
                 {
-                    array[i] = ca[i];
+                    array[i] = listeJobs[i];
                 }
-                ca = array;
-                ca[ca.Length - 1] = job;
+                listeJobs = array;
+                listeJobs[listeJobs.Length - 1] = job;
             }
 
-            job.xjob = ca.Length - 1;
-            return ca.Length - 1;
+            job.xjob = listeJobs.Length - 1;
+            return listeJobs.Length - 1;
         }
 
         public int ajouterOperation(int p_idOperation, int[] p_durees, string[] p_nomsMachines, string p_nomMachineDefaut, int p_dateDebut, bool p_testDateFin, int p_dateFin, bool p_testDeadline, int p_deadline, string[] p_nomsElement)
@@ -138,17 +138,17 @@ namespace obvalio.vsordo3
             // 6 and 8 give 6.
             for (num = 0; num < p_durees.Length; num++)
             {
-                for (num2 = 0; num2 < cb.Length; num2++)
+                for (num2 = 0; num2 < listeMachines.Length; num2++)
                 {
-                    if (cb[num2].name == p_nomsMachines[num])
+                    if (listeMachines[num2].name == p_nomsMachines[num])
                         break;
                 }
-                if (num2 == cb.Length)
+                if (num2 == listeMachines.Length)
                     throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
                 operation.identifiant_machine[num] = num2;
-                operation.machinesPossibles[num] = cb[num2];
-                cb[num2].capacity++;
+                operation.machinesPossibles[num] = listeMachines[num2];
+                listeMachines[num2].capacity++;
                 operation.temps_operationnel += p_durees[num];
                 operation.duree = divers.max(operation.duree, p_durees[num]);
             }
@@ -179,18 +179,18 @@ namespace obvalio.vsordo3
             // with the empty marker, are stored as -1.
             for (num = 0; num < 20; num++)
             {
-                if (cc[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(3, 43818003, 14L))
+                if (nomsElements[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(3, 43818003, 14L))
                 {
                     operation.attributs[num] = -1;
                     continue;
                 }
 
-                for (num2 = 0; num2 < cc[num].Length; num2++)
+                for (num2 = 0; num2 < nomsElements[num].Length; num2++)
                 {
-                    if (cc[num][num2] == p_nomsElement[num])
+                    if (nomsElements[num][num2] == p_nomsElement[num])
                         break;
                 }
-                if (num2 == cc[num].Length)
+                if (num2 == nomsElements[num].Length)
                     throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
                 operation.attributs[num] = num2;
@@ -233,15 +233,15 @@ namespace obvalio.vsordo3
 
             cla_operation operation = operations[num];
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
             // ordonancement is written on the operation itself. Calling this again for another machine
             // overwrites the value used to order the first one.
             operation.ordonancement = p_ti;
@@ -301,12 +301,12 @@ namespace obvalio.vsordo3
         {
             int num;
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_fenetre fenetre = new cla_fenetre();
@@ -315,7 +315,7 @@ namespace obvalio.vsordo3
             // valeur3 holds the window length. Example: 10 to 25 gives 15.
             fenetre.valeur3 = p_fin - p_debut;
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
             machine.AddWindow(fenetre);
             return 0;
         }
@@ -324,47 +324,47 @@ namespace obvalio.vsordo3
         {
             int num;
 
-            // The test accepts 20, but cc has only 20 slots (0..19), so a level of 20 throws
+            // The test accepts 20, but nomsElements has only 20 slots (0..19), so a level of 20 throws
             // IndexOutOfRange instead of -3.
             if (p_niveau < 0 || p_niveau > 20)
                 throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
-            if (cc[p_niveau] == null)
+            if (nomsElements[p_niveau] == null)
             {
-                cc[p_niveau] = new string[1];
-                cc[p_niveau][0] = p_nomElement;
+                nomsElements[p_niveau] = new string[1];
+                nomsElements[p_niveau][0] = p_nomElement;
             }
             else
             {
-                string[] array = new string[cc[p_niveau].Length + 1];
+                string[] array = new string[nomsElements[p_niveau].Length + 1];
                 bool flag_present = false;
 
                 // If the name is already present, the loop stops early and the list is left as it
                 // was.
-                for (num = 0; num < cc[p_niveau].Length && !flag_present; num++)
+                for (num = 0; num < nomsElements[p_niveau].Length && !flag_present; num++)
                 {
-                    if (cc[p_niveau][num] == p_nomElement)
+                    if (nomsElements[p_niveau][num] == p_nomElement)
                         flag_present = true;
                     else
-                        array[num] = cc[p_niveau][num];
+                        array[num] = nomsElements[p_niveau][num];
                 }
 
                 if (!flag_present)
                 {
-                    cc[p_niveau] = array;
-                    cc[p_niveau][cc[p_niveau].Length - 1] = p_nomElement;
+                    nomsElements[p_niveau] = array;
+                    nomsElements[p_niveau][nomsElements[p_niveau].Length - 1] = p_nomElement;
                 }
             }
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
 
             if (machine.attributeValues[p_niveau] == null)
             {
@@ -396,15 +396,15 @@ namespace obvalio.vsordo3
             if (p_niveau < 0 || p_niveau > 20)
                 throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
 
             // The setup matrix is sized to the elements known now. Elements added later at this
             // level are outside it.
@@ -443,15 +443,15 @@ namespace obvalio.vsordo3
             if (p_niveau < 0 || p_niveau > 20)
                 throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
             machine.setupTimes[p_niveau] = p_duree;
             return 0;
         }
@@ -495,10 +495,10 @@ namespace obvalio.vsordo3
             // afterwards have no row in it.
             if (liensMachines == null)
             {
-                liensMachines = new bool[cb.Length][];
-                for (i = 0; i < cb.Length; i++)
+                liensMachines = new bool[listeMachines.Length][];
+                for (i = 0; i < listeMachines.Length; i++)
                 {
-                    liensMachines[i] = new bool[cb.Length];
+                    liensMachines[i] = new bool[listeMachines.Length];
                     // The diagonal starts true so that a machine with no links still forms its own
                     // group.
                     liensMachines[i][i] = true;
@@ -524,10 +524,10 @@ namespace obvalio.vsordo3
 
             if (liensMachines == null)
             {
-                liensMachines = new bool[cb.Length][];
-                for (i = 0; i < cb.Length; i++)
+                liensMachines = new bool[listeMachines.Length][];
+                for (i = 0; i < listeMachines.Length; i++)
                 {
-                    liensMachines[i] = new bool[cb.Length];
+                    liensMachines[i] = new bool[listeMachines.Length];
                     liensMachines[i][i] = true;
                 }
             }
@@ -575,10 +575,10 @@ namespace obvalio.vsordo3
             nbSousProblemes = 0;
             problemeGlobal = new cla_fjssp(4, interf);
 
-            problemeGlobal.ListeMachines = new cla_machine[cb.Length];
-            for (i = 0; i < cb.Length; i++)
+            problemeGlobal.ListeMachines = new cla_machine[listeMachines.Length];
+            for (i = 0; i < listeMachines.Length; i++)
             {
-                problemeGlobal.ListeMachines[i] = cb[i].clone();
+                problemeGlobal.ListeMachines[i] = listeMachines[i].clone();
             }
 
             problemeGlobal.ListeOperations = new cla_operation[operations.Length];
@@ -607,10 +607,10 @@ namespace obvalio.vsordo3
                 }
             }
 
-            problemeGlobal.ListeJobs = new cla_job[ca.Length];
-            for (j = 0; j < ca.Length; j++)
+            problemeGlobal.ListeJobs = new cla_job[listeJobs.Length];
+            for (j = 0; j < listeJobs.Length; j++)
             {
-                problemeGlobal.ListeJobs[j] = ca[j].clone();
+                problemeGlobal.ListeJobs[j] = listeJobs[j].clone();
                 cla_job job = problemeGlobal.ListeJobs[j];
                 for (k = 0; k < job.numOperations.Length; k++)
                 {
@@ -624,17 +624,17 @@ namespace obvalio.vsordo3
             // Each machine not yet grouped opens a new group and pulls in every later machine
             // linked to it. This relies on the matrix being closed and symmetric, so a single row
             // lists the whole group.
-            for (i = 0; i < cb.Length; i++)
+            for (i = 0; i < listeMachines.Length; i++)
             {
-                cla_machine machine = cb[i];
+                cla_machine machine = listeMachines[i];
                 if (machine.group != -1)
                     continue;
 
                 machine.group = nbSousProblemes;
-                for (k = i + 1; k < cb.Length; k++)
+                for (k = i + 1; k < listeMachines.Length; k++)
                 {
                     if (liensMachines[i][k])
-                        cb[k].group = nbSousProblemes;
+                        listeMachines[k].group = nbSousProblemes;
                 }
                 nbSousProblemes++;
             }
@@ -664,9 +664,9 @@ namespace obvalio.vsordo3
                     jobsParSousProbleme[groupe].Add(operation.job);
             }
 
-            for (i = 0; i < cb.Length; i++)
+            for (i = 0; i < listeMachines.Length; i++)
             {
-                cla_machine machine = cb[i];
+                cla_machine machine = listeMachines[i];
                 machinesParSousProbleme[machine.group].Add(machine);
             }
 
@@ -758,9 +758,9 @@ namespace obvalio.vsordo3
             int num3;
             int maxOperations = 0;
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                cla_machine machine = cb[num];
+                cla_machine machine = listeMachines[num];
                 // Tracks the largest operation count on one machine, to be used below for the
                 // factorial.
                 maxOperations = divers.max(maxOperations, machine.capacity);
@@ -790,7 +790,7 @@ namespace obvalio.vsordo3
                 if (operation.job == null && operation.predecesseurs == null)
                 {
                     int numJob = ajouterJob();
-                    cla_job job = ca[numJob];
+                    cla_job job = listeJobs[numJob];
                     ajouterAuJob(operation, job);
                 }
             }
@@ -802,9 +802,9 @@ namespace obvalio.vsordo3
 
             // Each machine gets a slot for every operation that may run on it. The count capacity is
             // raised once per alternative in ajouterOperation.
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                cla_machine machine = cb[num];
+                cla_machine machine = listeMachines[num];
                 machine.operations = new cla_operation[machine.capacity];
             }
 
@@ -901,15 +901,15 @@ namespace obvalio.vsordo3
         {
             int num;
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cb[num].dateDispoInitiale = p_CInit;
+            listeMachines[num].dateDispoInitiale = p_CInit;
         }
 
         public void setFInit(string p_nomMachine, string[] p_nomsElement)
@@ -917,30 +917,30 @@ namespace obvalio.vsordo3
             int num;
             int num2;
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = cb[num];
+            cla_machine machine = listeMachines[num];
 
             for (num = 0; num < 20; num++)
             {
-                if (cc[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(7, 43818007, 14L))
+                if (nomsElements[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(7, 43818007, 14L))
                 {
                     machine.etatInitial[num] = -1;
                     continue;
                 }
 
-                for (num2 = 0; num2 < cc[num].Length; num2++)
+                for (num2 = 0; num2 < nomsElements[num].Length; num2++)
                 {
-                    if (cc[num][num2] == p_nomsElement[num])
+                    if (nomsElements[num][num2] == p_nomsElement[num])
                         break;
                 }
-                if (num2 == cc[num].Length)
+                if (num2 == nomsElements[num].Length)
                     throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
                 machine.etatInitial[num] = num2;
@@ -951,13 +951,13 @@ namespace obvalio.vsordo3
         {
             int num;
 
-            for (num = 0; num < cb.Length; num++)
+            for (num = 0; num < listeMachines.Length; num++)
             {
-                if (cb[num].name == p_nomMachine)
+                if (listeMachines[num].name == p_nomMachine)
                     break;
             }
 
-            if (num == cb.Length)
+            if (num == listeMachines.Length)
                 return -1;
 
             return num;
