@@ -25,7 +25,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(element, ChrW(&H148), ChrW(&H132)), 624, 559)
+			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H148), ChrW(&H132)), 624, 559)
 
 			While appInfoList.MoveNext()
 
@@ -35,7 +35,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(appInfoNode, ChrW(&H1F8), ChrW(&H182)), 918, 969)
+						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H1F8), ChrW(&H182)), 918, 969)
 
 						While sourceList.MoveNext()
 
@@ -116,7 +116,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(element, ChrW(&H258), ChrW(&H222)), 314, 357)
+			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H258), ChrW(&H222)), 314, 357)
 
 			While appInfoList.MoveNext()
 
@@ -126,7 +126,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(appInfoNode, "%"c, "_"c), 669, 706)
+						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, "%"c, "_"c), 669, 706)
 
 						While sourceList.MoveNext()
 
@@ -211,7 +211,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(element, ChrW(&H18), "b"c), 610, 573)
+			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H18), "b"c), 610, 573)
 
 			While appInfoList.MoveNext()
 
@@ -221,7 +221,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(appInfoNode, ChrW(&H244), ChrW(&H23E)), 128, 223)
+						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H244), ChrW(&H23E)), 128, 223)
 
 						While sourceList.MoveNext()
 

@@ -27,7 +27,7 @@ Partial Public MustInherit Class claDataScript
         _type_attrib = claSQLReader.Ⴐ(30, 871968876, 6)
         _schema_column = String.Empty
 
-        _lst_Tables = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(argNodeServer, ChrW(&H122), ChrW(&H158)), 818, 877)
+        _lst_Tables = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(&H122), ChrW(&H158)), 818, 877)
         Try
             Do While _lst_Tables.MoveNext
 
@@ -38,7 +38,7 @@ Partial Public MustInherit Class claDataScript
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 86, "6"c), _
                     My.MyApplication.Ⴀ(5, 11, 987053813, ChrW(&H9F)), False, 569, ChrW(&H20F)) = 0 Then
 
-                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(_node_Table, ChrW(&HA5), ChrW(&HDF)), 792, 839)
+                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, ChrW(&HA5), ChrW(&HDF)), 792, 839)
                     Try
                         Do While _lst_Colonnes.MoveNext
 
@@ -73,7 +73,7 @@ Partial Public MustInherit Class claDataScript
                 ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 987, ChrW(&H3BB)), _
                     claSQLReader.Ⴐ(13, 871970767, 5), False, 239, ChrW(&HD9)) = 0 Then
 
-                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(_node_Table, "j"c, ChrW(&H10)), 671, 704)
+                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, "j"c, ChrW(&H10)), 671, 704)
                     Try
                         Do While _lst_Colonnes.MoveNext
 
@@ -171,7 +171,7 @@ Partial Public MustInherit Class claDataScript
 
         _schema = claSQLReader.Ⴐ(10, 871964954, 6)
 
-        _lst_Index = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(argNodeServer, ChrW(8), "r"c), 10, 85)
+        _lst_Index = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(8), "r"c), 10, 85)
         Try
             Do While _lst_Index.MoveNext
 
@@ -180,7 +180,7 @@ Partial Public MustInherit Class claDataScript
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_IX, 485, ChrW(&H185)), _
                     My.MyApplication.Ⴀ(6, 6, 987051271, "}"c), False, 795, ChrW(&H32D)) = 0 Then
 
-                    _lst_IX_Attributs = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.Ⴜ(Of XmlNode)(_node_IX, ChrW(&H29C), ChrW(&H2E6)), 344, 263)
+                    _lst_IX_Attributs = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_IX, ChrW(&H29C), ChrW(&H2E6)), 344, 263)
                     Try
                         Do While _lst_IX_Attributs.MoveNext
 

@@ -282,12 +282,12 @@ Partial Public MustInherit Class claDataScript
         End If
 
         v_oNewNode = Nothing
-        v_nodeList = claOraReader.Ⴜ(p_oLogNode, "O"c, "5"c)
+        v_nodeList = claOraReader.f_Noeuds_Enfants(p_oLogNode, "O"c, "5"c)
 
         ' Returns the first matching node only. It returns Nothing when the list has no match.
         For Each oNode As XmlNode In v_nodeList
             ''Find If the Node Exist
-            If claOraReader.ႠႣ(oNode, "˳"c, 704) = p_strName Then
+            If claOraReader.f_Nom_Noeud(oNode, "˳"c, 704) = p_strName Then
                 ' The cast throws InvalidCastException if the matching node is not an element.
                 v_oNewNode = CType(oNode, XmlElement)
                 Exit For
