@@ -25,7 +25,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H148), ChrW(&H132)), 624, 559)
+			appInfoList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H148), ChrW(&H132)), 624, 559)
 
 			While appInfoList.MoveNext()
 
@@ -35,7 +35,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H1F8), ChrW(&H182)), 918, 969)
+						sourceList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H1F8), ChrW(&H182)), 918, 969)
 
 						While sourceList.MoveNext()
 
@@ -44,7 +44,7 @@ Partial Public MustInherit Class claDataScript
 
 							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(8, 871968882, 2), False, 586, ChrW(&H27C)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 838, 783), 605, ChrW(&H23C)), String.Empty, False, 765, ChrW(&H2CB)) <> 0 Then
+								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 838, 783), 605, ChrW(&H23C)), String.Empty, False, 765, ChrW(&H2CB)) <> 0 Then
 									strType = claParseScript.ႳႣ(Of XmlElement)(sourceNode, 136, 193)
 								End If
 
@@ -116,7 +116,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H258), ChrW(&H222)), 314, 357)
+			appInfoList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H258), ChrW(&H222)), 314, 357)
 
 			While appInfoList.MoveNext()
 
@@ -126,7 +126,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, "%"c, "_"c), 669, 706)
+						sourceList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, "%"c, "_"c), 669, 706)
 
 						While sourceList.MoveNext()
 
@@ -135,7 +135,7 @@ Partial Public MustInherit Class claDataScript
 
 							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(26, 871968881, 1), False, 801, ChrW(&H317)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 282, 339), 224, ChrW(&H81)), String.Empty, False, 420, ChrW(&H192)) <> 0 Then
+								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 282, 339), 224, ChrW(&H81)), String.Empty, False, 420, ChrW(&H192)) <> 0 Then
 									strType = claParseScript.ႳႣ(Of XmlElement)(sourceNode, 393, 448)
 								End If
 
@@ -211,7 +211,7 @@ Partial Public MustInherit Class claDataScript
 
 		Try
 
-			appInfoList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H18), "b"c), 610, 573)
+			appInfoList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H18), "b"c), 610, 573)
 
 			While appInfoList.MoveNext()
 
@@ -221,7 +221,7 @@ Partial Public MustInherit Class claDataScript
 
 					Try
 
-						sourceList = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H244), ChrW(&H23E)), 128, 223)
+						sourceList = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(appInfoNode, ChrW(&H244), ChrW(&H23E)), 128, 223)
 
 						While sourceList.MoveNext()
 
@@ -230,7 +230,7 @@ Partial Public MustInherit Class claDataScript
 
 							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(10, 871968888, 8), False, 576, ChrW(&H276)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 194, 139), 525, ChrW(&H26C)), String.Empty, False, 843, ChrW(&H37D)) <> 0 Then
+								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(sourceNode, 194, 139), 525, ChrW(&H26C)), String.Empty, False, 843, ChrW(&H37D)) <> 0 Then
 									strOwner = claParseScript.ႳႣ(Of XmlElement)(sourceNode, 166, 239)
 								End If
 

@@ -27,7 +27,7 @@ Partial Public MustInherit Class claDataScript
         _type_attrib = claSQLReader.Ⴐ(30, 871968876, 6)
         _schema_column = String.Empty
 
-        _lst_Tables = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(&H122), ChrW(&H158)), 818, 877)
+        _lst_Tables = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(&H122), ChrW(&H158)), 818, 877)
         Try
             Do While _lst_Tables.MoveNext
 
@@ -38,7 +38,7 @@ Partial Public MustInherit Class claDataScript
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 86, "6"c), _
                     My.MyApplication.Ⴀ(5, 11, 987053813, ChrW(&H9F)), False, 569, ChrW(&H20F)) = 0 Then
 
-                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, ChrW(&HA5), ChrW(&HDF)), 792, 839)
+                    _lst_Colonnes = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, ChrW(&HA5), ChrW(&HDF)), 792, 839)
                     Try
                         Do While _lst_Colonnes.MoveNext
 
@@ -46,7 +46,7 @@ Partial Public MustInherit Class claDataScript
                             _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 572, ChrW(&H25C))
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(1, 871968880, 0), False, 137, ChrW(&HBF)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
                                     String.Empty, False, 494, ChrW(&H1D8)) <> 0 Then
                                     _type_attrib = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 300, 357)
                                 End If
@@ -73,7 +73,7 @@ Partial Public MustInherit Class claDataScript
                 ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 987, ChrW(&H3BB)), _
                     claSQLReader.Ⴐ(13, 871970767, 5), False, 239, ChrW(&HD9)) = 0 Then
 
-                    _lst_Colonnes = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, "j"c, ChrW(&H10)), 671, 704)
+                    _lst_Colonnes = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, "j"c, ChrW(&H10)), 671, 704)
                     Try
                         Do While _lst_Colonnes.MoveNext
 
@@ -81,7 +81,7 @@ Partial Public MustInherit Class claDataScript
                             _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 500, ChrW(&H194))
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(9, 871968887, 7), False, 130, ChrW(&HB4)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
                                     String.Empty, False, 519, ChrW(&H231)) <> 0 Then
                                     _type_attrib = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 987, 914)
                                 End If
@@ -127,9 +127,9 @@ Partial Public MustInherit Class claDataScript
         _script_column = String.Empty
         _script_column = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(7, 5, 987052692, ChrW(&HDE)), code_column, 645, ChrW(&H298))
 
-        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.Ⴄ(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
+        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
             _script_column = _script_column & String.Format(My.MyApplication.Ⴀ(4, 11, 987051365, ChrW(&HF9)), code_schema, code_table, code_column)
-        ElseIf claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.Ⴄ(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
+        ElseIf claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
             _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
                 My.MyComputer.Ⴅ(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
         Else
@@ -171,7 +171,7 @@ Partial Public MustInherit Class claDataScript
 
         _schema = claSQLReader.Ⴐ(10, 871964954, 6)
 
-        _lst_Index = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(8), "r"c), 10, 85)
+        _lst_Index = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(argNodeServer, ChrW(8), "r"c), 10, 85)
         Try
             Do While _lst_Index.MoveNext
 
@@ -180,7 +180,7 @@ Partial Public MustInherit Class claDataScript
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_IX, 485, ChrW(&H185)), _
                     My.MyApplication.Ⴀ(6, 6, 987051271, "}"c), False, 795, ChrW(&H32D)) = 0 Then
 
-                    _lst_IX_Attributs = claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_IX, ChrW(&H29C), ChrW(&H2E6)), 344, 263)
+                    _lst_IX_Attributs = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_IX, ChrW(&H29C), ChrW(&H2E6)), 344, 263)
                     Try
                         Do While _lst_IX_Attributs.MoveNext
 

@@ -39,7 +39,7 @@ Partial Public MustInherit Class claDataScript
         ' value instead of blanking it.
         value5 = claSQLReader.Ⴐ(5, 871968874, 0)
 
-        nodeEnumerator = DirectCast(claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H348), ChrW(&H332)), 815, 880), IEnumerator)
+        nodeEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H348), ChrW(&H332)), 815, 880), IEnumerator)
         Try
             Do While nodeEnumerator.MoveNext()
 
@@ -51,7 +51,7 @@ Partial Public MustInherit Class claDataScript
                 ' script.
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(node, 184, ChrW(&HD8)), My.MyApplication.Ⴀ(1, 5, 987052100, "r"c), False, 290, ChrW(&H114)) = 0 Then
 
-                    childEnumerator = DirectCast(claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, "J"c, "0"c), 111, 48), IEnumerator)
+                    childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, "J"c, "0"c), 111, 48), IEnumerator)
                     Try
                         Do While childEnumerator.MoveNext()
 
@@ -71,19 +71,19 @@ Partial Public MustInherit Class claDataScript
                                 ' value3, value6 and value5 are overwritten only when the child
                                 ' yields a non-empty result, so an empty child keeps the earlier
                                 ' value.
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 951, 1022), 310, ChrW(&H157)), String.Empty, False, 524, ChrW(&H23A)) <> 0 Then
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 951, 1022), 310, ChrW(&H157)), String.Empty, False, 524, ChrW(&H23A)) <> 0 Then
                                     value3 = claParseScript.ႳႣ(Of XmlElement)(child, 850, 795)
                                 End If
 
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(1, 16, 987052371, ChrW(&HC3)), False, 131, ChrW(&HB5)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 838, 783), 228, ChrW(&H85)), String.Empty, False, 100, "R"c) <> 0 Then
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 838, 783), 228, ChrW(&H85)), String.Empty, False, 100, "R"c) <> 0 Then
                                     value6 = claParseScript.ႳႣ(Of XmlElement)(child, 324, 269)
                                 End If
 
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, claSQLReader.Ⴐ(29, 871968883, 3), False, 244, ChrW(&HC2)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 331, 258), 975, ChrW(&H3AE)), String.Empty, False, 921, ChrW(&H3AF)) <> 0 Then
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 331, 258), 975, ChrW(&H3AE)), String.Empty, False, 921, ChrW(&H3AF)) <> 0 Then
                                     value5 = claParseScript.ႳႣ(Of XmlElement)(child, 125, 52)
                                 End If
 
@@ -174,7 +174,7 @@ Partial Public MustInherit Class claDataScript
         value3 = String.Empty
         value4 = String.Empty
 
-        nodeEnumerator = DirectCast(claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H256), ChrW(&H22C)), 387, 476), IEnumerator)
+        nodeEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H256), ChrW(&H22C)), 387, 476), IEnumerator)
         Try
             Do While nodeEnumerator.MoveNext()
 
@@ -182,7 +182,7 @@ Partial Public MustInherit Class claDataScript
 
                 If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(node, 758, ChrW(&H296)), My.MyApplication.Ⴀ(3, 1, 987052183, ChrW(&HE1)), False, 783, ChrW(&H339)) = 0 Then
 
-                    childEnumerator = DirectCast(claOraAdapter.ႭႥ(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, ChrW(&H3F1), ChrW(&H38B)), 531, 588), IEnumerator)
+                    childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, ChrW(&H3F1), ChrW(&H38B)), 531, 588), IEnumerator)
                     Try
                         Do While childEnumerator.MoveNext()
 
@@ -195,13 +195,13 @@ Partial Public MustInherit Class claDataScript
 
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, claSQLReader.Ⴐ(27, 871968883, 3), False, 311, ChrW(&H101)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 675, 746), 756, ChrW(&H295)), String.Empty, False, 955, ChrW(&H38D)) <> 0 Then
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 675, 746), 756, ChrW(&H295)), String.Empty, False, 955, ChrW(&H38D)) <> 0 Then
                                     value1 = claParseScript.ႳႣ(Of XmlElement)(child, 135, 206)
                                 End If
 
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(8, 21, 987053716, ChrW(&H9C)), False, 710, ChrW(&H2F0)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 779, 834), 260, ChrW(&H165)), String.Empty, False, 421, ChrW(&H193)) <> 0 Then
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(child, 779, 834), 260, ChrW(&H165)), String.Empty, False, 421, ChrW(&H193)) <> 0 Then
                                     value3 = claParseScript.ႳႣ(Of XmlElement)(child, 428, 485)
                                 End If
 
@@ -249,7 +249,7 @@ Partial Public MustInherit Class claDataScript
 
         ' Which way the four parts are added depends on the value derived from part3. When it is
         ' not positive, they are appended through String.Format.
-        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.Ⴄ(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
+        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
             result = claDataCommand.Ⴄ(Of String, String)(result, FormatOf(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
         Else
             result = result & String.Format(claSQLReader.Ⴐ(23, 871970379, 6), part1, part2, part3, part4)

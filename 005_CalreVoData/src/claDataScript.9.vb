@@ -19,7 +19,7 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "-"c, "W"c)
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 666, "˺"c)
                         Case claSQLReader.Ⴐ(17, 871968886, 6)
-                            If claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 304, 377), 534, "ɷ"c) <> String.Empty Then
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 304, 377), 534, "ɷ"c) <> String.Empty Then
                                 firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 125, 52)
                             End If
                         Case My.MyApplication.Ⴀ(4, 22, 987046165, "K"c)
@@ -61,7 +61,7 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "ǣ"c, "ƙ"c)
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 94, ">"c)
                         Case claSQLReader.Ⴐ(9, 871968884, 4)
-                            If claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 241, 184), 64, "!"c) <> String.Empty Then
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 241, 184), 64, "!"c) <> String.Empty Then
                                 firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 790, 863)
                             End If
                         Case My.MyApplication.Ⴀ(7, 19, 987046166, ChrW(&H84))
@@ -97,7 +97,7 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, ChrW(&H32D), ChrW(&H357))
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 283, "Ż"c)
                         Case claSQLReader.Ⴐ(29, 871968883, 3)
-                            If claOraAdapter.Ⴄ(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 107, 34), 336, "ı"c) <> String.Empty Then
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 107, 34), 336, "ı"c) <> String.Empty Then
                                 firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 779, 834)
                             End If
                         Case claSQLReader.Ⴐ(29, 871970734, 4)

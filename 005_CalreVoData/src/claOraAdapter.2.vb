@@ -4,12 +4,12 @@ Partial Public Class claOraAdapter
 
 #Region "Proxys"
     ''' <summary>Trim of a text.</summary>
-    Friend Shared Function Ⴄ(Of T)(ByVal p_oTexte As T, ByVal i As Integer, ByVal c As Char) As String
+    Friend Shared Function f_Sans_Blancs(Of T)(ByVal p_oTexte As T, ByVal i As Integer, ByVal c As Char) As String
         Return Trim(CStr(CObj(p_oTexte)))
     End Function
 
     ''' <summary>Enumerator of a node list (XmlNodeList.GetEnumerator).</summary>
-    Friend Shared Function ႭႥ(Of T As XmlNodeList)(ByVal p_oListe As T, ByVal i As Integer, ByVal j As Integer) As IEnumerator
+    Friend Shared Function f_Enumerateur(Of T As XmlNodeList)(ByVal p_oListe As T, ByVal i As Integer, ByVal j As Integer) As IEnumerator
         Return p_oListe.GetEnumerator()
     End Function
 #End Region
