@@ -46,14 +46,14 @@ Partial Public MustInherit Class claDataScript
                             _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 572, ChrW(&H25C))
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(1, 871968880, 0), False, 137, ChrW(&HBF)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
                                     String.Empty, False, 494, ChrW(&H1D8)) <> 0 Then
-                                    _type_attrib = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 300, 357)
+                                    _type_attrib = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 300, 357)
                                 End If
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(3, 11, 987046162, ChrW(&HD1)), False, 479, ChrW(&H1E9)) = 0 Then
-                                _code = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 33, 104)
+                                _code = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 33, 104)
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(7, 2, 987053593, ChrW(&HB7)), False, 933, ChrW(&H393)) = 0 Then
-                                _code_Column = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 171, 226)
+                                _code_Column = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 171, 226)
                             End If
 
                         Loop
@@ -81,9 +81,9 @@ Partial Public MustInherit Class claDataScript
                             _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 500, ChrW(&H194))
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(9, 871968887, 7), False, 130, ChrW(&HB4)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
+                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
                                     String.Empty, False, 519, ChrW(&H231)) <> 0 Then
-                                    _type_attrib = claParseScript.ႳႣ(Of XmlElement)(_node_Col, 987, 914)
+                                    _type_attrib = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 987, 914)
                                 End If
                             ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(4, 12, 987046165, "6"c), False, 63, ChrW(9)) = 0 Then
                                 _code = _node_Col.InnerText
@@ -188,7 +188,7 @@ Partial Public MustInherit Class claDataScript
                             _name_IX = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_IX_Attribut, 364, ChrW(&H10C))
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_IX, claSQLReader.Ⴐ(17, 871969795, 2), False, 135, ChrW(&HB1)) = 0 Then
-                                _schema = claParseScript.ႳႣ(Of XmlElement)(_node_IX_Attribut, 393, 448)
+                                _schema = claParseScript.f_Texte_Element(Of XmlElement)(_node_IX_Attribut, 393, 448)
                             End If
 
                             If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_schema, String.Empty, False, 580, ChrW(&H272)) <> 0 Then

@@ -127,7 +127,7 @@ Partial Public MustInherit Class claDataScript
             v_Warning(3) = claOraCommand.Ⴃ(684, "ʽ"c)
             v_Warning(4) = My.MyApplication.Ⴀ(5, 7, 987051515, ChrW(1))
             v_Warning(5) = CType(v_oCommand, claDataCommand).ErrorMsg
-            Throw New Exception(claParseScript.ႥႰ(v_Warning, 183, ChrW(&HAD)))
+            Throw New Exception(claParseScript.f_Concatener(v_Warning, 183, ChrW(&HAD)))
 
         Next
 
@@ -249,7 +249,7 @@ Partial Public MustInherit Class claDataScript
                 ' the caller passed it.
                 _nbWarnings += 1
             Else
-                p_strResult = claParseScript.ႳႼ(CType(v_oCommand, claDataCommand).Result, 1001, "Ϡ"c)
+                p_strResult = claParseScript.f_Texte(CType(v_oCommand, claDataCommand).Result, 1001, "Ϡ"c)
                 Return True
             End If
 

@@ -20,48 +20,48 @@ Partial Public MustInherit Class claDataScript
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(4, 28, 987051080, ChrW(&H93))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(7, 31, 987051077, "¡"c) : Return False
         If i IsNot Nothing Then
-            i.strDescription = claParseScript.ႳႣ(Of XmlElement)(x, 470, 415)
+            i.strDescription = claParseScript.f_Texte_Element(Of XmlElement)(x, 470, 415)
         Else
-            Me._instance.strDescription = claParseScript.ႳႣ(Of XmlElement)(x, 424, 481)
+            Me._instance.strDescription = claParseScript.f_Texte_Element(Of XmlElement)(x, 424, 481)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(3, 30, 987051034, "W"c)), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(7, 11, 987051008, ChrW(&H9D)) : Return False
         If i IsNot Nothing Then
-            i.strNumVersionProgramme = claParseScript.ႳႣ(Of XmlElement)(x, 51, 122)
+            i.strNumVersionProgramme = claParseScript.f_Texte_Element(Of XmlElement)(x, 51, 122)
         Else
-            Me._instance.strVersionProgramme = claParseScript.ႳႣ(Of XmlElement)(x, 516, 589)
+            Me._instance.strVersionProgramme = claParseScript.f_Texte_Element(Of XmlElement)(x, 516, 589)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(1, 15, 987051227, ChrW(7))), XmlElement)
         ' TypeOf is False for Nothing, so this acts the same as the Is Nothing checks on the other
         ' entries.
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(4, 21, 987051202, "í"c) : Return False
         If i IsNot Nothing Then
-            i.strNumVersionResultat = claParseScript.ႳႣ(Of XmlElement)(x, 538, 595)
+            i.strNumVersionResultat = claParseScript.f_Texte_Element(Of XmlElement)(x, 538, 595)
         Else
-            Me._instance.strVersionSQL = claParseScript.ႳႣ(Of XmlElement)(x, 538, 595)
+            Me._instance.strVersionSQL = claParseScript.f_Texte_Element(Of XmlElement)(x, 538, 595)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(5, 19, 987051163, "9"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 12, 987051139, "é"c) : Return False
         If i IsNot Nothing Then
             ' With a supplied record, a revision that fails conversion stops the load. The state
             ' branch assigns the converted value without this check.
-            If Not claDataReader.ႥႳ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 836, 781), i.intNumRevisionApplication, 705, 734) Then Me._strLastError = claSQLReader.Ⴐ(12, 871969991, 1) : Return False
+            If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 836, 781), i.intNumRevisionApplication, 705, 734) Then Me._strLastError = claSQLReader.Ⴐ(12, 871969991, 1) : Return False
         Else
-            Me.z = claDataObjectProvider.Ⴐ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 948, 1021), 710, 667)
+            Me.z = claDataObjectProvider.Ⴐ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 948, 1021), 710, 667)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(7, 31, 987051858, "»"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 9, 987051847, ")"c) : Return False
         If i IsNot Nothing Then
-            If Not claDataReader.ႥႳ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
+            If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
         Else
-            Me._instance.intRevisionSQL = claDataObjectProvider.Ⴐ(Of String)(claParseScript.ႳႣ(Of XmlElement)(x, 76, 5), 36, 121)
+            Me._instance.intRevisionSQL = claDataObjectProvider.Ⴐ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 76, 5), 36, 121)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(3, 13, 987051797, ChrW(&H96))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(4, 7, 987051833, "m"c) : Return False
         If i IsNot Nothing Then
-            i.strNumVersionApplication = claParseScript.ႳႣ(Of XmlElement)(x, 269, 324)
+            i.strNumVersionApplication = claParseScript.f_Texte_Element(Of XmlElement)(x, 269, 324)
         Else
-            Me._strVersionDependance = claParseScript.ႳႣ(Of XmlElement)(x, 49, 120)
+            Me._strVersionDependance = claParseScript.f_Texte_Element(Of XmlElement)(x, 49, 120)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(2, 17, 987051977, "Å"c)), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(8, 6, 987052019, "a"c) : Return False

@@ -19,15 +19,15 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "-"c, "W"c)
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 666, "˺"c)
                         Case claSQLReader.Ⴐ(17, 871968886, 6)
-                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 304, 377), 534, "ɷ"c) <> String.Empty Then
-                                firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 125, 52)
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 304, 377), 534, "ɷ"c) <> String.Empty Then
+                                firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 125, 52)
                             End If
                         Case My.MyApplication.Ⴀ(4, 22, 987046165, "K"c)
-                            secondPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 30, 87)
+                            secondPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 30, 87)
                         Case My.MyApplication.Ⴀ(5, 14, 987052167, "$"c)
-                            thirdPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 493, 420)
+                            thirdPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 493, 420)
                         Case claSQLReader.Ⴐ(15, 871968801, 6)
-                            fourthPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 640, 713)
+                            fourthPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 640, 713)
                     End Select
                 Next
 
@@ -61,11 +61,11 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "ǣ"c, "ƙ"c)
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 94, ">"c)
                         Case claSQLReader.Ⴐ(9, 871968884, 4)
-                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 241, 184), 64, "!"c) <> String.Empty Then
-                                firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 790, 863)
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 241, 184), 64, "!"c) <> String.Empty Then
+                                firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 790, 863)
                             End If
                         Case My.MyApplication.Ⴀ(7, 19, 987046166, ChrW(&H84))
-                            secondPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 977, 920)
+                            secondPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 977, 920)
                     End Select
                 Next
 
@@ -97,11 +97,11 @@ Partial Public MustInherit Class claDataScript
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, ChrW(&H32D), ChrW(&H357))
                     Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 283, "Ż"c)
                         Case claSQLReader.Ⴐ(29, 871968883, 3)
-                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 107, 34), 336, "ı"c) <> String.Empty Then
-                                firstPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 779, 834)
+                            If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 107, 34), 336, "ı"c) <> String.Empty Then
+                                firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 779, 834)
                             End If
                         Case claSQLReader.Ⴐ(29, 871970734, 4)
-                            secondPart = claParseScript.ႳႣ(Of System.Xml.XmlElement)(child, 995, 938)
+                            secondPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 995, 938)
                     End Select
                 Next
 

@@ -44,17 +44,17 @@ Friend NotInheritable Class claParseScript
 
 #Region "Proxys"
     ''' <summary>Text of an element (ReplaceString).</summary>
-    Friend Shared Function ႳႣ(Of T As XmlElement)(ByVal p_oElement As T, ByVal i As Integer, ByVal j As Integer) As String
+    Friend Shared Function f_Texte_Element(Of T As XmlElement)(ByVal p_oElement As T, ByVal i As Integer, ByVal j As Integer) As String
         Return ReplaceString(p_oElement)
     End Function
 
     ''' <summary>Concatenation of texts (String.Concat).</summary>
-    Friend Shared Function ႥႰ(ByVal p_tabTextes As String(), ByVal i As Integer, ByVal c As Char) As String
+    Friend Shared Function f_Concatener(ByVal p_tabTextes As String(), ByVal i As Integer, ByVal c As Char) As String
         Return String.Concat(p_tabTextes)
     End Function
 
     ''' <summary>Text of a value (CStr).</summary>
-    Friend Shared Function ႳႼ(ByVal p_oValeur As Object, ByVal i As Integer, ByVal c As Char) As String
+    Friend Shared Function f_Texte(ByVal p_oValeur As Object, ByVal i As Integer, ByVal c As Char) As String
         Return CStr(p_oValeur)
     End Function
 #End Region
