@@ -89,7 +89,7 @@ Partial Public MustInherit Class claDataScript
 
 		strSql = String.Empty
 		strSql = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 15, 987052207, "q"c), strTable, 201, ChrW(&HD4))
-		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, My.MyComputer.Ⴅ(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 1, 987052901, ","c), strType, strTable, 251, ChrW(&H99)), 225, 190)
+		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 1, 987052901, ","c), strType, strTable, 251, ChrW(&H99)), 225, 190)
 		strSql = strSql & My.MyApplication.Ⴀ(7, 21, 987052124, ChrW(&HC))
 
 		Return strSql
@@ -183,7 +183,7 @@ Partial Public MustInherit Class claDataScript
 		Dim strSql As String
 
 		strSql = String.Empty
-		strSql = My.MyComputer.Ⴅ(Of Object, Object, String)(My.MyApplication.Ⴀ(4, 28, 987052815, ChrW(&H15)), strPrecision, strScale, 118, ChrW(&H14))
+		strSql = My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(4, 28, 987052815, ChrW(&H15)), strPrecision, strScale, 118, ChrW(&H14))
 		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, claBaseSQLSERVER.ႷႠ(Of Object, Object, Object, String)(My.MyApplication.Ⴀ(5, 0, 987052635, " "c), strType, strPrecision, strScale, 956, 964), 368, 303)
 		strSql = strSql & My.MyApplication.Ⴀ(4, 10, 987052127, ":"c)
 

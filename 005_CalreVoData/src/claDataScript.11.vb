@@ -131,7 +131,7 @@ Partial Public MustInherit Class claDataScript
             _script_column = _script_column & String.Format(My.MyApplication.Ⴀ(4, 11, 987051365, ChrW(&HF9)), code_schema, code_table, code_column)
         ElseIf claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
             _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
-                My.MyComputer.Ⴅ(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
+                My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
         Else
             _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
                 claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 30, 987051349, ChrW(&H8B)), code_column, 118, "k"c), 766, 673)

@@ -245,7 +245,7 @@ Partial Public MustInherit Class claDataScript
 
         Dim result As String
 
-        result = My.MyComputer.Ⴅ(Of Object, Object, String)(claSQLReader.Ⴐ(20, 871969137, 5), part2, part3, 561, ChrW(&H253))
+        result = My.MyComputer.f_Formater(Of Object, Object, String)(claSQLReader.Ⴐ(20, 871969137, 5), part2, part3, 561, ChrW(&H253))
 
         ' Which way the four parts are added depends on the value derived from part3. When it is
         ' not positive, they are appended through String.Format.
