@@ -125,7 +125,7 @@ Partial Public MustInherit Class claDataScript
         Dim _script_column As String
 
         _script_column = String.Empty
-        _script_column = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(7, 5, 987052692, ChrW(&HDE)), code_column, 645, ChrW(&H298))
+        _script_column = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(7, 5, 987052692, ChrW(&HDE)), code_column, 645, ChrW(&H298))
 
         If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
             _script_column = _script_column & String.Format(My.MyApplication.Ⴀ(4, 11, 987051365, ChrW(&HF9)), code_schema, code_table, code_column)
@@ -134,7 +134,7 @@ Partial Public MustInherit Class claDataScript
                 My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
         Else
             _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
-                claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 30, 987051349, ChrW(&H8B)), code_column, 118, "k"c), 766, 673)
+                claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 30, 987051349, ChrW(&H8B)), code_column, 118, "k"c), 766, 673)
         End If
 
         _script_column = _script_column & My.MyApplication.Ⴀ(7, 7, 987052124, "B"c)
@@ -148,7 +148,7 @@ Partial Public MustInherit Class claDataScript
         Dim _value_complete_script_column As String
 
         _value_complete_script_column = String.Empty
-        _value_complete_script_column = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 9, 987052693, ChrW(&H8F)), code_column, 25, ChrW(4))
+        _value_complete_script_column = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 9, 987052693, ChrW(&H8F)), code_column, 25, ChrW(4))
 
         _value_complete_script_column = claDataCommand.Ⴄ(Of String, String)(_value_complete_script_column, _
                         FormatOf(Of String)(claSQLReader.Ⴐ(12, 871970778, 0), New Object() {code_schema, code_table, code_column _

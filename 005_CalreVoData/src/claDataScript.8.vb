@@ -141,7 +141,7 @@ Partial Public MustInherit Class claDataScript
 
         Dim formatText As String
 
-        formatText = claSQLReader.ႭႥ(Of String, Object)(My.MyApplication.Ⴀ(6, 27, 987052157, "2"c), part1, 679, ChrW(&H2BA))
+        formatText = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 27, 987052157, "2"c), part1, 679, ChrW(&H2BA))
         formatText = claDataCommand.Ⴄ(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 4, 987052065, "p"c), 639, 544)
         formatText = claDataCommand.Ⴄ(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 18, 987052122, "Z"c), 500, 427)
 

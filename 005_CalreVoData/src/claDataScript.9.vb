@@ -82,7 +82,7 @@ Partial Public MustInherit Class claDataScript
     Private Function BuildTwoPartScript(ByVal firstPart As String, ByVal secondPart As String) As Object
         Dim script As String = String.Empty
 
-        script = claSQLReader.ႭႥ(Of String, Object)(claSQLReader.Ⴐ(4, 871970642, 3), secondPart, 107, "v"c)
+        script = claSQLReader.f_Formater(Of String, Object)(claSQLReader.Ⴐ(4, 871970642, 3), secondPart, 107, "v"c)
         script = claDataCommand.Ⴄ(Of String, String)(script, My.MyComputer.f_Formater(Of Object, Object, String)(claSQLReader.Ⴐ(6, 871970707, 3), firstPart, secondPart, 63, "]"c), 634, 549)
         script = script + My.MyApplication.Ⴀ(4, 14, 987052127, "Ç"c)
         Return script

@@ -9,7 +9,7 @@ Partial Public Class claSQLReader
     End Function
 
     ''' <summary>String.Format with one argument.</summary>
-    Friend Shared Function ႭႥ(Of T0, T1)(ByVal p_oFormat As T0, ByVal p_oArg As T1, ByVal i As Integer, ByVal c As Char) As String
+    Friend Shared Function f_Formater(Of T0, T1)(ByVal p_oFormat As T0, ByVal p_oArg As T1, ByVal i As Integer, ByVal c As Char) As String
         Return String.Format(CStr(CObj(p_oFormat)), CObj(p_oArg))
     End Function
 #End Region
