@@ -15,7 +15,7 @@ Partial Public Class claDataCommand
 
 #Region "Proxys"
     ''' <summary>Concatenation of two texts (String.Concat).</summary>
-    Friend Shared Function Ⴄ(Of T0, T1)(ByVal p_oA As T0, ByVal p_oB As T1, ByVal i As Integer, ByVal j As Integer) As String
+    Friend Shared Function f_Concatener(Of T0, T1)(ByVal p_oA As T0, ByVal p_oB As T1, ByVal i As Integer, ByVal j As Integer) As String
         Return String.Concat(CStr(CObj(p_oA)), CStr(CObj(p_oB)))
     End Function
 #End Region

@@ -89,7 +89,7 @@ Partial Public MustInherit Class claDataScript
 
 		strSql = String.Empty
 		strSql = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 15, 987052207, "q"c), strTable, 201, ChrW(&HD4))
-		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 1, 987052901, ","c), strType, strTable, 251, ChrW(&H99)), 225, 190)
+		strSql = claDataCommand.f_Concatener(Of String, String)(strSql, My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 1, 987052901, ","c), strType, strTable, 251, ChrW(&H99)), 225, 190)
 		strSql = strSql & My.MyApplication.Ⴀ(7, 21, 987052124, ChrW(&HC))
 
 		Return strSql
@@ -184,7 +184,7 @@ Partial Public MustInherit Class claDataScript
 
 		strSql = String.Empty
 		strSql = My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(4, 28, 987052815, ChrW(&H15)), strPrecision, strScale, 118, ChrW(&H14))
-		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, claBaseSQLSERVER.f_Formater(Of Object, Object, Object, String)(My.MyApplication.Ⴀ(5, 0, 987052635, " "c), strType, strPrecision, strScale, 956, 964), 368, 303)
+		strSql = claDataCommand.f_Concatener(Of String, String)(strSql, claBaseSQLSERVER.f_Formater(Of Object, Object, Object, String)(My.MyApplication.Ⴀ(5, 0, 987052635, " "c), strType, strPrecision, strScale, 956, 964), 368, 303)
 		strSql = strSql & My.MyApplication.Ⴀ(4, 10, 987052127, ":"c)
 
 		Return strSql
@@ -279,7 +279,7 @@ Partial Public MustInherit Class claDataScript
 
 		strSql = String.Empty
 		strSql = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(8, 14, 987052569, ChrW(&H9E)), strColumn, 448, ChrW(&H1DD))
-		strSql = claDataCommand.Ⴄ(Of String, String)(strSql, claBaseSQLSERVER.f_Formater(Of Object, Object, Object, String)(My.MyApplication.Ⴀ(1, 30, 987052739, ChrW(&H97)), strOwner, strTable, strColumn, 726, 686), 84, 11)
+		strSql = claDataCommand.f_Concatener(Of String, String)(strSql, claBaseSQLSERVER.f_Formater(Of Object, Object, Object, String)(My.MyApplication.Ⴀ(1, 30, 987052739, ChrW(&H97)), strOwner, strTable, strColumn, 726, 686), 84, 11)
 		strSql = strSql & My.MyApplication.Ⴀ(5, 8, 987052126, ChrW(&H99))
 
 		Return strSql

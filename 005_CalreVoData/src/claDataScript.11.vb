@@ -130,10 +130,10 @@ Partial Public MustInherit Class claDataScript
         If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
             _script_column = _script_column & String.Format(My.MyApplication.Ⴀ(4, 11, 987051365, ChrW(&HF9)), code_schema, code_table, code_column)
         ElseIf claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
-            _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
+            _script_column = claDataCommand.f_Concatener(Of String, String)(_script_column, _
                 My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
         Else
-            _script_column = claDataCommand.Ⴄ(Of String, String)(_script_column, _
+            _script_column = claDataCommand.f_Concatener(Of String, String)(_script_column, _
                 claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 30, 987051349, ChrW(&H8B)), code_column, 118, "k"c), 766, 673)
         End If
 
@@ -150,7 +150,7 @@ Partial Public MustInherit Class claDataScript
         _value_complete_script_column = String.Empty
         _value_complete_script_column = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 9, 987052693, ChrW(&H8F)), code_column, 25, ChrW(4))
 
-        _value_complete_script_column = claDataCommand.Ⴄ(Of String, String)(_value_complete_script_column, _
+        _value_complete_script_column = claDataCommand.f_Concatener(Of String, String)(_value_complete_script_column, _
                         FormatOf(Of String)(claSQLReader.Ⴐ(12, 871970778, 0), New Object() {code_schema, code_table, code_column _
                                 , value_script_column}, 472, 509), 370, 301)
 
@@ -242,7 +242,7 @@ Partial Public MustInherit Class claDataScript
         Next
 
         _num_bases += 1
-        _nom_base = claDataCommand.Ⴄ(Of String, String) _
+        _nom_base = claDataCommand.f_Concatener(Of String, String) _
                         (claSQLReader.Ⴐ(21, 871969820, 4), _num_bases.ToString, 428, 499)
 
         Return _nom_base

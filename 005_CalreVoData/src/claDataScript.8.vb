@@ -142,8 +142,8 @@ Partial Public MustInherit Class claDataScript
         Dim formatText As String
 
         formatText = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(6, 27, 987052157, "2"c), part1, 679, ChrW(&H2BA))
-        formatText = claDataCommand.Ⴄ(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 4, 987052065, "p"c), 639, 544)
-        formatText = claDataCommand.Ⴄ(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 18, 987052122, "Z"c), 500, 427)
+        formatText = claDataCommand.f_Concatener(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 4, 987052065, "p"c), 639, 544)
+        formatText = claDataCommand.f_Concatener(Of String, String)(formatText, My.MyApplication.Ⴀ(1, 18, 987052122, "Z"c), 500, 427)
 
         ' The argument order is deliberate: placeholder {2} receives part4 and {3} receives part3.
         ' Swapping them changes the generated script.
@@ -250,7 +250,7 @@ Partial Public MustInherit Class claDataScript
         ' Which way the four parts are added depends on the value derived from part3. When it is
         ' not positive, they are appended through String.Format.
         If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
-            result = claDataCommand.Ⴄ(Of String, String)(result, FormatOf(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
+            result = claDataCommand.f_Concatener(Of String, String)(result, FormatOf(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
         Else
             result = result & String.Format(claSQLReader.Ⴐ(23, 871970379, 6), part1, part2, part3, part4)
         End If

@@ -47,7 +47,7 @@ Partial Public MustInherit Class claDataScript
         Dim script As String = String.Empty
 
         script = My.MyComputer.f_Formater(Of Object, Object, String)(claSQLReader.Ⴐ(9, 871970423, 6), secondPart, thirdPart, 358, "Ą"c)
-        script = claDataCommand.Ⴄ(Of String, String)(script, FormatOf(Of String)(claSQLReader.Ⴐ(22, 871970590, 3), New Object() {firstPart, secondPart, thirdPart, fourthPart}, 830, 795), 857, 774)
+        script = claDataCommand.f_Concatener(Of String, String)(script, FormatOf(Of String)(claSQLReader.Ⴐ(22, 871970590, 3), New Object() {firstPart, secondPart, thirdPart, fourthPart}, 830, 795), 857, 774)
         script = script + My.MyApplication.Ⴀ(0, 0, 987052123, "Ó"c)
         Return script
     End Function
@@ -83,7 +83,7 @@ Partial Public MustInherit Class claDataScript
         Dim script As String = String.Empty
 
         script = claSQLReader.f_Formater(Of String, Object)(claSQLReader.Ⴐ(4, 871970642, 3), secondPart, 107, "v"c)
-        script = claDataCommand.Ⴄ(Of String, String)(script, My.MyComputer.f_Formater(Of Object, Object, String)(claSQLReader.Ⴐ(6, 871970707, 3), firstPart, secondPart, 63, "]"c), 634, 549)
+        script = claDataCommand.f_Concatener(Of String, String)(script, My.MyComputer.f_Formater(Of Object, Object, String)(claSQLReader.Ⴐ(6, 871970707, 3), firstPart, secondPart, 63, "]"c), 634, 549)
         script = script + My.MyApplication.Ⴀ(4, 14, 987052127, "Ç"c)
         Return script
     End Function
