@@ -148,7 +148,7 @@ Public MustInherit Class claDataConnection
 
 #Region "Proxys"
     ''' <summary>Boolean conversion of a value (Conversions.ToBoolean).</summary>
-    Friend Shared Function Ⴄ(ByVal p_oValeur As Object, ByVal i As Integer, ByVal j As Integer) As Boolean
+    Friend Shared Function f_Booleen(ByVal p_oValeur As Object, ByVal i As Integer, ByVal j As Integer) As Boolean
         Return CBool(p_oValeur)
     End Function
 #End Region

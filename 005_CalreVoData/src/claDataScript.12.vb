@@ -240,7 +240,7 @@ Partial Public MustInherit Class claDataScript
             CType(v_oCommand, claDataCommand).CommandText = p_strScript
             v_Result = CType(v_oCommand, claDataCommand).ExecuteScalar
 
-            If claDataConnection.Ⴄ(claCollectionBasesSQLSERVER.ႭႠ(v_Result, 638, 566), 783, 827) Then
+            If claDataConnection.f_Booleen(claCollectionBasesSQLSERVER.ႭႠ(v_Result, 638, 566), 783, 827) Then
                 _strJournal &= My.MyApplication.Ⴀ(1, 9, 987051445, "2"c)
                 _strJournalWarning &= p_strScript & claSQLReader.Ⴐ(23, 871967915, 0)
                 _strJournalWarning &= My.MyApplication.Ⴀ(4, 3, 987051440, "¹"c)
