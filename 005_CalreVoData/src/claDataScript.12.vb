@@ -173,7 +173,7 @@ Partial Public MustInherit Class claDataScript
         Catch v_exception
 
 
-            _strLastError = claCollectionBasesSQLSERVER.ႭႰ(v_exception, 612, "ɪ"c) & claSQLReader.Ⴐ(3, 871967907, 8) & p_strScript
+            _strLastError = claCollectionBasesSQLSERVER.f_Message_Erreur(v_exception, 612, "ɪ"c) & claSQLReader.Ⴐ(3, 871967907, 8) & p_strScript
 
             _strJournal &= v_exception.Message & claSQLReader.Ⴐ(10, 871967917, 6)
             Return (False)
@@ -215,7 +215,7 @@ Partial Public MustInherit Class claDataScript
 
         Catch v_exception
 
-            _strLastError = claCollectionBasesSQLSERVER.ႭႰ(v_exception, 772, ChrW(&H30A)) & claSQLReader.Ⴐ(7, 871967917, 6) & p_strScript
+            _strLastError = claCollectionBasesSQLSERVER.f_Message_Erreur(v_exception, 772, ChrW(&H30A)) & claSQLReader.Ⴐ(7, 871967917, 6) & p_strScript
 
             _strJournal &= v_exception.Message & claSQLReader.Ⴐ(2, 871967912, 3)
 
@@ -240,7 +240,7 @@ Partial Public MustInherit Class claDataScript
             CType(v_oCommand, claDataCommand).CommandText = p_strScript
             v_Result = CType(v_oCommand, claDataCommand).ExecuteScalar
 
-            If claDataConnection.f_Booleen(claCollectionBasesSQLSERVER.ႭႠ(v_Result, 638, 566), 783, 827) Then
+            If claDataConnection.f_Booleen(claCollectionBasesSQLSERVER.f_Non(v_Result, 638, 566), 783, 827) Then
                 _strJournal &= My.MyApplication.Ⴀ(1, 9, 987051445, "2"c)
                 _strJournalWarning &= p_strScript & claSQLReader.Ⴐ(23, 871967915, 0)
                 _strJournalWarning &= My.MyApplication.Ⴀ(4, 3, 987051440, "¹"c)
@@ -255,7 +255,7 @@ Partial Public MustInherit Class claDataScript
 
         Catch v_exception As Exception
 
-            _strLastError = claCollectionBasesSQLSERVER.ႭႰ(v_exception, 976, "Ϟ"c) & claSQLReader.Ⴐ(31, 871967918, 5) & p_strScript
+            _strLastError = claCollectionBasesSQLSERVER.f_Message_Erreur(v_exception, 976, "Ϟ"c) & claSQLReader.Ⴐ(31, 871967918, 5) & p_strScript
 
             _strJournal &= v_exception.Message & claSQLReader.Ⴐ(28, 871967914, 1)
 
