@@ -5,7 +5,7 @@ Partial Public Class claDataObjectProvider
     ''' Two calls share this proxy and its key (the two junk arguments XOR-ed) picks which: 94 is
     ''' the length of the text (Len), 93 its integer value (CInt).
     ''' </summary>
-    Friend Shared Function Ⴐ(Of T)(ByVal p_oTexte As T, ByVal i As Integer, ByVal j As Integer) As Integer
+    Friend Shared Function f_Longueur_Ou_Entier(Of T)(ByVal p_oTexte As T, ByVal i As Integer, ByVal j As Integer) As Integer
         Select Case i Xor j
             Case 94
                 Return Len(CStr(CObj(p_oTexte)))

@@ -127,9 +127,9 @@ Partial Public MustInherit Class claDataScript
         _script_column = String.Empty
         _script_column = claSQLReader.f_Formater(Of String, Object)(My.MyApplication.Ⴀ(7, 5, 987052692, ChrW(&HDE)), code_column, 645, ChrW(&H298))
 
-        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
+        If claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_schema, 558, ChrW(&H24F)), 42, 116) <> 0 Then
             _script_column = _script_column & String.Format(My.MyApplication.Ⴀ(4, 11, 987051365, ChrW(&HF9)), code_schema, code_table, code_column)
-        ElseIf claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
+        ElseIf claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(code_table, 848, ChrW(&H331)), 173, 243) <> 0 Then
             _script_column = claDataCommand.f_Concatener(Of String, String)(_script_column, _
                 My.MyComputer.f_Formater(Of Object, Object, String)(My.MyApplication.Ⴀ(1, 19, 987051390, ChrW(&HEC)), code_table, code_column, 449, ChrW(&H1A3)), 925, 962)
         Else

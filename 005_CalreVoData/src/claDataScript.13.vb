@@ -47,14 +47,14 @@ Partial Public MustInherit Class claDataScript
             ' branch assigns the converted value without this check.
             If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 836, 781), i.intNumRevisionApplication, 705, 734) Then Me._strLastError = claSQLReader.Ⴐ(12, 871969991, 1) : Return False
         Else
-            Me.z = claDataObjectProvider.Ⴐ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 948, 1021), 710, 667)
+            Me.z = claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 948, 1021), 710, 667)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(7, 31, 987051858, "»"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 9, 987051847, ")"c) : Return False
         If i IsNot Nothing Then
             If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
         Else
-            Me._instance.intRevisionSQL = claDataObjectProvider.Ⴐ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 76, 5), 36, 121)
+            Me._instance.intRevisionSQL = claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 76, 5), 36, 121)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(3, 13, 987051797, ChrW(&H96))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(4, 7, 987051833, "m"c) : Return False

@@ -249,7 +249,7 @@ Partial Public MustInherit Class claDataScript
 
         ' Which way the four parts are added depends on the value derived from part3. When it is
         ' not positive, they are appended through String.Format.
-        If claDataObjectProvider.Ⴐ(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
+        If claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claOraAdapter.f_Sans_Blancs(Of String)(part3, 533, ChrW(&H274)), 686, 752) > 0 Then
             result = claDataCommand.f_Concatener(Of String, String)(result, FormatOf(Of String)(claSQLReader.Ⴐ(29, 871970347, 8), New Object() {part1, part2, part3, part4}, 366, 331), 646, 729)
         Else
             result = result & String.Format(claSQLReader.Ⴐ(23, 871970379, 6), part1, part2, part3, part4)
