@@ -45,14 +45,14 @@ Partial Public MustInherit Class claDataScript
         If i IsNot Nothing Then
             ' With a supplied record, a revision that fails conversion stops the load. The state
             ' branch assigns the converted value without this check.
-            If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 836, 781), i.intNumRevisionApplication, 705, 734) Then Me._strLastError = claSQLReader.Ⴐ(12, 871969991, 1) : Return False
+            If Not claDataReader.f_Essayer_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 836, 781), i.intNumRevisionApplication, 705, 734) Then Me._strLastError = claSQLReader.Ⴐ(12, 871969991, 1) : Return False
         Else
             Me.z = claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 948, 1021), 710, 667)
         End If
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(7, 31, 987051858, "»"c)), XmlElement)
         If Not TypeOf x Is XmlElement Then Me._strLastError = My.MyApplication.Ⴀ(5, 9, 987051847, ")"c) : Return False
         If i IsNot Nothing Then
-            If Not claDataReader.ႥႳ(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
+            If Not claDataReader.f_Essayer_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 512, 585), i.intNumRevisionResultat, 597, 586) Then Me._strLastError = claSQLReader.Ⴐ(6, 871970059, 7) : Return False
         Else
             Me._instance.intRevisionSQL = claDataObjectProvider.f_Longueur_Ou_Entier(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(x, 76, 5), 36, 121)
         End If
