@@ -160,7 +160,7 @@ Partial Public MustInherit Class claDataScript
             ' _strLastError.
             If v_oCommand.Result Is Nothing Then
                 Return False
-            ElseIf claSQLFillAdapter.Ⴗ(v_oCommand.Result, 454, "Ƈ"c) = -1 Then
+            ElseIf claSQLFillAdapter.f_Entier(v_oCommand.Result, 454, "Ƈ"c) = -1 Then
 
                 _strJournal &= My.MyApplication.Ⴀ(4, 9, 987051501, "©"c)
                 _strJournalWarning &= p_strScript & claSQLReader.Ⴐ(20, 871967917, 6)
