@@ -31,7 +31,7 @@ Partial Public MustInherit Class claDataScript
 
 				appInfoNode = CType(appInfoList.Current, XmlElement)
 
-				If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(appInfoNode, 979, ChrW(&H3B3)), claSQLReader.Ⴐ(9, 871970739, 3), False, 347, ChrW(&H16D)) = 0 Then
+				If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(appInfoNode, 979, ChrW(&H3B3)), claSQLReader.Ⴐ(9, 871970739, 3), False, 347, ChrW(&H16D)) = 0 Then
 
 					Try
 
@@ -40,15 +40,15 @@ Partial Public MustInherit Class claDataScript
 						While sourceList.MoveNext()
 
 							sourceNode = CType(sourceList.Current, XmlElement)
-							strKey = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(sourceNode, 993, ChrW(&H381))
+							strKey = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(sourceNode, 993, ChrW(&H381))
 
-							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(8, 871968882, 2), False, 586, ChrW(&H27C)) = 0 Then
+							If Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, claSQLReader.Ⴐ(8, 871968882, 2), False, 586, ChrW(&H27C)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 838, 783), 605, ChrW(&H23C)), String.Empty, False, 765, ChrW(&H2CB)) <> 0 Then
+								If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 838, 783), 605, ChrW(&H23C)), String.Empty, False, 765, ChrW(&H2CB)) <> 0 Then
 									strType = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 136, 193)
 								End If
 
-							ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, My.MyApplication.Ⴀ(2, 26, 987053672, ChrW(&H8B)), False, 598, ChrW(&H260)) = 0 Then
+							ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, My.MyApplication.Ⴀ(2, 26, 987053672, ChrW(&H8B)), False, 598, ChrW(&H260)) = 0 Then
 
 								strTable = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 101, 44)
 							End If
@@ -122,7 +122,7 @@ Partial Public MustInherit Class claDataScript
 
 				appInfoNode = CType(appInfoList.Current, XmlElement)
 
-				If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(appInfoNode, 686, ChrW(&H2CE)), claSQLReader.Ⴐ(8, 871970750, 2), False, 927, ChrW(&H3A9)) = 0 Then
+				If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(appInfoNode, 686, ChrW(&H2CE)), claSQLReader.Ⴐ(8, 871970750, 2), False, 927, ChrW(&H3A9)) = 0 Then
 
 					Try
 
@@ -131,19 +131,19 @@ Partial Public MustInherit Class claDataScript
 						While sourceList.MoveNext()
 
 							sourceNode = CType(sourceList.Current, XmlElement)
-							strKey = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(sourceNode, 893, ChrW(&H31D))
+							strKey = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(sourceNode, 893, ChrW(&H31D))
 
-							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(26, 871968881, 1), False, 801, ChrW(&H317)) = 0 Then
+							If Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, claSQLReader.Ⴐ(26, 871968881, 1), False, 801, ChrW(&H317)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 282, 339), 224, ChrW(&H81)), String.Empty, False, 420, ChrW(&H192)) <> 0 Then
+								If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 282, 339), 224, ChrW(&H81)), String.Empty, False, 420, ChrW(&H192)) <> 0 Then
 									strType = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 393, 448)
 								End If
 
-							ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, My.MyApplication.Ⴀ(5, 0, 987046164, ChrW(&HAE)), False, 707, ChrW(&H2F5)) = 0 Then
+							ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, My.MyApplication.Ⴀ(5, 0, 987046164, ChrW(&HAE)), False, 707, ChrW(&H2F5)) = 0 Then
 
 								strPrecision = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 862, 791)
 
-							ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, My.MyApplication.Ⴀ(4, 27, 987052166, ChrW(&HD3)), False, 270, ChrW(&H138)) = 0 Then
+							ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, My.MyApplication.Ⴀ(4, 27, 987052166, ChrW(&HD3)), False, 270, ChrW(&H138)) = 0 Then
 
 								strScale = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 786, 859)
 							End If
@@ -217,7 +217,7 @@ Partial Public MustInherit Class claDataScript
 
 				appInfoNode = CType(appInfoList.Current, XmlElement)
 
-				If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(appInfoNode, 637, ChrW(&H21D)), My.MyApplication.Ⴀ(5, 20, 987052663, ChrW(&HC9)), False, 117, "C"c) = 0 Then
+				If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(appInfoNode, 637, ChrW(&H21D)), My.MyApplication.Ⴀ(5, 20, 987052663, ChrW(&HC9)), False, 117, "C"c) = 0 Then
 
 					Try
 
@@ -226,19 +226,19 @@ Partial Public MustInherit Class claDataScript
 						While sourceList.MoveNext()
 
 							sourceNode = CType(sourceList.Current, XmlElement)
-							strKey = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(sourceNode, 561, ChrW(&H251))
+							strKey = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(sourceNode, 561, ChrW(&H251))
 
-							If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, claSQLReader.Ⴐ(10, 871968888, 8), False, 576, ChrW(&H276)) = 0 Then
+							If Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, claSQLReader.Ⴐ(10, 871968888, 8), False, 576, ChrW(&H276)) = 0 Then
 
-								If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 194, 139), 525, ChrW(&H26C)), String.Empty, False, 843, ChrW(&H37D)) <> 0 Then
+								If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 194, 139), 525, ChrW(&H26C)), String.Empty, False, 843, ChrW(&H37D)) <> 0 Then
 									strOwner = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 166, 239)
 								End If
 
-							ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, My.MyApplication.Ⴀ(4, 8, 987046165, "N"c), False, 357, ChrW(&H153)) = 0 Then
+							ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, My.MyApplication.Ⴀ(4, 8, 987046165, "N"c), False, 357, ChrW(&H153)) = 0 Then
 
 								strTable = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 878, 807)
 
-							ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(strKey, My.MyApplication.Ⴀ(1, 20, 987052573, "a"c), False, 115, "E"c) = 0 Then
+							ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(strKey, My.MyApplication.Ⴀ(1, 20, 987052573, "a"c), False, 115, "E"c) = 0 Then
 
 								strColumn = claParseScript.f_Texte_Element(Of XmlElement)(sourceNode, 676, 749)
 							End If

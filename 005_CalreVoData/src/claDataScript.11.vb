@@ -35,7 +35,7 @@ Partial Public MustInherit Class claDataScript
                 _code_Column = String.Empty
                 _type_attrib = claSQLReader.Ⴐ(9, 871968876, 6)
 
-                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 86, "6"c), _
+                If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_Table, 86, "6"c), _
                     My.MyApplication.Ⴀ(5, 11, 987053813, ChrW(&H9F)), False, 569, ChrW(&H20F)) = 0 Then
 
                     _lst_Colonnes = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, ChrW(&HA5), ChrW(&HDF)), 792, 839)
@@ -43,16 +43,16 @@ Partial Public MustInherit Class claDataScript
                         Do While _lst_Colonnes.MoveNext
 
                             _node_Col = CType(_lst_Colonnes.Current, XmlElement)
-                            _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 572, ChrW(&H25C))
+                            _name_node = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_Col, 572, ChrW(&H25C))
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(1, 871968880, 0), False, 137, ChrW(&HBF)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(_name_node, claSQLReader.Ⴐ(1, 871968880, 0), False, 137, ChrW(&HBF)) = 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 2, 75), 837, ChrW(&H324)), _
                                     String.Empty, False, 494, ChrW(&H1D8)) <> 0 Then
                                     _type_attrib = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 300, 357)
                                 End If
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(3, 11, 987046162, ChrW(&HD1)), False, 479, ChrW(&H1E9)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(_name_node, My.MyApplication.Ⴀ(3, 11, 987046162, ChrW(&HD1)), False, 479, ChrW(&H1E9)) = 0 Then
                                 _code = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 33, 104)
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(7, 2, 987053593, ChrW(&HB7)), False, 933, ChrW(&H393)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(_name_node, My.MyApplication.Ⴀ(7, 2, 987053593, ChrW(&HB7)), False, 933, ChrW(&H393)) = 0 Then
                                 _code_Column = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 171, 226)
                             End If
 
@@ -63,14 +63,14 @@ Partial Public MustInherit Class claDataScript
                         End If
                     End Try
 
-                    If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_code_Column, String.Empty, False, 640, ChrW(&H2B6)) <> 0 Then
+                    If Global.Proxys.Textes.f_Comparer(Of String, String)(_code_Column, String.Empty, False, 640, ChrW(&H2B6)) <> 0 Then
                         _schema_column = fct_Script_Column(_type_attrib, _code, _code_Column)
                         If Not ExecuteScalarScript(_schema_column) Then
                             Return False
                         End If
                     End If
 
-                ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Table, 987, ChrW(&H3BB)), _
+                ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_Table, 987, ChrW(&H3BB)), _
                     claSQLReader.Ⴐ(13, 871970767, 5), False, 239, ChrW(&HD9)) = 0 Then
 
                     _lst_Colonnes = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_Table, "j"c, ChrW(&H10)), 671, 704)
@@ -78,14 +78,14 @@ Partial Public MustInherit Class claDataScript
                         Do While _lst_Colonnes.MoveNext
 
                             _node_Col = CType(_lst_Colonnes.Current, XmlElement)
-                            _name_node = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_Col, 500, ChrW(&H194))
+                            _name_node = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_Col, 500, ChrW(&H194))
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, claSQLReader.Ⴐ(9, 871968887, 7), False, 130, ChrW(&HB4)) = 0 Then
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(_name_node, claSQLReader.Ⴐ(9, 871968887, 7), False, 130, ChrW(&HB4)) = 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 699, 754), 213, ChrW(&HB4)), _
                                     String.Empty, False, 519, ChrW(&H231)) <> 0 Then
                                     _type_attrib = claParseScript.f_Texte_Element(Of XmlElement)(_node_Col, 987, 914)
                                 End If
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_node, My.MyApplication.Ⴀ(4, 12, 987046165, "6"c), False, 63, ChrW(9)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(_name_node, My.MyApplication.Ⴀ(4, 12, 987046165, "6"c), False, 63, ChrW(9)) = 0 Then
                                 _code = _node_Col.InnerText
                             ElseIf _name_node = My.MyApplication.Ⴀ(6, 5, 987053592, ChrW(&H10)) Then
                                 _code_Column = _node_Col.InnerText
@@ -177,7 +177,7 @@ Partial Public MustInherit Class claDataScript
 
                 _node_IX = CType(_lst_Index.Current, XmlElement)
 
-                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_IX, 485, ChrW(&H185)), _
+                If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_IX, 485, ChrW(&H185)), _
                     My.MyApplication.Ⴀ(6, 6, 987051271, "}"c), False, 795, ChrW(&H32D)) = 0 Then
 
                     _lst_IX_Attributs = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(_node_IX, ChrW(&H29C), ChrW(&H2E6)), 344, 263)
@@ -185,13 +185,13 @@ Partial Public MustInherit Class claDataScript
                         Do While _lst_IX_Attributs.MoveNext
 
                             _node_IX_Attribut = CType(_lst_IX_Attributs.Current, XmlElement)
-                            _name_IX = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(_node_IX_Attribut, 364, ChrW(&H10C))
+                            _name_IX = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(_node_IX_Attribut, 364, ChrW(&H10C))
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_name_IX, claSQLReader.Ⴐ(17, 871969795, 2), False, 135, ChrW(&HB1)) = 0 Then
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(_name_IX, claSQLReader.Ⴐ(17, 871969795, 2), False, 135, ChrW(&HB1)) = 0 Then
                                 _schema = claParseScript.f_Texte_Element(Of XmlElement)(_node_IX_Attribut, 393, 448)
                             End If
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(_schema, String.Empty, False, 580, ChrW(&H272)) <> 0 Then
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(_schema, String.Empty, False, 580, ChrW(&H272)) <> 0 Then
                                 If Not ExecuteScalarScript(_schema) Then
                                     Return False
                                 End If

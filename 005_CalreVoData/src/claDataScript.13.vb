@@ -15,7 +15,7 @@ Partial Public MustInherit Class claDataScript
         ' This check runs before any field is written, so a failure here leaves both the record
         ' and the current state untouched.
         If claSQLFillAdapter.f_Nombre_Noeuds(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(e, "Ĥ"c, "Ş"c), 1, 887, 889), "Đ"c, "Ū"c), "ĝ"c, "ī"c) <> 2 Then Me._strLastError = claSQLReader.Ⴐ(2, 871969902, 2) : Return False
-        If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraReader.f_Nom_Noeud(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(e, "Ǣ"c, "Ƙ"c), 1, 736, 750), ChrW(&H31F), ChrW(&H365)), 0, 389, 395), "Ŀ"c, 268), My.MyApplication.Ⴀ(6, 13, 987046420, ChrW(&H15)), False, 472, "Ǯ"c) <> 0 Then Me._strLastError = claSQLReader.Ⴐ(27, 871969949, 4) : Return False
+        If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraReader.f_Nom_Noeud(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(e, "Ǣ"c, "Ƙ"c), 1, 736, 750), ChrW(&H31F), ChrW(&H365)), 0, 389, 395), "Ŀ"c, 268), My.MyApplication.Ⴀ(6, 13, 987046420, ChrW(&H15)), False, 472, "Ǯ"c) <> 0 Then Me._strLastError = claSQLReader.Ⴐ(27, 871969949, 4) : Return False
         y = CType(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(My.MyComputer.f_Noeud_Indice(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(e, "ȁ"c, "ɻ"c), 1, 170, 164), "ͽ"c, ChrW(&H307)), 0, 412, 402), XmlElement)
         x = CType(RechercheNoeud(y, My.MyApplication.Ⴀ(4, 28, 987051080, ChrW(&H93))), XmlElement)
         If x Is Nothing Then Me._strLastError = My.MyApplication.Ⴀ(7, 31, 987051077, "¡"c) : Return False
@@ -88,7 +88,7 @@ Partial Public MustInherit Class claDataScript
         ' Stops at the first script whose revisions are equal but whose version strings differ.
         ' The flag is only ever set to True here, never cleared.
         For Each a As stInformationScript In Me._instance.listScript
-            If a.intNumRevisionApplication = a.intNumRevisionResultat AndAlso Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(a.strNumVersionApplication, a.strNumVersionResultat, False, 861, ChrW(&H36B)) <> 0 Then
+            If a.intNumRevisionApplication = a.intNumRevisionResultat AndAlso Global.Proxys.Textes.f_Comparer(Of String, String)(a.strNumVersionApplication, a.strNumVersionResultat, False, 861, ChrW(&H36B)) <> 0 Then
                 Me._instance.blnIsMAJVersion = True
                 Return
             End If

@@ -49,45 +49,45 @@ Partial Public MustInherit Class claDataScript
 
                 ' Nodes that fail this comparison are skipped entirely and add nothing to the
                 ' script.
-                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(node, 184, ChrW(&HD8)), My.MyApplication.Ⴀ(1, 5, 987052100, "r"c), False, 290, ChrW(&H114)) = 0 Then
+                If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(node, 184, ChrW(&HD8)), My.MyApplication.Ⴀ(1, 5, 987052100, "r"c), False, 290, ChrW(&H114)) = 0 Then
 
                     childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, "J"c, "0"c), 111, 48), IEnumerator)
                     Try
                         Do While childEnumerator.MoveNext()
 
                             child = DirectCast(childEnumerator.Current, XmlElement)
-                            childName = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(child, 235, ChrW(&H8B))
+                            childName = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(child, 235, ChrW(&H8B))
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(4, 16, 987053594, ChrW(&H1F)), False, 148, ChrW(&HA2)) = 0 Then
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(4, 16, 987053594, ChrW(&H1F)), False, 148, ChrW(&HA2)) = 0 Then
 
                                 value1 = claParseScript.f_Texte_Element(Of XmlElement)(child, 19, 90)
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(7, 31, 987046166, ChrW(&HA7)), False, 965, ChrW(&H3F3)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(7, 31, 987046166, ChrW(&HA7)), False, 965, ChrW(&H3F3)) = 0 Then
 
                                 value2 = claParseScript.f_Texte_Element(Of XmlElement)(child, 255, 182)
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(2, 20, 987053726, ChrW(&H12)), False, 672, ChrW(&H296)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(2, 20, 987053726, ChrW(&H12)), False, 672, ChrW(&H296)) = 0 Then
 
                                 ' value3, value6 and value5 are overwritten only when the child
                                 ' yields a non-empty result, so an empty child keeps the earlier
                                 ' value.
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 951, 1022), 310, ChrW(&H157)), String.Empty, False, 524, ChrW(&H23A)) <> 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 951, 1022), 310, ChrW(&H157)), String.Empty, False, 524, ChrW(&H23A)) <> 0 Then
                                     value3 = claParseScript.f_Texte_Element(Of XmlElement)(child, 850, 795)
                                 End If
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(1, 16, 987052371, ChrW(&HC3)), False, 131, ChrW(&HB5)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(1, 16, 987052371, ChrW(&HC3)), False, 131, ChrW(&HB5)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 838, 783), 228, ChrW(&H85)), String.Empty, False, 100, "R"c) <> 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 838, 783), 228, ChrW(&H85)), String.Empty, False, 100, "R"c) <> 0 Then
                                     value6 = claParseScript.f_Texte_Element(Of XmlElement)(child, 324, 269)
                                 End If
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, claSQLReader.Ⴐ(29, 871968883, 3), False, 244, ChrW(&HC2)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, claSQLReader.Ⴐ(29, 871968883, 3), False, 244, ChrW(&HC2)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 331, 258), 975, ChrW(&H3AE)), String.Empty, False, 921, ChrW(&H3AF)) <> 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 331, 258), 975, ChrW(&H3AE)), String.Empty, False, 921, ChrW(&H3AF)) <> 0 Then
                                     value5 = claParseScript.f_Texte_Element(Of XmlElement)(child, 125, 52)
                                 End If
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, claSQLReader.Ⴐ(6, 871968888, 0), False, 841, ChrW(&H37F)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, claSQLReader.Ⴐ(6, 871968888, 0), False, 841, ChrW(&H37F)) = 0 Then
 
                                 ' value4, value7 and value8 take InnerText as it is, with no
                                 ' emptiness check, so an empty child still sets them to an empty
@@ -180,28 +180,28 @@ Partial Public MustInherit Class claDataScript
 
                 node = DirectCast(nodeEnumerator.Current, XmlElement)
 
-                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(node, 758, ChrW(&H296)), My.MyApplication.Ⴀ(3, 1, 987052183, ChrW(&HE1)), False, 783, ChrW(&H339)) = 0 Then
+                If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(node, 758, ChrW(&H296)), My.MyApplication.Ⴀ(3, 1, 987052183, ChrW(&HE1)), False, 783, ChrW(&H339)) = 0 Then
 
                     childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, ChrW(&H3F1), ChrW(&H38B)), 531, 588), IEnumerator)
                     Try
                         Do While childEnumerator.MoveNext()
 
                             child = DirectCast(childEnumerator.Current, XmlElement)
-                            childName = Global.Ⴅ.ႳႠ.Ⴈ(Of XmlElement)(child, 749, ChrW(&H28D))
+                            childName = Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(child, 749, ChrW(&H28D))
 
-                            If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(1, 25, 987046160, ChrW(&HC3)), False, 382, ChrW(&H148)) = 0 Then
+                            If Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(1, 25, 987046160, ChrW(&HC3)), False, 382, ChrW(&H148)) = 0 Then
 
                                 value2 = claParseScript.f_Texte_Element(Of XmlElement)(child, 61, 116)
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, claSQLReader.Ⴐ(27, 871968883, 3), False, 311, ChrW(&H101)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, claSQLReader.Ⴐ(27, 871968883, 3), False, 311, ChrW(&H101)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 675, 746), 756, ChrW(&H295)), String.Empty, False, 955, ChrW(&H38D)) <> 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 675, 746), 756, ChrW(&H295)), String.Empty, False, 955, ChrW(&H38D)) <> 0 Then
                                     value1 = claParseScript.f_Texte_Element(Of XmlElement)(child, 135, 206)
                                 End If
 
-                            ElseIf Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(childName, My.MyApplication.Ⴀ(8, 21, 987053716, ChrW(&H9C)), False, 710, ChrW(&H2F0)) = 0 Then
+                            ElseIf Global.Proxys.Textes.f_Comparer(Of String, String)(childName, My.MyApplication.Ⴀ(8, 21, 987053716, ChrW(&H9C)), False, 710, ChrW(&H2F0)) = 0 Then
 
-                                If Global.Ⴅ.ႳႣ.Ⴀ(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 779, 834), 260, ChrW(&H165)), String.Empty, False, 421, ChrW(&H193)) <> 0 Then
+                                If Global.Proxys.Textes.f_Comparer(Of String, String)(claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of XmlElement)(child, 779, 834), 260, ChrW(&H165)), String.Empty, False, 421, ChrW(&H193)) <> 0 Then
                                     value3 = claParseScript.f_Texte_Element(Of XmlElement)(child, 428, 485)
                                 End If
 

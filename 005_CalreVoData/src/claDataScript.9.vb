@@ -15,9 +15,9 @@ Partial Public MustInherit Class claDataScript
         Dim fourthPart As String = String.Empty
         Dim script As String = String.Empty
         For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, "Ω"c, "ϓ"c)
-            If Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(element, 358, "Ć"c) = My.MyApplication.Ⴀ(5, 10, 987052172, "û"c) Then
+            If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 358, "Ć"c) = My.MyApplication.Ⴀ(5, 10, 987052172, "û"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "-"c, "W"c)
-                    Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 666, "˺"c)
+                    Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 666, "˺"c)
                         Case claSQLReader.Ⴐ(17, 871968886, 6)
                             If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 304, 377), 534, "ɷ"c) <> String.Empty Then
                                 firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 125, 52)
@@ -57,9 +57,9 @@ Partial Public MustInherit Class claDataScript
         Dim firstPart As String = claSQLReader.Ⴐ(27, 871968875, 1)
         Dim script As String = String.Empty
         For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, "Ɏ"c, "ȴ"c)
-            If Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(element, 413, "ǽ"c) = My.MyApplication.Ⴀ(7, 17, 987052220, "~"c) Then
+            If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 413, "ǽ"c) = My.MyApplication.Ⴀ(7, 17, 987052220, "~"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "ǣ"c, "ƙ"c)
-                    Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 94, ">"c)
+                    Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 94, ">"c)
                         Case claSQLReader.Ⴐ(9, 871968884, 4)
                             If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 241, 184), 64, "!"c) <> String.Empty Then
                                 firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 790, 863)
@@ -93,9 +93,9 @@ Partial Public MustInherit Class claDataScript
         Dim firstPart As String = claSQLReader.Ⴐ(10, 871968876, 6)
         Dim script As String = String.Empty
         For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, ChrW(&H329), ChrW(&H353))
-            If Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(element, 124, ChrW(&H1C)) = My.MyApplication.Ⴀ(4, 31, 987052215, "Q"c) Then
+            If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 124, ChrW(&H1C)) = My.MyApplication.Ⴀ(4, 31, 987052215, "Q"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, ChrW(&H32D), ChrW(&H357))
-                    Select Case Global.Ⴅ.ႳႠ.Ⴈ(Of System.Xml.XmlElement)(child, 283, "Ż"c)
+                    Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 283, "Ż"c)
                         Case claSQLReader.Ⴐ(29, 871968883, 3)
                             If claOraAdapter.f_Sans_Blancs(Of String)(claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 107, 34), 336, "ı"c) <> String.Empty Then
                                 firstPart = claParseScript.f_Texte_Element(Of System.Xml.XmlElement)(child, 779, 834)
