@@ -3,7 +3,7 @@ Namespace My
     Partial Friend NotInheritable Class MySettings
 
 #Region "Générateur de scripts"
-        ' Tag names and SQL templates of the script generator (claDataScript.6). They come from the
+        ' Tag names and SQL templates of the script generator (claDataScript.Donnees). They come from the
         ' application's configuration file; the sources hold none of their values, so a setting the
         ' configuration lacks throws rather than match nothing.
 
