@@ -36,7 +36,7 @@ Partial Public Class frmGanttIndus
         AddHandler _tab_pop_Tache_Marqueur(8).Click, AddressOf Pop_Tache_Marqueur_9_Click
         AddHandler _tab_pop_Tache_Marqueur(9).Click, AddressOf Pop_Tache_Marqueur_10_Click
 
-        ' Textes des entrées du diagramme (frmGantt.19) ; Dispose le débranche en premier
+        ' Textes des entrées du diagramme (frmGantt.TextesGantt) ; Dispose le débranche en premier
         AddHandler obj_gantt.VcTextEntrySupplying, AddressOf obj_gantt_VcTextEntrySupplying
 
         Formulaire_Localiser()

@@ -521,7 +521,7 @@ Namespace DirectPlanning
         Marqueur7 = EightMarkerFillColor
         Marqueur8 = NinethMarkerFillColor
         Marqueur9 = TenthMarkerFillColor
-        ' ColonneNode (frmGantt.6)
+        ' ColonneNode (frmGantt.NavigationSelection)
         identifiant = Id_Tache
         dateDebut = StartTime
         dateFin = EndTime

@@ -106,8 +106,8 @@ Public Enum VcSelectionType
 End Enum
 
 ''' <summary>
-''' Autre écriture de la sélection (frmGantt.6) : la sélection complète est celle des noeuds
-''' marqués.
+''' Autre écriture de la sélection (frmGantt.NavigationSelection) : la sélection complète est
+''' celle des noeuds marqués.
 ''' </summary>
 Public Enum VgSelectType
     ST_FULL_SELECT = VcSelectionType.vcMarked

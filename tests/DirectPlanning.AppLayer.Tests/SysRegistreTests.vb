@@ -27,7 +27,7 @@ Public Class SysRegistreTests
         Dim l_ds As dsSYS_REGISTRE = Nothing
         Dim l_oReg As SysRegistre = f_Registre(l_ds)
 
-        ' Pas du Gantt (frmGantt.4 : CShort(...)), couleur d'alerte (Color.FromArgb(...)),
+        ' Pas du Gantt (frmGantt.AffichageEvidence : CShort(...)), couleur d'alerte (Color.FromArgb(...)),
         ' colonnes de liste (DirectCast(..., Boolean())), libellé de zone (.ToString.Trim).
         Assert.Equal(15, l_oReg.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.AVANCEMENT_TACHES, eCleSysRegistre_Taches.UnitesParPas))
         Assert.IsType(Of Integer)(l_oReg.Get_Valeur_Registre(eChapitreSysRegistre.SYSREGISTRE_GENERAL, eSousChapitreSysRegistre_General.SYSREGISTRE_GENERAL_ALERTES, eCleSysRegistre_Alertes.ALERTE_TROP_TARD_COULEUR))
