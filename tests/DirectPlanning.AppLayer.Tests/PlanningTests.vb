@@ -128,7 +128,7 @@ Public Class PlanningTests
 
     <Fact>
     Public Sub Les_modeles_et_plannings_de_demonstration_livres_s_ouvrent_avec_leur_type()
-        Dim l_strProgramme As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(PlanningTests).Assembly.Location), "..", "..", "..", "..", "..", "001_DirectPlanningWinLayer", "src"))
+        Dim l_strProgramme As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(PlanningTests).Assembly.Location), "..", "..", "..", "..", "..", "DirectPlanning.WinLayer", "src"))
         Dim l_colFichiers As New List(Of String)(Directory.GetFiles(Path.Combine(l_strProgramme, "DataInitServer", "Model"), "*.mdpl2", SearchOption.AllDirectories))
         For Each l_strDossier As String In {"Exemples en Francais", "Examples in English"}
             l_colFichiers.AddRange(Directory.GetFiles(Path.Combine(l_strProgramme, l_strDossier), "*.dpl2", SearchOption.AllDirectories))
