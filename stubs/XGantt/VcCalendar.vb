@@ -1,5 +1,5 @@
 ' Stand-in for the calendars of the outside Gantt component (NETRONIC.XGantt): work days, work
-' weeks, calendars and their periods, written from the callers in 001 only. A calendar answers
+' weeks, calendars and their periods, written from the program's callers only. A calendar answers
 ' for real: working minutes between two dates, work time at a date, next and previous work time.
 
 #Region "Profils : jour type, semaine type"

@@ -1,6 +1,6 @@
 ' Stand-in for the configuration objects of the outside Gantt component (NETRONIC.XGantt): the
 ' stored configuration, layers, date lines, maps, filters, time scales, the left table, the
-' print border and the printer settings, written from the callers in 001 only. The component's
+' print border and the printer settings, written from the program's callers only. The component's
 ' configuration file can't be had: the objects the code looks up by name are made on first
 ' lookup, with the defaults of VcGantt.f_Configuration_Charger.
 

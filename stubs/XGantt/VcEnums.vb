@@ -1,5 +1,5 @@
 ' Stand-in for the enums of the outside Gantt component (NETRONIC.XGantt), written from the
-' callers in 001 only. Where the callers spell one value several ways, the other spellings are
+' program's callers only. Where the callers spell one value several ways, the other spellings are
 ' aliases of the value they mean.
 
 #Region "Jours, motifs, statuts"

@@ -1,5 +1,5 @@
 ' Stand-in for the event arguments of the outside Gantt component (NETRONIC.XGantt), written from
-' the callers in 001 only. ReturnStatus starts at vcReturnStatusDefault; a handler that sets
+' the program's callers only. ReturnStatus starts at vcReturnStatusDefault; a handler that sets
 ' vcReturnStatusFailure refuses the action the event announces.
 
 #Region "Base"

@@ -1,5 +1,5 @@
 ' Stand-in for the Gantt control of the outside component (NETRONIC.XGantt), written from the
-' callers in 001 only: it holds the nodes, links and groups the program gives it, lays them out
+' program's callers only: it holds the nodes, links and groups the program gives it, lays them out
 ' on a time scale, computes its calendars, draws plainly (VcGantt.Dessin.vb), raises the events
 ' of the user's actions (VcGantt.Souris.vb) and prints through the framework
 ' (VcGantt.Impression.vb). Its configuration file can't be had: f_Configuration_Charger builds the

@@ -1,5 +1,5 @@
 ' Stand-in for the data objects of the outside Gantt component (NETRONIC.XGantt): nodes, links,
-' groups and their collections, written from the callers in 001 only. A node or a link is a
+' groups and their collections, written from the program's callers only. A node or a link is a
 ' record of data fields; field 0 is its identifier.
 
 #Region "Enregistrement"

@@ -94,7 +94,7 @@ Public Class VSDataGridViewTests
             ' The header columns are numbered among themselves (Sem = 0, Du = 1, Au = 2).
             Assert.Equal(New Integer() {0, 1, 2}, lstEntetes.Distinct.OrderBy(Function(i) i).ToArray)
             Assert.Contains(4, lstCellules)
-            ' A drop-down column edits with the image and text cell of 003.
+            ' A drop-down column edits with the image and text cell of CalreVo.Controls.
             Assert.IsType(Of VsDataGridViewTextImageCell)(oForm.Grille.Rows(0).Cells(4))
             ' The permanent filter narrows the rows shown.
             oForm.Grille.PermanentFilter = "Num_Sem > 2"

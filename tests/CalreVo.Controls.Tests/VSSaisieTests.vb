@@ -313,7 +313,7 @@ Public Class VSSaisieTests
 #Region "Adresse e-mail"
 
     ''' <summary>
-    ''' VSEmailTextBox (003) on the VSTextBox cycle: a valid address is kept and passed to
+    ''' VSEmailTextBox (CalreVo.Controls) on the VSTextBox cycle: a valid address is kept and passed to
     ''' ValidatingValue, a wrong one gets Msg_IncorrectEmail, a blank box is accepted.
     ''' </summary>
     <Fact>
