@@ -144,30 +144,31 @@ Public Class claTraitement : Implements IDisposable
         _blnStopProcessus = False
         If ts Is Nothing Then ts = New CancellationTokenSource
         _clsToken = ts.Token
-        ' The token only stops the task if it is cancelled before it starts running. Once the loop
-        ' is running, it ends through _blnStopProcessus or by returning False. The Boolean result
-        ' tells why it ended: True means a stop was requested, False means the planning was gone,
-        ' closed or had no input mode.
-        _thread = Task.Factory.StartNew(Function() Processus_Traitement(), _clsToken, TaskCreationOptions.AttachedToParent)
+        ' The token stops the task if it is cancelled before it starts running. Once the loop is
+        ' running, it ends through _blnStopProcessus, its own cancelled token (so a restart ends
+        ' the previous loop), or by returning False. The Boolean result tells why it ended: True
+        ' means a stop was requested, False means the planning was gone, closed or had no input
+        ' mode.
+        Dim clsToken As CancellationToken = _clsToken
+        _thread = Task.Factory.StartNew(Function() Processus_Traitement(clsToken), _clsToken, TaskCreationOptions.AttachedToParent)
 
     End Sub
 
     ''' <summary>
-    ''' The task is cancelled through the token only if it has not started yet.
+    ''' The token is cancelled, so the task does not start or its loop ends at its next check.
     ''' </summary>
     Public Sub StopProcessusTraitement()
         _blnStopProcessus = True
 
-        If _thread IsNot Nothing Then
-            If _thread.Status = TaskStatus.Created Then
-                ts.Cancel()
-            End If
+        If ts IsNot Nothing Then
+            ts.Cancel()
+            ts = Nothing
         End If
         _dteImport = Date.MinValue
 
     End Sub
 
-    Private Function Processus_Traitement() As Boolean
+    Private Function Processus_Traitement(ByVal p_clsToken As CancellationToken) As Boolean
 
         Dim dteHorloge As Date
 
@@ -199,7 +200,7 @@ Public Class claTraitement : Implements IDisposable
             ' any pass in progress.
             System.Threading.Thread.Sleep(TimeSpan.FromSeconds(5))
 
-        Loop Until _blnStopProcessus
+        Loop Until _blnStopProcessus OrElse p_clsToken.IsCancellationRequested
 
         Return True
 
@@ -442,10 +443,9 @@ Public Class claTraitement : Implements IDisposable
             sender.Description = String.Empty
             ' In a custom format, "/" is replaced by the current culture's date separator.
             sender.Date_Creation_Fichier = Now.ToString("dd/MM/yyyy HH:mm")
-            If File.Exists(strReponse) Then
-                'un fichier autosave a déjà été créé, il est écrasé
-                File.Delete(strReponse)
-            End If
+            'un fichier autosave a déjà été créé, il est écrasé
+            ' Sauvegarde writes a temporary file and replaces the previous autosave only once it
+            ' is written, so a failed save keeps it.
             If Not sender.Sauvegarde(strReponse) Then
                 _delAfficheMessageErreur.Invoke(sender.Message_Erreur, "f_ProcessusTraitement_Epurations", "Sauvegarde")
                 Return False
@@ -523,7 +523,7 @@ Public Class claTraitement : Implements IDisposable
                         End If
                     Next
                 Else
-                    str2Valeur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1156", "Le répertoire %1 n'existe pas.", str1Valeur & "\histo")
+                    str2Valeur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1156", "Le répertoire %1 n'existe pas.", str1Valeur)
                 End If
                 ' When the folder exists, str2Valeur is empty, so this clears the status message.
                 _delAfficheMessage.Invoke(str2Valeur)
