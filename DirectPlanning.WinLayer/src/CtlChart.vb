@@ -154,11 +154,13 @@ Public Class CtlChart
     Public Sub Initialiser()
         Dim oTitle As New Title
 
+        Annotations.Clear()
         ChartAreas.Clear()
         Legends.Clear()
         Series.Clear()
-        ' Titles are not cleared, so Titles(0), used by Titre_General, stays the title added by
-        ' the first call.
+        ' Titles are cleared, so Titles(0), used by Titre_General, is the title added by
+        ' this call.
+        Titles.Clear()
         Titles.Add(oTitle)
 
         _Message_Erreur = ""
@@ -409,7 +411,7 @@ Public Class CtlChart
             Dim oRectAnnot As New RectangleAnnotation()
             oRectAnnot.Text = p_Valeurs(i).ToString("#,##0") & " " & _Symbole_Unite
             oRectAnnot.BackColor = Color.Transparent
-            oRectAnnot.ClipToChartArea = "Default"
+            oRectAnnot.ClipToChartArea = p_Serie.ChartArea
             oRectAnnot.AnchorDataPoint = p_Serie.Points(i)
             ' With an anchor point and Y set to NaN, the vertical position follows the anchored
             ' point, shifted by AnchorOffsetY.
@@ -517,50 +519,56 @@ Public Class CtlChart
         Dim oBitmap As Bitmap
         Dim Ex As Exception
 
-        With oSaveFileDialog
-            .Title = _oBag.Local.GetText(My.Resources.ID_RES, "_#1307", "Enregistrer une image du graphique")
-            ' Without a diagram name, the default file name is "chart.png".
-            If _Nom_Diagramme.Length > 0 Then
-                .FileName = _Nom_Diagramme & ".png"
-            Else
-                .FileName = "chart.png"
-            End If
-            .DefaultExt = "png"
-            .Filter = _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " PNG (*.png)|*.png|" & _
-                      _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " JPEG (*.jpg)|*.jpg|" & _
-                      _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " Bitmap (*.bmp)|*.bmp|" & _
-                      _oBag.Local.GetText(My.Resources.ID_RES, "_#1309", "Tous les fichiers") & " (*.*)|*.*"
-            ' Index 1 is the first filter, PNG.
-            .FilterIndex = 1
-            .RestoreDirectory = True
+        Try
+            With oSaveFileDialog
+                .Title = _oBag.Local.GetText(My.Resources.ID_RES, "_#1307", "Enregistrer une image du graphique")
+                ' Without a diagram name, the default file name is "chart.png".
+                If _Nom_Diagramme.Length > 0 Then
+                    .FileName = _Nom_Diagramme & ".png"
+                Else
+                    .FileName = "chart.png"
+                End If
+                .DefaultExt = "png"
+                .Filter = _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " PNG (*.png)|*.png|" & _
+                          _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " JPEG (*.jpg)|*.jpg|" & _
+                          _oBag.Local.GetText(My.Resources.ID_RES, "_#1308", "Images") & " Bitmap (*.bmp)|*.bmp|" & _
+                          _oBag.Local.GetText(My.Resources.ID_RES, "_#1309", "Tous les fichiers") & " (*.*)|*.*"
+                ' Index 1 is the first filter, PNG.
+                .FilterIndex = 1
+                .RestoreDirectory = True
 
-            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                Exit Sub
-            End If
-
-            ' The format comes from the extension, not from the chosen filter. The comparison is
-            ' case-sensitive, so any other extension, including upper-case ones, ends without
-            ' writing a file or showing a message.
-            Select Case IO.Path.GetExtension(.FileName)
-                Case ".png" : SaveImage(oMemoryStream, Imaging.ImageFormat.Png)
-                Case ".jpg" : SaveImage(oMemoryStream, Imaging.ImageFormat.Jpeg)
-                Case ".bmp" : SaveImage(oMemoryStream, Imaging.ImageFormat.Bmp)
-                Case Else
+                If .ShowDialog() <> Windows.Forms.DialogResult.OK Then
                     Exit Sub
-            End Select
+                End If
 
-            ' Bitmap.Save with only a file name writes the image's own format, which is the format
-            ' rendered into the stream above.
-            oBitmap = New Bitmap(oMemoryStream)
+                ' The format comes from the extension, not from the chosen filter. The comparison is
+                ' case-sensitive, so any other extension, including upper-case ones, ends without
+                ' writing a file or showing a message.
+                Select Case IO.Path.GetExtension(.FileName)
+                    Case ".png" : SaveImage(oMemoryStream, Imaging.ImageFormat.Png)
+                    Case ".jpg" : SaveImage(oMemoryStream, Imaging.ImageFormat.Jpeg)
+                    Case ".bmp" : SaveImage(oMemoryStream, Imaging.ImageFormat.Bmp)
+                    Case Else
+                        Exit Sub
+                End Select
 
-            ' Only the file write is guarded, and a failure is reported under the dialog's title.
-            Try
-                oBitmap.Save(.FileName)
-            Catch Ex
-                MsgBox(_oBag.Local.GetText(My.Resources.ID_RES, "_#1310", "Echec à l'enregistrement du fichier") & " :" & vbCrLf _
-                       & Ex.Message, MsgBoxStyle.Critical, .Title)
-            End Try
-        End With
+                ' Bitmap.Save with only a file name writes the image's own format, which is the format
+                ' rendered into the stream above.
+                oBitmap = New Bitmap(oMemoryStream)
+
+                ' Only the file write is guarded, and a failure is reported under the dialog's title.
+                Try
+                    oBitmap.Save(.FileName)
+                Catch Ex
+                    MsgBox(_oBag.Local.GetText(My.Resources.ID_RES, "_#1310", "Echec à l'enregistrement du fichier") & " :" & vbCrLf _
+                           & Ex.Message, MsgBoxStyle.Critical, .Title)
+                End Try
+            End With
+        Finally
+            If oBitmap IsNot Nothing Then oBitmap.Dispose()
+            oMemoryStream.Dispose()
+            oSaveFileDialog.Dispose()
+        End Try
 
     End Sub
 
