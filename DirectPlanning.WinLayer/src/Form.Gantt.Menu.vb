@@ -53,7 +53,7 @@ Partial Public Class frmGanttIndus
         '=================================
 
         If _oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAcces.Reader Then
-            f_DisableMenuItem(pop_Tache_Terminer_Liste, False)
+            f_DisableMenuItem(pop_Tache_Terminer_Liste, True)
         Else
             f_DisableMenuItem(pop_Tache_Terminer_Liste, True)
         End If
@@ -690,6 +690,7 @@ Partial Public Class frmGanttIndus
         pop_Diagramme_ModeCreationLien.Enabled = True
         pop_Diagramme_ModeCreationTache.Enabled = True
         pop_Diagramme_ModeSelection.Enabled = True
+        pop_Diagramme_Creer_Tache.Enabled = True
 
         '-------------------------------------------------
         'Parametres par mode de saisie
