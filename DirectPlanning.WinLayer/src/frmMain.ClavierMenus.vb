@@ -556,6 +556,7 @@ Partial Public Class frmMain
         If ribMain.InvokeRequired Then
             Dim lDelegate As New delConfiguration_Menu_Rapide(AddressOf Configuration_Menu_Rapide)
             Me.Invoke(lDelegate)
+            Exit Sub
         Else
 
             If Me.Planning_Ouvert Then
