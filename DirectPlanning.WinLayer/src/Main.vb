@@ -225,6 +225,11 @@ Module Main
         Win = Nothing
       End If
     Catch ex As Exception
+      windows.Forms.MessageBox.Show(ex.ToString, "DirectPlanning 2", windows.Forms.MessageBoxButtons.OK, windows.Forms.MessageBoxIcon.Error)
+      If Not oBag Is Nothing Then
+        oBag.Dispose()
+        oBag = Nothing
+      End If
 
     End Try
 
