@@ -400,6 +400,8 @@ Public Class claControleurCalendriers
         Dim Brosse As New SolidBrush(colorImage)
 
         g.FillRectangle(Brosse, New Rectangle(0, 0, monImage.Width, monImage.Height))
+        Brosse.Dispose()
+        g.Dispose()
         Return monImage
 
     End Function
@@ -517,7 +519,7 @@ Public Class claControleurCalendriers
 
         ' In single-calendar mode, the calendar named by p_strCodeCal is loaded as its own
         ' read-only instance instead of using _oGestionCalendrier. It is unloaded at the end
-        ' of the year branch.
+        ' of this method.
         If _blnCalendrierUnique = False Then
             claCal = get_Calendrier(p_strCodeCal)
         Else
@@ -625,9 +627,9 @@ Public Class claControleurCalendriers
                 End If
             End If
 
-            If _blnCalendrierUnique = True Then
-                claCal.Decharger()
-            End If
+        End If
+        If _blnCalendrierUnique = True Then
+            claCal.Decharger()
         End If
 
 
@@ -1137,7 +1139,7 @@ Public Class claControleurCalendriers
                 claCal.Semaines.Supprimer()
             End If
             dtePremierJourAnnee = dtePremierJourAnnee.AddDays(7)
-        Loop While dtePremierJourAnnee <= dtePremierJourAnneeSuivante
+        Loop While dtePremierJourAnnee < dtePremierJourAnneeSuivante
         claCal.Annees.Supprimer()
         Return True
     End Function
@@ -1570,8 +1572,14 @@ Public Class claControleurCalendriers
         End If
 
         'Setter l'annee
-        If claCalSosrce.Annees.SetAnneeCourante(get_YearOfDate(w_dteDateSource)) = False Then Return False '"Annee introuvable"
-        If claCalDest.Annees.SetAnneeCourante(get_YearOfDate(w_dteDateDest)) = False Then Return False '"Annee introuvable"
+        If claCalSosrce.Annees.SetAnneeCourante(get_YearOfDate(w_dteDateSource)) = False Then
+            If Calendrier_Unique = True AndAlso w_strCalSource <> w_strCalDest Then claCalDest.Decharger()
+            Return False '"Annee introuvable"
+        End If
+        If claCalDest.Annees.SetAnneeCourante(get_YearOfDate(w_dteDateDest)) = False Then
+            If Calendrier_Unique = True AndAlso w_strCalSource <> w_strCalDest Then claCalDest.Decharger()
+            Return False '"Annee introuvable"
+        End If
         Dim strCodeSemSource As String
         Dim strCodeSemDest As String
         strCodeSemSource = getCodeSemaineAnnuelle(claCalSosrce.CodeCalendrier, get_YearOfDate(w_dteDateSource))
@@ -1726,12 +1734,15 @@ Public Class claControleurCalendriers
 
         If claCalDest.Copie(claCalSource, p_intAnnee, p_Options) = False Then
             claCalDest.Annuler()
-            claCalDest.Decharger()
+            If Me.Calendrier_Unique = True Then claCalDest.Decharger()
             claCalSource.Decharger()
+            Return False
         End If
         If claCalDest.Valider() = False Then
             claCalDest.Annuler()
             claCalSource.Decharger()
+            If Me.Calendrier_Unique = True Then claCalDest.Decharger()
+            Return False
         End If
 
         claCalDest.Enregistrer()
@@ -1993,8 +2004,8 @@ Public Class claControleurCalendriers
                             End If
 
                         Else
-                            drX.Item(strCL) = claCal.Annees.Enregistrement.COD_SEMAINE_TYPE_ANNUELLE
-                            drX.Item(strCL & "_SEM") = claCal.Annees.Enregistrement.SEMAINE_TYPERow.LIB_SEMAINE_TYPE
+                            drX.Item(strCL) = String.Empty
+                            drX.Item(strCL & "_SEM") = String.Empty
                         End If
                     Else
                         'S'il n'y a pas de calendrier associé à la ressource
@@ -2214,6 +2225,8 @@ Public Class claControleurCalendriers
 
         Catch exc As Exception
             Return False
+        Finally
+            oclaJourNT.Decharger()
         End Try
         Return True
     End Function
