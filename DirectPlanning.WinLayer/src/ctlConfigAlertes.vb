@@ -230,6 +230,7 @@ Public Class ctlConfigAlertes
             If p_TextBox.BoxRoBackColor <> frmColor.CouleurChoisie Then Formulaire_Conteneur.Force_Actualisation = True
             p_TextBox.BoxRoBackColor = frmColor.CouleurChoisie
         End If
+        frmColor.Dispose()
 
     End Sub
 
