@@ -194,6 +194,17 @@ Public Class ctlConfigCalendrier
     End Function
 
     ''' <summary>
+    ''' Minutes since midnight, with a morning time counted on the next day when the night shift
+    ''' starts in the evening, so times on both sides of midnight compare in order.
+    ''' </summary>
+    Private Function f_MinutesNuit(ByVal p_Valeur As TimeSpan, ByVal p_DebutFaction As TimeSpan) As Double
+        f_MinutesNuit = p_Valeur.TotalMinutes
+        If p_DebutFaction.TotalMinutes > 1020 AndAlso p_Valeur.TotalMinutes <= 720 Then
+            f_MinutesNuit = f_MinutesNuit + 1440
+        End If
+    End Function
+
+    ''' <summary>
     ''' On refusal the box turns light salmon and e.Cancel is set. On acceptance it turns white
     ''' again.
     ''' </summary>
@@ -293,8 +304,9 @@ Public Class ctlConfigCalendrier
 
 
         ' Above 19:00 the pause is taken to lie on the start side of midnight, so it must not come
-        ' before the shift start. Below 19:00 the pause is checked against both ends only when the
-        ' shift starts at 00:00. In every other case the value passes with no check.
+        ' before the shift start. At or below 19:00 the pause is checked against both ends when the
+        ' shift starts at 00:00, and otherwise must lie past midnight, before the shift end, unless
+        ' it is the shift start itself (a shift starting at 19:00).
         If dblValeur.TotalMinutes > 1140 Then
             If dblValeur < dblDebutFaction Then
                 Me.dte_Debut_Pause_Nuit.BoxBackColor = Color.LightSalmon
@@ -311,6 +323,12 @@ Public Class ctlConfigCalendrier
                 Me.f_Affiche_ToolTip(dte_Debut_Pause_Nuit, Bag.Local.getText(My.Resources.ID_RES, "_#2966", "L'heure saisie doit être comprise entre le début et la fin de faction."))
                 Exit Sub
             End If
+        ElseIf dblValeur >= dblFinFaction AndAlso dblValeur < dblDebutFaction Then
+            e.Cancel = True
+            Me.dte_Debut_Pause_Nuit.BoxBackColor = Color.LightSalmon
+
+            Me.f_Affiche_ToolTip(dte_Debut_Pause_Nuit, Bag.Local.getText(My.Resources.ID_RES, "_#2966", "L'heure saisie doit être comprise entre le début et la fin de faction."))
+            Exit Sub
         End If
 
         Me.dte_Debut_Pause_Nuit.BoxBackColor = Color.White
@@ -372,9 +390,9 @@ Public Class ctlConfigCalendrier
             Exit Sub
         End If
 
-        ' This test is strict, so an afternoon shift starting exactly at 12:00 lets any pause
-        ' start through.
-        If dblDebutFaction.TotalMinutes > 720 Then
+        ' This test holds for any afternoon start from 12:00, so a shift starting exactly at 12:00
+        ' is checked too.
+        If dblDebutFaction.TotalMinutes >= 720 Then
             If dblValeur < dblDebutFaction Then
                 Me.dte_Debut_Pause_Apres_Midi.BoxBackColor = Color.LightSalmon
                 e.Cancel = True
@@ -451,8 +469,9 @@ Public Class ctlConfigCalendrier
             Exit Sub
         End If
 
-        ' A night pause may only end in the morning part of the shift, at 12:00 or earlier.
-        If dblValeur.TotalMinutes > 720 Then
+        ' A night pause may end at 12:00 or earlier, or in the evening part of a shift crossing
+        ' midnight, after its start.
+        If dblValeur.TotalMinutes > 720 AndAlso Not (dblDebutFaction.TotalMinutes > 1020 AndAlso dblValeur > dblDebutFaction) Then
             Me.dte_Fin_Pause_Nuit.BoxBackColor = Color.LightSalmon
             e.Cancel = True
 
@@ -479,12 +498,12 @@ Public Class ctlConfigCalendrier
 
             ' With the example above and a morning start of 05:00 (300), the value 60 passes this
             ' test. It then only has to come after the pause start.
-            If dblValeur >= dblFinFaction Then
+            If f_MinutesNuit(dblValeur, dblDebutFaction) >= f_MinutesNuit(dblFinFaction, dblDebutFaction) Then
                 Me.dte_Fin_Pause_Nuit.BoxBackColor = Color.LightSalmon
                 e.Cancel = True
 
                 Me.f_Affiche_ToolTip(dte_Fin_Pause_Nuit, Bag.Local.getText(My.Resources.ID_RES, "_#2966", "L'heure saisie doit être comprise entre le début et la fin de faction."))
-            ElseIf dblValeur <= dblDebutPause Then
+            ElseIf f_MinutesNuit(dblValeur, dblDebutFaction) <= f_MinutesNuit(dblDebutPause, dblDebutFaction) Then
                 Me.dte_Fin_Pause_Nuit.BoxBackColor = Color.LightSalmon
                 e.Cancel = True
 
