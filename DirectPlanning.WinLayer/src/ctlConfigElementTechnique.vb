@@ -240,7 +240,7 @@ Partial Public Class ctlConfigElementTechnique
                                                 eCleSysRegistre_AttibutionCouleur.ELTCOULEURAUTO), Boolean())
             ' The array only grows when it has fewer than 20 slots, so a stored array of
             ' exactly 20 slots keeps that length.
-            If tab_Couleur.Length < _MAXELEMENT Then ReDim Preserve tab_Couleur(_MAXELEMENT)
+            If tab_Couleur Is Nothing OrElse tab_Couleur.Length < _MAXELEMENT Then ReDim Preserve tab_Couleur(_MAXELEMENT)
             ' The strict comparison means slot N-1 is read only when the array has more than N
             ' entries. With exactly 20 slots, element 20 leaves the checkbox unchanged.
             If tab_Couleur.Length > _intNumero Then
@@ -255,9 +255,9 @@ Partial Public Class ctlConfigElementTechnique
                         eCleSysRegistre_AttibutionCouleur.ELTCOULEURAUTO, _
                         tab_Couleur)
 
-            ' The name is kept upper-case because f_Controle_Nom_Modifier compares trimmed
-            ' upper-case text. A change of case alone does not count as a rename.
-            _strNomCourant = _oclaGestion.Enregistrement.LABEL_ELEMENT_TECHNIQUE.ToUpper
+            ' The name is kept trimmed and upper-case because f_Controle_Nom_Modifier compares
+            ' trimmed upper-case text. A change of case or spaces alone does not count as a rename.
+            _strNomCourant = _oclaGestion.Enregistrement.LABEL_ELEMENT_TECHNIQUE.Trim.ToUpper
         End If
 
 
@@ -328,12 +328,12 @@ Partial Public Class ctlConfigElementTechnique
             ' Only an error is shown, and the deactivation is always cancelled.
             If Not _oclaGestion.Controle_Supprimer() Then
                 strMessage = _oclaGestion.Dernier_Message
-                _strTitre = Bag.Local.GetText(CInt(My.Resources.ID_RES), "_#1187", "Suppression de l'élément technique %1", New String() {CStr(_intNumero)})
+                strTitre = Bag.Local.GetText(CInt(My.Resources.ID_RES), "_#1187", "Suppression de l'élément technique %1", New String() {CStr(_intNumero)})
 
                 Windows.Forms.MessageBox.Show( _
                     Me.ParentForm, _
                     strMessage, _
-                    _strTitre, _
+                    strTitre, _
                     Windows.Forms.MessageBoxButtons.OK, _
                     Windows.Forms.MessageBoxIcon.Error)
 
