@@ -271,7 +271,7 @@ Public Class ctlConfigEntite
             Return False
         End If
         p_TransRow = _oclaGestionEntite.Enregistrement
-        p_TransRow.NUM_ENTITE = _intNumero
+        If p_TransRow IsNot Nothing Then p_TransRow.NUM_ENTITE = _intNumero
         If p_TransRow Is Nothing Then
         ElseIf chk_Actif.Checked = False Then
         Else
@@ -391,9 +391,9 @@ Public Class ctlConfigEntite
                 txt_Identifiant.BoxText = _rowConfigEntite.LABEL_COD_ENTITE
                 txt_Designation.BoxText = _rowConfigEntite.LABEL_LIB_ENTITE
                 txt_Nom.BoxText = _rowConfigEntite.LABEL_ENTITE
-                ' Stored in upper case so that the first Validated of an unchanged name does not
-                ' regenerate the identifier and designation.
-                _strNomCourant = _rowConfigEntite.LABEL_ENTITE.ToUpper
+                ' Stored trimmed and in upper case so that the first Validated of an unchanged name
+                ' does not regenerate the identifier and designation.
+                _strNomCourant = _rowConfigEntite.LABEL_ENTITE.Trim.ToUpper
                 Zp_1.Text = _rowConfigEntite.LABEL_PARAM_1
                 Zp_1.Valeur_Initiale = _rowConfigEntite.LABEL_PARAM_1
                 Zp_2.Text = _rowConfigEntite.LABEL_PARAM_2
