@@ -371,7 +371,7 @@ Public Class ctlConfigExport
             p_strRepertoire = String.Empty
         End If
 
-        If txt_Repertoire_Export.BoxText = _strRepertoire_Import Then
+        If p_strRepertoire.Length > 0 AndAlso p_strRepertoire = _strRepertoire_Import Then
             MessageBox.Show(Me.ParentForm, Me.Bag.Local.GetText(My.Resources.ID_RES, "_#1243", "Le répertoire d'import et le répertoire d'export doivent être différents."), Me.Bag.Local.GetText(My.Resources.ID_RES, "_#1240", "Sélection non valide"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             p_strRepertoire = String.Empty
             Return False
