@@ -276,6 +276,9 @@ Public Class ctlConfigGeneral
                 ' Pour chaque sous lment
                 For Each oElement In oNode.ChildNodes
 
+                    strCodPays = String.Empty
+                    strLibPays = String.Empty
+
                     ' rcupre la zone second langue
                     For Each oSousElement In oElement.ChildNodes
 
