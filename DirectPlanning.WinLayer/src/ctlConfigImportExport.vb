@@ -337,6 +337,7 @@ Public Class ctlConfigImportExport
     Private Function f_Valide_Repertoire(ByRef p_strRepertoire As String) As Boolean
         ' A blank path is accepted so the field can be cleared.
         If p_strRepertoire.Trim.Length = 0 Then Return True
+        Dim strSaisie As String = p_strRepertoire
 
         'si le chemin sélectionné est un chemin de réseau, modifier le contenu du champ pour afficher le chemin réseau
         Dim newShare As Share = ShareCollection.PathToShare(p_strRepertoire)
@@ -366,7 +367,9 @@ Public Class ctlConfigImportExport
         End If
 
         'teste si le chemin est le même que l'autre répertoire
-        If txt_Repertoire_Export.BoxText = Me.txt_Repertoire_Import.BoxText Then
+        If p_strRepertoire.Length > 0 AndAlso _
+            ((txt_Repertoire_Export.BoxText = p_strRepertoire AndAlso Me.txt_Repertoire_Import.BoxText = p_strRepertoire) OrElse _
+             (strSaisie <> p_strRepertoire AndAlso (txt_Repertoire_Export.BoxText = p_strRepertoire OrElse Me.txt_Repertoire_Import.BoxText = p_strRepertoire))) Then
             MessageBox.Show(Me.ParentForm, Bag.Local.GetText(My.Resources.ID_RES, "_#1243", "Le répertoire d'import et le répertoire d'export doivent être différents."), Bag.Local.GetText(My.Resources.ID_RES, "_#1240", "Sélection non valide"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             p_strRepertoire = String.Empty
             Return False
