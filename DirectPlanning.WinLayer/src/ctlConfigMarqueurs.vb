@@ -370,6 +370,7 @@ Public Class ctlConfigMarqueurs
         If Me._colRowMarqueurs.ContainsKey(p_NumMarqueur) Then
             If Not Me._colRowMarqueurs(p_NumMarqueur).EstCharger Then
                 If Not Me._colRowMarqueurs(p_NumMarqueur).Ajouter(CStr(p_NumMarqueur)) Then
+                    l_frmConfigMarqueur.Dispose()
                     Exit Sub
                 End If
             End If
@@ -385,6 +386,7 @@ Public Class ctlConfigMarqueurs
                 Me.Formulaire_Conteneur.Force_Actualisation = True
             End If
         End If
+        l_frmConfigMarqueur.Dispose()
 
     End Sub
 
@@ -396,6 +398,7 @@ Public Class ctlConfigMarqueurs
         If l_frmCouleurPicker.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             p_TextBox.BoxRoBackColor = l_frmCouleurPicker.CouleurChoisie
         End If
+        l_frmCouleurPicker.Dispose()
     End Sub
 
 #End Region
