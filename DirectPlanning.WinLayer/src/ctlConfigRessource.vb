@@ -152,16 +152,16 @@ Public Class ctlConfigRessource
         chk_Couleur_Auto_Ressource.Checked = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.AttributionCouleur, eCleSysRegistre_AttibutionCouleur.AttributionCouleur_NewComposant)
 
         txt_Nom_Ressource.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Nom_Ressource)
-        ' The loaded name is upper-cased but not trimmed, while f_Controle_Nom_Modifier trims. A
-        ' stored name with surrounding spaces therefore counts as changed at the first validation.
-        _strNomCourant = txt_Nom_Ressource.BoxText.ToUpper()
+        ' The loaded name is trimmed and upper-cased, as in f_Controle_Nom_Modifier, so a stored
+        ' name with surrounding spaces does not count as changed at the first validation.
+        _strNomCourant = txt_Nom_Ressource.BoxText.Trim().ToUpper()
         txt_Identifiant_Ressource.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Identifiant_Ressource)
         txt_Designation_Ressource.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Designation_Ressource)
 
         txt_Nom_Famille.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Nom_Famille)
         ' Same rule as the resource name: f_Controle_Famille_Modifier compares against this
         ' upper-cased value.
-        _strFamilleCourant = txt_Nom_Famille.BoxText.ToUpper()
+        _strFamilleCourant = txt_Nom_Famille.BoxText.Trim().ToUpper()
         txt_Identifiant_Famille.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Identifiant_Famille)
         txt_Designation_Famille.BoxText = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Designation_Famille)
 
