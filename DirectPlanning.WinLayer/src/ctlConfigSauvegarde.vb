@@ -274,7 +274,7 @@ Public Class ctlConfigSauvegarde
             System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Labs\DirectPlanning 2\backup\")
         End If
         Try
-            Shell("explorer " & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Labs\DirectPlanning 2\backup\", AppWinStyle.NormalFocus)
+            Shell("explorer """ & Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Labs\DirectPlanning 2\backup\""", AppWinStyle.NormalFocus)
         Catch
         End Try
 
