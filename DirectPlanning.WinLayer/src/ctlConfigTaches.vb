@@ -226,6 +226,7 @@ Public Class ctlConfigTaches
                     '** On les attribure au 2...10 valeurs **'
                     ZP_7.Text = l_strValeur_Zone
                     ZP_7.TypeDeZone = CType(l_intTypes_Zone, eNumTypeZone)
+                    ZP_7.Valeur_Initiale = l_strValeur_Zone
                     '*** 8 : Zone configurable 8 ***'
                 Case 8
                     l_strValeur_Zone = CType(p_oPlanning.SysRegistre.Get_Valeur_Registre(SysRegistre.eChapitreSysRegistre.General, SysRegistre.eSousChapitreSysRegistre_General.Taches, SysRegistre.eCleSysRegistre_Taches.Nom_Zone_Paramerable_8), String)
