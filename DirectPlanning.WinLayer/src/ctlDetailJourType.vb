@@ -357,12 +357,18 @@ Public Class ctlDetailJourType
         dte_Pause_Fin_3.ReadOnly = _blnReadOnly
         dte_Pause_Fin_4.ReadOnly = _blnReadOnly
 
-        ' The checkboxes are only disabled here; this method never enables them.
+        ' The checkboxes are disabled when read-only; otherwise only the last checked pause can be
+        ' unchecked.
         If _blnReadOnly Then
             chk_Pause_1.Enabled = False
             chk_Pause_2.Enabled = False
             chk_Pause_3.Enabled = False
             chk_Pause_4.Enabled = False
+        Else
+            chk_Pause_1.Enabled = Not chk_Pause_2.Checked
+            chk_Pause_2.Enabled = Not chk_Pause_3.Checked
+            chk_Pause_3.Enabled = Not chk_Pause_4.Checked
+            chk_Pause_4.Enabled = True
         End If
 
 
@@ -489,10 +495,18 @@ Public Class ctlDetailJourType
         Next
 
         'Validation de la zone "DE"
-        If Not f_Valide_Date_Debut_Faction(dte_Debut_Faction.BoxDate, l_StrMsg) Then Return False
+        If Not f_Valide_Date_Debut_Faction(dte_Debut_Faction.BoxDate, l_StrMsg) Then
+            dte_Debut_Faction.BoxBackColor = Color.LightSalmon
+            f_Affiche_ToolTip(dte_Debut_Faction, l_StrMsg)
+            Return False
+        End If
 
         'Validation de la zone "A"
-        If Not f_Valide_Date_Fin_Faction(dte_Fin_Faction.BoxDate, l_StrMsg) Then Return False
+        If Not f_Valide_Date_Fin_Faction(dte_Fin_Faction.BoxDate, l_StrMsg) Then
+            dte_Fin_Faction.BoxBackColor = Color.LightSalmon
+            f_Affiche_ToolTip(dte_Fin_Faction, l_StrMsg)
+            Return False
+        End If
 
         Return True
 
@@ -503,7 +517,8 @@ Public Class ctlDetailJourType
 #Region "Private"
 
     ''' <summary>
-    ''' Night faction: duration is (1440 min - start) + end. For example, 21:00 to 02:00 gives 3 h +
+    ''' Night faction: duration is (1440 min - start) + end, less one day when that exceeds a day.
+    ''' For example, 21:00 to 02:00 gives 3 h +
     ''' 2 h = 5 h. For other factions, an end of 00:00 means midnight. If start is also 00:00, the
     ''' label shows the fixed 24 h text. Otherwise the duration is 24 h - start, so 16:00 to 00:00
     ''' gives 8 h 00. In all remaining cases the duration is end - start.
@@ -519,6 +534,9 @@ Public Class ctlDetailJourType
         If _claGestionDetail.FACTION = eFaction.Nuit Then
             l_Duree_Faction = refMinuit.Subtract(f_ToTimeSpan(dte_Debut_Faction.BoxDate))
             l_Duree_Faction = l_Duree_Faction.Add(TimeSpan.FromMinutes(f_ToTimeSpan(dte_Fin_Faction.BoxDate).TotalMinutes))
+            If l_Duree_Faction > refMinuit Then
+                l_Duree_Faction = l_Duree_Faction.Subtract(refMinuit)
+            End If
             ' The "hh" format prints only the Hours component (0 to 23), and the day part is not
             ' shown.
             l_StrLbl = _oBag.Local.GetText(My.Resources.ID_RES, "_#2975", "Durée de la faction : %1", New String() {l_Duree_Faction.ToString("hh' h 'mm")})
@@ -1354,8 +1372,6 @@ Public Class ctlDetailJourType
                 Exit Sub
             End If
 
-        Else
-
             Select Case l_numControl
                 Case 1
                     If ClasseGestion.Enregistrement.FLAG_PAUSE_1_ACTIVE Then
@@ -1385,17 +1401,18 @@ Public Class ctlDetailJourType
 
 
         ' On failure the box is coloured and the message from the validator is shown. On success
-        ' the time is stored, the duration is recomputed, and then the event is raised, so
-        ' listeners read the new value.
+        ' the time is stored, the box takes the new value before the duration is recomputed, and
+        ' then the event is raised, so listeners read the new value.
         If Not f_Valide_Date_Debut_Faction(CType(e.Value, Date), l_Msg) Then
             dte_Debut_Faction.BoxBackColor = Color.LightSalmon
             f_Affiche_ToolTip(dte_Debut_Faction, l_Msg)
         Else
 
-            ClasseGestion.DP_HEURE_DEBUT_FACTION = f_ToTimeSpan(dte_Debut_Faction.BoxDate)
+            ClasseGestion.DP_HEURE_DEBUT_FACTION = f_ToTimeSpan(CType(e.Value, Date))
 
             dte_Debut_Faction.BoxBackColor = Color.White
 
+            dte_Debut_Faction.BoxDate = CType(e.Value, Date)
             f_Calcul_Duree_Faction()
 
             RaiseEvent Changement_Date_Debut(Me, EventArgs.Empty)
@@ -1417,10 +1434,11 @@ Public Class ctlDetailJourType
 
         Else
 
-            ClasseGestion.DP_HEURE_FIN_FACTION = f_ToTimeSpan(dte_Fin_Faction.BoxDate)
+            ClasseGestion.DP_HEURE_FIN_FACTION = f_ToTimeSpan(CType(e.Value, Date))
 
             dte_Fin_Faction.BoxBackColor = Color.White
 
+            dte_Fin_Faction.BoxDate = CType(e.Value, Date)
             f_Calcul_Duree_Faction()
 
             RaiseEvent Changement_Date_Fin(Me, EventArgs.Empty)
