@@ -245,28 +245,36 @@ Public Class ctlDetailJourTypeScroll
         Me._claGestionDetail.DP_HEURE_DEBUT_FACTION = Me.f_ToTimeSpan(Me.dte_Debut_Faction.BoxDate)
         Me._claGestionDetail.DP_HEURE_FIN_FACTION = Me.f_ToTimeSpan(Me.dte_Fin_Faction.BoxDate)
 
-        ' Only checked breaks are written. For an unchecked break, the flag and times in the
-        ' record stay as they were.
+        ' Only checked breaks are written. For an unchecked break, the flag is cleared and the
+        ' times in the record stay as they were.
         If Me.chk_Pause_1.Checked Then
             Me._claGestionDetail.Enregistrement.FLAG_PAUSE_1_ACTIVE = True
             Me._claGestionDetail.DP_HEURE_DEBUT_PAUSE_1 = Me.f_ToTimeSpan(Me.dte_Pause_Debut_1.BoxDate)
             Me._claGestionDetail.DP_HEURE_FIN_PAUSE_1 = Me.f_ToTimeSpan(Me.dte_Pause_Fin_1.BoxDate)
+        Else
+            Me._claGestionDetail.Enregistrement.FLAG_PAUSE_1_ACTIVE = False
         End If
 
         If Me.chk_Pause_2.Checked Then
             Me._claGestionDetail.Enregistrement.FLAG_PAUSE_2_ACTIVE = True
             Me._claGestionDetail.DP_HEURE_DEBUT_PAUSE_2 = Me.f_ToTimeSpan(Me.dte_Pause_Debut_2.BoxDate)
             Me._claGestionDetail.DP_HEURE_FIN_PAUSE_2 = Me.f_ToTimeSpan(Me.dte_Pause_Fin_2.BoxDate)
+        Else
+            Me._claGestionDetail.Enregistrement.FLAG_PAUSE_2_ACTIVE = False
         End If
         If Me.chk_Pause_3.Checked Then
             Me._claGestionDetail.Enregistrement.FLAG_PAUSE_3_ACTIVE = True
             Me._claGestionDetail.DP_HEURE_DEBUT_PAUSE_3 = Me.f_ToTimeSpan(Me.dte_Pause_Debut_3.BoxDate)
             Me._claGestionDetail.DP_HEURE_FIN_PAUSE_3 = Me.f_ToTimeSpan(Me.dte_Pause_Fin_3.BoxDate)
+        Else
+            Me._claGestionDetail.Enregistrement.FLAG_PAUSE_3_ACTIVE = False
         End If
         If Me.chk_Pause_4.Checked Then
             Me._claGestionDetail.Enregistrement.FLAG_PAUSE_4_ACTIVE = True
             Me._claGestionDetail.DP_HEURE_DEBUT_PAUSE_4 = Me.f_ToTimeSpan(Me.dte_Pause_Debut_4.BoxDate)
             Me._claGestionDetail.DP_HEURE_FIN_PAUSE_4 = Me.f_ToTimeSpan(Me.dte_Pause_Fin_4.BoxDate)
+        Else
+            Me._claGestionDetail.Enregistrement.FLAG_PAUSE_4_ACTIVE = False
         End If
 
     End Sub
@@ -750,7 +758,7 @@ Public Class ctlDetailJourTypeScroll
             Me.f_Affiche_ToolTip(dte_Debut_Faction, l_strMessage)
         Else
             ' Sauvegarde en mémoire de la valeur saisie
-            Me.ClasseGestion.DP_HEURE_DEBUT_FACTION = f_ToTimeSpan(Me.dte_Debut_Faction.BoxDate)
+            Me.ClasseGestion.DP_HEURE_DEBUT_FACTION = f_ToTimeSpan(CType(e.Value, DateTime))
             dte_Debut_Faction.BoxBackColor = Color.White
         End If
     End Sub
@@ -770,7 +778,7 @@ Public Class ctlDetailJourTypeScroll
             e.Cancel = True
             Me.f_Affiche_ToolTip(dte_Fin_Faction, l_strMessage)
         Else
-            Me.ClasseGestion.DP_HEURE_FIN_FACTION = Me.f_ToTimeSpan(Me.dte_Fin_Faction.BoxDate)
+            Me.ClasseGestion.DP_HEURE_FIN_FACTION = Me.f_ToTimeSpan(CType(e.Value, DateTime))
             Me.dte_Fin_Faction.BoxBackColor = Color.White
         End If
     End Sub
@@ -824,21 +832,21 @@ Public Class ctlDetailJourTypeScroll
         If l_strVSMasql.Checked Then
             If Not f_Valide_Date_Fin_Pause(sender, CType(e.Value, DateTime)) Then
                 e.Cancel = True
+            Else
+                Select Case l_strTagPause
+                    Case 1
+                        If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_1_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_1 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
+                    Case 2
+                        If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_2_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_2 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
+                    Case 3
+                        If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_3_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_3 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
+                    Case 4
+                        If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_4_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_4 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
+                End Select
             End If
-        Else
-            Select Case l_strTagPause
-                Case 1
-                    If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_1_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_1 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
-                Case 2
-                    If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_2_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_2 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
-                Case 3
-                    If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_3_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_3 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
-                Case 4
-                    If Me.ClasseGestion.Enregistrement.FLAG_PAUSE_4_ACTIVE Then Me.ClasseGestion.DP_HEURE_FIN_PAUSE_4 = Me.f_ToTimeSpan(CType(e.Value, DateTime))
-            End Select
         End If
 
-        DirectCast(sender, CalreVo.Controls.VSDateTimeBox).BoxBackColor = Color.White
+        If Not e.Cancel Then DirectCast(sender, CalreVo.Controls.VSDateTimeBox).BoxBackColor = Color.White
     End Sub
 
     ''' <summary>
