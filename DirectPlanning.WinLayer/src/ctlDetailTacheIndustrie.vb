@@ -316,7 +316,6 @@ Public Class ctlDetailTacheIndustrie
         ' A read-only lock box also blocks toggling through the padlock image.
         If Not chk_Verrouille.ReadOnly Then
             chk_Verrouille.Checked = Not chk_Verrouille.Checked
-            Action_Verrouiller()
         End If
     End Sub
 
@@ -343,7 +342,9 @@ Public Class ctlDetailTacheIndustrie
 
         ' With transition mode off, the path has no figures, so nothing visible is drawn.
         If Not _oPlanning.SysRegistre.Mode_Temps_Transition Then
-            e.Graphics.FillPath(New SolidBrush(Color.White), objGraph)
+            Using oBrush As New SolidBrush(Color.White)
+                e.Graphics.FillPath(oBrush, objGraph)
+            End Using
 
             objGraph.Dispose()
             objGraph = Nothing
@@ -427,6 +428,7 @@ Public Class ctlDetailTacheIndustrie
             oFormulaire.Formulaire_Configurer(eModeSaisie.EnConsultation, Me.ctl_GroupeRessource.GetCode())
             oFormulaire.ShowDialog(Me.ParentForm)
         End If
+        oFormulaire.Dispose()
     End Sub
 
     Private Sub ctl_GroupeRessource_Demande_Filtrage(ByRef sender As Object, ByRef e As eventCodeLibelleFiltrage) Handles ctl_Ressource.Demande_Filtrage
@@ -440,6 +442,7 @@ Public Class ctlDetailTacheIndustrie
             oFormulaire.Formulaire_Configurer(eModeSaisie.EnConsultation, Me.ctl_Ressource.GetCode())
             oFormulaire.ShowDialog(Me.ParentForm)
         End If
+        oFormulaire.Dispose()
     End Sub
 
     Private Sub ctl_Ressource_Demande_Filtrage(ByRef sender As Object, ByRef e As eventCodeLibelleFiltrage) Handles ctl_Ressource.Demande_Filtrage
@@ -546,9 +549,9 @@ Public Class ctlDetailTacheIndustrie
         End If
 
         ' The X position is turned into a percent of the bar width: X = 90 on the 180-pixel bar
-        ' gives 50. Nothing clamps it here, so a drag to X = 198 gives 110 and a drag left of the
-        ' bar gives a negative value. CInt rounds halves to even.
-        l_valeur = CInt(ptLoc.X / Me.prg_Entete.Width * 100)
+        ' gives 50. It is held within 0 to 100, so a drag to X = 198 gives 100 and a drag left of
+        ' the bar gives 0. CInt rounds halves to even.
+        l_valeur = Math.Max(0, Math.Min(100, CInt(ptLoc.X / Me.prg_Entete.Width * 100)))
 
         _oClasseGestion.Etat_Avancement = CShort(l_valeur)
         Me._blnPrgDown = False
@@ -575,7 +578,7 @@ Public Class ctlDetailTacheIndustrie
         ' Progress follows the mouse only while the left button is held, and each move writes to
         ' the task at once.
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            l_valeur = CInt(e.Location.X / Me.prg_Entete.Width * 100)
+            l_valeur = Math.Max(0, Math.Min(100, CInt(e.Location.X / Me.prg_Entete.Width * 100)))
 
             _oClasseGestion.Etat_Avancement = CShort(l_valeur)
         End If
