@@ -137,6 +137,7 @@ Public Class ctlDetailTacheMarqueur
         ' The flag must stay set until after f_Controle_Agencer, because that method's Refresh can
         ' run paint code while the row is half updated.
         _blnMiseAjour_En_Cours = True
+        Try
 
         chk_Actif.Checked = p_EtatMarqueur.Actif
         ' The state number is used as an index into LABEL_ETAT here and into COULEUR_ETAT and
@@ -183,7 +184,9 @@ Public Class ctlDetailTacheMarqueur
         End If
 
         f_Controle_Agencer()
-        _blnMiseAjour_En_Cours = False
+        Finally
+            _blnMiseAjour_En_Cours = False
+        End Try
         Me.Invalidate()
     End Sub
     '----------------------------------------------------------------------------------------
@@ -287,9 +290,13 @@ Public Class ctlDetailTacheMarqueur
                 ' With a transparent row, the inside of the dashed frame is filled with the
                 ' parent's colour instead.
                 If Me.BackColor = Color.Transparent Then
-                    e.Graphics.FillRectangle(New SolidBrush(Me.Parent.BackColor), r)
+                    Using brFond As New SolidBrush(Me.Parent.BackColor)
+                        e.Graphics.FillRectangle(brFond, r)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), r)
+                    Using brFond As New SolidBrush(Me.BackColor)
+                        e.Graphics.FillRectangle(brFond, r)
+                    End Using
                 End If
 
                 e.Graphics.DrawRectangle(_InvisiblePen, r)
@@ -319,6 +326,12 @@ Public Class ctlDetailTacheMarqueur
             objCouleur = Nothing
             br.Dispose()
         End If
+    End Sub
+
+    Private Sub ctlDetailTacheMarqueur_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _InvisiblePen.Dispose()
+        _VisiblePen.Dispose()
+        _toolTip.Dispose()
     End Sub
 
 
