@@ -221,7 +221,7 @@ Public Class ctlDetailTacheNavigation
         Select Case p_Type
             Case eDeplacementType.Gamme
                 ' Récuperation de l'identifiant dans la gamme
-                If _oListeGamme.Count > _oIntPosition Then
+                If _oIntPosition >= 0 AndAlso _oListeGamme.Count > _oIntPosition Then
                     lngIdTache = _oListeGamme(_oIntPosition).lngIdentifiant
                 Else
                     lngIdTache = -1
@@ -229,9 +229,9 @@ Public Class ctlDetailTacheNavigation
             Case eDeplacementType.Ressource
                 Select Case p_Destination
                     Case eDeplacementDestination.Precedent
-                        lngIdTache = _oClasseGestion.Identifiant_Tache_Precedente
+                        lngIdTache = If(_oClasseGestion IsNot Nothing, _oClasseGestion.Identifiant_Tache_Precedente, -1)
                     Case eDeplacementDestination.Suivant
-                        lngIdTache = _oClasseGestion.Identifiant_Tache_Suivante
+                        lngIdTache = If(_oClasseGestion IsNot Nothing, _oClasseGestion.Identifiant_Tache_Suivante, -1)
                 End Select
         End Select
 
