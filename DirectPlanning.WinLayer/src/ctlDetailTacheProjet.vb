@@ -129,7 +129,6 @@ Public Class ctlDetailTacheProjet
   Private Sub pic_Verrou_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pic_Verrou.Click
     If Not Me.chk_Verrouille.ReadOnly Then
       Me.chk_Verrouille.Checked = Not Me.chk_Verrouille.Checked
-      Action_Verrouiller()
     End If
   End Sub
 
@@ -150,7 +149,7 @@ Public Class ctlDetailTacheProjet
       lrct.Width -= 8
     End If
     ' An empty rectangle would make LinearGradientBrush throw, so painting stops here.
-    If lrct.Width = 0 Then Exit Sub
+    If lrct.Width <= 0 Then Exit Sub
     If lrct.Height = 0 Then Exit Sub
     Dim larrPinceauFond As LinearGradientBrush = New LinearGradientBrush(lrct, Color.FromArgb(-5383962), Color.FromArgb(-5383962), LinearGradientMode.Horizontal)
     e.Graphics.FillRectangle(larrPinceauFond, lrct)
@@ -487,6 +486,7 @@ Public Class ctlDetailTacheProjet
             lFrmGROUPE_RESSOURCE.Formulaire_Configurer(eModeSaisie.ReadOnly, Me.ctl_GroupeRessource.GetCode)
             lFrmGROUPE_RESSOURCE.ShowDialog(Me.ParentForm)
         End If
+        lFrmGROUPE_RESSOURCE.Dispose()
     End Sub
 
     ''' <summary>
@@ -499,6 +499,7 @@ Public Class ctlDetailTacheProjet
             lFrmRESSOURCE.Formulaire_Configurer(eModeSaisie.ReadOnly, Me.ctl_Ressource.GetCode)
             lFrmRESSOURCE.ShowDialog(Me.ParentForm)
         End If
+        lFrmRESSOURCE.Dispose()
     End Sub
 
     Private Sub txt_NomTache_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_NomTache.Validated
