@@ -283,7 +283,7 @@ Public Class ctlDetailTacheQuantiteIndustrie
 
         Me.txt_Quantite_Realise.ReadOnly = p_blnAjr
         Me.chk_Quantite_Termine.ReadOnly = p_blnAjr
-        Me.tps_Reglage_Realise.ReadOnly = p_blnAjr
+        Me.tps_Reglage_Realise.ReadOnly = p_blnAjr Or Me.chk_Reglage_Realise_Termine.Checked
         Me.chk_Reglage_Realise_Termine.ReadOnly = p_blnAjr
         Me.tps_Arret_Realise.ReadOnly = p_blnAjr
         Me.tps_Passage_Realise.ReadOnly = p_blnAjr
@@ -519,8 +519,8 @@ Public Class ctlDetailTacheQuantiteIndustrie
 
     Private Sub chk_Reglage_Realise_Termine_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Reglage_Realise_Termine.CheckedChanged
         ' This handler has no _blnActionEnCours guard, so setting Checked in Charger also writes
-        ' back to the management object. Verrouiller later sets tps_Reglage_Realise.ReadOnly from
-        ' the mode alone, replacing the lock set here.
+        ' back to the management object. Verrouiller also keeps tps_Reglage_Realise read-only
+        ' while this box is ticked.
         Me._oClasseGestion.Reglage_Realiser_Terminer = Me.chk_Reglage_Realise_Termine.Checked
         Me.tps_Reglage_Realise.ReadOnly = Me.chk_Reglage_Realise_Termine.Checked
     End Sub
