@@ -340,6 +340,7 @@ Public Class ctlDetailTacheQuantiteProjet
     ''' any pending realised time and stoppages into the task before it recalculates.
     ''' </summary>
     Private Sub prg_Realiser_Etat_Avancement_Change(ByRef sender As Object, e As System.EventArgs) Handles prg_Realiser.Etat_Avancement_Change
+        If _blnActionEnCours Then Exit Sub
         Dim Etat_Avancement As Integer
         Etat_Avancement = prg_Realiser.Etat_Avancement
 
