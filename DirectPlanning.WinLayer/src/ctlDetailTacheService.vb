@@ -244,11 +244,11 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
 
         'Initialiser le paramètre ReadOnly de la checkBox 'Verrouillé'
         blnVisuOnly = _
-            If(_oPlanning.ModeSaisie = eModeSaisie.Consultation, Not _oPlanning.Utilisateur_Courant.Test_Acces_Restreint, True)
+            If(_oPlanning.ModeSaisie = eModeSaisie.Consultation, _oPlanning.Utilisateur_Courant.Test_Acces_Restreint, True)
         ' This runs after Verrouiller, so these are the values Charger leaves. The next
         ' Verrouiller call sets chk_Verrouille.ReadOnly to Not blnVisuOnly.
-        chk_Verrouille.ReadOnly = blnVisuOnly
-        txt_Note.ReadOnly = blnVisuOnly
+        chk_Verrouille.ReadOnly = Not blnVisuOnly
+        txt_Note.ReadOnly = Not blnVisuOnly
 
     End Function
 
@@ -404,7 +404,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
         Dim blnVisuOnly As Boolean
 
         blnVisuOnly = _
-            If(_oPlanning.ModeSaisie = eModeSaisie.Consultation, Not _oPlanning.Utilisateur_Courant.Test_Acces_Restreint, True)
+            If(_oPlanning.ModeSaisie = eModeSaisie.Consultation, _oPlanning.Utilisateur_Courant.Test_Acces_Restreint, True)
 
         ' Resource and start date are editable only when the task is unlocked and the mode is not
         ' Consultation. The end date also needs end-date mode, and the duration needs duration
@@ -627,6 +627,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
                 ctl_GroupeRessource.GetCode)
             frmGR.ShowDialog(Me.ParentForm)
         End If
+        frmGR.Dispose()
 
     End Sub
 
@@ -641,6 +642,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
                 ctl_Ressource.GetCode)
             frmRes.ShowDialog(Me.ParentForm)
         End If
+        frmRes.Dispose()
     End Sub
 
     Private Sub txt_NomTache_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_NomTache.Validated
@@ -651,7 +653,6 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
         ' The padlock toggles the lock only when the checkbox itself is editable.
         If chk_Verrouille.ReadOnly = False Then
             chk_Verrouille.Checked = Not chk_Verrouille.Checked
-            Action_Verrouiller()
         End If
     End Sub
 
@@ -666,7 +667,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
     Private Sub tps_Passage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tps_Passage.Click
         ' Clicking the read-only duration first switches to duration mode, which makes the box
         ' editable, and then gives it focus.
-        If Not rdo_Saisie_Duree.Checked Then
+        If Not rdo_Saisie_Duree.Checked AndAlso rdo_Saisie_Duree.Enabled Then
             rdo_Saisie_Duree.Checked = True
             tps_Passage.Focus()
         End If
@@ -675,7 +676,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
     Private Sub dte_Fin_Tache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dte_Fin_Tache.Click
         ' Clicking the read-only end date first switches to end-date mode, which makes the box
         ' editable, and then gives it focus.
-        If Not Me.rdo_Saisie_Fin.Checked Then
+        If Not Me.rdo_Saisie_Fin.Checked AndAlso Me.rdo_Saisie_Fin.Enabled Then
             Me.rdo_Saisie_Fin.Checked = True
             dte_Fin_Tache.Focus()
         End If
