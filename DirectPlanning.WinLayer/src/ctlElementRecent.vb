@@ -359,6 +359,7 @@ Public Class ctlElementRecent
     ' Restores the caller's clip. Without this, the clip set above would remain on the Graphics
     ' after the method returns.
     p_Graph.Clip = actualRegion
+    actualRegion.Dispose()
 
     lgbGradBrush.Dispose()
     lgbGradBrush = Nothing
