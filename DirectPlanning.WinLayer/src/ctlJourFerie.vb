@@ -51,6 +51,7 @@ Public Class ctlJourFerie
 
         Dim intTmp As Integer
         Dim strErrMsg As String = String.Empty
+        _blnValid = False
 
         If Integer.TryParse(strErrMsg, intTmp) Then
             Return False
@@ -71,6 +72,7 @@ Public Class ctlJourFerie
         ' values.
         _strLibelle = txt_Libelle.BoxText
         _dteDate = dte_Jour.BoxDate
+        _blnValid = True
 
         Return True
 
