@@ -262,9 +262,13 @@ Public Class ctlMarqueursTache
             ' A transparent control paints the box with its parent's colour. This branch therefore
             ' needs Parent to be set.
             If Me.BackColor = Color.Transparent Then
-                g.FillRectangle(New SolidBrush(Me.Parent.BackColor), get_Marqueur(p_Idx_Marqueur).ClientRectangle)
+                Using brFond As New SolidBrush(Me.Parent.BackColor)
+                    g.FillRectangle(brFond, get_Marqueur(p_Idx_Marqueur).ClientRectangle)
+                End Using
             Else
-                g.FillRectangle(New SolidBrush(Me.BackColor), get_Marqueur(p_Idx_Marqueur).ClientRectangle)
+                Using brFond As New SolidBrush(Me.BackColor)
+                    g.FillRectangle(brFond, get_Marqueur(p_Idx_Marqueur).ClientRectangle)
+                End Using
             End If
             g.DrawRectangle(_InvisiblePen, rc)
         Else
@@ -286,6 +290,7 @@ Public Class ctlMarqueursTache
             If Not _blnAfficheLabel Then
                 lbl_Marqueur.Visible = False
             Else
+                lbl_Marqueur.Visible = True
                 lbl_Marqueur.Left = _padMarges.Left
                 intPosition += lbl_Marqueur.Width + _padMarges.Right
             End If
@@ -305,7 +310,7 @@ Public Class ctlMarqueursTache
                 Me.Controls("pic_Marqueur_" & i).Left = _padMarges.Left
                 Me.Controls("pic_Marqueur_" & i).Top = intPosition
                 Me.Controls("pic_Marqueur_" & i).Size = _sizMarqueur
-                intPosition += _sizMarqueur.Width + _padMarges.Bottom
+                intPosition += _sizMarqueur.Height + _padMarges.Bottom
             Next
             Me.Height = intPosition
         End If
