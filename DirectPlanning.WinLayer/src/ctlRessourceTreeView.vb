@@ -311,11 +311,14 @@ Public Class ctlRessourceTreeView
                     ' A group whose resources were all filtered out is not shown.
                     If node.Nodes.Count = 0 Then
                         tvw_Select.Nodes.Remove(node)
+                        If nodePremier Is node Then nodePremier = Nothing
                     End If
                 Else
 
                     If _Avec_Liste_Reduite Then
                         If Not _Groupe_ReducedList.Contains(dr.COD_GROUPE_RESSOURCE) Then
+                            tvw_Select.Nodes.Remove(node)
+                            If nodePremier Is node Then nodePremier = Nothing
                             Continue For
                         End If
                     End If
@@ -331,7 +334,7 @@ Public Class ctlRessourceTreeView
             End If
         Next
 
-        ' The first group added becomes the selected node.
+        ' The first group still shown becomes the selected node.
         tvw_Select.SelectedNode = nodePremier
         tvw_Select.EndUpdate()
 
