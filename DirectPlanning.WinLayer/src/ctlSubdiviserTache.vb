@@ -11,7 +11,7 @@ Public Class ctlSubdiviserTache
     Private _oPlanning As ClaAppPlanning
     Private WithEvents _oClasseGestion As claAppGestionTache
     Private _blnReadonly As Boolean = False
-    Private _blnAfficheActualiser As Boolean
+    Private _blnAfficheActualiser As Boolean = True
     Private _blnDeplacement As Boolean = False
 
 #Region " Evènement "
@@ -192,14 +192,19 @@ Public Class ctlSubdiviserTache
 
 
             ' The actualised column is also hidden when the planned total equals the forecast
-            ' total, since it would show the same figures. Nothing in this class makes these boxes
-            ' visible again.
+            ' total, since it would show the same figures. Otherwise these boxes are shown again.
             If _blnAfficheActualiser = False OrElse ClasseGestion.Duree_Total_Prevue = ClasseGestion.Duree_Total_Planifie Then
                 lbl_Duree_Actualisee.Visible = False
 
                 tps_Passage_Actualise.Visible = False
                 tps_Reglage_Actualise.Visible = False
                 tps_Total_Actualise.Visible = False
+            Else
+                lbl_Duree_Actualisee.Visible = True
+
+                tps_Passage_Actualise.Visible = True
+                tps_Reglage_Actualise.Visible = True
+                tps_Total_Actualise.Visible = True
             End If
 
         End If
