@@ -143,6 +143,7 @@ Public Class frmAdminBases
         If frmServeur.ShowDialog = Windows.Forms.DialogResult.Cancel Then
             'Cancel de Saisie Login Password
             Me.Cursor = Windows.Forms.Cursors.Default
+            frmServeur.Dispose()
             Return False
         End If
 
@@ -152,6 +153,7 @@ Public Class frmAdminBases
             'Déterminer le nom du serveur distant 
             If frmServeur.Serveur = String.Empty Then
                 Me.Cursor = Windows.Forms.Cursors.Default
+                frmServeur.Dispose()
                 Return False
             End If
             ' Remote servers are reached through the named instance SQLEXPRESS_VSW. For a local
@@ -162,6 +164,7 @@ Public Class frmAdminBases
         Else
             Me._strServeur = "Localhost"
         End If
+        frmServeur.Dispose()
 
         If Not Me._oAppBaseMaster.Connexion Then
             Dim strTitre As String = Me._oLocal.GetText(My.Resources.ID_RES, "_#1951", "Connexion")
@@ -325,6 +328,7 @@ Public Class frmAdminBases
         If Not Me._oAppBaseMaster.Connexion Then
             strTitre = Me._oLocal.GetText(My.Resources.ID_RES, "_#1951", "Connexion")
             MessageBox.Show(Me, Me._oAppBaseMaster.ErrorMsg, strTitre, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            frmLoginPassword.Dispose()
             Exit Sub
         End If
 
@@ -650,6 +654,7 @@ Public Class frmAdminBases
             ' falls back to the first entry.
             Me.lst_BasesLocales.SelectedIndex = -1
             Me.Bases_Actualiser_Liste()
+            Me._ChargementListeEnCours = False
 
             strMsg = Me._oLocal.GetText(My.Resources.ID_RES, "_#2323", "La base %1 a été détruite avec succès.", New String() {strBase})
             MessageBox.Show(Me, strMsg, "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -685,6 +690,7 @@ Public Class frmAdminBases
         Me.btn_SupprimerBase.Enabled = Me.chk_Supprimer.Checked
     End Sub
     Private Sub lst_BasesLocales_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lst_BasesLocales.DoubleClick
+        If Not Me.btn_AdminBase.Enabled Then Exit Sub
         Me.Bases_Administrer()
     End Sub
 
