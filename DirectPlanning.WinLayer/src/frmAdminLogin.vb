@@ -154,10 +154,10 @@ Public Class frmAdminLogin
             Me.btn_Ok.Top = 140
             Me.btn_Annuler.Top = Me.btn_Ok.Top
             Me.txt_Password.Top = 90
-            Me.btn_Ok.Width = CInt(Me.btn_Annuler.Width * Me._XScaleFactor)
+            Me.btn_Ok.Width = Me.btn_Annuler.Width
             ' The OK button sits left of Annuler with a 6 pixel gap. With Annuler at 349, width 75
             ' and factors of 1, OK gets width 75 and Left 268.
-            Me.btn_Ok.Left = CInt(Me.btn_Annuler.Left - ((Me.btn_Ok.Width + 6) * Me._XScaleFactor))
+            Me.btn_Ok.Left = CInt(Me.btn_Annuler.Left - Me.btn_Ok.Width - (6 * Me._XScaleFactor))
             ' Password must be set before Formulaire_Configurer for this pre-fill to show it.
             Me.txt_Password.BoxText = Me._Password
         Else 'Définition du mot de passe
