@@ -69,9 +69,11 @@ Public Class frmAvertissementTache
         _oResultats.Clear()
         'Vider la liste
         _tabMessage.Clear()
+        _tabMessageOptions.Clear()
 
         'Configuration de l'option par defaut
         Dim intDefaulOption As Integer = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Tache, eSousChapitreSysRegistre_General.Standard, eCleSysRegistre_Taches.DefautAvertissement)
+        _intLastOption = intDefaulOption
 
         'Déplacer d'une tâche
         If p_blnMulti = False Then
