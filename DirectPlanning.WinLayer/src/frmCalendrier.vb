@@ -347,7 +347,9 @@ Public Class frmCalendrier
 
         ' The value is a packed ARGB integer, so the top byte is alpha: &HFF00FF00 is opaque
         ' green, while a value below &H01000000 is fully transparent.
-        g.FillRectangle(New SolidBrush(Color.FromArgb(p_Couleur)), New Rectangle(0, 0, 16, 16))
+        Using oBrush As New SolidBrush(Color.FromArgb(p_Couleur))
+            g.FillRectangle(oBrush, New Rectangle(0, 0, 16, 16))
+        End Using
 
         g.Flush()
         g.Dispose()
