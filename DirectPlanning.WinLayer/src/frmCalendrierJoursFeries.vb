@@ -10,6 +10,9 @@ Public Class frmCalendrierJoursFeries
     Private _oBag As claBag
 
     Private _oPlanning As AppLayer.ClaAppPlanning
+    ' The window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeJourFerie As System.Drawing.Icon
 
     'MODE SAISIE 
     Private _ModeSaisie As eModeSaisie 'Defaut Mode Consultation
@@ -229,7 +232,8 @@ Public Class frmCalendrierJoursFeries
         Me.Controls.Remove(Me.btn_ModFichier)
         Me.Controls.Remove(Me.btn_SupFichier)
 
-        Me.Icon = Drawing.Icon.FromHandle((My.Resources.Images.calendrier_jour_ferie16).GetHicon)
+        If _oIconeJourFerie Is Nothing Then _oIconeJourFerie = Drawing.Icon.FromHandle((My.Resources.Images.calendrier_jour_ferie16).GetHicon)
+        Me.Icon = _oIconeJourFerie
 
 
     End Sub
@@ -372,9 +376,10 @@ Public Class frmCalendrierJoursFeries
             Case Keys.Enter
 
                 ' Reloads only when the year has actually changed.
-                If Me._oAnneeCourante <> Int32.Parse(Me.txt_Annee.Text) Then
+                Dim v_intAnnee As Integer
+                If Int32.TryParse(Me.txt_Annee.Text, v_intAnnee) AndAlso Me._oAnneeCourante <> v_intAnnee Then
 
-                    Me.f_Visualiser_Annee(Int32.Parse(Me.txt_Annee.Text))
+                    Me.f_Visualiser_Annee(v_intAnnee)
 
                 End If
 
@@ -583,6 +588,8 @@ Public Class frmCalendrierJoursFeries
         Me._dtSource.Rows.Clear()
 
         If Not System.IO.File.Exists(p_sFichier) Then Exit Sub
+
+        Me._xmlClaCalendrier = New claXMLCalendrier
 
         v_TextReader = System.IO.File.OpenText(p_sFichier)
 
@@ -802,7 +809,7 @@ Public Class frmCalendrierJoursFeries
 
     ''' <summary>
     ''' Copies the header, the groups and the grid rows into _xmlClaCalendrier, replacing whatever
-    ''' it held.
+    ''' it held. With an empty cbo_Groupe its groups are kept.
     ''' </summary>
     Private Sub f_Enregistre_Donnee_XML()
 
@@ -811,13 +818,17 @@ Public Class frmCalendrierJoursFeries
         ' StrPays keeps the full value, including the year prefix for a customised list.
         Me._xmlClaCalendrier.Entete.StrPays = CType(Me.cbo_Pays.SelectedItem, cboItem).Valeur
 
-        Me._xmlClaCalendrier.Liste_Groupes.Clear()
+        ' Groups are taken from cbo_Groupe. If it holds no items the calendar keeps its current
+        ' groups.
+        If cbo_Groupe.Items.Count > 0 Then
 
-        ' Groups are taken from cbo_Groupe. If it holds no items the saved calendar has no groups,
-        ' and f_Charger_Groupes adds the three defaults again on the next load.
-        For Each v_item As cboItem In cbo_Groupe.Items
-            Me._xmlClaCalendrier.Add_Groupe(v_item.Valeur, v_item.Affichage)
-        Next
+            Me._xmlClaCalendrier.Liste_Groupes.Clear()
+
+            For Each v_item As cboItem In cbo_Groupe.Items
+                Me._xmlClaCalendrier.Add_Groupe(v_item.Valeur, v_item.Affichage)
+            Next
+
+        End If
 
         Me._xmlClaCalendrier.Liste_Jours.Clear()
 
@@ -2316,7 +2327,7 @@ Public Class frmCalendrierJoursFeries
     End Sub
 
     ''' <summary>
-    ''' Discards edits by reloading from the file given by f_getNomFichierCourant, then leaves edit
+    ''' Discards edits by reloading the list of the selected country, then leaves edit
     ''' mode.
     ''' </summary>
     Private Sub f_Action_Annuler()
@@ -2325,7 +2336,7 @@ Public Class frmCalendrierJoursFeries
 
         Me._dtSource.Rows.Clear()
 
-        Me.f_Chargement_Fichier_Jours(f_getNomFichierCourant)
+        Me.f_Changement_Selection_Pays()
 
         Me._blnEnModification = False
 
@@ -2577,15 +2588,17 @@ Public Class frmCalendrierJoursFeries
 
             Me.gri_Liste.SelectAllRows()
 
+            e.Handled = True
+
         End If
 
         If e.KeyCode = Keys.Delete Then
 
             Me.f_Action_Supprimer_Jour_Liste()
 
-        End If
+            e.Handled = True
 
-        e.Handled = True
+        End If
 
     End Sub
 
@@ -2622,6 +2635,10 @@ Public Class frmCalendrierJoursFeries
             If Me.f_Enregistre_Fichier(v_dlg.InitialDirectory & v_dlg.FileName, Me.f_Serialiser_XML) Then
 
                 MessageBox.Show(Me._oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#3153", "Traitement terminé"), "DirectPlanning 2")
+
+            Else
+
+                MessageBox.Show("L'export du fichier a échoué.", "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End If
 
