@@ -154,6 +154,9 @@ Partial Public Class frmCalendrierRessouces
         ' Columns without a calendar code are ignored, such as the Date, Sem, Du, Au and hidden
         ' code columns.
         If strTagCalendrier.strCodeCal.Trim.Length = 0 Then Exit Sub
+        ' The flag is given back the value the caller had set, so a caller looping over cells
+        ' stays guarded until it clears the flag itself.
+        Dim blnActionEncoursPrec As Boolean = _blnActionEncours
         _blnActionEncours = True
 
         dteDate = f_getDateLigne(p_intLigne)
@@ -165,7 +168,7 @@ Partial Public Class frmCalendrierRessouces
             gri_Calendrier.Rows.Item(p_intLigne).Cells(p_intColonne).Value = strItem
             gri_Calendrier.Rows.Item(p_intLigne).Cells(p_intColonne + 1).Value = strCodeSEM
         End If
-        _blnActionEncours = False
+        _blnActionEncours = blnActionEncoursPrec
         gri_Calendrier.InvalidateColumn(p_intColonne)
     End Sub
 
@@ -244,7 +247,7 @@ Partial Public Class frmCalendrierRessouces
             Case eDataGridViewTypeSelection.Colonnes
                 For Each iColonne As Integer In gri_Calendrier.CurrentSelectionColumns.Values
                     oColonneTag = f_getColonneTag(iColonne)
-                    If Not blnSelectionEmpty Then
+                    If blnSelectionEmpty Then
                         strCodeCal = _oCtrlCalendriers.getCodeSemaineAnnuelle(oColonneTag.strCodeCal, _oAnneeCourante)
                         If strCodeCal.Trim.Length > 0 Then blnSelectionEmpty = False
                     Else
