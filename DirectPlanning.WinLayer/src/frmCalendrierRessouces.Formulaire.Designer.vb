@@ -73,7 +73,8 @@ Partial Class frmCalendrierRessouces
         _blnEchelleDeTemps = False
         tsm_Principal.BackColor = System.Drawing.Color.FromArgb(214, 228, 244)
         pan_Detail_Semaines.BackColor = System.Drawing.Color.FromArgb(214, 228, 244)
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon())
+        If _oIconeCalendrier Is Nothing Then _oIconeCalendrier = f_Creer_Icone(My.Resources.Images.cal_calendrier16)
+        Icon = _oIconeCalendrier
     End Sub
 
     Private Sub Formulaire_Localiser()
@@ -143,7 +144,8 @@ Partial Class frmCalendrierRessouces
         f_Visualiser_Annee(p_dteVisu.Year)
         _intRowToDay = f_getLigneDate(CalreVo.Kernel.DateTimeTools.GetFirstDayOfWeek(Now))
         f_Rafraichir_Detail()
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.calendrier_liste16.GetHicon())
+        If _oIconeListe Is Nothing Then _oIconeListe = f_Creer_Icone(My.Resources.Images.calendrier_liste16)
+        Icon = _oIconeListe
         Return True
     End Function
 
@@ -230,4 +232,15 @@ Partial Class frmCalendrierRessouces
         End If
         f_Visualiser_Annee(Integer.Parse(txt_Annee.Text))
     End Sub
+
+    ' Each window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeCalendrier As System.Drawing.Icon
+    Private Shared _oIconeListe As System.Drawing.Icon
+
+    Private Shared Function f_Creer_Icone(ByVal p_oBitmap As System.Drawing.Bitmap) As System.Drawing.Icon
+        Using p_oBitmap
+            Return System.Drawing.Icon.FromHandle(p_oBitmap.GetHicon())
+        End Using
+    End Function
 End Class
