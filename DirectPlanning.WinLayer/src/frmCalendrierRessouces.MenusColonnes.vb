@@ -145,7 +145,7 @@ Partial Public Class frmCalendrierRessouces
 		If p_strCodeSem = "SUPP" Then
 			p_strCodeSem = String.Empty
 		ElseIf p_strCodeSem.Trim.Length = 0 Then
-
+			Me.Formulaire_Suspendre(False)
 			Exit Sub
 		End If
 
