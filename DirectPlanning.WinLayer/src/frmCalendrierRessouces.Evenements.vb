@@ -148,8 +148,9 @@ Partial Public Class frmCalendrierRessouces
         If e.KeyCode = Keys.Enter Then
             ' Enter reloads only when the typed year differs from the one shown, so the grid is
             ' not rebuilt for nothing.
-            If _oAnneeCourante <> Integer.Parse(txt_Annee.Text) Then
-                f_Visualiser_Annee(Integer.Parse(txt_Annee.Text))
+            Dim iAnnee As Integer
+            If Integer.TryParse(txt_Annee.Text, iAnnee) AndAlso iAnnee > 1990 AndAlso _oAnneeCourante <> iAnnee Then
+                f_Visualiser_Annee(iAnnee)
             End If
             Exit Sub
         ElseIf e.KeyCode = Keys.Back OrElse e.KeyCode = Keys.Left Then
@@ -404,12 +405,12 @@ Partial Public Class frmCalendrierRessouces
             ' week type colour is drawn only when the cell is not selected.
             If gri_Calendrier.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected = True Then
                 If strSemStatut.Trim.Length > 0 Then        ' === Semaine imposée ou exceptionnelle
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = f_Get_Font_Gras(e.CellStyle.Font)
                 End If
 
             Else        ' Cellule non selectionnée
                 If strSemStatut.Trim.Length > 0 Then
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = f_Get_Font_Gras(e.CellStyle.Font)
                 End If
 
                 ' A week with its own type uses that type's colour. Otherwise the colour comes
@@ -417,11 +418,14 @@ Partial Public Class frmCalendrierRessouces
                 If strSemType.Trim.Length > 0 Then
 
                     Dim oSemType As dsCalendrier.SEMAINE_TYPERow = _oPlanning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(strSemType) 'Prend la semaine selectionnée
-                    e.CellStyle.BackColor = Drawing.Color.FromArgb(CInt(oSemType.COULEUR))
-                    ' COULEUR is read as a 32-bit ARGB value. A colour saved without an alpha
-                    ' byte, such as 16711680 (&H00FF0000), would be fully transparent, so alpha is
-                    ' forced to 255 to get opaque red.
-                    If e.CellStyle.BackColor.A = 0 Then e.CellStyle.BackColor = Drawing.Color.FromArgb(255, e.CellStyle.BackColor)
+                    ' A week type code not found in the table leaves the default colour.
+                    If (oSemType Is Nothing) = False Then
+                        e.CellStyle.BackColor = Drawing.Color.FromArgb(CInt(oSemType.COULEUR))
+                        ' COULEUR is read as a 32-bit ARGB value. A colour saved without an alpha
+                        ' byte, such as 16711680 (&H00FF0000), would be fully transparent, so alpha is
+                        ' forced to 255 to get opaque red.
+                        If e.CellStyle.BackColor.A = 0 Then e.CellStyle.BackColor = Drawing.Color.FromArgb(255, e.CellStyle.BackColor)
+                    End If
 
                 Else
 
@@ -438,6 +442,24 @@ Partial Public Class frmCalendrierRessouces
             End If
         End If
 
+    End Sub
+
+    Private _dicFontsGras As New Dictionary(Of Font, Font)
+
+    Private Function f_Get_Font_Gras(ByVal p_oFont As Font) As Font
+        Dim oGras As Font = Nothing
+        If Not _dicFontsGras.TryGetValue(p_oFont, oGras) Then
+            oGras = New Font(p_oFont, FontStyle.Bold)
+            _dicFontsGras.Add(p_oFont, oGras)
+        End If
+        Return oGras
+    End Function
+
+    Private Sub f_Liberer_Fonts_Gras(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        For Each oGras As Font In _dicFontsGras.Values
+            oGras.Dispose()
+        Next
+        _dicFontsGras.Clear()
     End Sub
 
     ''' <summary>Formatage de l'entete</summary>
