@@ -356,6 +356,7 @@ Public Class frmCalendrierTraitement
             _strCodeJourSelectionner = frm.Code_Jour_Selectionner
         End If
 
+        frm.Dispose()
         blnResultat = True
         Return blnResultat
     End Function
@@ -684,6 +685,8 @@ Public Class frmCalendrierTraitement
                         messageErreur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1476", "L'année %1 n'a pas été créée", upd_anneeDepart.Value.ToString)
                         v_Erreurs.Add(keyCalendrier, ocalendriers.libelleRessource & " : " & messageErreur)
                     End If
+                    oCalendrier.Decharger()
+                    Continue For
                 End If
             End If
 
@@ -842,6 +845,8 @@ Public Class frmCalendrierTraitement
                                 messageErreur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1479", "La semaine type n'a pas été créée pour l'année %1", intAnnee.ToString)
                                 v_Erreurs.Add(keyCalendrier, ocalendriers.libelleRessource & " : " & messageErreur)
                             End If
+                            jourCourant = jourCourant.AddDays(7)
+                            Continue While
                         End If
                     End If
 
@@ -1290,7 +1295,15 @@ Public Class frmCalendrierTraitement
                 End If
 
                 If nouveauCodeSemaine.Valider() = False Then
-                    Return False
+                    keyCalendrier = ocalendriers.keyRessource & "/" & p_date.ToShortDateString
+                    If v_Erreurs.ContainsKey(keyCalendrier) = False Then
+                        messageErreur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1481", "La semaine type %1 n'est pas valide : %2", nouveauCodeSemaine.Enregistrement.COD_SEMAINE_TYPE, _
+                                                                         nouveauCodeSemaine.Dernier_Message)
+                        v_Erreurs.Add(keyCalendrier, strMessagePrefixe & messageErreur)
+                    End If
+                    nouveauCodeSemaine.Decharger()
+                    oCalendrier.Decharger()
+                    Continue For
                 End If
                 If nouveauCodeSemaine.Enregistrer() = False Then
                     MsgBox("Internal Error 234 : " & nouveauCodeSemaine.GetCodeSemaine(eSemaineType.eSemaineException, oCalendrier.CodeCalendrier, premierJourDeLaSemaine))
@@ -1332,7 +1345,7 @@ Public Class frmCalendrierTraitement
 
                 keyCalendrier = ocalendriers.keyRessource & "/" & p_date.ToShortDateString
                 If v_Erreurs.ContainsKey(keyCalendrier) = False Then
-                    messageErreur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1484", "Le jour férié '%1' n'a pas été défini pour la date du %2", p_date.ToShortDateString)
+                    messageErreur = _oBag.Local.GetText(My.Resources.ID_RES, "_#1484", "Le jour férié '%1' n'a pas été défini pour la date du %2", p_Lib_JourFerie, p_date.ToShortDateString)
                     v_Erreurs.Add(keyCalendrier, strMessagePrefixe & messageErreur)
                 End If
 
@@ -1388,7 +1401,7 @@ Public Class frmCalendrierTraitement
 
                 If oCalendrier.Semaines.Est_Jour_Definit(numJour, libJourFerie, blnExisteException, False) Then
                     If libJourFerie = "JT_FERIE" Then
-                        oCalendrier.Semaines.Definit_Jour(numJour, True, "")
+                        oCalendrier.Semaines.Definit_Jour(numJour, False, "")
                     End If
                 End If
                 ' Order matters: the holiday day is cleared first, so the emptiness tests see the
@@ -1558,10 +1571,12 @@ Public Class frmCalendrierTraitement
         v_Erreurs = New Hashtable
         Me.Cursor = Cursors.WaitCursor
         If tvw_ressources.GetNodeCount(False) > 0 Then
-            ' Collects the tagged nodes of the first top-level node of the right tree and all its
+            ' Collects the tagged nodes of every top-level node of the right tree and all their
             ' descendants. A calendar shared by several resources is collected once per resource,
             ' so it is loaded and updated that many times.
-            fm_construireListeCalendrierImpactes(tvw_ressources.Nodes(0))
+            For Each tnRacine As TreeNode In tvw_ressources.Nodes
+                fm_construireListeCalendrierImpactes(tnRacine)
+            Next
             If rdo_SemAnu.Checked Then
                 ' A False result means no template was picked. The action has not touched any
                 ' calendar, so the method leaves before repair, report and refresh flag.
