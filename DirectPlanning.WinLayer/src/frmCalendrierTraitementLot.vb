@@ -7,6 +7,9 @@ Public Class frmCalendrierTraitementLot
 
     Private _oBag As claBag
     Private _oPlanning As AppLayer.ClaAppPlanning
+    ' The window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeCalendrier As System.Drawing.Icon
     Private _blnToutSelectionner As Boolean                 'Indique si tous les elements sont sélectionner
     Private _lstMachineSelectionnee As List(Of String)      'Liste des machines sélectionnées dans l'arbre (sous la forme de code machine)
     Private _intPosCur As Integer                           'Position courante dans boucle de recuperation des machine sélectionnées
@@ -73,7 +76,8 @@ Public Class frmCalendrierTraitementLot
         Me.txt_Selection.LbtnEnabled = False
         Me.txt_Selection.BoxText = String.Empty
         _octrlCalendrier.Initialiser()
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        If _oIconeCalendrier Is Nothing Then _oIconeCalendrier = System.Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        Me.Icon = _oIconeCalendrier
 
         Formulaire_Configurer = True
     End Function
@@ -186,8 +190,11 @@ Public Class frmCalendrierTraitementLot
 
             End If
             ' Keeps start <= end by dragging the end to the start. The other box's Validated
-            ' handler is not run, so its stored field is not updated here.
-            If Me.dat_debut.BoxDate > Me.dat_fin.BoxDate Then Me.dat_fin.BoxDate = Me.dat_debut.BoxDate
+            ' handler is then run, so its stored field is updated here too.
+            If Me.dat_debut.BoxDate > Me.dat_fin.BoxDate Then
+                Me.dat_fin.BoxDate = Me.dat_debut.BoxDate
+                dat_fin_ValueChanged(Me.dat_fin, EventArgs.Empty)
+            End If
             ' Weekly and daily modes each keep their own range, so switching actions restores the
             ' range last used in that mode.
             If _blnSelectionSemaineType Then
@@ -224,7 +231,10 @@ Public Class frmCalendrierTraitementLot
                 End Select
             End If
             ' Keeps end >= start by dragging the start to the end.
-            If Me.dat_fin.BoxDate < Me.dat_debut.BoxDate Then Me.dat_debut.BoxDate = Me.dat_fin.BoxDate
+            If Me.dat_fin.BoxDate < Me.dat_debut.BoxDate Then
+                Me.dat_debut.BoxDate = Me.dat_fin.BoxDate
+                dat_debut_ValueChanged(Me.dat_debut, EventArgs.Empty)
+            End If
             If _blnSelectionSemaineType Then
                 _dteFinSem = DateSeule(Me.dat_fin.BoxDate)
             Else
@@ -585,6 +595,7 @@ Public Class frmCalendrierTraitementLot
             If .Formulaire_Configurer(eModeSaisie.Read, p_strCodeJour) Then
                 .ShowDialog(Me)
             End If
+            .Dispose()
         End With
 
 
@@ -597,6 +608,7 @@ Public Class frmCalendrierTraitementLot
 
                 .ShowDialog(Me)
             End If
+            .Dispose()
 
         End With
     End Sub
@@ -663,8 +675,10 @@ Public Class frmCalendrierTraitementLot
 
         If oForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             p_strCode = oForm.Code_Jour_Selectionner
+            oForm.Dispose()
             Return True
         Else
+            oForm.Dispose()
             Return False
         End If
 
@@ -690,8 +704,10 @@ Public Class frmCalendrierTraitementLot
 
         If oForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             p_strCode = oForm.Code_Semaine_Selectionner
+            oForm.Dispose()
             Return True
         Else
+            oForm.Dispose()
             Return False
         End If
 
@@ -704,7 +720,8 @@ Public Class frmCalendrierTraitementLot
         ' Set before running any action, so the caller is asked to reload and replan even when
         ' every update failed.
         _blnActualisePlanning = True
-        ' The report only covers the current run. It is shown only if at least one update failed.
+        ' The report only covers the current run. It is shown only if at least one update failed
+        ' or a machine was skipped.
         _strRapport = String.Empty
         Call f_getAnnee()
         If Me.rdo_Action_Modif_Annuelle.Checked Then
@@ -721,8 +738,9 @@ Public Class frmCalendrierTraitementLot
             blnSucces = f_Action_Supp_Jour_Type()
         End If
 
-        ' The report is shown only on failure. Otherwise a plain success message appears.
-        If Not blnSucces Then
+        ' The report is shown on failure or when it holds a skipped machine. Otherwise a plain
+        ' success message appears.
+        If Not blnSucces OrElse _strRapport.Length <> 0 Then
             Call f_AfficheRapport()
         Else
             MessageBox.Show(_oBag.Local.GetText(My.Resources.ID_RES, "_#3096", "Opération terminée."), _oBag.Local.GetText(My.Resources.ID_RES, "_#3196", "Opération réussie"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -780,13 +798,13 @@ Public Class frmCalendrierTraitementLot
             ' D+14 stops the loop.
             While dteDebut < _dteFinSem
                 If Not _octrlCalendrier.set_Semaine_Hebdomadaire(strCodeCalendrier, dteDebut, strCodeSemaineHebdo) Then
-                    ' An empty annual week code for the year in the year box is read as "no
+                    ' An empty annual week code for the year of dteDebut is read as "no
                     ' calendar for that year", and the report line says so. This uses
-                    ' _oAnneeCourante, not the year of dteDebut.
-                    If _octrlCalendrier.getCodeSemaineAnnuelle(strCodeCalendrier, _oAnneeCourante) <> String.Empty Then
+                    ' the year of dteDebut, not _oAnneeCourante.
+                    If _octrlCalendrier.getCodeSemaineAnnuelle(strCodeCalendrier, dteDebut.Year) <> String.Empty Then
                         _strRapport &= _oBag.Local.GetText(My.Resources.ID_RES, "_#", "Impossible de modifier la semaine hebdomadaire  à la date du %2 sur '%1'.%/", _lstMachineSelectionnee.Item(_intPosCur), dteDebut)
                     Else
-                        _strRapport &= _oBag.Local.GetText(My.Resources.ID_RES, "_#", "Le calendrier de '%1' sur l'année %2 n'existe pas.%/", _lstMachineSelectionnee.Item(_intPosCur), _oAnneeCourante)
+                        _strRapport &= _oBag.Local.GetText(My.Resources.ID_RES, "_#", "Le calendrier de '%1' sur l'année %2 n'existe pas.%/", _lstMachineSelectionnee.Item(_intPosCur), dteDebut.Year)
                     End If
 
                     blnSucces = False
@@ -905,8 +923,8 @@ Public Class frmCalendrierTraitementLot
     End Sub
 
     ''' <summary>
-    ''' Returns False both when the list is exhausted and when a machine has no calendar code, so
-    ''' callers stop their loop at the first machine without a calendar. The True start call resets
+    ''' Returns False when the list is exhausted. A machine with no calendar code is added to the
+    ''' report and skipped, so callers go on with the next machine. The True start call resets
     ''' the position and re-reads the tree into _lstMachineSelectionnee, which also becomes the
     ''' selection restored on cancel.
     ''' </summary>
@@ -938,8 +956,11 @@ Public Class frmCalendrierTraitementLot
         oCtrlRessource.Decharger()
 
         ' An empty code here comes from a failed Charger or from a resource with no
-        ' COD_CALENDRIER; either one ends the caller's loop.
-        If p_strCodeCalendrier.Trim.Length = 0 Then Return False
+        ' COD_CALENDRIER; either one is reported and the next machine is read.
+        If p_strCodeCalendrier.Trim.Length = 0 Then
+            _strRapport &= _oBag.Local.GetText(My.Resources.ID_RES, "_#", "Le calendrier de '%1' n'existe pas.%/", strCodeRessource)
+            Return f_GetCalendrierSuivant(p_strCodeCalendrier, False)
+        End If
 
         Return True
 
