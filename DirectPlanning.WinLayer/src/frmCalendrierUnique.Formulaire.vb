@@ -7,6 +7,10 @@ Imports DPAWinCtrl
 Partial Public Class frmCalendrierUnique
     Inherits System.Windows.Forms.Form
 
+    ' The window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeCalendrier As Icon
+
 
     Public Sub New(ByRef p_oBag As claBag, ByRef p_oPlanning As ClaAppPlanning)
         MyBase.New()
@@ -219,7 +223,12 @@ Partial Public Class frmCalendrierUnique
         _intRowVisu = f_getLigneDate(DateTimeTools.GetFirstDayOfWeek(p_dteVisu))
         _intRowToDay = f_getLigneDate(DateTimeTools.GetFirstDayOfWeek(Now))
 
-        Me.Icon = Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon())
+        If _oIconeCalendrier Is Nothing Then
+            Using pBmpIcone As Bitmap = My.Resources.Images.cal_calendrier16
+                _oIconeCalendrier = Icon.FromHandle(pBmpIcone.GetHicon())
+            End Using
+        End If
+        Me.Icon = _oIconeCalendrier
 
 
 
@@ -327,6 +336,7 @@ Partial Public Class frmCalendrierUnique
 
             f_getTopCellCurrentSelection.Column = -1
             f_getTopCellCurrentSelection.Row = -1
+            Exit Function
         End If
 
         f_getTopCellCurrentSelection.Column = pintColumnMin
