@@ -53,8 +53,9 @@ Partial Public Class frmCalendrierUnique
 
         dteDateSem = f_getDateLigne(p_intLigne)
 
-        ' As in f_Actualise_Colonne, the flag is left at False on exit whatever the caller had
-        ' set.
+        ' Unlike f_Actualise_Colonne, the flag is given back the value the caller had set on
+        ' exit.
+        Dim blnActionEncoursPrec As Boolean = _blnActionEncours
         _blnActionEncours = True
         oSemaine = _oCtrlCalendriers.getSemaineHebdo(_oCtrlCalendriers.Code_Calendrier_Unique, dteDateSem)
 
@@ -71,7 +72,7 @@ Partial Public Class frmCalendrierUnique
         For Each oColumn As VSDataGridViewColumn In gri_Calendrier.Columns
             f_Actualise_Cellule(oColumn.Index, p_intLigne)
         Next
-        _blnActionEncours = False
+        _blnActionEncours = blnActionEncoursPrec
 
         Me.gri_Calendrier.InvalidateRow(p_intLigne)
 
@@ -187,7 +188,7 @@ Partial Public Class frmCalendrierUnique
                     For intRow As Integer = 0 To (Me.gri_Calendrier.RowCount - 1)
                         dteDate = f_getDateLigne(intRow)
 
-                        _oCtrlCalendriers.set_Jour_Type(_oCtrlCalendriers.Code_Calendrier_Unique, dteDate, intJour, strJourType, False, False)
+                        _oCtrlCalendriers.set_Jour_Type(_oCtrlCalendriers.Code_Calendrier_Unique, dteDate, intJour, If(strJourType = "SUPP", String.Empty, strJourType), False, False)
                     Next
 
                     f_Actualise_Colonne(intColumn)
@@ -564,8 +565,12 @@ Partial Public Class frmCalendrierUnique
                 If gri_Calendrier.CurrentSelectionType = eDataGridViewTypeSelection.Columns Then
 
                     'on parcourt toutes les colonnes de la sélection de colonnes
+                    _oCtrlCalendriers.Debute_Semaines()
                     For Each intColumn As Integer In gri_Calendrier.CurrentSelectionColumns.Values
                         For Each Coordinates In gri_Calendrier.CurrentSelectionCells.Values
+                            If Coordinates.Column <> intColumn Then
+                                Continue For
+                            End If
                             ' le code calendrier est déterminé à la volée
                             'en fonction de la date de la ligne.
                             oCopySemaine.dteDateSemaine = f_getDateLigne(Coordinates.Row)
