@@ -229,7 +229,7 @@ Partial Public Class frmCalendrierUnique
             ' for type weeks.
             _blnActionEncours = True
             ' Only a copy holding a single date is pasted here.
-            If _oCtrlCalendriers.CurrentCopyDates.Count > 1 Then Exit Sub
+            If _oCtrlCalendriers.CurrentCopyDates.Count > 1 Then _blnActionEncours = False : Exit Sub
             Dim oDateSelection As sCopieSemaine = _oCtrlCalendriers.CurrentCopyWeeks.Item(0)
             For Each intRowIndex As Integer In Me.gri_Calendrier.CurrentSelectionRows.Values
                 dteDateSemaineDestination = Me.f_getDateLigne(intRowIndex)
