@@ -333,10 +333,10 @@ Partial Public Class frmCalendrierUnique
         End If
 
         '--- Gestion du détail de la journée type
-        If pan_Detail_Jours.Controls.ContainsKey("Jour") Then pan_Detail_Jours.Controls.RemoveByKey("Jour")
-        If pan_Detail_Jours.Controls.ContainsKey("Matin") Then pan_Detail_Jours.Controls.RemoveByKey("Matin")
-        If pan_Detail_Jours.Controls.ContainsKey("ApresMidi") Then pan_Detail_Jours.Controls.RemoveByKey("ApresMidi")
-        If pan_Detail_Jours.Controls.ContainsKey("Nuit") Then pan_Detail_Jours.Controls.RemoveByKey("Nuit")
+        If pan_Detail_Jours.Controls.ContainsKey("Jour") Then pan_Detail_Jours.Controls("Jour").Dispose() : pan_Detail_Jours.Controls.RemoveByKey("Jour")
+        If pan_Detail_Jours.Controls.ContainsKey("Matin") Then pan_Detail_Jours.Controls("Matin").Dispose() : pan_Detail_Jours.Controls.RemoveByKey("Matin")
+        If pan_Detail_Jours.Controls.ContainsKey("ApresMidi") Then pan_Detail_Jours.Controls("ApresMidi").Dispose() : pan_Detail_Jours.Controls.RemoveByKey("ApresMidi")
+        If pan_Detail_Jours.Controls.ContainsKey("Nuit") Then pan_Detail_Jours.Controls("Nuit").Dispose() : pan_Detail_Jours.Controls.RemoveByKey("Nuit")
         lbl_JourNonTravaille.Visible = False
 
         If _sDetailSemaineCourante.claJour IsNot Nothing AndAlso _sDetailSemaineCourante.claJour.EstCharger Then
@@ -438,28 +438,29 @@ Partial Public Class frmCalendrierUnique
     ''' <returns>Vrai si OK, false si l'utilisateur a annulé la saisie</returns>
     Private Function f_Affiche_Picker_Jour_Type(ByRef p_strCode As String) As Boolean
 
-        Dim _frm As New frmListeJoursTypeV2(_oBag, _oPlanning)
+        Using _frm As New frmListeJoursTypeV2(_oBag, _oPlanning)
 
-        _frm.Mode_Selection = True
-        ' Affiche_Ferie is set after Formulaire_Initialiser and before Formulaire_Configurer, so
-        ' the configured list never offers the "ferie" day types.
-        _frm.Formulaire_Initialiser()
-        _frm.Affiche_Ferie = False
-        _frm.Formulaire_Configurer(eModeSaisie.Consultation)
-        _frm.Code_Jour_Selectionner = p_strCode
-        _frm.StartPosition = FormStartPosition.Manual
-        ' The picker opens 15 pixels to the right of the cursor, with its bottom edge at the
-        ' cursor height.
-        _frm.Left = Windows.Forms.Control.MousePosition.X + 15
-        _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
+            _frm.Mode_Selection = True
+            ' Affiche_Ferie is set after Formulaire_Initialiser and before Formulaire_Configurer, so
+            ' the configured list never offers the "ferie" day types.
+            _frm.Formulaire_Initialiser()
+            _frm.Affiche_Ferie = False
+            _frm.Formulaire_Configurer(eModeSaisie.Consultation)
+            _frm.Code_Jour_Selectionner = p_strCode
+            _frm.StartPosition = FormStartPosition.Manual
+            ' The picker opens 15 pixels to the right of the cursor, with its bottom edge at the
+            ' cursor height.
+            _frm.Left = Windows.Forms.Control.MousePosition.X + 15
+            _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
 
-        If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' p_strCode is changed only on OK, so a cancel leaves the caller's code untouched.
-            p_strCode = _frm.Code_Jour_Selectionner
-            Return True
-        Else
-            Return False
-        End If
+            If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                ' p_strCode is changed only on OK, so a cancel leaves the caller's code untouched.
+                p_strCode = _frm.Code_Jour_Selectionner
+                Return True
+            Else
+                Return False
+            End If
+        End Using
 
     End Function
 
@@ -470,73 +471,75 @@ Partial Public Class frmCalendrierUnique
     ''' <returns>Vrai si le formulaire valide, faux sinon (annulotion par l'utilisateur)</returns>
     Private Function f_Affiche_Picker_Semaine_Type(ByRef p_strCode As String, Optional ByVal p_intPosition As Integer = -1) As Boolean
 
-        Dim _frm As New frmListeSemainesType(_oBag, _oPlanning)
+        Using _frm As New frmListeSemainesType(_oBag, _oPlanning)
 
-        _frm.Mode_Selection = True
-        _frm.Formulaire_Initialiser()
-        _frm.Formulaire_Configurer(eModeSaisie.Consultation)
-        _frm.Code_Semaine_Selectionner = p_strCode
+            _frm.Mode_Selection = True
+            _frm.Formulaire_Initialiser()
+            _frm.Formulaire_Configurer(eModeSaisie.Consultation)
+            _frm.Code_Semaine_Selectionner = p_strCode
 
-        _frm.StartPosition = FormStartPosition.CenterScreen
+            _frm.StartPosition = FormStartPosition.CenterScreen
 
-        If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            p_strCode = _frm.Code_Semaine_Selectionner
-            Return True
-        Else
-            Return False
-        End If
+            If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                p_strCode = _frm.Code_Semaine_Selectionner
+                Return True
+            Else
+                Return False
+            End If
+        End Using
 
     End Function
 
     Private Function f_Affiche_Picker_Horaire_Type(ByRef p_strCode As String, ByVal p_blnNouveau As Boolean, Optional ByVal p_intNumJour As Integer = 0) As Boolean
 
-        Dim _frm As New frmDetailJourTypeV2(_oBag, _oPlanning, Nothing)
-        Dim oGestSem As claAppGestionSemaine
+        Using _frm As New frmDetailJourTypeV2(_oBag, _oPlanning, Nothing)
+            Dim oGestSem As claAppGestionSemaine
 
-        If p_blnNouveau Then
+            If p_blnNouveau Then
 
-            oGestSem = New claAppGestionSemaine(_oBag, _oPlanning)
+                oGestSem = New claAppGestionSemaine(_oBag, _oPlanning)
 
-            ' A new day type is attached to the weekly template that applies to the selected
-            ' week's start date.
-            _frm.CodeSemaine = oGestSem.GetCodeSemaine(eSemaineType.Hebdo, _oCtrlCalendriers.Code_Calendrier_Unique, _sDetailSemaineCourante.dteDateDebut)
-            ' The week helper is unloaded as soon as the code has been read.
-            oGestSem.Decharger()
+                ' A new day type is attached to the weekly template that applies to the selected
+                ' week's start date.
+                _frm.CodeSemaine = oGestSem.GetCodeSemaine(eSemaineType.Hebdo, _oCtrlCalendriers.Code_Calendrier_Unique, _sDetailSemaineCourante.dteDateDebut)
+                ' The week helper is unloaded as soon as the code has been read.
+                oGestSem.Decharger()
 
-            _frm.Categorie = eJourType.Individuel
-            ' The date of the new day is the week start plus the day number minus one. For
-            ' example, day 3 is the start date plus 2 days.
-            _frm.OptionAjout = _sDetailSemaineCourante.dteDateDebut.AddDays(p_intNumJour - 1)
+                _frm.Categorie = eJourType.Individuel
+                ' The date of the new day is the week start plus the day number minus one. For
+                ' example, day 3 is the start date plus 2 days.
+                _frm.OptionAjout = _sDetailSemaineCourante.dteDateDebut.AddDays(p_intNumJour - 1)
 
-            _frm.Formulaire_Configurer(eModeSaisie.Insertion, p_strCode)
-        Else
-            _frm.Formulaire_Configurer(eModeSaisie.Modification, p_strCode)
-        End If
-
-        _frm.StartPosition = FormStartPosition.Manual
-        _frm.Left = Windows.Forms.Control.MousePosition.X + 15
-        _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
-
-        ' The category is set again after Formulaire_Configurer, so the dialog always edits an
-        ' individual day type whatever configuration did.
-        _frm.Categorie = eJourType.Individuel
-
-        If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' On OK, the category is forced to individual and the record is saved here. The
-            ' returned code changes only when the dialog exposes a management object, but True is
-            ' returned either way.
-            If _frm.ClasseGestion IsNot Nothing Then
-                _frm.ClasseGestion.Enregistrement.CATEGORIE_JOUR_TYPE = eJourType.Individuel
-                _frm.ClasseGestion.Enregistrer()
-
-                p_strCode = _frm.ClasseGestion.Enregistrement.COD_JOUR_TYPE
-
+                _frm.Formulaire_Configurer(eModeSaisie.Insertion, p_strCode)
+            Else
+                _frm.Formulaire_Configurer(eModeSaisie.Modification, p_strCode)
             End If
-        Else
-            Return False
-        End If
 
-        Return True
+            _frm.StartPosition = FormStartPosition.Manual
+            _frm.Left = Windows.Forms.Control.MousePosition.X + 15
+            _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
+
+            ' The category is set again after Formulaire_Configurer, so the dialog always edits an
+            ' individual day type whatever configuration did.
+            _frm.Categorie = eJourType.Individuel
+
+            If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                ' On OK, the category is forced to individual and the record is saved here. The
+                ' returned code changes only when the dialog exposes a management object, but True is
+                ' returned either way.
+                If _frm.ClasseGestion IsNot Nothing Then
+                    _frm.ClasseGestion.Enregistrement.CATEGORIE_JOUR_TYPE = eJourType.Individuel
+                    _frm.ClasseGestion.Enregistrer()
+
+                    p_strCode = _frm.ClasseGestion.Enregistrement.COD_JOUR_TYPE
+
+                End If
+            Else
+                Return False
+            End If
+
+            Return True
+        End Using
 
     End Function
 
