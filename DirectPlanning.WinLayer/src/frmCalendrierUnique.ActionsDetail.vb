@@ -53,10 +53,12 @@ Partial Public Class frmCalendrierUnique
             f_Actualise_Cellule((p_IntNumJour - 1) * 3 + 6, Me.f_getLigneDate(_sDetailSemaineCourante.dteDateDebut))
             _sDetailSemaineCourante.strCodeJour = strCodeJour
             _sDetailSemaineCourante.strTypeJour = "IH"
-            ' The day object is reloaded from the new code so the detail panel reflects the
+            ' A loaded day object is reloaded from the new code so the detail panel reflects the
             ' schedule just written.
-            _sDetailSemaineCourante.claJour.Decharger()
-            _sDetailSemaineCourante.claJour.Charger(strCodeJour)
+            If Not _sDetailSemaineCourante.claJour Is Nothing Then
+                _sDetailSemaineCourante.claJour.Decharger()
+                _sDetailSemaineCourante.claJour.Charger(strCodeJour)
+            End If
             Me.f_Rafraichir_Detail()
             Return True
         End With
@@ -188,7 +190,10 @@ Partial Public Class frmCalendrierUnique
         nOptionsCopie.Defaut() 'Reset par défaut les options de copie
         ofrmSelectionMa.Titre = _oBag.Local.GetText(My.Resources.ID_RES, "_#3214", "Copier vers les calendriers suivants :", New String() {})
         ofrmSelectionMa.Formulaire_Configurer()
-        If ofrmSelectionMa.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If ofrmSelectionMa.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            ofrmSelectionMa.Dispose()
+            Exit Sub
+        End If
         'Sauvegarde du calendrier courant dans le presse papier clipboard
         _oCtrlCalendriers.Copie_Calendrier(_oCtrlCalendriers.Code_Calendrier_Unique)
 
@@ -258,7 +263,10 @@ Partial Public Class frmCalendrierUnique
         ofrmSelectionMa.PreSelection = False
         ofrmSelectionMa.Titre = _oBag.Local.GetText(My.Resources.ID_RES, "_#3214", "Copier vers les calendriers suivants :", New String() {})
         ofrmSelectionMa.Formulaire_Configurer()
-        If ofrmSelectionMa.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If ofrmSelectionMa.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            ofrmSelectionMa.Dispose()
+            Exit Sub
+        End If
         ' Copying a selection never carries the annual week or public holidays. Only the chosen
         ' weeks or days are copied.
         nOptionsCopie.blnSemaineAnnuelle = False
@@ -433,8 +441,9 @@ Partial Public Class frmCalendrierUnique
         If Not (e.KeyCode >= Keys.D0 AndAlso e.KeyCode <= Keys.D9) AndAlso Not (e.KeyCode >= Keys.NumPad0 AndAlso e.KeyCode <= Keys.NumPad9) Then
             If e.KeyCode = Keys.Enter Then
                 Dim intAnneeSaisie As Integer
-                ' Enter reloads only when the text parses and differs from the displayed year.
-                If Integer.TryParse(txt_Annee.Text, intAnneeSaisie) AndAlso _oAnneeCourante <> intAnneeSaisie Then Me.f_Visualiser_Annee(intAnneeSaisie)
+                ' Enter reloads only when the text parses, passes the same above-1990 rule as
+                ' Validating, and differs from the displayed year.
+                If Integer.TryParse(txt_Annee.Text, intAnneeSaisie) AndAlso intAnneeSaisie > 1990 AndAlso _oAnneeCourante <> intAnneeSaisie Then Me.f_Visualiser_Annee(intAnneeSaisie)
                 Exit Sub
             Else
                 If Not (e.KeyCode = Keys.Back OrElse e.KeyCode = Keys.Left OrElse e.KeyCode = Keys.Right) Then
