@@ -139,11 +139,13 @@ Partial Public Class frmCalendrierUnique
             If sCod_Semaine_Type.Trim.Length > 0 Then
                 oS_Type = Me._oPlanning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(sCod_Semaine_Type)
 
-                e.CellStyle.BackColor = Color.FromArgb(oS_Type.COULEUR)
-                ' A stored colour with alpha 0 would draw as transparent, so it is forced opaque.
-                ' For example, 0x00FF0000 becomes 0xFFFF0000.
-                If e.CellStyle.BackColor.A = 0 Then
-                    e.CellStyle.BackColor = Color.FromArgb(255, e.CellStyle.BackColor)
+                If Not (oS_Type Is Nothing) Then
+                    e.CellStyle.BackColor = Color.FromArgb(oS_Type.COULEUR)
+                    ' A stored colour with alpha 0 would draw as transparent, so it is forced opaque.
+                    ' For example, 0x00FF0000 becomes 0xFFFF0000.
+                    If e.CellStyle.BackColor.A = 0 Then
+                        e.CellStyle.BackColor = Color.FromArgb(255, e.CellStyle.BackColor)
+                    End If
                 End If
             End If
         End If
@@ -185,7 +187,7 @@ Partial Public Class frmCalendrierUnique
             If Me.gri_Calendrier.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected Then
                 If (sMod_Detail = "F") OrElse _
                     (sMod_Detail = "FH") Then
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = f_Get_Font_Gras(e.CellStyle.Font)
                 End If
                 Return
             End If
@@ -213,7 +215,7 @@ Partial Public Class frmCalendrierUnique
                     e.CellStyle.ForeColor = Color.Black
 
                 Case "F", "FH"
-                    e.CellStyle.Font = New Font(e.CellStyle.Font, FontStyle.Bold)
+                    e.CellStyle.Font = f_Get_Font_Gras(e.CellStyle.Font)
 
             End Select
 
@@ -223,6 +225,26 @@ Partial Public Class frmCalendrierUnique
             MessageBox.Show(ex.Message)
         End Try
 
+    End Sub
+
+    ' One bold font is kept per base font, so formatting cells creates no new font each time.
+    ' They are released with the form.
+    Private _dicFontsGras As New Dictionary(Of Font, Font)
+
+    Private Function f_Get_Font_Gras(ByVal p_oFont As Font) As Font
+        Dim oGras As Font = Nothing
+        If Not _dicFontsGras.TryGetValue(p_oFont, oGras) Then
+            oGras = New Font(p_oFont, FontStyle.Bold)
+            _dicFontsGras.Add(p_oFont, oGras)
+        End If
+        Return oGras
+    End Function
+
+    Private Sub f_Liberer_Fonts_Gras(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        For Each oGras As Font In _dicFontsGras.Values
+            oGras.Dispose()
+        Next
+        _dicFontsGras.Clear()
     End Sub
 
     Private Sub gri_Calendrier_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gri_Calendrier.CellValueChanged
@@ -429,99 +451,101 @@ Partial Public Class frmCalendrierUnique
         sDescription = claEnumAcces.GetDescription(p_eType)
         Dim sCode As String = claEnumAcces.GetCodeLocalisation(p_eType)
 
-        With oDialog
-            .Title = Me._oBag.Local.GetText( _
-                My.Resources.ID_RES, _
-                "_#3144", _
-                "Exporter dans un fichier")
-            sNomFichier = Me._oBag.Local.GetText( _
-                My.Resources.ID_RES, _
-                "_#3217", _
-                "Export calendrier %1 %2", _
-                Me._oCtrlCalendriers.get_Code_Ressource_Calendrier(Me._oCtrlCalendriers.Code_Calendrier_Unique), _
-                CStr(Me._oAnneeCourante))
-            ' The name is passed through Convert_String_to_FileName before the extension is
-            ' appended.
-            .FileName = FileTools.Convert_String_to_FileName(sNomFichier) & "." & sExtension
-            .DefaultExt = sExtension
-            .Filter = Me._oBag.Local.GetText(My.Resources.ID_RES, sCode, sDescription) & "|*." & sExtension & "|" & _
-                      Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1309", "Tous les fichiers") & " (*.*)|*.*"
-            .FilterIndex = 1
-            .RestoreDirectory = True
-
-            ' On cancel nothing is exported and the progress display is never started.
-            If .ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
-                Exit Sub
-            End If
-
-            ' --- Affichage de la progression
-            If p_eType = eTypeExportFichier.XLSX Then
-                Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+        Using oDialog
+            With oDialog
+                .Title = Me._oBag.Local.GetText( _
                     My.Resources.ID_RES, _
-                    "_#1673", _
-                    "Export %1 de la liste", _
-                    "XLSX")
-            ElseIf p_eType = eTypeExportFichier.XLS Then
-                Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+                    "_#3144", _
+                    "Exporter dans un fichier")
+                sNomFichier = Me._oBag.Local.GetText( _
                     My.Resources.ID_RES, _
-                    "_#1673", _
-                    "Export %1 de la liste", _
-                    "XLS")
-            Else
-                Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+                    "_#3217", _
+                    "Export calendrier %1 %2", _
+                    Me._oCtrlCalendriers.get_Code_Ressource_Calendrier(Me._oCtrlCalendriers.Code_Calendrier_Unique), _
+                    CStr(Me._oAnneeCourante))
+                ' The name is passed through Convert_String_to_FileName before the extension is
+                ' appended.
+                .FileName = FileTools.Convert_String_to_FileName(sNomFichier) & "." & sExtension
+                .DefaultExt = sExtension
+                .Filter = Me._oBag.Local.GetText(My.Resources.ID_RES, sCode, sDescription) & "|*." & sExtension & "|" & _
+                          Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1309", "Tous les fichiers") & " (*.*)|*.*"
+                .FilterIndex = 1
+                .RestoreDirectory = True
+
+                ' On cancel nothing is exported and the progress display is never started.
+                If .ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+                    Exit Sub
+                End If
+
+                ' --- Affichage de la progression
+                If p_eType = eTypeExportFichier.XLSX Then
+                    Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+                        My.Resources.ID_RES, _
+                        "_#1673", _
+                        "Export %1 de la liste", _
+                        "XLSX")
+                ElseIf p_eType = eTypeExportFichier.XLS Then
+                    Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+                        My.Resources.ID_RES, _
+                        "_#1673", _
+                        "Export %1 de la liste", _
+                        "XLS")
+                Else
+                    Me._oBag.Progression.Titre = Me._oBag.Local.GetText( _
+                        My.Resources.ID_RES, _
+                        "_#1673", _
+                        "Export %1 de la liste", _
+                        "CSV")
+                End If
+                Me._oBag.Progression.EtatText = Me._oBag.Local.GetText( _
                     My.Resources.ID_RES, _
-                    "_#1673", _
-                    "Export %1 de la liste", _
-                    "CSV")
-            End If
-            Me._oBag.Progression.EtatText = Me._oBag.Local.GetText( _
-                My.Resources.ID_RES, _
-                "_#0914", _
-                "Etat")
-            Me._oBag.Progression.AfficherBoutonAnnuler = True
-            Me._oBag.Progression.Start()
+                    "_#0914", _
+                    "Etat")
+                Me._oBag.Progression.AfficherBoutonAnnuler = True
+                Me._oBag.Progression.Start()
 
-            ' --- Export
-            Try
-                Select Case p_eType
-                    Case eTypeExportFichier.XLSX
-                        blnOk = Me.gri_Calendrier.ExportOpenXML(.FileName)
-                    Case eTypeExportFichier.CSV_PointVirgule
-                        blnOk = Me.gri_Calendrier.ExportCSV(.FileName, ";")
-                    Case eTypeExportFichier.CSV_Virgule
-                        blnOk = Me.gri_Calendrier.ExportCSV(.FileName, ",")
-                    Case eTypeExportFichier.CSV_Tabulation
-                        blnOk = Me.gri_Calendrier.ExportCSV(.FileName, vbTab)
-                    ' Types without an export call leave blnOk False.
-                    Case Else
-                        blnOk = False
-                End Select
-            Catch ex As Exception
-                MessageBox.Show(Me._oBag.Local.GetText( _
-                                    My.Resources.ID_RES, _
-                                    "_#1310", _
-                                    "Echec à l'enregistrement du fichier :" & vbCrLf & ex.Message), _
-                                "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            End Try
+                ' --- Export
+                Try
+                    Select Case p_eType
+                        Case eTypeExportFichier.XLSX
+                            blnOk = Me.gri_Calendrier.ExportOpenXML(.FileName)
+                        Case eTypeExportFichier.CSV_PointVirgule
+                            blnOk = Me.gri_Calendrier.ExportCSV(.FileName, ";")
+                        Case eTypeExportFichier.CSV_Virgule
+                            blnOk = Me.gri_Calendrier.ExportCSV(.FileName, ",")
+                        Case eTypeExportFichier.CSV_Tabulation
+                            blnOk = Me.gri_Calendrier.ExportCSV(.FileName, vbTab)
+                        ' Types without an export call leave blnOk False.
+                        Case Else
+                            blnOk = False
+                    End Select
+                Catch ex As Exception
+                    MessageBox.Show(Me._oBag.Local.GetText( _
+                                        My.Resources.ID_RES, _
+                                        "_#1310", _
+                                        "Echec à l'enregistrement du fichier :" & vbCrLf & ex.Message), _
+                                    "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                End Try
 
-            ' Errors while stopping the progress display are ignored so that the result can still
-            ' be reported.
-            Try
-                Me._oBag.Progression.Stop()
-            Catch ex As Exception
-            End Try
+                ' Errors while stopping the progress display are ignored so that the result can still
+                ' be reported.
+                Try
+                    Me._oBag.Progression.Stop()
+                Catch ex As Exception
+                End Try
 
-            ' This lets pending window messages run before the message box opens.
-            Application.DoEvents()
+                ' This lets pending window messages run before the message box opens.
+                Application.DoEvents()
 
-            If blnOk Then
-                MessageBox.Show(Me._oBag.Local.GetText( _
-                                    My.Resources.ID_RES, _
-                                    "_#3145", _
-                                    "Le fichier d'export a été créé avec succès."), _
-                                "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End If
-        End With
+                If blnOk Then
+                    MessageBox.Show(Me._oBag.Local.GetText( _
+                                        My.Resources.ID_RES, _
+                                        "_#3145", _
+                                        "Le fichier d'export a été créé avec succès."), _
+                                    "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End If
+            End With
+        End Using
     End Sub
 
     Private Sub Grille_Exporter_Tableur()
