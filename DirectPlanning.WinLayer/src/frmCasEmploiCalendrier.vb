@@ -96,6 +96,7 @@ Public Class frmCasEmploiCalendrier
                     oGestJour.Annuler()
                     oGestJour.Decharger()
                     Me.Close()
+                    Exit Sub
                 End If
                 oGestJour.Decharger()
             Case eTypeEmploi.Semaine_Type
@@ -110,6 +111,7 @@ Public Class frmCasEmploiCalendrier
                     oGestSemaine.Annuler()
                     oGestSemaine.Decharger()
                     Me.Close()
+                    Exit Sub
                 End If
                 oGestSemaine.Decharger()
         End Select
@@ -454,6 +456,7 @@ Public Class frmCasEmploiCalendrier
                 p_Node.Text = frmType.ClasseGestion.Enregistrement.LIB_SEMAINE_TYPE
             End If
         End If
+        frmType.Dispose()
         '
     End Sub
     Private Sub f_Action_Affiche_Calendrier(ByVal p_Tag As stTag, ByRef p_Node As TreeNode)
@@ -471,6 +474,7 @@ Public Class frmCasEmploiCalendrier
         Cursor = Cursors.Default
         '
         frmCal.ShowDialog(Me)
+        frmCal.Dispose()
         frmCal = Nothing
     End Sub
 
