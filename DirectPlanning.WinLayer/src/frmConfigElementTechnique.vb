@@ -91,11 +91,15 @@ Public Class frmConfigElementTechnique
         If _olstConfigControles.ContainsKey(p_index + 1) Then
             _ctlConfig = Nothing
             If Not Me.f_AfficheControle(p_index + 1, _ctlConfig) Then
+                splContenu.ResumeLayout()
+                Me.ResumeLayout()
                 Return False
             End If
         Else
             _ctlConfig = New ctlConfigElementTechnique(_oBag, p_index + 1)
             If Not Me.f_AfficheControle(p_index + 1, _ctlConfig) Then
+                splContenu.ResumeLayout()
+                Me.ResumeLayout()
                 Return False
             End If
         End If
