@@ -406,6 +406,7 @@ Partial Public Class frmConfigMarqueur
                     .FLAG_ALERTE_ELEMENT_NON_RECU = True
                     .COULEUR_ALERTE = pic_Couleur_Alerte.BackColor.ToArgb()
                 Else
+                    If .FLAG_ALERTE_ELEMENT_NON_RECU Then _blnForceActualisation = True
                     .FLAG_ALERTE_ELEMENT_NON_RECU = False
                     .COULEUR_ALERTE = -1
                 End If
@@ -518,12 +519,12 @@ Partial Public Class frmConfigMarqueur
         If rad_TypeMarqueur_3.Checked Then
             ' Based on the stored type, not the button just left, so this warning shows only for a
             ' saved type 2 marker.
-            If ClasseGestion.Enregistrement.TYPE_MARQUEUR = 2 Then
+            If ClasseGestion.Enregistrement IsNot Nothing AndAlso ClasseGestion.Enregistrement.TYPE_MARQUEUR = 2 Then
                 VarMessage = _oBag.Local.GetText(My.Resources.ID_RES, "_#2683", "Le passage du marqueur en multi-état avec attente de réception va le désactiver de toutes les tâches sur lesquelles il est actif.%/")
             End If
             ' The dialog appears only when the saved record has an extended scope and a previous
             ' button is known.
-            If ClasseGestion.Enregistrement.FLAG_PORTEE_ETENDUE And Not IsNothing(p_TypePrecedent) Then
+            If ClasseGestion.Enregistrement IsNot Nothing AndAlso ClasseGestion.Enregistrement.FLAG_PORTEE_ETENDUE AndAlso Not IsNothing(p_TypePrecedent) Then
                 If MessageBox.Show(VarMessage & _oBag.Local.GetText(My.Resources.ID_RES, "_#2684", "Le passage du marqueur en multi-état avec attente de réception d'un élément va désactiver la portée du marqueur.%/Voulez-vous continuer ?"), _
                                 "DirectPlanning 2", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                     ' Re-checking the previous button raises CheckedChanged again, which runs this
@@ -671,6 +672,7 @@ Partial Public Class frmConfigMarqueur
             p_box.BackColor = obj.CouleurChoisie
             p_box.Tag = obj.CouleurChoisie
         End If
+        obj.Dispose()
 
     End Sub
     ''' <summary>
@@ -685,6 +687,7 @@ Partial Public Class frmConfigMarqueur
             p_box.Tag = obj.MotifChoisi
             p_box.Refresh()
         End If
+        obj.Dispose()
 
     End Sub
 
@@ -704,6 +707,7 @@ Partial Public Class frmConfigMarqueur
 
         If Frm.ShowDialog = Windows.Forms.DialogResult.OK Then
         End If
+        Frm.Dispose()
 
     End Sub
 
@@ -713,6 +717,7 @@ Partial Public Class frmConfigMarqueur
         Frm.Formulaire_Configurer(Me._ModeSaisie, ClasseGestion.Enregistrement)
         If Frm.ShowDialog = Windows.Forms.DialogResult.OK Then
         End If
+        Frm.Dispose()
     End Sub
 #End Region
 
