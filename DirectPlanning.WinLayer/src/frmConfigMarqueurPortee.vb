@@ -161,10 +161,9 @@ Public Class frmConfigMarqueurPortee
         If p_Confirmer = True Then Return True
 
         ' rapatriement du paramétrage
-        _RowAnnexe.FLAG_PORTEE_ETENDUE = rad_Etendue.Checked
         If rad_Etendue.Checked = True Then
-            ' FLAG_PORTEE_ETENDUE is already True here, and the method returns False without
-            ' setting NUM_ENTITE_PORTEE.
+            ' FLAG_PORTEE_ETENDUE is written only after this check, so the method returns False
+            ' without changing the row.
             If cbo_Entite.SelectedValue Is Nothing Then
                 MessageBox.Show(Me, _
                     _oBag.Local.GetText(My.Resources.ID_RES, "_#2865", "Aucune information sélectionnée"), _
@@ -177,6 +176,7 @@ Public Class frmConfigMarqueurPortee
             ' Local scope always stores entity 0.
             _RowAnnexe.NUM_ENTITE_PORTEE = 0
         End If
+        _RowAnnexe.FLAG_PORTEE_ETENDUE = rad_Etendue.Checked
 
         ' terminé
         Return True
