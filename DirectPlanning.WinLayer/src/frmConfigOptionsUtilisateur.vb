@@ -152,7 +152,7 @@ Public Class frmConfigOptionsUtilisateur
         Me.splContenu.ResumeLayout()
         Me.ResumeLayout()
 
-        Return True
+        Return bRet
     End Function
 #End Region
 
