@@ -242,6 +242,11 @@ Public Class frmCopieCalendrier
             Next
         Next
 
+        ' The check pass closes the dialog and unloads the source when a target cannot be read.
+        If _oclaAppRessource Is Nothing Then
+            Exit Sub
+        End If
+
         ' Trim keeps a report made only of whitespace from triggering the prompt.
         If strRapport.Trim.Length > 0 Then
             ' Le message de validation
@@ -319,6 +324,7 @@ Public Class frmCopieCalendrier
             If oRessource.Charger(oInfoItem.Code) Then
                 If oRessource.Calendrier Is Nothing Then
                     MessageBox.Show("Internal Error : the calendar doesn't exist", "DirectPlanning 2")
+                    oRessource.Decharger()
                     Formulaire_Fermer()
                     Exit Sub
                 End If
@@ -362,6 +368,7 @@ Public Class frmCopieCalendrier
             If Not oRessource.Valider(intOperation) Then
                 MessageBox.Show(oRessource.Dernier_Message, "DirectPlanning 2", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                oRessource.Decharger()
                 Return False
             End If
 
@@ -369,10 +376,12 @@ Public Class frmCopieCalendrier
             If Not oRessource.Enregistrer() Then
                 MessageBox.Show(oRessource.Dernier_Message, "DirectPlanning 2", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                oRessource.Decharger()
                 Return False
             End If
         End If
 
+        oRessource.Decharger()
         Return True
     End Function
 
@@ -435,7 +444,8 @@ Public Class frmCopieCalendrier
         p_trvSource.SelectedNode = Nothing
         p_trvSource.Refresh()
 
-        If p_trvNode.Nodes.Count > 0 Then
+        If p_trvNode.Nodes.Count > 0 OrElse (TypeOf p_trvNode.Tag Is sTreeItem AndAlso _
+                CType(p_trvNode.Tag, sTreeItem).Type = TYPE_ELEMENT.Groupe) Then
             ' Il s'agit d'un noeud de type groupe
             ' On verifie que le noeud n'existe pas déjà en cible
             Dim nodeAdd As TreeNode = f_TrouveNoeud(p_trvCible, p_trvNode)
@@ -638,7 +648,7 @@ Public Class frmCopieCalendrier
 
     Private Sub frmCopieCalendrier_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
-            Me.Close()
+            Formulaire_Fermer()
         End If
     End Sub
 End Class
