@@ -219,6 +219,7 @@ Partial Public Class frmDetailCalendrier
 
         ' Changes made in the child form also require the plan to be refreshed.
         If frmListeJoursType.Actualise_Planning Then _blnActualisePlanning = True
+        frmListeJoursType.Dispose()
     End Sub
 
     Private Sub btn_SemainesType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_SemainesType.Click
@@ -235,6 +236,7 @@ Partial Public Class frmDetailCalendrier
         frmListeSemainesType.ShowDialog(Me)
 
         If frmListeSemainesType.Actualise_Planning Then _blnActualisePlanning = True
+        frmListeSemainesType.Dispose()
     End Sub
 
     Private Sub btn_HoraireX0_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_HoraireX0.Click, btn_HoraireX1.Click, btn_HoraireX2.Click, btn_HoraireX3.Click, btn_HoraireX4.Click, btn_HoraireX5.Click, btn_HoraireX6.Click
@@ -254,6 +256,7 @@ Partial Public Class frmDetailCalendrier
             f_Charger_Semaine_Courante()
             _blnActualisePlanning = True
         End If
+        frmDetailJourType.Dispose()
     End Sub
 
     Private Sub txt_FiltreSemaineType_RightButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_FiltreSemaineType.RightButtonClick
@@ -295,6 +298,7 @@ Partial Public Class frmDetailCalendrier
             End If
             clsAppGestionJour.Decharger()
         End If
+        clsfrmListeJoursType.Dispose()
 
         f_Remplit_Liste_Semaines()
 
@@ -391,9 +395,9 @@ Partial Public Class frmDetailCalendrier
             '*** Vérification des semaines types actives ***'
             For Each enr As dsCalendrier.CALENDRIER_SEMAINERow In ClasseGestion.Semaines.Enregistrements
                 ' A week counts for the shown year when it starts in that year or when its start
-                ' plus 7 days falls in it. For example, a week starting on 28 December counts for
-                ' both years, because 7 days later is in January.
-                If enr.DATE_DEBUT_SEMAINE.Year = Me.upd_Annee.Value OrElse enr.DATE_DEBUT_SEMAINE.AddDays(7).Year = Me.upd_Annee.Value Then
+                ' plus 6 days falls in it. For example, a week starting on 28 December counts for
+                ' both years, because 6 days later is in January.
+                If enr.DATE_DEBUT_SEMAINE.Year = Me.upd_Annee.Value OrElse enr.DATE_DEBUT_SEMAINE.AddDays(6).Year = Me.upd_Annee.Value Then
 
                     ' Restoring the check runs under the guard, so the nested CheckedChanged only
                     ' re-enables the button.
