@@ -351,7 +351,7 @@ Lbl_MODE_LECTURE_SEULE:
                 If ClasseGestion.EstCharger Then
 
                     If ClasseGestion.Semaines.Enregistrement.FLAG_SEMAINE_TYPE_HEBDO_ACTIVE Then
-                        Return ClasseGestion.Semaines.Enregistrement.SEMAINE_TYPERowBySEMAINE_TYPE_EXCEPTIONNELLE.Item("J" & p_intJour & "_COD_JOUR_TYPE")
+                        Return ClasseGestion.Semaines.Enregistrement.SEMAINE_TYPERowBySEMAINE_TYPE_HEBDO.Item("J" & p_intJour & "_COD_JOUR_TYPE")
                     ElseIf Not ClasseGestion.Annees.Enregistrement Is Nothing Then
                         Return ClasseGestion.Annees.Enregistrement.SEMAINE_TYPERow.Item("J" & p_intJour & "_COD_JOUR_TYPE")
                     End If
@@ -427,6 +427,7 @@ Lbl_MODE_LECTURE_SEULE:
                                 ' place.
                                 If Not l_strPlage = String.Empty Then
                                     l_lblJourType.Text = l_strPlage
+                                    l_lblJourType.Visible = True
                                     l_lblJourType.BackColor = SystemColors.Control
                                 Else
                                     l_lblJourType.Visible = False
@@ -626,11 +627,15 @@ Lbl_MODE_LECTURE_SEULE:
             ' The picker opens 15 pixels right of the cursor, centred on it vertically. For
             ' example, cursor at (400, 500) with a 300-pixel-high form gives Left 415 and Top 350.
             l_frm.Top = (MousePosition.Y - l_frm.Height / 2)
-            If l_frm.ShowDialog(Me) = DialogResult.OK Then
-                Return l_frm.Code_Jour_Selectionner
-            Else
-                Return p_strCode
-            End If
+            Try
+                If l_frm.ShowDialog(Me) = DialogResult.OK Then
+                    Return l_frm.Code_Jour_Selectionner
+                Else
+                    Return p_strCode
+                End If
+            Finally
+                l_frm.Dispose()
+            End Try
 
         End Function
 #End Region
