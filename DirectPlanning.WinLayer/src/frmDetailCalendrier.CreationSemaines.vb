@@ -8,29 +8,30 @@ Partial Public Class frmDetailCalendrier
 	''' Procédure évènementielle de sélection d'une semaine type lors de la création initiale du calendrier
 	''' </summary>
 	Private Function f_Affiche_Picker_Semaine_Type(ByVal p_strCode As String, ByVal p_blnPositionDroite As Boolean) As String
-		Dim l_frmListeSemainesType As New frmListeSemainesType(_oBag, _oPlanning)
-		l_frmListeSemainesType.Mode_Selection = True
-		l_frmListeSemainesType.Formulaire_Initialiser()
-		l_frmListeSemainesType.Formulaire_Configurer(eModeSaisie.consultation)
+		Using l_frmListeSemainesType As New frmListeSemainesType(_oBag, _oPlanning)
+			l_frmListeSemainesType.Mode_Selection = True
+			l_frmListeSemainesType.Formulaire_Initialiser()
+			l_frmListeSemainesType.Formulaire_Configurer(eModeSaisie.consultation)
 
-		' The current code is preselected in the list.
-		l_frmListeSemainesType.Code_Semaine_Selectionner = p_strCode
+			' The current code is preselected in the list.
+			l_frmListeSemainesType.Code_Semaine_Selectionner = p_strCode
 
-		If p_blnPositionDroite Then
-			l_frmListeSemainesType.StartPosition = FormStartPosition.Manual
-			l_frmListeSemainesType.Left = Control.MousePosition.X + 15
-			' Placed 15 pixels right of the cursor and vertically centred on it: cursor Y 500
-			' and height 300 give Top 350.
-			l_frmListeSemainesType.Top = CInt(MousePosition.Y - l_frmListeSemainesType.Height / 2)
-		End If
+			If p_blnPositionDroite Then
+				l_frmListeSemainesType.StartPosition = FormStartPosition.Manual
+				l_frmListeSemainesType.Left = Control.MousePosition.X + 15
+				' Placed 15 pixels right of the cursor and vertically centred on it: cursor Y 500
+				' and height 300 give Top 350.
+				l_frmListeSemainesType.Top = CInt(MousePosition.Y - l_frmListeSemainesType.Height / 2)
+			End If
 
-		' Affichage du formulaire pour sélectionner un calendrier par modale
-		If l_frmListeSemainesType.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-			Return l_frmListeSemainesType.Code_Semaine_Selectionner
-		Else
-			' Cancel returns the code passed in, so the caller sees no change.
-			Return p_strCode
-		End If
+			' Affichage du formulaire pour sélectionner un calendrier par modale
+			If l_frmListeSemainesType.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+				Return l_frmListeSemainesType.Code_Semaine_Selectionner
+			Else
+				' Cancel returns the code passed in, so the caller sees no change.
+				Return p_strCode
+			End If
+		End Using
 
 	End Function
 
@@ -44,54 +45,55 @@ Partial Public Class frmDetailCalendrier
 	''' <returns></returns>
 	''' <remarks></remarks>
 	Private Function f_Affiche_Picker_Horaire_Type(ByVal p_strCode As String, ByVal p_blnNouveau As Boolean, Optional ByVal p_blnControle As Boolean = False, Optional ByVal p_intNumJour As Integer = 0) As String
-		Dim l_frmDetailHorairetype As New frmDetailJourTypeV2(_oBag, _oPlanning, Nothing)
-		Dim l_lblPlageCourante As System.Windows.Forms.Label
-		Dim l_intIndexPlage As Integer
+		Using l_frmDetailHorairetype As New frmDetailJourTypeV2(_oBag, _oPlanning, Nothing)
+			Dim l_lblPlageCourante As System.Windows.Forms.Label
+			Dim l_intIndexPlage As Integer
 
-		If p_blnNouveau Then
-			l_frmDetailHorairetype.CodeSemaine = ClasseGestion.Semaines.Enregistrement.COD_SEMAINE_EXCEPTIONNELLE
+			If p_blnNouveau Then
+				l_frmDetailHorairetype.CodeSemaine = ClasseGestion.Semaines.Enregistrement.COD_SEMAINE_EXCEPTIONNELLE
+				l_frmDetailHorairetype.Categorie = eJourType.Exceptionnel
+
+				' p_intNumJour is 1-based: day 1 gives DATE_DEBUT_SEMAINE, day 3 gives that date
+				' plus 2 days. This branch needs Semaines.Enregistrement to be loaded.
+				l_frmDetailHorairetype.OptionAjout = ClasseGestion.Semaines.Enregistrement.DATE_DEBUT_SEMAINE.AddDays(p_intNumJour - 1)
+
+				l_frmDetailHorairetype.Formulaire_Configurer(eModeSaisie.creation, p_strCode)
+
+				' Parcourt les plages existantes dans l'ancien jour type
+				For l_intIndexPlage = 1 To 5
+					l_lblPlageCourante = DirectCast(Panel_Droite.Controls("lbl_Plage" & (p_intNumJour - 1) & "_" & (l_intIndexPlage - 1)), Label)
+					If Not l_lblPlageCourante Is Nothing AndAlso l_lblPlageCourante.Text.Trim.Length > 0 Then
+					End If
+				Next
+			Else
+				l_frmDetailHorairetype.Formulaire_Configurer(eModeSaisie.modification, p_strCode)
+			End If
+			l_frmDetailHorairetype.StartPosition = FormStartPosition.Manual
+			l_frmDetailHorairetype.Left = Control.MousePosition.X + 15
+			l_frmDetailHorairetype.Top = CInt(MousePosition.Y - l_frmDetailHorairetype.Height / 2)
+			' Set after configuration, so in modification mode as well as creation the dialog
+			' opens with the exceptional category.
 			l_frmDetailHorairetype.Categorie = eJourType.Exceptionnel
 
-			' p_intNumJour is 1-based: day 1 gives DATE_DEBUT_SEMAINE, day 3 gives that date
-			' plus 2 days. This branch needs Semaines.Enregistrement to be loaded.
-			l_frmDetailHorairetype.OptionAjout = ClasseGestion.Semaines.Enregistrement.DATE_DEBUT_SEMAINE.AddDays(p_intNumJour - 1)
-
-			l_frmDetailHorairetype.Formulaire_Configurer(eModeSaisie.creation, p_strCode)
-
-			' Parcourt les plages existantes dans l'ancien jour type
-			For l_intIndexPlage = 1 To 5
-				l_lblPlageCourante = DirectCast(Panel_Droite.Controls("lbl_Plage" & (p_intNumJour - 1) & "_" & (l_intIndexPlage - 1)), Label)
-				If Not l_lblPlageCourante Is Nothing AndAlso l_lblPlageCourante.Text.Trim.Length > 0 Then
+			' Affichage du formulaire de détail du jour type par modale
+			If l_frmDetailHorairetype.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+				If Not l_frmDetailHorairetype.ClasseGestion Is Nothing Then
+					' The category is forced to exceptional before saving, whatever the dialog
+					' left.
+					l_frmDetailHorairetype.ClasseGestion.Enregistrement.CATEGORIE_JOUR_TYPE = CShort(eJourType.Exceptionnel)
+					l_frmDetailHorairetype.ClasseGestion.Enregistrer()
+					Return l_frmDetailHorairetype.ClasseGestion.Enregistrement.COD_JOUR_TYPE
 				End If
-			Next
-		Else
-			l_frmDetailHorairetype.Formulaire_Configurer(eModeSaisie.modification, p_strCode)
-		End If
-		l_frmDetailHorairetype.StartPosition = FormStartPosition.Manual
-		l_frmDetailHorairetype.Left = Control.MousePosition.X + 15
-		l_frmDetailHorairetype.Top = CInt(MousePosition.Y - l_frmDetailHorairetype.Height / 2)
-		' Set after configuration, so in modification mode as well as creation the dialog
-		' opens with the exceptional category.
-		l_frmDetailHorairetype.Categorie = eJourType.Exceptionnel
 
-		' Affichage du formulaire de détail du jour type par modale
-		If l_frmDetailHorairetype.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-			If Not l_frmDetailHorairetype.ClasseGestion Is Nothing Then
-				' The category is forced to exceptional before saving, whatever the dialog
-				' left.
-				l_frmDetailHorairetype.ClasseGestion.Enregistrement.CATEGORIE_JOUR_TYPE = CShort(eJourType.Exceptionnel)
-				l_frmDetailHorairetype.ClasseGestion.Enregistrer()
-				Return l_frmDetailHorairetype.ClasseGestion.Enregistrement.COD_JOUR_TYPE
+			Else
+				' Cas de l'annulation pour un nouveau jour -> critère
+				If p_blnControle Then
+					Return String.Empty
+				End If
 			End If
 
-		Else
-			' Cas de l'annulation pour un nouveau jour -> critère
-			If p_blnControle Then
-				Return String.Empty
-			End If
-		End If
-
-		Return p_strCode
+			Return p_strCode
+		End Using
 	End Function
 
 	''' <summary>
