@@ -96,7 +96,9 @@ Public Class frmDetailElementTech
             Me.Formulaire_Saisie_Initialiser()
 
         ElseIf p_Mode = eModeSaisie.INTER_DUPLIC Then
-            Me.Formulaire_Saisie_Dupliquer(p_CodeElement)
+            If Not Me.Formulaire_Saisie_Dupliquer(p_CodeElement) Then
+                Return False
+            End If
         Else
             Me.Formulaire_Saisie_Charger(p_CodeElement)
         End If
@@ -156,6 +158,7 @@ Public Class frmDetailElementTech
 
         Else
             Me.Close()
+            Exit Sub
         End If
 
         ' Mise à jour des champs du formulaire
@@ -415,6 +418,7 @@ Public Class frmDetailElementTech
             ' Mettre la couleur choisie dans la textbox de couleur et de simulation
             Me.txt_Couleur.BoxRoBackColor = frmColorPicker.CouleurChoisie
         End If
+        frmColorPicker.Dispose()
     End Sub
 
 
