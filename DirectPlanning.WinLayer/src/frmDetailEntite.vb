@@ -1057,6 +1057,7 @@ Public Class frmDetailEntite
 		If frmTempPicker.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 			txt_Couleur.BoxRoBackColor = frmTempPicker.CouleurChoisie
 		End If
+		frmTempPicker.Dispose()
 
 	End Sub
 
@@ -1549,8 +1550,6 @@ Public Class frmDetailEntite
 			.Dispose()
 
 		End With
-
-		ClasseGestion.Enregistrement.SUP_LIB_ENTITE_1 = ""
 
 	End Sub
 
