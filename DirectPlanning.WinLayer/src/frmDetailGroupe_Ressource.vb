@@ -199,7 +199,7 @@ Public Partial Class frmDetailGroupe_Ressource
                 If Me.txt_Lib.BoxText <> ClasseGestion.Enregistrement.LIB_GROUPE_RESSOURCE Then Return True
                 If Me.txt_Couleur.BoxRoBackColor <> System.Drawing.Color.FromArgb(ClasseGestion.Enregistrement.COULEUR) Then Return True
             Else
-                If Me.txt_Cod.BoxText.Trim.Length > 0 OrElse Me.txt_Lib.BoxText.Trim.Length > 0 Then
+                If Me.txt_Cod.BoxText <> ClasseGestion.Enregistrement.COD_GROUPE_RESSOURCE OrElse Me.txt_Lib.BoxText <> ClasseGestion.Enregistrement.LIB_GROUPE_RESSOURCE OrElse Me.txt_Couleur.BoxRoBackColor <> System.Drawing.Color.FromArgb(ClasseGestion.Enregistrement.COULEUR) Then
                     Return True
                 End If
             End If
@@ -277,14 +277,15 @@ Public Partial Class frmDetailGroupe_Ressource
     ' Actions pour ouvrir le colorpicker
     Private Sub Action_Ouvrir_ColorPicker()
 
-        Dim oColorpicker As New CalreVo.Kernel.frmColorPicker
-        oColorpicker.StartPosition = FormStartPosition.CenterScreen
-        oColorpicker.ShowInTaskbar = False
-        oColorpicker.Formulaire_Configurer(Me._oPalette, Me.txt_Couleur.BoxRoBackColor)
+        Using oColorpicker As New CalreVo.Kernel.frmColorPicker
+            oColorpicker.StartPosition = FormStartPosition.CenterScreen
+            oColorpicker.ShowInTaskbar = False
+            oColorpicker.Formulaire_Configurer(Me._oPalette, Me.txt_Couleur.BoxRoBackColor)
 
-        If oColorpicker.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-            Me.txt_Couleur.BoxRoBackColor = oColorpicker.CouleurChoisie
-        End If
+            If oColorpicker.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+                Me.txt_Couleur.BoxRoBackColor = oColorpicker.CouleurChoisie
+            End If
+        End Using
     End Sub
    
     Private Sub txt_Couleur_RightButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Couleur.RightButtonClick
