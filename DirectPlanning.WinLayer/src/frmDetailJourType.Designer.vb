@@ -175,7 +175,7 @@ Partial Class frmDetailJourType
         Me.dte_Debut_Plage_2.BoxDataType = CalreVo.Controls.eDateTimeBoxDataType.DTB_Heure
         Me.dte_Debut_Plage_2.Creneau = CType(30, Short)
         Me.dte_Debut_Plage_2.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.dte_Debut_Plage_2.LabelText = "Plage 1 : de"
+        Me.dte_Debut_Plage_2.LabelText = "Plage 2 : de"
         Me.dte_Debut_Plage_2.Location = New System.Drawing.Point(65, 104)
         Me.dte_Debut_Plage_2.Name = "dte_Debut_Plage_2"
         Me.dte_Debut_Plage_2.Size = New System.Drawing.Size(170, 20)
@@ -199,7 +199,7 @@ Partial Class frmDetailJourType
         Me.dte_Debut_Plage_3.BoxDataType = CalreVo.Controls.eDateTimeBoxDataType.DTB_Heure
         Me.dte_Debut_Plage_3.Creneau = CType(30, Short)
         Me.dte_Debut_Plage_3.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.dte_Debut_Plage_3.LabelText = "Plage 1 : de"
+        Me.dte_Debut_Plage_3.LabelText = "Plage 3 : de"
         Me.dte_Debut_Plage_3.Location = New System.Drawing.Point(65, 130)
         Me.dte_Debut_Plage_3.Name = "dte_Debut_Plage_3"
         Me.dte_Debut_Plage_3.Size = New System.Drawing.Size(170, 20)
@@ -223,7 +223,7 @@ Partial Class frmDetailJourType
         Me.dte_Debut_Plage_4.BoxDataType = CalreVo.Controls.eDateTimeBoxDataType.DTB_Heure
         Me.dte_Debut_Plage_4.Creneau = CType(30, Short)
         Me.dte_Debut_Plage_4.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.dte_Debut_Plage_4.LabelText = "Plage 1 : de"
+        Me.dte_Debut_Plage_4.LabelText = "Plage 4 : de"
         Me.dte_Debut_Plage_4.Location = New System.Drawing.Point(65, 159)
         Me.dte_Debut_Plage_4.Name = "dte_Debut_Plage_4"
         Me.dte_Debut_Plage_4.Size = New System.Drawing.Size(170, 20)
@@ -247,7 +247,7 @@ Partial Class frmDetailJourType
         Me.dte_Debut_Plage_5.BoxDataType = CalreVo.Controls.eDateTimeBoxDataType.DTB_Heure
         Me.dte_Debut_Plage_5.Creneau = CType(30, Short)
         Me.dte_Debut_Plage_5.LabelFont = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.dte_Debut_Plage_5.LabelText = "Plage 1 : de"
+        Me.dte_Debut_Plage_5.LabelText = "Plage 5 : de"
         Me.dte_Debut_Plage_5.Location = New System.Drawing.Point(65, 186)
         Me.dte_Debut_Plage_5.Name = "dte_Debut_Plage_5"
         Me.dte_Debut_Plage_5.Size = New System.Drawing.Size(170, 20)
