@@ -131,6 +131,7 @@ Public Class frmDetailJourType
 
         If p_Mode = eModeSaisie.Ajout Then
             Formulaire_Saisie_Initialiser()
+            If Me.IsDisposed Then Return False
 
             'cocher la plage 1 par défaut
             If Me.Categorie <> eJourType.JourReference Then
@@ -158,7 +159,7 @@ Public Class frmDetailJourType
 
         ' CanFocus is False while the form is not yet visible, so focus is set this way instead of
         ' calling Focus.
-        If Me.txt_Libelle.CanFocus Then Me.ActiveControl = Me.txt_Libelle
+        Me.ActiveControl = Me.txt_Libelle
 
         Return True
     End Function
