@@ -802,9 +802,9 @@ Public Class frmDetailJourTypeV2
         Next
 
 
-        ' Overlap is checked only between morning and afternoon and between afternoon and night,
-        ' and only when the whole-day mode is off. If either control of a pair is missing from the
-        ' panel, that pair is skipped.
+        ' Overlap is checked between morning and afternoon, afternoon and night, and morning and
+        ' night when the afternoon is inactive, and only when the whole-day mode is off. If either
+        ' control of a pair is missing from the panel, that pair is skipped.
         If Not ClasseGestion.FLAG_FACTION_JOUR_ACTIVE Then
             If ClasseGestion.FLAG_FACTION_APRESMIDI_ACTIVE And ClasseGestion.FLAG_FACTION_MATIN_ACTIVE Then
                 Dim oDetailFormApresMidi As ctlDetailJourType = CType(Me.flp_Controles.Controls("Apres_Midi"), ctlDetailJourType)
@@ -829,6 +829,19 @@ Public Class frmDetailJourTypeV2
 
                 If oDetailFormApresMidi IsNot Nothing AndAlso oDetailFormNuit IsNot Nothing Then
                     If oDetailFormApresMidi.ClasseGestion.DP_HEURE_FIN_FACTION > oDetailFormNuit.ClasseGestion.DP_HEURE_DEBUT_FACTION Then
+                        p_strMessage = _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3122", "Les factions ne peuvent pas se chevaucher")
+
+                        Return False
+                    End If
+
+                End If
+            End If
+            If ClasseGestion.FLAG_FACTION_MATIN_ACTIVE And ClasseGestion.FLAG_FACTION_NUIT_ACTIVE And Not ClasseGestion.FLAG_FACTION_APRESMIDI_ACTIVE Then
+                Dim oDetailFormMatin As ctlDetailJourType = CType(Me.flp_Controles.Controls("Matin"), ctlDetailJourType)
+                Dim oDetailFormNuit As ctlDetailJourType = CType(Me.flp_Controles.Controls("Nuit"), ctlDetailJourType)
+
+                If oDetailFormMatin IsNot Nothing AndAlso oDetailFormNuit IsNot Nothing Then
+                    If oDetailFormMatin.ClasseGestion.DP_HEURE_FIN_FACTION > oDetailFormNuit.ClasseGestion.DP_HEURE_DEBUT_FACTION Then
                         p_strMessage = _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#3122", "Les factions ne peuvent pas se chevaucher")
 
                         Return False
@@ -974,6 +987,7 @@ Public Class frmDetailJourTypeV2
         If odlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Me.txt_Couleur.BoxRoBackColor = odlg.CouleurChoisie
         End If
+        odlg.Dispose()
     End Sub
 
     Private Sub chk_Jour_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_Jour.CheckedChanged
@@ -1135,8 +1149,9 @@ Public Class frmDetailJourTypeV2
        Not ClasseGestion.FLAG_FACTION_MATIN_ACTIVE AndAlso _
        Not ClasseGestion.FLAG_FACTION_NUIT_ACTIVE Then
             Me.txt_Couleur.BoxRoBackColor = Color.White
+        Else
+            Me.txt_Couleur.BoxRoBackColor = CType(ClasseGestion, claAppGestionRoot).Get_Couleur_Suivante
         End If
-        Me.txt_Couleur.BoxRoBackColor = CType(ClasseGestion, claAppGestionRoot).Get_Couleur_Suivante
 
     End Sub
 
