@@ -151,16 +151,16 @@ Public Class frmDetailLien2
 
         Dim _strSource As String
 
-        _strSource = _oBag.Local.GetText(My.Resources.ID_RES, _
-                                         "_#2838", _
-                                         "Tâche #%1 vers tâche #%2", _
-                                         _oClassGestion.Enregistrement("ID_TACHE_SOURCE").ToString, _
-                                         _oClassGestion.Enregistrement("ID_TACHE_DESTINATION").ToString)
-
         ' The title is only changed once a record is loaded. Creation mode shows just the window
         ' title, without the task pair.
         If Not _oClassGestion Is Nothing Then
             If _oClassGestion.EstCharger Then
+
+                _strSource = _oBag.Local.GetText(My.Resources.ID_RES, _
+                                                 "_#2838", _
+                                                 "Tâche #%1 vers tâche #%2", _
+                                                 _oClassGestion.Enregistrement("ID_TACHE_SOURCE").ToString, _
+                                                 _oClassGestion.Enregistrement("ID_TACHE_DESTINATION").ToString)
 
                 Select Case _ModeSaisie()
                     Case eModeSaisie.eCREATION
@@ -229,7 +229,7 @@ Public Class frmDetailLien2
 
         ' In consultation mode focus goes to Cancel; otherwise it goes to the first editable field
         ' of the selected link kind.
-        If _oPlanning.ModeSaisie = eModeSaisie.eCONSULTATION Then
+        If _ModeSaisie() = eModeSaisie.eCONSULTATION Then
             Me.ActiveControl = Me.btn_Annuler
         Else
             If Me.rdo_Decalage.Checked Then
@@ -593,7 +593,7 @@ Public Class frmDetailLien2
     Private Sub txt_Duree_Min_Debut_Chevauchement_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Duree_Min_Debut_Chevauchement.Validated
         ' This is the inverse relation, overlap = passage - min start. Passage 120 and min start
         ' 90 give an overlap of 30.
-        Me.txt_Duree_Max_Chevauchement.Valeur = Me.txt_Duree_Passage.Valeur - Me.txt_Duree_Min_Debut_Chevauchement.Valeur
+        Me.txt_Duree_Max_Chevauchement.Valeur = Math.Max(Me.txt_Duree_Passage.Valeur - Me.txt_Duree_Min_Debut_Chevauchement.Valeur, 0)
     End Sub
 
     ''' <summary>
