@@ -88,8 +88,8 @@ Partial Public Class frmDetailListeParametrable
         End If
 
         ' Forçage mode consultation
-        If _oPlanning.ModeSaisie = eModeSaisie.intConsultation Then
-            ' The consultation flag follows the planning's mode, and it only changes the
+        If _oPlanning.ModeSaisie = eModeSaisie.intConsultation OrElse p_ModeConsultationForce Then
+            ' The consultation flag follows the planning's mode or the caller's forcing, and it only changes the
             ' Modify button's label.
             _Flag_ModeConsultation = True
         Else
