@@ -277,8 +277,8 @@ Partial Public Class frmDetailListeParametrable
 
     Private Sub Filtres_Ouvrir_Picker_Generique(ByVal p_TextBox As VSFilterTextBox, ByVal p_ChampRef As dsListeConfig.dtListeChampRow, ByVal p_filtre_picker As String)
 
-        Dim oPicker As New frmPickerFiltreListeParam(_oBag, _oPlanning)
         If Not _FormulaireCharge Then Exit Sub
+        Dim oPicker As New frmPickerFiltreListeParam(_oBag, _oPlanning)
         Dim rect As Rectangle
         With oPicker
             .Nom_DataTable = p_ChampRef.JoinTable
@@ -295,6 +295,7 @@ Partial Public Class frmDetailListeParametrable
                 _oListeParam.Fill_Picker_CodeLibelle(p_ChampRef.JoinTable, p_ChampRef.NumDonnee, .ds_ListeCodes, .Tri)
                 If .ds_ListeCodes Is Nothing Then
                     MessageBox.Show(Me, "Internal Error - Picker List not found", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    .Dispose()
                     Exit Sub
                 End If
                 ' JoinCodColumn takes precedence over CodColumn when it is set.
