@@ -214,6 +214,7 @@ Partial Public Class frmDetailListeParametrable
         Grille_Creer_Dataset()
         If Liste_Charger_Dataset(p_ChargerListeVide, eDemandeRequeteSQL.Non) = False Then
             lbl_Compteur.Text = ""
+            Cursor = Cursors.Default
             _oBag.Progression.Stop()
             Return
         End If
@@ -632,6 +633,7 @@ Partial Public Class frmDetailListeParametrable
                 Formulaire_Demande_Recalcul()
             End If
         End With
+        l_form.Dispose()
     End Sub
 #End Region
 
@@ -654,6 +656,7 @@ Partial Public Class frmDetailListeParametrable
 
             End If
         End With
+        l_form.Dispose()
     End Sub
 #End Region
 
