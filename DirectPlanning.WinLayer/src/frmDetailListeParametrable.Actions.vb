@@ -85,10 +85,9 @@ Partial Public Class frmDetailListeParametrable
             End If
         Next
 
-        ' The marker header appears only when at least one marker was shown, while its separator
-        ' is always shown.
+        ' The marker header and its separator appear only when at least one marker was shown.
         pop_Tache_Marqueurs.Visible = Flag_Afficher
-        pop_Tache_sep_Marqueurs.Visible = True
+        pop_Tache_sep_Marqueurs.Visible = Flag_Afficher
         pop_Tache_Marqueurs_sep_vertical.Visible = Flag_Sep
 
         ' Nothing in this method makes these two items visible again.
@@ -159,8 +158,8 @@ Partial Public Class frmDetailListeParametrable
                 Me.f_DisableMenuItem(Me.pop_Tache_Verrouiller, False)
                 Me.f_DisableMenuItem(Me.pop_Tache_Non_Verrouiller, True)
                 '---
-                frmMain.DefInstance.MenusRibbonsDeplacerVers_Configurer(Me.popr_Tache, False, p_Row.ID_TACHE)
                 Me.f_DisableMenuItem(Me.pop_Tache_Deplacer_Vers_Machine_Compatible, False)
+                frmMain.DefInstance.MenusRibbonsDeplacerVers_Configurer(Me.popr_Tache, False, p_Row.ID_TACHE)
                 Me.f_DisableMenuItem(Me.pop_Tache_Reporter, False)
                 '---
                 Me.f_DisableMenuItem(Me.pop_Tache_Diviser, False)
