@@ -1209,6 +1209,7 @@ Public Class frmDetailMarqueur
         e.Graphics.FillRectangle(brSurface, _
         Me.pic_Etat.ClientRectangle)
 
+        If Not chk_ActiveMarqueur.Checked Then brSurface.Dispose()
         brSurface = Nothing
     End Sub
 
