@@ -403,6 +403,7 @@ Partial Public Class frmDetailModeAffichage
     form.StartPosition = FormStartPosition.CenterScreen
     form.Formulaire_Configurer(oPalette, txt_Couleur_Inactivite.BoxRoBackColor)
     If form.ShowDialog = DialogResult.OK Then txt_Couleur_Inactivite.BoxRoBackColor = form.CouleurChoisie
+    form.Dispose()
   End Sub
 
 #End Region
