@@ -400,6 +400,8 @@ Public Class frmDetailOperation
             If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.txt_Couleur.BoxRoBackColor = .CouleurChoisie
             End If
+
+            .Dispose()
         End With
     End Sub
 
@@ -527,6 +529,7 @@ Public Class frmDetailOperation
         ' The unit detail opens read-only.
         frm01.Formulaire_Configurer(eModeSaisie.Visualisation, Me.txt_Cod_Unite.BoxText)
         frm01.ShowDialog(Me)
+        frm01.Dispose()
 
     End Sub
 
