@@ -113,10 +113,10 @@ Public Class frmDetailRessource
         If Not _oPlanning.Mode_Service Then
             ong_General.Text = _oLocal.GetText(CInt(My.Resources.ID_RES), "_#1327", "Machine")
         Else
-            _oPlanning.SysRegistre.Get_Valeur_Registre( _
+            ong_General.Text = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre( _
                                                 Enumere.eChapitreSysRegistre.Planning, _
                                                 eSousChapitreSysRegistre_General.Vue, _
-                                                eCleSysRegistre_Ressource.Titre_Service_Pluriel)
+                                                eCleSysRegistre_Ressource.Titre_Service_Pluriel))
         End If
 
         txt_Note.LabelText = _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#1378", "Notes")
@@ -200,6 +200,9 @@ Public Class frmDetailRessource
         '...Chargement 
         If p_Mode = eModeSaisie.Ajout Then
             Formulaire_Saisie_Initialiser_Ouverture()
+            If Me.IsDisposed Then
+                Return False
+            End If
         ElseIf p_Mode = eModeSaisie.Duplication Then
             Formulaire_Saisie_Dupliquer(p_CodeDonnee)
         Else
@@ -622,6 +625,7 @@ Public Class frmDetailRessource
 
         If Not _oClassGestion.Ajouter("") Then
             Me.Close()
+            Exit Sub
         End If
 
         '...Initialise la couleur de la donnée
@@ -1078,6 +1082,7 @@ Public Class frmDetailRessource
         If frmColorPicker.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             txt_Couleur.BoxRoBackColor = frmColorPicker.CouleurChoisie
         End If
+        frmColorPicker.Dispose()
     End Sub
 #End Region
 
@@ -1269,6 +1274,7 @@ Public Class frmDetailRessource
         End With
         frmDetailGroupe_Ressource.Formulaire_Configurer(eModeSaisie.Consultation, txt_Cod_Groupe.BoxText)
         frmDetailGroupe_Ressource.ShowDialog(Me)
+        frmDetailGroupe_Ressource.Dispose()
     End Sub
 
     Private Sub Action_Ouvrir_Fenetre_Detail_Unite_Oeuvre()
@@ -1290,6 +1296,7 @@ Public Class frmDetailRessource
         End With
         frmDetail.Formulaire_Configurer(eModeSaisie.Consultation, txt_Cod_Unite_Oeuvre.BoxText)
         frmDetail.ShowDialog(Me)
+        frmDetail.Dispose()
     End Sub
 
     Private Sub Action_Ouvrir_Fenetre_Detail_Operation()
@@ -1311,6 +1318,7 @@ Public Class frmDetailRessource
         End With
         frmDetail.Formulaire_Configurer(eModeSaisie.Consultation, txt_Cod_Activite.BoxText)
         frmDetail.ShowDialog(Me)
+        frmDetail.Dispose()
     End Sub
 
 
