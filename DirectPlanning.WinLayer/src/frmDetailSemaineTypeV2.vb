@@ -480,6 +480,9 @@ Public Class frmDetailSemaineTypeV2
                                         txtBox.Visible = False
                                     End If
                                 Next
+                                For idxVide As Integer = nbPlages To 2
+                                    CType(Me.Controls.Item("txt_Plage" & CStr(i - 1) & "_" & CStr(idxVide)), VSTextBox).Visible = False
+                                Next
                             End If
 
                             AGJour.Decharger()
@@ -1030,6 +1033,7 @@ Public Class frmDetailSemaineTypeV2
         ' The list dialog can edit day types in Modification mode, so labels, ranges and colours
         ' are reloaded whatever its result.
         Me.f_Charger_Semaine_Courante()
+        fListe.Dispose()
 
     End Sub
 
