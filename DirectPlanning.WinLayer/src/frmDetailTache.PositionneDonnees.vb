@@ -93,7 +93,7 @@ Partial Public Class frmDetailTache
     ' Actualisation des données du formulaire
 
     If _ctlDetailQuantite IsNot Nothing Then _ctlDetailQuantite.Actualise_Affichage(eType)
-    _ctlDetailTache.Actualise_Affichage(eType)
+    If _ctlDetailTache IsNot Nothing Then _ctlDetailTache.Actualise_Affichage(eType)
 
     If (eType And eTypeActualisation.InfosTache) <> 0 Then
       f_Positionne_Donnees_Formulaire_Informations()
@@ -108,8 +108,8 @@ Partial Public Class frmDetailTache
     ' constraints. When both flags are set, the constraints are filled twice.
     If (eType And eTypeActualisation.DatesTache) <> 0 Then
       f_Positionne_Donnees_Formulaire_Contraines_Horaires()
-      f_Positionne_Donnees_Formulaire_Alerte_Systeme()
       f_Positionne_Donnees_Formulaire_Alerte_Manuelle()
+      f_Positionne_Donnees_Formulaire_Alerte_Systeme()
     End If
     If (eType And eTypeActualisation.Cycle) <> 0 Then
       f_Positionne_Donnees_Formulaire_Contraines_Horaires()
@@ -613,9 +613,8 @@ Partial Public Class frmDetailTache
     If (iNumAlerte > 0) Then
       tab_Alertes.CouleurSpecifique = txt_Alerte_Systeme.BoxRoBackColor
     Else
-      ' This reads the text written by f_Positionne_Donnees_Formulaire_Alerte_Manuelle. On a
-      ' dates refresh that method runs after this one, so the tab colour here follows the manual
-      ' alert text from the previous load.
+      ' This reads the text written by f_Positionne_Donnees_Formulaire_Alerte_Manuelle, which
+      ' runs before this one, so the tab colour follows the current manual alert text.
       If txt_Alerte_Manuelle.BoxText.Length > 0 Then
         tab_Alertes.CouleurSpecifique = Color.FromArgb(ClasseGestion.Couleur_Alerte_Manuelle)
       Else
