@@ -351,8 +351,9 @@ Partial Public Class frmDetailTache
             Exit Sub
         End If
 
-        ' The date is locked only in consultation combined with restricted modification.
-        If _oPlanning.ModeSaisie = eModeSaisie.Consultation And _blnModificationRestreinte Then
+        ' In consultation without restricted modification, the date stays locked whatever the box
+        ' says.
+        If _oPlanning.ModeSaisie = eModeSaisie.Consultation And Not _blnModificationRestreinte Then
             dte_Contrainte_Fin_Manuelle.ReadOnly = True
         Else
             dte_Contrainte_Fin_Manuelle.ReadOnly = Not chk_Contrainte_Fin_Manuelle.Checked
@@ -470,15 +471,15 @@ Partial Public Class frmDetailTache
                 End If
             End If
         ElseIf mypicker.Nom_DataTable = "ELEMENT_TECHNIQUE" Then
-            ' This uses the same scheme with offset 25 after "NUM_ELEMENT_TECHNIQUE =": two
-            ' characters when at least 28 follow the match start, one when exactly 27, otherwise
+            ' This uses the same scheme with offset 24 after "NUM_ELEMENT_TECHNIQUE =": two
+            ' characters when at least 26 follow the match start, one when exactly 25, otherwise
             ' "zz", so nothing is added.
             Dim iDebCodeActivite As Integer = mypicker.FiltreGrille.IndexOf("NUM_ELEMENT_TECHNIQUE =")
             If iDebCodeActivite >= 0 Then
-                If mypicker.FiltreGrille.Length >= iDebCodeActivite + 28 Then
-                    NumEntite = mypicker.FiltreGrille.Substring(iDebCodeActivite + 25, 2)
-                ElseIf mypicker.FiltreGrille.Length = iDebCodeActivite + 27 Then
-                    NumEntite = mypicker.FiltreGrille.Substring(iDebCodeActivite + 25, 1)
+                If mypicker.FiltreGrille.Length >= iDebCodeActivite + 26 Then
+                    NumEntite = mypicker.FiltreGrille.Substring(iDebCodeActivite + 24, 2)
+                ElseIf mypicker.FiltreGrille.Length = iDebCodeActivite + 25 Then
+                    NumEntite = mypicker.FiltreGrille.Substring(iDebCodeActivite + 24, 1)
                 Else
                     NumEntite = "zz"
                 End If
