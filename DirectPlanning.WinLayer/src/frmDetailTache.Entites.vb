@@ -306,7 +306,7 @@ Partial Public Class frmDetailTache
 
       If FormEntiteContenu.ShowDialog(Me) = DialogResult.OK Then
         If _ModeSaisie = eModeSaisie.NormalConsultation Then
-          f_Entite_Affiche_Informations(CType(sender, VsCodeLibellePicker).Tag, False)
+          f_Entite_Affiche_Informations(CType(sender, VsCodeLibellePicker).Tag, True)
         Else
           If _oPlanning.Utilisateur_Courant.Test_Niveau_Acces(eNiveauAccesUtilisateur.ADMIN) OrElse
               (_oPlanning.Utilisateur_Courant.Test_Role(ePrivilegesUtilisateur.Responsable) And
@@ -320,6 +320,9 @@ Partial Public Class frmDetailTache
           _blnModificationEntite = True
         End If
       End If
+      FormEntiteContenu.ClasseGestion.Annuler()
+      FormEntiteContenu.Dispose()
+      FormEntiteContenu = Nothing
       ' Affichage des nouveaux libelle apres modification de l'entité en cours
       strLibelleLiaison = String.Empty
       oGestionEntite = New claAppGestionEntite(_oBag, _oPlanning)
@@ -573,7 +576,7 @@ Partial Public Class frmDetailTache
           End If
         Next
       Case "Entite"
-        For Each ctlPanel As Control In flp_Elements_Technique.Controls
+        For Each ctlPanel As Control In flp_Entites.Controls
           If TypeOf ctlPanel Is VsCodeLibellePicker Then
             With CType(ctlPanel, VsCodeLibellePicker)
               RemoveHandler .Affiche_Code, AddressOf f_Affiche_Code_Entite
