@@ -18,6 +18,7 @@ Partial Public Class frmDetailTache
             dlgDetail.Formulaire_Configurer(eModeSaisie.Visualisation, CType(CType(sender, CalreVo.Controls.VsCodeLibellePicker).Tag, Integer), e.Code)
             If dlgDetail.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             End If
+            dlgDetail.Dispose()
         End If
     End Sub
     Private Sub f_Changement_Code_Element_Technique(ByRef sender As Object, ByRef e As System.EventArgs)
@@ -114,6 +115,7 @@ Partial Public Class frmDetailTache
                 'On bascule l'état du marqueur.
                 Me.ClasseGestion.ColGestionMarqueurs.Basculer_Activation_Marqueur(CType(e.Num_Marqueur, Int16))
                 _Modif_Marqueur = True
+                Me.ClasseGestion.Calcul_Date_Plus_Tot_Marqueurs()
             Else
                 Dim eEtat_Marqueur As claEtatMarqueur
                 Dim eTypeSaisie As eModeSaisie
@@ -145,6 +147,7 @@ Partial Public Class frmDetailTache
                         _blnActualiseAffichage = True
                     End If
                 End If
+                dlgDetailMarqueur.Dispose()
             End If
             ' The display is refreshed even when the dialog was cancelled.
             Me._ctlDetailTache.Actualise_Affichage(eTypeActualisation.Marqueur)
