@@ -199,6 +199,7 @@ Public Class frmDetailUnite_Oeuvre
         If ColorPickerForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             txt_Couleur.BoxRoBackColor = ColorPickerForm.CouleurChoisie
         End If
+        ColorPickerForm.Dispose()
 
     End Sub
     Private Sub txt_Couleur_RightButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Couleur.RightButtonClick
