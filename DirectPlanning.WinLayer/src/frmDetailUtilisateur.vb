@@ -349,6 +349,11 @@ Public Class frmDetailUtilisateur
                 Return False
             End If
 
+            If txt_Password_Nouveau.BoxText.Trim.Length < 3 Then
+                p_strMessage = _oBag.Local.GetText(vsRes.ID_RES, "_#1850", "Le mot de passe doit avoir un minimum de 3 caractères.")
+                Return False
+            End If
+
             If txt_Password_Confirme.BoxText.Trim.Length = 0 Then
                 p_strMessage = _oBag.Local.GetText(vsRes.ID_RES, "_#1845", "Le champ de controle de saisie du mot de passe n'est pas renseigné.")
                 Return False
@@ -361,13 +366,18 @@ Public Class frmDetailUtilisateur
                 End If
             End If
 
-        ElseIf txt_Password_Nouveau.BoxText.Trim.Length > 0 And _ModeSaisie = eModeSaisie.Modification Then
+        ElseIf (txt_Password_Nouveau.BoxText.Trim.Length > 0 Or txt_Password_Confirme.BoxText.Trim.Length > 0) And _ModeSaisie = eModeSaisie.Modification Then
             ' Controle le mot de passe en modification
-            If txt_Password_Nouveau.BoxText.Trim.Length > 0 Then
+            If txt_Password_Nouveau.BoxText.Trim.Length > 0 Or txt_Password_Confirme.BoxText.Trim.Length > 0 Then
                 If txt_Password_Nouveau.BoxText <> txt_Password_Confirme.BoxText Then
                     p_strMessage = _oBag.Local.GetText(vsRes.ID_RES, "_#1846", "Les mots de passe ne correspondent pas.")
                     Return False
                 End If
+            End If
+
+            If txt_Password_Nouveau.BoxText.Trim.Length < 3 Then
+                p_strMessage = _oBag.Local.GetText(vsRes.ID_RES, "_#1850", "Le mot de passe doit avoir un minimum de 3 caractères.")
+                Return False
             End If
 
         End If
