@@ -75,9 +75,12 @@ Public Class frmDialogAssistantCreation
         lGP.AddArc(New Rectangle(0, Height - 120, 120, 120), 90, 90)
         lGP.AddLine(0, 0, Height, 0)
 
-        Dim g As Graphics = Graphics.FromImage(Me.BackgroundImage)
-        g.DrawPath(New Pen(Brushes.Black, 2), lGP)
-        g.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        Using g As Graphics = Graphics.FromImage(Me.BackgroundImage)
+            Using pPen As New Pen(Brushes.Black, 2)
+                g.DrawPath(pPen, lGP)
+            End Using
+            g.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        End Using
 
         Me.Region = New Region(lGP)
 
@@ -223,7 +226,7 @@ Public Class frmDialogAssistantCreation
         End If
     End Sub
     Private Sub f_Affiche_Titre_Etape(ByVal p_intEtape As Integer)
-        If p_intEtape > 0 And p_intEtape <= 5 Then
+        If p_intEtape > 0 And p_intEtape <= 6 Then
             Select Case p_intEtape
                 Case 1
                     lbl_Titre_Etape.Text = _obag.Local.GetText(My.Resources.ID_RES, "_#1865", "Sélection du type de planning")
@@ -429,7 +432,7 @@ Public Class frmDialogAssistantCreation
         End If
 
 
-        f_Affiche_Titre_Etape(5)
+        f_Affiche_Titre_Etape(6)
 
         btnAnnuler.Enabled = True
         lbl_Msg_Fin_Etape.Visible = True
@@ -740,7 +743,7 @@ Public Class frmDialogAssistantCreation
                                      , tabStopOnly:=False _
                                      , nested:=True _
                                      , wrap:=False)
-            Else
+            ElseIf _intEtapeCourante < _ctEtapeMaximum Then
                 f_Etape_Suivante()
                 f_Etape_Active_Controle(_intEtapeCourante)
             End If
@@ -752,6 +755,7 @@ Public Class frmDialogAssistantCreation
             ' This moves the form with the cursor. _lastPoint must hold the point inside the title
             ' label where the drag started.
             Me.Location = lbl_Titre_Etape.PointToScreen(New Point(e.X - _lastPoint.X, e.Y - _lastPoint.Y))
+            Me.ResumeLayout()
         End If
 
     End Sub
