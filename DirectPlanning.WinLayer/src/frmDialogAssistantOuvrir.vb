@@ -104,8 +104,11 @@ Public Class frmDialogAssistantOuvrir
         GP_Body.AddLine(0, 0, Me.Height, 0)
         ' The outline is drawn into BackgroundImage itself, so it stays part of that image.
         Dim g As Graphics = Graphics.FromImage(Me.BackgroundImage)
-        g.DrawPath(New Pen(Brushes.Black, 2), GP_Body)
+        Using oPen As New Pen(Brushes.Black, 2)
+            g.DrawPath(oPen, GP_Body)
+        End Using
         g.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        g.Dispose()
 
         ' The region clips the borderless form to the path, so the rounded corners become
         ' transparent.
@@ -350,7 +353,7 @@ Public Class frmDialogAssistantOuvrir
             btnAnnuler.Focus()
             btnAnnuler.Text = _obag.Local.GetText(My.Resources.ID_RES, "_#1058", "Terminer") 'Terminer
         Else
-            btnSuivant.Visible = True
+            btnSuivant.Visible = Not btnOuvrir.Visible
             btnAnnuler.Text = _obag.Local.GetText(My.Resources.ID_RES, "_#0681", "Annuler") 'Annuler"
         End If
     End Sub
@@ -1140,6 +1143,7 @@ Public Class frmDialogAssistantOuvrir
             Me.SuspendLayout()
             ' The borderless form is moved by dragging the title label with the left button.
             Me.Location = lbl_Titre_Etape.PointToScreen(New Point(e.X - _lastPoint.X, e.Y - _lastPoint.Y))
+            Me.ResumeLayout()
         End If
     End Sub
 
