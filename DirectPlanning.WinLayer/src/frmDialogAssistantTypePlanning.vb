@@ -56,8 +56,11 @@ Public Class frmDialogAssistantTypePlanning
         Dim gx As Graphics = Graphics.FromImage(Me.BackgroundImage)
         ' This draws onto the BackgroundImage object itself, so the image must be set;
         ' Graphics.FromImage throws on Nothing or on an indexed-pixel image.
-        gx.DrawPath(New Pen(Brushes.Black, 2), myPath)
+        Using oPen As New Pen(Brushes.Black, 2)
+            gx.DrawPath(oPen, myPath)
+        End Using
         gx.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        gx.Dispose()
         'On assigne la nouvelle région à notre formulaire
         Me.Region = New Region(myPath)
 
