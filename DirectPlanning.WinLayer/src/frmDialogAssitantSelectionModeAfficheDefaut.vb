@@ -38,8 +38,11 @@ Public Class frmDialogAssitantSelectionModeAfficheDefaut
         ' Draws onto the background image itself, so the outline stays in that image;
         ' BackgroundImage must be set.
         CheminBackground = Graphics.FromImage(Me.BackgroundImage)
-        CheminBackground.DrawPath(New Pen(Brushes.Black, 2), Chemin)
+        Using oPen As New Pen(Brushes.Black, 2)
+            CheminBackground.DrawPath(oPen, Chemin)
+        End Using
         CheminBackground.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        CheminBackground.Dispose()
         ' Clips the window to the path; the 120-pixel arc boxes round the top-right and
         ' bottom-left corners with radius 60.
         Me.Region = New Region(Chemin)
@@ -106,6 +109,7 @@ Public Class frmDialogAssitantSelectionModeAfficheDefaut
 
    
     Private Sub btnOuvrir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOuvrir.Click
+        If cbo_Affichages.SelectedIndex < 0 Then Exit Sub
         Me.DialogResult = DialogResult.OK
         ' Hide rather than Close keeps the form alive so the selection can still be read.
         Me.Hide()
