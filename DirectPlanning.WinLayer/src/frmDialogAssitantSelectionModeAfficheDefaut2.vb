@@ -72,6 +72,7 @@ Public Class frmDialogAssitantSelectionModeAfficheDefaut2
     End Sub
 
     Private Sub btn_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_OK.Click
+        If cbo_Affichages.SelectedIndex < 0 Then Exit Sub
         Me.DialogResult = DialogResult.OK
     End Sub
 End Class
