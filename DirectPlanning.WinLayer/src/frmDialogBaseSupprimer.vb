@@ -66,7 +66,7 @@ Public Class frmDialogBaseSupprimer
 		Me.Text = ""
 		Me.lbl_NomBase.Text = p_Nom_Base
 		' Enter then presses Annuler, not the destroy button.
-		Me.btn_Annuler.Focus()
+		Me.ActiveControl = Me.btn_Annuler
 	End Sub
 #End Region
 
