@@ -180,7 +180,7 @@ Public Class frmDialogDatesPlanning
     ''' start date is never moved.
     ''' </summary>
     Private Sub f_Met_A_Jour_Date_Fin()
-        If dte_Fin_Planif.BoxDate < dte_Debut_Planif.BoxDate.AddDays(txt_NbJours_Diff.Value).Subtract(-System.TimeSpan.FromSeconds(dte_Debut_Planif.BoxDate.Second)) Then
+        If dte_Fin_Planif.BoxDate < dte_Debut_Planif.BoxDate.AddDays(txt_NbJours_Diff.Value) Then
             dte_Fin_Planif.BoxDate = dte_Debut_Planif.BoxDate.AddDays(txt_NbJours_Diff.Value)
         End If
     End Sub
