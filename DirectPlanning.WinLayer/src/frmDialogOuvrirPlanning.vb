@@ -37,9 +37,13 @@ Public Class frmDialogOuvrirPlanning
     Public ReadOnly Property Instance() As String
         Get
             txt_Serveur.Validate()
-            ' The instance typed after the backslash is ignored, and this fixed name is always
+            ' The instance typed after the backslash is returned; without one, this fixed name is
             ' returned.
             Dim oValue As String = "SQLExpress2008_DP2"
+            Dim aValue() As String = txt_Serveur.BoxText.Split("\"c)
+            If aValue.Length > 1 AndAlso aValue(1) <> String.Empty Then
+                oValue = aValue(1)
+            End If
             Return oValue
         End Get
     End Property
