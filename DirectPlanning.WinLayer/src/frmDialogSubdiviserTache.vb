@@ -426,16 +426,16 @@ Public Class frmDialogSubdiviserTache
                     If oLienLie.Ajouter(_oClasseGestionFinale.Identifiant, idTacheDestination, typeLien) Then
                         oLienLie.Enregistrement.DUREE_LIEN = duree
                         If oLienLie.Valider Then oLienLie.Enregistrer()
+
+                        oHistorique = New claAppHistorique
+                        oHistorique.Initialiser(eTypeActionModification.Creation, eTypeElementModification.Lien, oLienLie.Enregistrement)
+                        _oPlanning.Historique.Ajouter_Element(oHistorique)
+
+                        '25/08/2010 suppression sur la bd
+                        '22/12/2010
+                        col = New claModifLien(oLienLie.Enregistrement.ID_TACHE_SOURCE, oLienLie.Enregistrement.ID_TACHE_DESTINATION, typeLien, eTypeActionModification.Creation)
+                        _oPlanning.ColModifLiens.Add(col)
                     End If
-
-                    oHistorique = New claAppHistorique
-                    oHistorique.Initialiser(eTypeActionModification.Creation, eTypeElementModification.Lien, oLienLie.Enregistrement)
-                    _oPlanning.Historique.Ajouter_Element(oHistorique)
-
-                    '25/08/2010 suppression sur la bd
-                    '22/12/2010
-                    col = New claModifLien(oLienLie.Enregistrement.ID_TACHE_SOURCE, oLienLie.Enregistrement.ID_TACHE_DESTINATION, typeLien, eTypeActionModification.Creation)
-                    _oPlanning.ColModifLiens.Add(col)
                     oLienLie.Decharger()
 
                 End If
@@ -754,6 +754,7 @@ Public Class frmDialogSubdiviserTache
             _frmDetailRessource.Formulaire_Configurer(eModeSaisie.Modification, ctl_Ressource.GetCode)
             _frmDetailRessource.ShowDialog(Me.ParentForm)
         End If
+        _frmDetailRessource.Dispose()
     End Sub
 
     ''' <summary>
