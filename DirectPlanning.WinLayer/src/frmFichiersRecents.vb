@@ -50,8 +50,11 @@ Partial Public Class frmFichiersRecents
 
         'dessin de la forme avec effet
         theme = Graphics.FromImage(BackgroundImage)
-        theme.DrawPath(New Pen(Brushes.Black, 2), gpPath)
+        Using penTour As New Pen(Brushes.Black, 2)
+            theme.DrawPath(penTour, gpPath)
+        End Using
         theme.DrawImage(Me.BackgroundImage, New Point(0, 0))
+        theme.Dispose()
         ' Because the form has no border, the region is what gives the window its outline.
         Me.Region = New Region(gpPath)
 
@@ -356,6 +359,7 @@ Partial Public Class frmFichiersRecents
             ' The grab offset in _lastPoint is subtracted so the point grabbed on the title stays
             ' under the cursor.
             Me.Location = lbl_Titre_frm.PointToScreen(New Point(e.X - _lastPoint.X, e.Y - _lastPoint.Y))
+            Me.ResumeLayout()
 
         End If
     End Sub
