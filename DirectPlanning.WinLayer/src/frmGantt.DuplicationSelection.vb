@@ -185,7 +185,7 @@ Partial Public Class frmGantt
 
                 'On stocke la date maxi, utilisée de référence pour actualiser le planning
                 dtReportMin = CalreVo.Kernel.DateTimeTools.GetMaxDate(daoTacheNew.Date_Fin_Tache, dtReportMin)
-                dtReportMax = CalreVo.Kernel.DateTimeTools.GetMaxDate(daoTacheNew.Date_Debut_Transition, dtReportMax)
+                dtReportMax = CalreVo.Kernel.DateTimeTools.GetMinDate(daoTacheNew.Date_Debut_Transition, dtReportMax)
             End If
 
             'On décharge
@@ -282,7 +282,7 @@ Partial Public Class frmGantt
             'PLANNING : Mise à jour du planning à partir de la première tâche en date
             If p_dupliquer Then
                 _oPlanning.IndusTache_AutomatePlanification(drTacheNew)
-            Else
+            ElseIf drTacheNew IsNot Nothing Then
                 _oPlanning.IndusTache_AutomatePlanification(drTacheNew, drTacheNew.COD_RESSOURCE)
             End If
 
