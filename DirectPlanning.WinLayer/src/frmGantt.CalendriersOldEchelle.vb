@@ -430,7 +430,7 @@ Partial Public Class frmGantt
                         f_Chargement_Charger_SemainesType(l_obj_SemaineType.COD_SEMAINE_TYPE_HEBDO)
                         l_obj_GanttSemaineEnCours = l_obj_GanttWorkweekCollection.WorkweekByName(l_obj_SemaineType.COD_SEMAINE_TYPE_HEBDO)
                     End If
-                    l_obj_GanttCalendar.AddWorkweek(l_obj_GanttSemaineEnCours, l_obj_SemaineType.DATE_DEBUT_SEMAINE, l_obj_SemaineType.DATE_DEBUT_SEMAINE.AddDays(7))
+                    l_obj_GanttCalendar.AddWorkweek(l_obj_GanttSemaineEnCours, l_obj_SemaineType.DATE_DEBUT_SEMAINE, l_obj_SemaineType.DATE_DEBUT_SEMAINE.AddDays(6))
                 End If
             Else
 
