@@ -448,8 +448,8 @@ Partial Public Class frmGantt
                                                 ' day. One that also ends after 1140 stays within
                                                 ' it; otherwise it wraps midnight and is split at
                                                 ' 1440. Breaks starting at or before 1140 go to the
-                                                ' next day's collection, so they rely on the shift
-                                                ' having crossed midnight above.
+                                                ' next day's collection when the shift crossed
+                                                ' midnight above, and stay in this day otherwise.
                                                 If heureDebutFaction > 1140 Then
                                                     Dim dtePrecedent As DateTime
                                                     dtePrecedent = dteCurJour.AddDays(-1)
@@ -458,9 +458,11 @@ Partial Public Class frmGantt
                                                         logIntervalProfil.AddInterval(New claAppIntervalCalendrier(False, heureDebutFaction, heureFinFaction, False))
                                                     Else
                                                         logIntervalProfil.AddInterval(New claAppIntervalCalendrier(False, heureDebutFaction, 1440, False))
-                                                        logIntervalProfilJ7.AddInterval(New claAppIntervalCalendrier(False, 0, heureFinFaction, False))
+                                                        If Not logIntervalProfilJ7 Is Nothing Then logIntervalProfilJ7.AddInterval(New claAppIntervalCalendrier(False, 0, heureFinFaction, False))
                                                     End If
 
+                                                ElseIf logIntervalProfilJ7 Is Nothing Then
+                                                    logIntervalProfil.AddInterval(New claAppIntervalCalendrier(False, heureDebutFaction, heureFinFaction, False))
                                                 Else
                                                     logIntervalProfilJ7.AddInterval(New claAppIntervalCalendrier(False, heureDebutFaction, heureFinFaction, False))
                                                 End If
