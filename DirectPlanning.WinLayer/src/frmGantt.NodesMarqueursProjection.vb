@@ -466,7 +466,7 @@ Partial Public Class frmGantt
         '   initialiser _donnee une seule fois
         If _donneeTri Is Nothing Then
             _donneeTri = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_GROUPEMENT_TRI)
-            _donneeProTri = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_GROUPEMENT_TRI)
+            _donneeProTri = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_PROJECTION_TRI)
             _donneeGrp = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_GROUPEMENT_AFFICHAGE)
             _donneePro = New claStrDonnee(Me.FormStatus.AffichageActif.Enregistrement.ZONE_PROJECTION_AFFICHAGE)
         End If
