@@ -164,6 +164,7 @@ Partial Public Class frmGantt
                 oMenuHeader.Enabled = False
                 Exit Sub
             End If
+            oMenuHeader.Enabled = True
 
             oMachineOrigine = p_MachinesCompatibles.Find(Function(p) p.Cod_Ressource = oTacheAppGestion.Code_Ressource)
             ' Unlike the ribbon menu, the origin entry is removed from the caller's list only when
