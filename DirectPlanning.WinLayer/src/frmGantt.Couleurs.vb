@@ -540,7 +540,7 @@ Partial Public Class frmGantt
         Dim tmp As Integer
         ' Puts the cursor in the middle of the client area; CInt rounds halves to even, so a
         ' width of 801 gives 400.
-        Cursor.Position = New System.Drawing.Point(CInt((ClientRectangle.Width - ClientRectangle.Left) / 2), CInt((ClientRectangle.Height - ClientRectangle.Top) / 2))
+        Cursor.Position = PointToScreen(New System.Drawing.Point(CInt((ClientRectangle.Width - ClientRectangle.Left) / 2), CInt((ClientRectangle.Height - ClientRectangle.Top) / 2)))
 
         ' Activation sends &H207 then &H208 at the centre point, the x in the low word and the
         ' y in the high word of the last argument.
