@@ -684,6 +684,7 @@ Partial Public Class frmGantt
             If ModeTrace Then _oBag.Journal.AjouterChrono("frmGantt : Fin   Formulaire_Mettre_A_jour_Ensemble_Taches")
 
         Catch
+            If blnChargementDonnees AndAlso Me._blnFormulaire_Geler Then Me.Formulaire_Geler_Application(False)
             MessageBox.Show("Internal error : Fatal error while updating Tasks (Formulaire_Mettre_A_jour_Ensemble_Taches)")
         End Try
 
