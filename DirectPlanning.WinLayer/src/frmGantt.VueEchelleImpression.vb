@@ -178,8 +178,8 @@ Partial Public Class frmGantt
 		If p_afficher Then
 			' Places the overview 800 by 150 pixels at the Gantt's top right in screen
 			' coordinates, 1 pixel below its top and 10 pixels from its right edge.
-			_obj_Gantt.WorldView.Top = _obj_Gantt.RectangleToScreen(_obj_Gantt.Bounds).Top + 1
-			_obj_Gantt.WorldView.Left = _obj_Gantt.RectangleToScreen(_obj_Gantt.Bounds).Right - 800 - 10
+			_obj_Gantt.WorldView.Top = _obj_Gantt.RectangleToScreen(_obj_Gantt.ClientRectangle).Top + 1
+			_obj_Gantt.WorldView.Left = _obj_Gantt.RectangleToScreen(_obj_Gantt.ClientRectangle).Right - 800 - 10
 			_obj_Gantt.WorldView.Height = 150
 			_obj_Gantt.WorldView.Width = 800
 		End If
@@ -293,7 +293,7 @@ Partial Public Class frmGantt
 				End Select
 		End Select
 
-		If p_NumEchelle > 0 AndAlso p_NumEchelle < 6 Then
+		If p_NumEchelle > 0 AndAlso p_NumEchelle <= 6 Then
 			If p_NumEchelle < 6 Then
 				With _obj_Gantt.TimeScaleCollection
 					If .Active.Name <> lstr_NomTemps Then
