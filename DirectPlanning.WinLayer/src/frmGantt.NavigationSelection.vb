@@ -291,7 +291,8 @@ Partial Public Class frmGantt
         Dim datFinDroite As Date
         _obj_Gantt.GetCurrentViewDates(datDebutGauche, datFinDroite)
         Dim intDurreeAffichageActif As Integer
-        If FormStatus.Echelle_Condensee Then
+        If FormStatus.Echelle_Condensee AndAlso _
+           Not _CalendrierEchelle Is Nothing Then
             intDurreeAffichageActif = _CalendrierEchelle.CalcDuration(datDebutGauche, datFinDroite)
         Else
             intDurreeAffichageActif = DateDiff(DateInterval.Minute, _
@@ -314,7 +315,8 @@ Partial Public Class frmGantt
         Dim datDebutGauche As Date
         Dim datFinDroite As Date
         _obj_Gantt.GetCurrentViewDates(datDebutGauche, datFinDroite)
-        intDurreeAffichageActif = _CalendrierEchelle.CalcDuration(datDebutGauche, datFinDroite)
+        If Not _CalendrierEchelle Is Nothing Then _
+            intDurreeAffichageActif = _CalendrierEchelle.CalcDuration(datDebutGauche, datFinDroite)
 
         Dim objNodeColl As VcNodeCollection
         objNodeColl = _obj_Gantt.NodeCollection
@@ -501,7 +503,7 @@ Partial Public Class frmGantt
             _obj_Gantt.GetCurrentViewDates(datDebut, datFin)
         ' A left date outside the loaded scale falls back to the planning start. GetDateDroite
         ' does the same with the planning end.
-        If datDebut > _obj_Gantt.TimeScaleEnd OrElse datDebut < _obj_Gantt.TimeScaleStart Then datDebut = _oFormStatus.DateDebutPlanning
+        If _obj_Gantt Is Nothing OrElse datDebut > _obj_Gantt.TimeScaleEnd OrElse datDebut < _obj_Gantt.TimeScaleStart Then datDebut = _oFormStatus.DateDebutPlanning
 
         Return datDebut
     End Function
