@@ -148,7 +148,7 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
                 _oPlanning.IndusTache_PropagerContraintes(detail.ClasseGestion.Enregistrement)
             End If
 
-            l_Modification_Entite = detail.Modification_Entite
+            If detail.Modification_Entite Then l_Modification_Entite = True
 
             'Mise A jour de l'affichage des tâches, table des modifications, suppression de l'enregistrement, libération de la mémoire, ...
             If detail.Actualise_Affichage Then
@@ -344,7 +344,8 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
         End If
 
         If l_IdNode = 0 Then Exit Sub
-        ' On OK this group is validated at 370, and on Cancel it is dropped at 383.
+        ' On OK this group is validated at 370; on Cancel, or when the task cannot be split, it
+        ' is dropped.
         _oPlanning.Historique.Ajouter_Groupe(_oBag.Local.GetText(ResMe.ID_RES, "_#2738", "Subdivision d'une tâche"), eTypeGroupeHistorique.GRP_IHM, eTypeActionGroupeHistorique.GRP_ACT_SAISIE, GetDateGauche, GetListeTacheSelectionnee())
 
         'Affichage de l'interface
@@ -354,6 +355,7 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
                              "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             l_dlgSubdiviser.Formulaire_Annulation()
             l_dlgSubdiviser.Dispose() : l_dlgSubdiviser = Nothing
+            _oPlanning.Historique.Annuler_Groupe()
         Else
             If l_dlgSubdiviser.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
@@ -371,8 +373,8 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
                 Next
 
                 'Libération de la mémoire
-                l_dlgSubdiviser.ClasseInitiale.Decharger()
-                l_dlgSubdiviser.ClasseFinale.Decharger()
+                If l_dlgSubdiviser.ClasseInitiale IsNot Nothing Then l_dlgSubdiviser.ClasseInitiale.Decharger()
+                If l_dlgSubdiviser.ClasseFinale IsNot Nothing Then l_dlgSubdiviser.ClasseFinale.Decharger()
 
                 'Affichage de la fenetre d'affichage
                 _oBag.Progression.Titre = _oBag.Local.GetText(ResMe.ID_RES, "_#2137", "Application des modifications")
@@ -408,8 +410,8 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
 
                 _oBag.Progression.Stop()
 
-                l_dlgSubdiviser.ClasseInitiale.Decharger()
-                l_dlgSubdiviser.ClasseFinale.Decharger()
+                If l_dlgSubdiviser.ClasseInitiale IsNot Nothing Then l_dlgSubdiviser.ClasseInitiale.Decharger()
+                If l_dlgSubdiviser.ClasseFinale IsNot Nothing Then l_dlgSubdiviser.ClasseFinale.Decharger()
             Else
                 _oPlanning.Historique.Annuler_Groupe()
             End If
@@ -514,6 +516,7 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
                 If Not l_Appli_GestionTache.Planifier() Then
                     l_Appli_GestionTache.Annuler()
                     l_Appli_GestionTache.Decharger()
+                    Continue For
                 End If
             Else
                 'Si la procédure de bascule du mode non planifié échoue,
@@ -522,6 +525,7 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
                 If Not l_Appli_GestionTache.Non_Planifier() Then
                     l_Appli_GestionTache.Annuler()
                     l_Appli_GestionTache.Decharger()
+                    Continue For
                 End If
             End If
 
