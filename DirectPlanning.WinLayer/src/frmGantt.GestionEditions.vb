@@ -295,9 +295,9 @@ Partial Public Class frmGantt
 
         Dim _cntNode As VcNode
         For Each _cntNode In _NodeColMarked
-            ' The SortedList orders the chain by DataField(2). Two marked tasks with the same
-            ' DataField(2) make Add throw ArgumentException.
-            oListaddedlinks.Add(_cntNode.DataField(2), _cntNode)
+            ' The SortedList orders the chain by DataField(2). Marked tasks with the same
+            ' DataField(2) keep their marking order, as the key also holds the position.
+            oListaddedlinks.Add(Tuple.Create(_cntNode.DataField(2), oListaddedlinks.Count), _cntNode)
         Next
 
         ' The loop links consecutive pairs, so n tasks give n - 1 links. For example, keys A <
