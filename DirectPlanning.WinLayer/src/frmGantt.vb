@@ -326,6 +326,10 @@ Partial Public Class frmGantt
         ' Also renews the journal and empties the list of tasks that already have a detail
         ' page.
         Value_Assignment_Date(_obj_Gantt.TimeScaleStart, _obj_Gantt.TimeScaleEnd)
+        ' Sauvegarde de l'etat du planning
+        _EchelleTemps = _oFormStatus.Num_Echelle_Temps
+        _CondenserTemps = _obj_Gantt.TimeScaleCollection.Active.Section(0).NonWorkIntervalsCollapsed
+        _ZoomFactor = _obj_Gantt.ZoomFactor
         Try
             _oBag.Progression.Titre = _oLocal.GetText(CInt(My.Resources.Resources.ID_RES), "_#2727", "Création Web Direct Planning")
             _oBag.Progression.EtatText = _oLocal.GetText(CInt(My.Resources.Resources.ID_RES), "_#0914", "Etat")
@@ -348,14 +352,10 @@ Partial Public Class frmGantt
             ' earlier run.
             If File.Exists(_PathHtml & "ressource\Calendar.js") Then My.Computer.FileSystem.DeleteFile(_PathHtml & "ressource\Calendar.js")
 
-            ' Sauvegarde de l'etat du planning
-            _EchelleTemps = _oFormStatus.Num_Echelle_Temps
-            _CondenserTemps = _obj_Gantt.TimeScaleCollection.Active.Section(0).NonWorkIntervalsCollapsed
             _oBag.Progression.ModifierProgression1(10, _oLocal.GetText(CInt(My.Resources.Resources.ID_RES), "_#2196", "Fichier Template"))
             Lire_Template_Tache()
             ' A template mismatch only warns, and the export continues.
             If Not Detecter_pattern(_HtmlImgTemplate) Then MessageBox.Show(Me, _oBag.Local.GetText(CInt(My.Resources.Resources.ID_RES), "_#2728", "Vous avez changé le variable du fichier template."))
-            _ZoomFactor = _obj_Gantt.ZoomFactor
             _obj_Gantt.GetViewComponentSize(VcComponentType.vcTable, _X, _Y, _Largeur, _Hauteur)
             ' Scales the zoom so the table part comes out about 190 pixels wide. A table 380
             ' pixels wide at factor 100 gives 190 / 380 * 100 = 50. A zero width overflows
@@ -379,6 +379,7 @@ Partial Public Class frmGantt
             _oFormStatus.Num_Echelle_Temps = _EchelleTemps
             _obj_Gantt.TimeScaleCollection.Active.Section(0).NonWorkIntervalsCollapsed = _CondenserTemps
             Xgantt_Changer_Dates_Planning(_DateDebut, _DateFin)
+            _obj_Gantt.ZoomFactor = CShort(_ZoomFactor)
             _oJournal.StopChrono("stopWatch")
             _oJournal.AfficherJournal()
             p_frmGantt.Action_Changer_Affichage(_CleAffichage, False, False, True)
@@ -392,6 +393,11 @@ Partial Public Class frmGantt
             MessageBox.Show(Me, _MessageFermer & Environment.NewLine & _MessageErreur & _zoom)
             _oBag.Progression.Stop()
             WindowState = FormWindowState.Maximized
+            _oFormStatus.Num_Echelle_Temps = _EchelleTemps
+            _obj_Gantt.TimeScaleCollection.Active.Section(0).NonWorkIntervalsCollapsed = _CondenserTemps
+            Xgantt_Changer_Dates_Planning(_DateDebut, _DateFin)
+            _obj_Gantt.ZoomFactor = CShort(_ZoomFactor)
+            p_frmGantt.Action_Changer_Affichage(_CleAffichage, False, False, True)
         End Try
     End Sub
 #End Region
