@@ -105,6 +105,9 @@ Partial Public Class frmGanttIndus
         If Not oGesT.Charger(e.OldNode.DataField(0)) Then
             MessageBox.Show(_oLocal.GetText(My.Resources.ID_RES, "_#2779", "Tâche inconnue."), "DirectPlanning 2")
             e.ReturnStatus = VcReturnStatus.vcRetStatFalse
+            Me._NodeModifying_cptNode1 = 0
+            Me._NodeModifying_cptNode2 = 0
+            Exit Sub
         End If
         If e.ModificationType = CType(24, VcModificationTypes) Then
             'Recupération de la projection d'origine
@@ -286,7 +289,7 @@ Partial Public Class frmGanttIndus
             Me._TabNodeModifier.Item(0) = sNodeMod
             Me._NodeModifying_cptNode1 = Me._NodeModifying_cptNode1 + 1
             ' The error box is shown once, on the last node of the selection.
-            If Me._NodeModifying_cptNode1 = li_cptSelected Then
+            If Me._NodeModifying_cptNode1 >= li_cptSelected Or li_cptSelected = 0 Then
                 _blnPasse = True
                 MessageBox.Show(_oBag.Local.GetText(My.Resources.ID_RES, "_#2781", "Vous avez tenté de déplacer une tâche sur un emplacement non valide."), _
                                     "DirectPlanning 2", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -359,7 +362,7 @@ Partial Public Class frmGanttIndus
             _oBag.Progression.Titre = _oBag.Local.GetText(My.Resources.ID_RES, "_#2248", "Traitement en cours")
             _oBag.Progression.Start()
             'Geler l'application s'elle ne l'est pas
-            If _blnFormulaire_Geler Then
+            If Not _blnFormulaire_Geler Then
                 Formulaire_Geler_Application(True)
                 _blnUpdateModif = True
             End If
@@ -401,6 +404,7 @@ Partial Public Class frmGanttIndus
             x = _TabNodeModifier.Count
             For Each sNodeMod In _TabNodeModifier
                 _oBag.Progression.ModifierProgression1(CInt((li_indexTab / x) * 100 - 30), _oBag.Local.GetText(My.Resources.ID_RES, "_#2249", "Traitement des tâches"))
+                li_indexTab = li_indexTab + 1
 
                 If blnHist1 Then
 
@@ -553,6 +557,7 @@ Partial Public Class frmGanttIndus
 
                     End If
                     Me._blnPasse = False
+                    _oBag.Progression.Stop()
                     Exit Sub
                 End If
 
