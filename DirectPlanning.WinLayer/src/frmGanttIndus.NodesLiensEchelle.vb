@@ -394,6 +394,7 @@ Creer:
                 objtestlvk.DataField(4) = FormLien.ClasseGestion.Enregistrement.DUREE_LIEN
             Else
                 e.ReturnStatus = VcReturnStatus.vcReturnStatusFailure
+                _oPlanning.Historique.Annuler_Groupe()
             End If
         Else
             e.ReturnStatus = NETRONIC.XGantt.VcReturnStatus.vcReturnStatusFailure
@@ -401,6 +402,7 @@ Creer:
             _oPlanning.Historique.Annuler_Groupe()
         End If
 
+        FormLien.Dispose()
     End Sub
 
     Private Sub obj_gantt_VcLinkCreated(ByVal sender As Object, ByVal e As NETRONIC.XGantt.VcLinkCreatedEventArgs) Handles obj_gantt.VcLinkCreated
@@ -527,8 +529,10 @@ Creer:
                 Formulaire_Geler_Application(False)
             End If
 
+            Form.Dispose()
             Return True
         Else
+            Form.Dispose()
             Return False
         End If
     End Function
