@@ -20,6 +20,9 @@ Public Class frmGestionFichierJoursFerie
 
     Private _obag As claBag
     Private _oPlanning As ClaAppPlanning
+    ' The window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeCalendrier As System.Drawing.Icon
     Private _xmlDoc As XmlDocument
     Private _strFichier As String
     Private _eModeSaisie As eModeSaisie
@@ -56,18 +59,22 @@ Public Class frmGestionFichierJoursFerie
             ' is in use.
             Dim xmlRead As XmlReader = New XmlTextReader(p_Fichier)
             _xmlDoc = New XmlDocument()
-            _xmlDoc.Load(xmlRead)
-            xmlRead.Close()
+            Try
+                _xmlDoc.Load(xmlRead)
+            Finally
+                xmlRead.Close()
+            End Try
             xmlRead = Nothing
             _strFichier = p_Fichier
-        ElseIf p_ModeSaisie <> eModeSaisie.Creation Then
+        Else
             _xmlDoc = f_Creation_Xml_Vide()
         End If
 
         _eModeSaisie = p_ModeSaisie
         Call f_Charger_Grille()
 
-        Me.Icon = Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        If _oIconeCalendrier Is Nothing Then _oIconeCalendrier = Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        Me.Icon = _oIconeCalendrier
         Me.Formulaire_Agencer()
     End Sub
 
@@ -112,7 +119,10 @@ Public Class frmGestionFichierJoursFerie
         itm = New cboItem(_obag.Local.GetText(My.Resources.ID_RES, "_#3036", "Espagne"), "Spain")
         cbo_Pays.Items.Add(itm)
 
-        cbo_Pays.SelectedValue = "France"
+        ' SelectedValue needs a DataSource, so the default country is selected by its index.
+        For ia As Integer = 0 To cbo_Pays.Items.Count - 1
+            If CType(cbo_Pays.Items(ia), cboItem).Valeur = "French" Then cbo_Pays.SelectedIndex = ia
+        Next
 
     End Sub
 
@@ -226,9 +236,10 @@ Public Class frmGestionFichierJoursFerie
             If Not (s.StartsWith("x_")) Then
                 s = "x_" & s
             End If
-            Call f_Add_Jour(_xmlDoc, xmlNodeElemDecl, CStr(s), CStr(dr("Libelle")), CDate(dr("date")))
+            Call f_Add_Jour(_xmlDoc, xmlNodeElemDecl, CStr(s), Convert.ToString(dr("Libelle")), CDate(dr("date")))
         Next
 
+        Directory.CreateDirectory(Path.GetDirectoryName(strFichier))
         _xmlDoc.Save(strFichier)
 
         ' DialogResult is set before Close so the caller can tell that the file was saved.
