@@ -127,14 +127,12 @@ Partial Public Class frmHistogrammeCharge
             If (p_selection = 2) Then
 
                 'tri des ressources
-                Dim t_sortedList As New SortedList(Of Integer, String)
+                Dim t_sortedList As New SortedList(Of Tuple(Of Integer, String, Integer, String), String)
                 For Each t_code_ressource In trv_Ressource.Ressource_SelectedList
                     t_RowRessource = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(t_code_ressource)
-                    ' The key is group ORDRE * 1000 + resource ORDRE, for example group 3 and
-                    ' resource 12 give 3012. Resource ORDRE must stay below 1000 or groups
-                    ' interleave. Two resources with the same key make Add throw, which ends
-                    ' in the export error message.
-                    t_sortedList.Add(t_RowRessource.GROUPE_RESSOURCERow.ORDRE * 1000 + t_RowRessource.ORDRE, t_RowRessource.COD_RESSOURCE)
+                    ' The key is the group ORDRE and code, then the resource ORDRE and code, so the
+                    ' list is sorted by group and then by resource.
+                    t_sortedList.Add(Tuple.Create(CInt(t_RowRessource.GROUPE_RESSOURCERow.ORDRE), t_RowRessource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, CInt(t_RowRessource.ORDRE), t_RowRessource.COD_RESSOURCE), t_RowRessource.COD_RESSOURCE)
                 Next
 
                 'ajout des ressources dans la collection
@@ -293,7 +291,7 @@ Partial Public Class frmHistogrammeCharge
                 ' whatever rows were written.
                 ExcelApp.visible = True
                 ExcelApp.ScreenUpdating = True
-                If ExcelApp.WindowState = 2 Then ExcelApp.WindowState = 0
+                If ExcelApp.WindowState = -4140 Then ExcelApp.WindowState = -4143
             Catch ex2 As Exception
                 'sinon laisse l'application sans changer l'état
             End Try
