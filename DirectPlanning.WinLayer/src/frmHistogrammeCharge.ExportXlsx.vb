@@ -94,7 +94,10 @@ Partial Public Class frmHistogrammeCharge
             "|*." & l_strExtension & "|" & _oBag.Local.GetText(RES.ID_RES, "_#1309", "Tous les fichiers", New String() {}) & " (*.*)|*.*"
             .FilterIndex = 1
             .RestoreDirectory = True
-            If .ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+            If .ShowDialog <> System.Windows.Forms.DialogResult.OK Then
+                Me.Cursor = System.Windows.Forms.Cursors.Default
+                Exit Sub
+            End If
 
         End With
 
@@ -146,17 +149,14 @@ Partial Public Class frmHistogrammeCharge
 
                 'affectation du code des ressources sélectionnées à un Collection
                 Dim l_codressource As String
-                Dim l_oSLressourceselectionnee As New SortedList(Of Integer, String)
+                Dim l_oSLressourceselectionnee As New SortedList(Of Tuple(Of Integer, String, Integer, String), String)
 
                 For Each l_codressource In trv_Ressource.Ressource_SelectedList
 
                     l_Ressource = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_codressource)
-                    ' The key is the group ORDRE times 1000 plus the resource ORDRE, so the list
-                    ' is sorted by group and then by resource. For example, group 2 with resource
-                    ' 15 gives 2015. A resource ORDRE of 1000 or more overlaps the next group's
-                    ' keys. Two resources with the same key make Add throw, which ends the export
-                    ' in the Catch below.
-                    l_oSLressourceselectionnee.Add(l_Ressource.GROUPE_RESSOURCERow.ORDRE * 1000 + l_Ressource.ORDRE, l_Ressource.COD_RESSOURCE)
+                    ' The key is the group ORDRE and code, then the resource ORDRE and code, so the
+                    ' list is sorted by group and then by resource.
+                    l_oSLressourceselectionnee.Add(Tuple.Create(CInt(l_Ressource.GROUPE_RESSOURCERow.ORDRE), l_Ressource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, CInt(l_Ressource.ORDRE), l_Ressource.COD_RESSOURCE), l_Ressource.COD_RESSOURCE)
 
                 Next
 
