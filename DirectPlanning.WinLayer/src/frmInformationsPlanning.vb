@@ -17,7 +17,7 @@ Partial Public Class frmInformationsPlanning
     ''' builds the controls. It always returns True.
     ''' </summary>
     Public Function Formulaire_Configurer()
-        ' Localiser must run before Initialiser, because Initialiser overwrites lib_Version.Text
+        ' Localiser must run before Initialiser, because Initialiser overwrites lib_BaseDonnees.Text
         ' depending on the planning mode.
         Formulaire_Localiser()
         Formulaire_Initialiser()
@@ -95,7 +95,7 @@ Partial Public Class frmInformationsPlanning
             txt_BaseDonnees.Left += txt_BaseDonnees.Width - txt_BaseDonnees.BoxWidth
             txt_BaseDonnees.Width = txt_BaseDonnees.BoxWidth
             txt_BaseDonnees.BoxText = _oPlanning.FileInfo.HostName & ":" & _oPlanning.FileInfo.FilePath
-            lib_Version.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2091", "Base de données")
+            lib_BaseDonnees.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2091", "Base de données")
         Else
             txt_BaseDonnees.LbtnVisible = True
             ' A blank path means the plan has never been saved, so there is no folder to open and
@@ -108,7 +108,7 @@ Partial Public Class frmInformationsPlanning
             Else
                 txt_BaseDonnees.BoxText = _oPlanning.FileInfo.FilePath
             End If
-            lib_Version.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2098", "Fichier source")
+            lib_BaseDonnees.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#2098", "Fichier source")
         End If
     End Sub
 

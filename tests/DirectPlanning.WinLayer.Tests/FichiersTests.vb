@@ -47,7 +47,7 @@ Public Class FichiersTests
         Assert.Equal(New FileInfo(_oWin.Argument_Fichier).Length \ 1024, CLng(Val(f_Membre(Of Object)(l_frm, "txt_Taille").BoxText)))
         Assert.Contains(CStr(Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information, eSousChapitreSysRegistre_Information.Base, eCleSysRegistre_Information_Base.NomPlanning)), l_frm.Text)
         ' Le fichier source, ouvert en consultation, n'est pas montré comme une base
-        Assert.Equal("Fichier source", f_Membre(Of Label)(l_frm, "lib_Version").Text)
+        Assert.Equal("Fichier source", f_Membre(Of Label)(l_frm, "lib_BaseDonnees").Text)
         Assert.Equal(Planning.FileInfo.FilePath, f_Membre(Of Object)(l_frm, "txt_BaseDonnees").BoxText)
     End Sub
 
