@@ -70,6 +70,10 @@ Public Class frmListeCalendriers
     Private _blnActualisePlanning As Boolean
     Private _blnActionEnCours As Boolean
 
+    ' The window icon is made once and shared by every instance, so opening the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeListe As System.Drawing.Icon
+
     Public ReadOnly Property Actualise_Planning() As Boolean
         Get
             Return _blnActualisePlanning
@@ -103,7 +107,8 @@ Public Class frmListeCalendriers
 
         lbl_Annee.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#1473", "Année :", New String() {})
 
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.liste_calendriers16.GetHicon)
+        If _oIconeListe Is Nothing Then _oIconeListe = System.Drawing.Icon.FromHandle(My.Resources.Images.liste_calendriers16.GetHicon)
+        Me.Icon = _oIconeListe
 
     End Sub
 
@@ -276,25 +281,29 @@ Public Class frmListeCalendriers
         If _blnActionEnCours Then Return
         _blnActionEnCours = True
 
-        Me.Cursor = Cursors.WaitCursor
-        mFormulaire = New frmCalendrierUnique(_oBag, _oPlanning)
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            mFormulaire = New frmCalendrierUnique(_oBag, _oPlanning)
 
-        mFormulaire.Formulaire_Configurer(_ModeSaisie, CType(p_Code, String), New DateTime(_oAnneCourante, 01, 01))
-        Me.Cursor = Cursors.Default
+            mFormulaire.Formulaire_Configurer(_ModeSaisie, CType(p_Code, String), New DateTime(_oAnneCourante, 01, 01))
+            Me.Cursor = Cursors.Default
 
-        mFormulaire.ShowDialog()
+            mFormulaire.ShowDialog()
 
-        If CBool(mFormulaire.Actualise_Planning) = True Then
-            Call f_Remplir_Datatable()
-            gri_Liste.Select(lCurrentRow)
-        End If
+            If CBool(mFormulaire.Actualise_Planning) = True Then
+                Call f_Remplir_Datatable()
+                gri_Liste.Select(lCurrentRow)
+            End If
 
-        ' Overwritten after each dialog, so Actualise_Planning only reflects the most recent edit.
-        _blnActualisePlanning = CBool(mFormulaire.Actualise_Planning)
-        ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
-        mFormulaire.Dispose()
-        mFormulaire = Nothing
-        _blnActionEnCours = False
+            ' Accumulated over the dialogs, so Actualise_Planning reflects any edit made since the list opened.
+            _blnActualisePlanning = _blnActualisePlanning OrElse CBool(mFormulaire.Actualise_Planning)
+        Finally
+            Me.Cursor = Cursors.Default
+            ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
+            If mFormulaire IsNot Nothing Then mFormulaire.Dispose()
+            mFormulaire = Nothing
+            _blnActionEnCours = False
+        End Try
 
     End Sub
 
