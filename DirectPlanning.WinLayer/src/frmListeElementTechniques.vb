@@ -218,19 +218,21 @@ Public Class frmListeElementTechniques
 
     Protected Overrides Sub Action_Modifier(ByVal p_Dupliquer As Boolean, ByVal p_Code As Object)
         Dim frmModif As New frmDetailElementTech(_oBag, _oPlanning, Nothing, New claPaletteDP())
+        Dim blnConfigure As Boolean
         ' Read-only mode wins over the duplicate flag.
         If _blnModeConsultation Then
-            frmModif.Formulaire_Configurer(eModeSaisie.Consultation, _intNumElement, p_Code)
+            blnConfigure = frmModif.Formulaire_Configurer(eModeSaisie.Consultation, _intNumElement, p_Code)
         ElseIf p_Dupliquer Then
-            frmModif.Formulaire_Configurer(eModeSaisie.Dupliquer, _intNumElement, p_Code)
+            blnConfigure = frmModif.Formulaire_Configurer(eModeSaisie.Dupliquer, _intNumElement, p_Code)
         Else
-            frmModif.Formulaire_Configurer(eModeSaisie.Modifier, _intNumElement, p_Code)
+            blnConfigure = frmModif.Formulaire_Configurer(eModeSaisie.Modifier, _intNumElement, p_Code)
         End If
 
-        If frmModif.ShowDialog(Me) = DialogResult.OK Then
-            ' This replaces the flag instead of adding to it, so a later OK edit without a display
-            ' change clears an earlier True.
-            _blnActualisePlanning = frmModif.ActualiseAffichage
+        ' A form whose configuration failed is not shown.
+        If blnConfigure AndAlso frmModif.ShowDialog(Me) = DialogResult.OK Then
+            ' This adds to the flag instead of replacing it, so a later OK edit without a display
+            ' change keeps an earlier True.
+            _blnActualisePlanning = _blnActualisePlanning OrElse frmModif.ActualiseAffichage
         End If
 
         gri_Liste.Refresh()
