@@ -211,13 +211,15 @@ Partial Public Class frmListeEntites
                     If oclaConfigEntite.Enregistrement("FLAG_LIAISON_ENTITE_" & intBcl.ToString) = True Then
 
                         Dim oclaConfigLiaison As New claAppGestionConfigEntite(_oBag, _oPlanning)
-                        oclaConfigEntite.Lecture_Seule = True
+                        oclaConfigLiaison.Lecture_Seule = True
                         If oclaConfigLiaison.Charger(intBcl) Then
                             oCol = _tabListeColonnes.Find(_oPlanning.dsEntite.ENTITE.Columns("COD_ENTITE_LIEE_" & intBcl.ToString).ColumnName)
                             oCol.strTitre = oclaConfigLiaison.Enregistrement.LABEL_COD_ENTITE
                             ' The column is as wide as its header text plus 15 pixels, so the
                             ' linked entity's label is never cut off.
-                            oCol.intWidth = CInt(Me.CreateGraphics.MeasureString(oCol.strTitre, Me.gri_Liste.HeaderFont).Width + 15)
+                            Using oGraphics As System.Drawing.Graphics = Me.CreateGraphics()
+                                oCol.intWidth = CInt(oGraphics.MeasureString(oCol.strTitre, Me.gri_Liste.HeaderFont).Width + 15)
+                            End Using
                             oCol.blnModifiable = True
                             oCol.blnAutoSize = False
                             _tabListeColonnes.Set_Ordre_Colonne(oCol, shtNbColVis)
