@@ -369,6 +369,7 @@ Public Class frmListeJoursType
                 End If
             End If
 
+            lfrm_Detail.Dispose()
             lfrm_Detail = Nothing
         End If
     End Sub
@@ -381,7 +382,11 @@ Public Class frmListeJoursType
         lfrm_Detail = New frmDetailJourType(_oBag, _oPlanning, Nothing)
         ' Same category as the permanent filter, so a new day appears in this list.
         lfrm_Detail.Categorie = eJourType.CAP
-        lfrm_Detail.Formulaire_Configurer(eModeSaisie.Creation, "")
+        ' A day that cannot be created closes the detail form, which is then not shown.
+        If Not lfrm_Detail.Formulaire_Configurer(eModeSaisie.Creation, "") Then
+            lfrm_Detail.Dispose()
+            Exit Sub
+        End If
         If lfrm_Detail.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
             For lint_Index = 0 To _dv_Liste.Count - 1
@@ -397,6 +402,7 @@ Public Class frmListeJoursType
             gri_Liste.Refresh()
         End If
 
+        lfrm_Detail.Dispose()
         lfrm_Detail = Nothing
     End Sub
 
@@ -435,7 +441,7 @@ Public Class frmListeJoursType
         lfrm_EmploiJourType = New frmCasEmploiCalendrier(_oBag, _oPlanning)
 
         ' Usage is shown only when a row with a code is current. The form is disposed either way.
-        If gri_Liste(gri_Liste.CurrentRowIndex, 0).ToString.Trim.Length > 0 Then
+        If gri_Liste.CurrentRowIndex >= 0 AndAlso gri_Liste(gri_Liste.CurrentRowIndex, 0).ToString.Trim.Length > 0 Then
             lfrm_EmploiJourType.Formulaire_Configurer(_ModeSaisie, eTypeEmploi.Jour_Type, gri_Liste(gri_Liste.CurrentRowIndex, 0).ToString)
             lfrm_EmploiJourType.ShowDialog()
         End If
