@@ -423,6 +423,9 @@ Public Class frmListeJoursTypeV2
                 Formulaire_Raffraichir_Liste(Nothing)
                 gri_Liste.Refresh()
                 _ClaJourType.Decharger()
+            Else
+                _ClaJourType.Annuler()
+                _ClaJourType.Decharger()
             End If
 
         End If
@@ -441,7 +444,7 @@ Public Class frmListeJoursTypeV2
 
         frm = New frmCasEmploiCalendrier(_oBag, _oPlanning)
         ' A blank code opens nothing, but the window is still created and then disposed.
-        If gri_Liste.Item(gri_Liste.CurrentRowIndex, 0).ToString.Trim.Length > 0 Then
+        If gri_Liste.CurrentRowIndex >= 0 AndAlso gri_Liste.Item(gri_Liste.CurrentRowIndex, 0).ToString.Trim.Length > 0 Then
 
             frm.Formulaire_Configurer(_ModeSaisie, eTypeEmploi.Jour_Type, gri_Liste.Item(gri_Liste.CurrentRowIndex, 0).ToString)
             frm.ShowDialog()
