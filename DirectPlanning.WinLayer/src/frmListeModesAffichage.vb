@@ -356,7 +356,7 @@ Public Class frmListeModesAffichage
                 _SaisieEnregistree = True
 
                 ' Flagger la ligne qui a été modifiée si elle n'a pas été préalablement flaggée
-                If Not _ListeAffichagesActifs.Contains(lCleAffichage) Then
+                If Not _ListeAffichagesModifies.Contains(lCleAffichage) Then
                     _ListeAffichagesModifies.Add(lCleAffichage)
                 End If
 
