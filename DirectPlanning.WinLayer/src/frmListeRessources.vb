@@ -26,8 +26,7 @@ Public Class frmListeRessources
 
 #Region "Formulaire"
     Public Function Formulaire_Configurer(ByVal p_Mode As eModeSaisie, ByRef p_strCode As String) As Boolean
-        Formulaire_Configurer(p_Mode, p_strCode, 0)
-        Return True
+        Return Formulaire_Configurer(p_Mode, p_strCode, 0)
     End Function
 
     ''' <summary>
@@ -535,6 +534,7 @@ Public Class frmListeRessources
             _SaisieEnregistree = True
         End If
 
+        m_oFrm.Dispose()
         m_oFrm = Nothing
     End Sub
 
@@ -552,6 +552,7 @@ Public Class frmListeRessources
             _SaisieEnregistree = True
             _blnActualisePlanning = True
         End If
+        m_oFrm.Dispose()
         m_oFrm = Nothing
     End Sub
 
