@@ -31,7 +31,7 @@ Partial Class frmListeSemainesType
         '
         'btn_Fermer
         '
-        Me.btn_Fermer.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btn_Fermer.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btn_Fermer.Location = New System.Drawing.Point(1046, 7)
         '
         'grf_Liste
