@@ -275,6 +275,10 @@ Public Class frmListeSemainesType
             'Récupérer la valeur de la semaine sélectionnée
             _strCodeSemaineSelectionnee = p_Code
 
+            w_fsem.ClasseGestion.Decharger()
+            w_fsem.Dispose()
+            w_fsem = Nothing
+
             'Fermer le formulaire
             Me.Close()
             Me.DialogResult = Windows.Forms.DialogResult.OK
