@@ -263,6 +263,7 @@ Public Class frmListeUnites_Oeuvre
                 _blnActualisePlanning = True
             End If
         End If
+        Frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -278,6 +279,7 @@ Public Class frmListeUnites_Oeuvre
             Frm.Formulaire_Configurer(Me._ModeSaisie, gri_Liste(intLigne, _IdxColonneCode), 1)
             Frm.ShowDialog(Me)
         End If
+        Frm.Dispose()
     End Sub
 
 #End Region
