@@ -138,7 +138,7 @@ Partial Public Class frmMachinesCompatibles
                 ' mode, or when the user has neither the modification access level nor the
                 ' resource-editing role. Either one of those two is enough to allow editing.
                 Me._blnDroitModification = False
-                If Not Me._blnFormulaireCharger Then Me.Text = Me.Text & Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1380", "(Mode consultation)")
+                If Not Me.Text.EndsWith(Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1380", "(Mode consultation)")) Then Me.Text = Me.Text & Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1380", "(Mode consultation)")
 
             Else
 
@@ -375,7 +375,7 @@ Partial Public Class frmMachinesCompatibles
         Me.rdo_Reglage_1_Tech.Enabled = Me._blnDroitModification
         Me.rdo_Reglage_2_Tech.Enabled = Me._blnDroitModification
 
-        Me.txt_Reglage_Impose.Enabled = Not Me._blnDroitModification
+        Me.txt_Reglage_Impose.Enabled = Me._blnDroitModification
 
     End Sub
 
@@ -388,7 +388,7 @@ Partial Public Class frmMachinesCompatibles
         Me.rdo_Cadence_Plage_1_Tech.Enabled = Me._blnDroitModification
         Me.rdo_Cadence_Plage_2_Tech.Enabled = Me._blnDroitModification
 
-        Me.txt_Cadence_Impose.Enabled = Not Me._blnDroitModification
+        Me.txt_Cadence_Impose.Enabled = Me._blnDroitModification
 
     End Sub
 
