@@ -189,8 +189,11 @@ Partial Public Class frmMachinesCompatibles
 
                 If oclaFamille.Valider Then
                     'on enregistre le changement 
-                    oclaFamille.Enregistrer()
-                    trv_Machines_Compatibles.SelectedNode.Text = strLibFamille
+                    If oclaFamille.Enregistrer() Then
+                        trv_Machines_Compatibles.SelectedNode.Text = strLibFamille
+                    Else
+                        MessageBox.Show(Me, oclaFamille.Dernier_Message, "DirectPlanning 2", MessageBoxButtons.OK)
+                    End If
                 Else
                     MessageBox.Show(Me, oclaFamille.Dernier_Message, "DirectPlanning 2", MessageBoxButtons.OK)
                 End If
@@ -285,26 +288,24 @@ Partial Public Class frmMachinesCompatibles
         'on charge la compatibilité
         oclaActiviteRessourceFamille.Charger(_oclaActivite.Enregistrement.COD_ACTIVITE, drRessource.COD_RESSOURCE)
 
-        If oclaActiviteRessourceFamille.EstCharger Then
-
-            'on désaffecte la ressource
-            oclaActiviteRessourceFamille.Valider()
+        'on désaffecte la ressource
+        If oclaActiviteRessourceFamille.EstCharger AndAlso _
+           oclaActiviteRessourceFamille.Valider() Then
 
             'on vérifie si le groupe existe dans la treeview
             For Each ndTreeSearch In trv_Machine_Disponibles.Nodes
                 If ndTreeSearch.Tag.GetType Is GetType(dsRessource.GROUPE_RESSOURCERow) AndAlso _
                     DirectCast(ndTreeSearch.Tag, dsRessource.GROUPE_RESSOURCERow).COD_GROUPE_RESSOURCE = drRessource.COD_GROUPE_RESSOURCE Then
-                    'on déplace le node dans la treeview 
-                    p_TreeSource.Remove()
-                    ' The node keeps its Tag and Name when moved, so it can be dragged back into a
-                    ' family later without being rebuilt.
-                    ndTreeSearch.Nodes.Add(p_TreeSource)
-                    ndTreeSearch.Expand()
-
                     If oclaActiviteRessourceFamille.Supprimer() Then
                         ' The form-level link instance is unloaded after a delete so it no longer
                         ' holds the removed link.
                         _oclaActiviteRessource.Decharger()
+                        'on déplace le node dans la treeview 
+                        p_TreeSource.Remove()
+                        ' The node keeps its Tag and Name when moved, so it can be dragged back into a
+                        ' family later without being rebuilt.
+                        ndTreeSearch.Nodes.Add(p_TreeSource)
+                        ndTreeSearch.Expand()
                     End If
                     blnCopier = True
 
@@ -314,11 +315,11 @@ Partial Public Class frmMachinesCompatibles
 
             'si le groupe n'existe pas dans la treeview 
             If Not blnCopier Then
-                'on retire le node de la treeview 
-                p_TreeSource.Remove()
                 'on supprime le record
                 If oclaActiviteRessourceFamille.Supprimer() Then
                     _oclaActiviteRessource.Decharger()
+                    'on retire le node de la treeview 
+                    p_TreeSource.Remove()
                 End If
             End If
 
@@ -360,16 +361,15 @@ Partial Public Class frmMachinesCompatibles
         'si l'enregistrement est créé 
         If oclaActiviteRessource.Ajouter(_oclaActivite.Enregistrement.COD_ACTIVITE, drMachine.COD_RESSOURCE, drFamille.ID_ACTIVITE_FAMILLE_RESSOURCE) Then
 
-            If oclaActiviteRessource.Valider Then
-                'on enregistre
-                oclaActiviteRessource.Enregistrer()
+            'on enregistre
+            If oclaActiviteRessource.Valider AndAlso oclaActiviteRessource.Enregistrer() Then
                 'on met à jour la liste des machine compatible en détruisant le dataset 
                 _oclaActiviteRessource.Decharger()
 
                 'on deplace la machine dans la famille destination 
                 p_TreeSource.Remove()
-                ' The node is moved only after validation succeeds, so a rejected link leaves the
-                ' machine in the available list.
+                ' The node is moved only after validation and save succeed, so a rejected link
+                ' leaves the machine in the available list.
                 p_TreeDest.Nodes.Add(p_TreeSource)
                 p_TreeDest.Expand()
             Else
