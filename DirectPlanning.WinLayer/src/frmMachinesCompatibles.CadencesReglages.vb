@@ -446,7 +446,7 @@ Partial Public Class frmMachinesCompatibles
         rdo_Reglage_2_Tech.Enabled = _blnDroitModification And p_Actif And intNbElementTechnique >= 2
         btn_Saisie_Reglage_1_tech.Enabled = False
         btn_Saisie_Reglage_2_Tech.Enabled = False
-        txt_Reglage_Impose.BoxText = String.Empty
+        If Not p_Actif Then txt_Reglage_Impose.BoxText = String.Empty
         txt_Reglage_Impose.Enabled = p_Actif
         _blnFormulaireCharger = True
     End Sub
