@@ -75,6 +75,7 @@ Partial Public Class frmMachinesCompatibles
             End If
             'Sinon il n'est pas possible d'utiliser cette fonction puisque le noeud n'est pas une ressource.
         End If
+        dlg.Dispose()
 
     End Sub
 #End Region
@@ -782,6 +783,7 @@ Partial Public Class frmMachinesCompatibles
                 'Ferme la fenetre 
                 MessageBox.Show(Me, "Internal error : Unable to save the modifications")
                 Me.Close()
+                Exit Sub
             End If
             'Initilaisation de la ressource selectioné
             codeRessourceActuel = String.Empty
@@ -819,6 +821,7 @@ Partial Public Class frmMachinesCompatibles
             theFenetreDetail.Formulaire_Configurer(eModeSaisie.Consultation, txt_Operation.GetCode)
             theFenetreDetail.ShowDialog(Me)
         End If
+        theFenetreDetail.Dispose()
 
     End Sub
 
@@ -830,6 +833,7 @@ Partial Public Class frmMachinesCompatibles
             theFenetreDetail.Formulaire_Configurer(eModeSaisie.Consultation, txt_Unite_Oeuvre.GetCode)
             theFenetreDetail.ShowDialog(Me)
         End If
+        theFenetreDetail.Dispose()
 
     End Sub
 #End Region
@@ -844,7 +848,7 @@ Partial Public Class frmMachinesCompatibles
             MessageBox.Show(strMessage, strTitre, MessageBoxButtons.OK, MessageBoxIcon.Error)
             e.Cancel = True
             txt_Cadence_Impose.BoxBackColor = Drawing.Color.Salmon
-        ElseIf Integer.Parse(txt_Cadence_Impose.Text) = 0 Then
+        ElseIf CDbl(txt_Cadence_Impose.Text) = 0 Then
             txt_Cadence_Impose.BoxBackColor = Drawing.Color.Salmon
             strMessage = _oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#1425", "Une cadence à zéro n'est pas une valeur correcte, elle ne sera pas prise en compte.%/Désirez-vous modifier cette donnée ?")
             If MessageBox.Show(strMessage, strTitre, MessageBoxButtons.YesNo, MessageBoxIcon.Error) = Windows.Forms.DialogResult.Yes Then
