@@ -86,6 +86,8 @@ Partial Public Class frmMain
             Configuration_Menu_Charger()
 
         End If
+        l_FormDlg.Dispose()
+        l_FormDlg = Nothing
         '****************************************************************************
         '  A faire avant le dégel 
         If l_FomulaireGelee = True Then
