@@ -483,7 +483,7 @@ Partial Public Class frmMain
                 _oPlanning.Historique.Ajouter_Groupe( _
                     _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#2163", "Aucun calage de tâche"), _
                     eTypeGroupeHistorique.Parametre, _
-                    eTypeActionGroupeHistorique.DesactiverCalageDroite, _
+                    eTypeActionGroupeHistorique.DesactiverCalageGauche, _
                     Nothing, _
                     Nothing)
             End If
