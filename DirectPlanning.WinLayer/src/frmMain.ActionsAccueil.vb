@@ -239,7 +239,9 @@ Partial Public Class frmMain
                             "DirectPlanning 2",
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Error)
-            Me.Formulaire_Geler_Application(False)
+            If l_Gele Then
+                Me.Formulaire_Geler_Application(False)
+            End If
             Planning_Fermer(False, True)
             Return False
         Else
@@ -541,11 +543,10 @@ Partial Public Class frmMain
             ' colour combo is left unchanged but the display is still switched.
             Dim l_Row_ModeAffichage As dsModeAffichage0.MODE_AFFICHAGERow = _oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(CInt(p_Key))
             If Not l_Row_ModeAffichage Is Nothing Then
-                ' This tests the colour zone of the display that is still active, not the new
-                ' row. Action_Changer_Affichage further down is what replaces it. When the
-                ' current display colours by COD_RESSOURCE, the new display's zone is ignored
-                ' and COD_RESSOURCE_1 is used.
-                If _frmGantt.FormStatus.AffichageActif.Enregistrement.ZONE_COULEUR_TACHE = "COD_RESSOURCE" Then
+                ' This tests the colour zone of the new row, not the display that is still
+                ' active. Action_Changer_Affichage further down is what replaces it. When the
+                ' new display colours by COD_RESSOURCE, COD_RESSOURCE_1 is used.
+                If l_Row_ModeAffichage.ZONE_COULEUR_TACHE = "COD_RESSOURCE" Then
                     l_zon = New claStrDonnee("COD_RESSOURCE_1")
                 Else
                     l_zon = New claStrDonnee(l_Row_ModeAffichage.ZONE_COULEUR_TACHE)
