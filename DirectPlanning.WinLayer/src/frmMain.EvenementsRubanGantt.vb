@@ -61,19 +61,21 @@ Partial Public Class frmMain
                 'Si on change la durée de la période ou si on force l'actualisation
                 'Alors on selectionne les boutons appropriés
                 '-------------------------------------------
-                _Nodes = _frmGantt.Gantt.NodeCollection
-                ' Fills the collection with the currently selected nodes. Their count (none, one,
-                ' several) decides which ribbon selection menus are enabled.
-                _Nodes.SelectNodes(VcSelectionType.vcSelected)
+                If _frmGantt IsNot Nothing Then
+                    _Nodes = _frmGantt.Gantt.NodeCollection
+                    ' Fills the collection with the currently selected nodes. Their count (none, one,
+                    ' several) decides which ribbon selection menus are enabled.
+                    _Nodes.SelectNodes(VcSelectionType.vcSelected)
 
-                If _Nodes.Count = 0 Then            ' Aucune sélectionnée
-                    Menu_Ruban_Selection_Tache_Unique(False)
-                    Configuration_Menu_Parcourir(False)
-                ElseIf _Nodes.Count = 1 Then        ' Une sélectionnée
-                    Menu_Ruban_Selection_Tache_Unique(True)
-                Else                                ' Plusieurs sélectionnées
-                    Menu_Ruban_Selection_Tache_Unique(False)
-                    Menu_Ruban_Selection_Tache_Multiple(True)
+                    If _Nodes.Count = 0 Then            ' Aucune sélectionnée
+                        Menu_Ruban_Selection_Tache_Unique(False)
+                        Configuration_Menu_Parcourir(False)
+                    ElseIf _Nodes.Count = 1 Then        ' Une sélectionnée
+                        Menu_Ruban_Selection_Tache_Unique(True)
+                    Else                                ' Plusieurs sélectionnées
+                        Menu_Ruban_Selection_Tache_Unique(False)
+                        Menu_Ruban_Selection_Tache_Multiple(True)
+                    End If
                 End If
 
                 ' #2137   Application des modifications 
@@ -102,7 +104,7 @@ Partial Public Class frmMain
                     '#2139	Actualisation des tâches.
                     _oBag.Progression.ModifierProgression1(25, _oBag.Local.GetText(My.Resources.ID_RES, "_#2139", "Actualisation des tâches."))
                     MDI_Raffraichir_Affichage(True)
-                ElseIf _oPlanning.Type_Planning <> eTypePlanning.Consultation Then
+                ElseIf _oPlanning.Type_Planning <> eTypePlanning.Consultation AndAlso _frmGantt IsNot Nothing Then
                     ' On vérifie la taille de l'unité
                     If _frmGantt.getGantt.TimeUnitsPerStep <> _
                     _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General,
