@@ -284,30 +284,31 @@ Partial Public Class frmMain
 #Region "Changement de machine"
     Private Sub f_Nouveau_Picker(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtEdition_Deplacer_Vers_Machine.Click
         'Creer un filtre excel pour selectionner une machine ou une ressource
-        Dim l_frm As frmPickerRessource = New frmPickerRessource(Me._oBag, Me._oPlanning)
-        With l_frm
-            .FiltreGrille = ""
-            .ds_ListeCodes = Me._oPlanning.dsRessource
+        Using l_frm As frmPickerRessource = New frmPickerRessource(Me._oBag, Me._oPlanning)
+            With l_frm
+                .FiltreGrille = ""
+                .ds_ListeCodes = Me._oPlanning.dsRessource
 
-            .Nom_DataTable = "RESSOURCE"
-            .Nom_Colonne_Code = "COD_RESSOURCE"
-            .Nom_Colonne_Libelle = "LIB_RESSOURCE"
+                .Nom_DataTable = "RESSOURCE"
+                .Nom_Colonne_Code = "COD_RESSOURCE"
+                .Nom_Colonne_Libelle = "LIB_RESSOURCE"
 
-            ' The picker opens with the current task's machine preselected.
-            .Code_Initial = Me._frmGantt.getCurrent_Tache.COD_RESSOURCE
+                ' The picker opens with the current task's machine preselected.
+                .Code_Initial = Me._frmGantt.getCurrent_Tache.COD_RESSOURCE
 
-            .Options_Visible = False
-            .Titre = Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1325", "Liste de sélection des machines")
+                .Options_Visible = False
+                .Titre = Me._oBag.Local.GetText(My.Resources.ID_RES, "_#1325", "Liste de sélection des machines")
 
-            .Formulaire_Configurer()
-            .Location = New Point(0, 0)
-            .Codes_Filtrer_Liste()
-            If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso .Code_Choisi.Length > 0 Then
-                ' Only the first chosen code is used, so the tasks move to a single machine.
-                Dim l_Machine As String = .Code_Choisi(0)
-                Me._frmGantt.Action_Nodes_Deplacer_vers_Machine(l_Machine)
-            End If
-        End With
+                .Formulaire_Configurer()
+                .Location = New Point(0, 0)
+                .Codes_Filtrer_Liste()
+                If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso .Code_Choisi.Length > 0 Then
+                    ' Only the first chosen code is used, so the tasks move to a single machine.
+                    Dim l_Machine As String = .Code_Choisi(0)
+                    Me._frmGantt.Action_Nodes_Deplacer_vers_Machine(l_Machine)
+                End If
+            End With
+        End Using
     End Sub
 #End Region
 
