@@ -212,6 +212,7 @@ Partial Public Class frmMain
         rbtAccueil_ModeCreation_Lien.SmallImage = My.Resources.Images.mode_lien16
         rbtAller_Debut_Planification.Visible = True
         rbtAller_Fin_Planification.Visible = True
+        rbt_Terminer_Taches.Visible = True
       End If
     Else
       ' With no plan, the two toggles are unchecked as well as disabled.
@@ -219,6 +220,7 @@ Partial Public Class frmMain
       rbtAccueil_Mise_Evidence.Checked = False
       rbtAller_Debut_Planification.Visible = True
       rbtAller_Fin_Planification.Visible = True
+      rbt_Terminer_Taches.Visible = True
     End If
 
     ' These are set whatever the open state. Finishing tasks is refused only in read-only mode, so
@@ -336,6 +338,8 @@ Partial Public Class frmMain
     rckAffichage_Liens_Directs.Enabled = Planning_Ouvert
     If Planning_Ouvert AndAlso _oPlanning.Type_Planning = eTypePlanning.CalendrierTaches Then
       rckAffichage_Liens_Directs.Visible = False
+    Else
+      rckAffichage_Liens_Directs.Visible = True
     End If
     rckAffichage_Messages_Alerte.Enabled = Planning_Ouvert
     rckAffichage_Temps_Condenser.Enabled = Planning_Ouvert
