@@ -498,4 +498,38 @@ Public Class CalendrierTests
 
 #End Region
 
+    <Fact>
+    Public Sub J56_Machine_Sans_Calendrier_Signalee_Et_Les_Suivantes_Traitees()
+        Dim l_colCalendriers As New List(Of String)
+
+        ' La première machine de l'arbre n'a pas de calendrier : elle est signalée au rapport, les
+        ' suivantes reçoivent le lundi 5 janvier chômé
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Lots"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierTraitementLot Then
+                           Dim l_oArbre As VSTriStateTreeview = f_Membre(Of VSTriStateTreeview)(l_oForm, "trv_List")
+                           Dim l_colMachines As List(Of dsRessource.RESSOURCERow) = l_oArbre.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).
+                               Select(Function(n) _frmMain.Planning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(CStr(n.Tag))).ToList
+                           l_colCalendriers.AddRange(l_colMachines.Skip(1).Select(Function(r) r.COD_CALENDRIER))
+                           l_colMachines(0).COD_CALENDRIER = String.Empty
+                           f_Membre(Of RadioButton)(l_oForm, "rdo_Action_Modif_Jour_Type").Checked = True
+                           f_Saisir_Date(f_Membre(Of VSDateTimeBox)(l_oForm, "dat_debut"), LUNDI)
+                           f_Saisir_Date(f_Membre(Of VSDateTimeBox)(l_oForm, "dat_fin"), LUNDI)
+                           f_Bouton_Droit(f_Membre(Of VSTextBox)(l_oForm, "txt_Selection"))
+                           f_Membre(Of Button)(l_oForm, "btn_Execute").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmListeJoursTypeV2 Then
+                           f_Selectionner_Ligne(l_oForm, "COD_JOUR_TYPE", "CHOME")
+                           f_Membre(Of Button)(l_oForm, "btn_Selectionner").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmRapportFinal", _colFenetres)
+        Assert.NotEmpty(l_colCalendriers)
+        For Each l_strCalendrier As String In l_colCalendriers
+            Assert.False(f_Travaille(l_strCalendrier, LUNDI.AddHours(10)))
+        Next
+    End Sub
+
 End Class
