@@ -532,4 +532,42 @@ Public Class CalendrierTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub J56_Annee_Supprimee_Par_Lot_Sans_La_Premiere_Semaine_De_L_Annee_Suivante()
+        ' TOUR1 a l'année 2027, dont la première semaine (lundi 4 janvier 2027) est fermée
+        Dim l_dteSemaine2027 As New Date(2027, 1, 4)
+        f_Ajouter_Semaine_Fermee()
+        With _frmMain.Planning.dsCalendrier
+            If .CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE("TOUR1", 2027) Is Nothing Then
+                Dim l_oAnnee As dsCalendrier.CALENDRIER_ANNEERow = .CALENDRIER_ANNEE.NewCALENDRIER_ANNEERow
+                l_oAnnee.ItemArray = .CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE("TOUR1", 2026).ItemArray
+                l_oAnnee.ANNEE = 2027
+                .CALENDRIER_ANNEE.AddCALENDRIER_ANNEERow(l_oAnnee)
+            End If
+            Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = .CALENDRIER_SEMAINE.NewCALENDRIER_SEMAINERow
+            l_oSemaine.COD_CALENDRIER = "TOUR1"
+            l_oSemaine.DATE_DEBUT_SEMAINE = l_dteSemaine2027
+            l_oSemaine.COD_SEMAINE_TYPE_HEBDO = "FERMEE"
+            l_oSemaine.FLAG_SEMAINE_TYPE_HEBDO_ACTIVE = True
+            l_oSemaine.FLAG_SEMAINE_EXCEPTIONNELLE_ACTIVE = False
+            .CALENDRIER_SEMAINE.AddCALENDRIER_SEMAINERow(l_oSemaine)
+        End With
+
+        ' Suppression par lot de l'année 2026 de toutes les machines
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Lots"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierTraitementLot Then
+                           f_Membre(Of RadioButton)(l_oForm, "rdo_Action_Supprime_Annuelle").Checked = True
+                           f_Membre(Of TextBox)(l_oForm, "txt_Annee").Text = "2026"
+                           f_Membre(Of Button)(l_oForm, "btn_Execute").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Null(_frmMain.Planning.dsCalendrier.CALENDRIER_ANNEE.FindByCOD_CALENDRIERANNEE("TOUR1", 2026))
+        ' La semaine fermée de 2027 reste
+        Assert.NotNull(_frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE("TOUR1", l_dteSemaine2027))
+    End Sub
+
 End Class
