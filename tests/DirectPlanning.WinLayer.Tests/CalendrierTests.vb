@@ -570,4 +570,38 @@ Public Class CalendrierTests
         Assert.NotNull(_frmMain.Planning.dsCalendrier.CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE("TOUR1", l_dteSemaine2027))
     End Sub
 
+    <Fact>
+    Public Sub J52_Planning_Replanifie_Apres_Un_Second_Calendrier_Sans_Changement()
+        Dim l_oTache As dsTache.TACHERow = _frmMain.Planning.dsTache.TACHE.FindByID_TACHE(2)
+        Dim l_blnPremier As Boolean = True
+
+        ' Le lundi 5 janvier de TOUR1 devient chômé ; puis le calendrier de FRAISE1 est ouvert et
+        ' fermé sans changement
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Detail"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmListeCalendriers Then
+                           f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "TOUR1")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
+                           f_Selectionner_Ligne(l_oForm, "COD_CALENDRIER", "FRAISE1")
+                           f_Membre(Of ToolStripButton)(l_oForm, "ts_btn_Calendrier").PerformClick()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf l_oForm Is frmCalendrierUnique Then
+                           If l_blnPremier Then
+                               l_blnPremier = False
+                               Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                               Dim l_oMenu As ToolStripMenuItem = f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "J1_LIB")).
+                                   Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Modifier Jour Type")
+                               l_oMenu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = "CHOME").PerformClick()
+                           End If
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.False(l_blnPremier)
+        Assert.False(f_Travaille("TOUR1", LUNDI.AddHours(15)))
+        ' Le planning est replanifié : la tâche commencée de TOUR1 quitte le lundi chômé
+        Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
+    End Sub
+
 End Class
