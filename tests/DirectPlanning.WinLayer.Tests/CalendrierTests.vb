@@ -604,4 +604,24 @@ Public Class CalendrierTests
         Assert.True(l_oTache.DATE_DEBUT_TACHE >= LUNDI.AddDays(1))
     End Sub
 
+    <Fact>
+    Public Sub J51_Annee_Effacee_Puis_Entree_Garde_L_Annee_Affichee()
+        Dim l_intAnnee As Integer = 0
+
+        ' L'utilisateur efface l'année du calendrier général, puis appuie sur Entrée
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Generale"),
+                   Sub(l_oForm As Form)
+                       l_intAnnee = f_Membre(Of Integer)(l_oForm, "_oAnneeCourante")
+                       Dim l_oAnnee As TextBox = f_Membre(Of TextBox)(l_oForm, "txt_Annee")
+                       l_oAnnee.Text = String.Empty
+                       GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oAnnee, New Object() {New KeyEventArgs(Keys.Enter)})
+                       Assert.Equal(l_intAnnee, f_Membre(Of Integer)(l_oForm, "_oAnneeCourante"))
+                       l_oAnnee.Text = CStr(l_intAnnee)
+                       f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.NotEqual(0, l_intAnnee)
+    End Sub
+
 End Class
