@@ -488,4 +488,40 @@ Public Class ConfigurationTests
         Assert.False(CBool(_oBag.UserGlobalSettings.Get_Valeur(eUserGlobalSettings.AutoCheckUpdate)))
     End Sub
 
+
+    <Fact>
+    Public Sub J64_Mode_Affichage_Actif_Modifie_Le_Gantt_Suit()
+        ' Une copie du mode standard, choisie dans le ruban
+        f_Repondre(Sub() f_Cliquer("rbtConfiguration_Affichage"),
+                   Sub(p_oForm)
+                       If TypeOf p_oForm Is frmListeModesAffichage Then
+                           f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Dupliquer").PerformClick()
+                           f_Membre(Of Button)(p_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf p_oForm Is frmDetailModeAffichage Then
+                           f_Membre(Of VSTextBox)(p_oForm, "txt_Lib").BoxText = "Vue atelier"
+                           f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                       End If
+                   End Sub)
+        Dim l_oListe As RibbonComboBox = f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Affichage")
+        f_Repondre(Sub() GetType(RibbonComboBox).GetMethod("f_Choisir", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oListe, New Object() {l_oListe.DropDownItems.First(Function(i) i.Text = "Vue atelier")}))
+
+        ' Le mode actif modifié (texte « Très grand ») : le Gantt montre aussitôt ses barres plus hautes
+        f_Repondre(Sub() f_Cliquer("rbtConfiguration_Affichage"),
+                   Sub(p_oForm)
+                       If TypeOf p_oForm Is frmListeModesAffichage Then
+                           f_Selectionner_Ligne(p_oForm, "LIB_MODE_AFFICHAGE", "Vue atelier")
+                           f_Membre(Of ToolStripButton)(p_oForm, "ts_btn_Liste_Modifier").PerformClick()
+                           f_Membre(Of Button)(p_oForm, "btn_Fermer").PerformClick()
+                       ElseIf TypeOf p_oForm Is frmDetailModeAffichage Then
+                           f_Membre(Of ComboBox)(p_oForm, "cbo_Taille_Texte").SelectedIndex = 4
+                           f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
+                       End If
+                   End Sub)
+        Dim l_oGantt As NETRONIC.XGantt.VcGantt = _frmMain.MdiChildren.OfType(Of frmGanttIndus).First.Gantt
+        Dim l_rectBarre As Rectangle = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, New Object() {l_oGantt.GetNodeByID(1)}), Rectangle)
+        Assert.Empty(_colErreurs)
+        Assert.Equal(420, _frmMain.Planning.dsModeAffichage.MODE_AFFICHAGE.Select("LIB_MODE_AFFICHAGE = 'Vue atelier'").Cast(Of dsModeAffichage.MODE_AFFICHAGERow).Single.TAILLE_TEXTE)
+        Assert.InRange(l_rectBarre.Height, 15, 17)
+    End Sub
+
 End Class
