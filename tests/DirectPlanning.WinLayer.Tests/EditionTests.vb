@@ -587,4 +587,24 @@ Public Class EditionTests
         Assert.Equal(30, l_oLien.DUREE_LIEN)
     End Sub
 
+    <Fact>
+    Public Sub J33_Deplacer_Garde_L_Option_Par_Defaut()
+        ' L'option retenue pour les durées imposées (la seconde : les conserver) reste celle des
+        ' avertissements suivants quand un déplacement qui ne la propose pas est confirmé
+        _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Tache, eSousChapitreSysRegistre_General.Standard, eCleSysRegistre_Taches.DefautAvertissement, 2)
+        f_Selectionner(4)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
+                   Sub(f)
+                       If TypeOf f Is frmPickerRessource Then
+                           f_Choisir_Machine(f, "TOUR1")
+                       Else
+                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmAvertissementTache", _colFenetres)
+        Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
+        Assert.Equal(2, CInt(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Tache, eSousChapitreSysRegistre_General.Standard, eCleSysRegistre_Taches.DefautAvertissement)))
+    End Sub
+
 End Class
