@@ -607,4 +607,22 @@ Public Class EditionTests
         Assert.Equal(2, CInt(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Tache, eSousChapitreSysRegistre_General.Standard, eCleSysRegistre_Taches.DefautAvertissement)))
     End Sub
 
+    <Fact>
+    Public Sub J24_Creer_Une_Tache_Du_Menu_Apres_La_Consultation()
+        ' Le menu du diagramme ouvert en consultation, puis de nouveau une fois le planning en
+        ' saisie : « Créer une tâche » y est grisé, puis de nouveau actif
+        _frmGantt.Action_Aller_UneDate(#1/5/2026#)
+        _frmGantt.Action_SelectionnerTout(False)
+        Dim l_oBarre As Rectangle = f_Barre(3)
+        Dim l_oPoint As New Point(f_X(#1/7/2026 10:00:00 AM#), l_oBarre.Top + l_oBarre.Height \ 2)
+        Dim l_oCreer As ToolStripMenuItem = f_Membre(Of ToolStripMenuItem)(_frmGantt, "pop_Diagramme_Creer_Tache")
+        _oPlanning.ModeSaisie = eModeSaisie.Consultation
+        f_Souris("MouseUp", l_oPoint, 1, MouseButtons.Right)
+        Assert.False(l_oCreer.Enabled)
+        _oPlanning.ModeSaisie = eModeSaisie.EnCours
+        f_Souris("MouseUp", l_oPoint, 1, MouseButtons.Right)
+        Assert.Empty(_colErreurs)
+        Assert.True(l_oCreer.Enabled)
+    End Sub
+
 End Class
