@@ -633,4 +633,36 @@ Public Class FichiersTests
 
 #End Region
 
+#Region "J01 Fin de l'assistant de création"
+
+    <Fact>
+    Public Sub Entree_Sur_La_Derniere_Etape_De_L_Assistant_De_Creation()
+        Dim l_frm As frmDialogAssistantCreation = Nothing
+
+        ' Un planning vierge créé par l'assistant, puis la touche Entrée, le focus sur Terminer
+        f_Avec_Dossier_Programme("DataInitServer",
+            Sub() f_Repondre(Sub()
+                                 l_frm = New frmDialogAssistantCreation(_oBag)
+                                 l_frm.Show()
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
+                                 f_Membre(Of Object)(l_frm, "txt_Nom_Planning").BoxText = "Planning vierge"
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
+                                 f_Membre(Of Object)(l_frm, "txt_Definir_Pwd").BoxText = "secret"
+                                 f_Membre(Of Object)(l_frm, "txt_Confirmer_Pwd").BoxText = "secret"
+                                 f_Cliquer_Bouton(l_frm, "btnSuivant")
+                                 l_frm.ActiveControl = f_Membre(Of Button)(l_frm, "btnAnnuler")
+                                 GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_frm, New Object() {New KeyEventArgs(Keys.Enter)})
+                                 ' La création terminée s'annonce dans le titre de l'étape
+                                 Assert.Equal("Création terminée avec succès", f_Membre(Of Label)(l_frm, "lbl_Titre_Etape").Text)
+                                 f_Cliquer_Bouton(l_frm, "btnAnnuler")
+                             End Sub))
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal(DialogResult.OK, l_frm.DialogResult)
+        Assert.NotNull(l_frm.Planning)
+    End Sub
+
+#End Region
+
 End Class
