@@ -320,11 +320,10 @@ Partial Public Class frmHistogrammeCharge
                 Exit Sub
             End If
 
-            ' The key sorts by group order, then by resource order. Example: group ORDRE 3 and
-            ' resource ORDRE 12 give 3012. The sort holds only while resource ORDRE is below 1000.
-            ' SortedList.Add throws on a repeated key, so a code selected twice, or two resources
-            ' with equal orders in groups of equal order, stops the build.
-            Dim v_dic As SortedList(Of Integer, String) = New SortedList(Of Integer, String)
+            ' The key is the group ORDRE and code, then the resource ORDRE and code, so the list
+            ' is sorted by group and then by resource. SortedList.Add throws on a repeated key, so
+            ' a code selected twice stops the build.
+            Dim v_dic As SortedList(Of Tuple(Of Integer, String, Integer, String), String) = New SortedList(Of Tuple(Of Integer, String, Integer, String), String)
             'Récup détail ressource
             For v_index As Integer = 0 To Me.trv_Ressource.Ressource_SelectedList.Count - 1
                 strCodeRes = CStr(Me.trv_Ressource.Ressource_SelectedList(v_index))
@@ -333,7 +332,7 @@ Partial Public Class frmHistogrammeCharge
                 'Si une ressource ne se trouve pas dans le dataset
                 'voir si elle n'y a pas choit
                 If v_ressource IsNot Nothing Then
-                    v_dic.Add(v_ressource.GROUPE_RESSOURCERow.ORDRE * 1000 + v_ressource.ORDRE, v_ressource.COD_RESSOURCE)
+                    v_dic.Add(Tuple.Create(v_ressource.GROUPE_RESSOURCERow.ORDRE, v_ressource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, v_ressource.ORDRE, v_ressource.COD_RESSOURCE), v_ressource.COD_RESSOURCE)
                 Else
                     ' Codes no longer in the dataset are collected here. This list holds resource
                     ' codes in this branch despite its name.
