@@ -80,7 +80,7 @@ Partial Public Class frmHistogrammeCharge
         Dim strNomModele As String
         Dim strCodeLocalisation As String
         Dim strChampClef As String
-        Dim lstTriRessource As SortedList(Of Integer, String)
+        Dim lstTriRessource As SortedList(Of Tuple(Of Integer, String, Integer, String), String)
         Dim lstTriGroupeRessource As SortedList(Of Integer, String)
         Dim strError As String
         Dim strMessage As String
@@ -168,14 +168,12 @@ Partial Public Class frmHistogrammeCharge
             'REMPLISSAGE DE LA LISTE D'EXPORT
             'Par Ressource
             If p_selection = ePorteeRessource.Individu Then
-                lstTriRessource = New SortedList(Of Integer, String)
+                lstTriRessource = New SortedList(Of Tuple(Of Integer, String, Integer, String), String)
                 For Each strCodeRessource As String In trv_Ressource.Ressource_SelectedList
                     Dim oRessource As dsRessource0.RESSOURCERow = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(strCodeRessource)
-                    ' The sort key places group order first, then resource order. For example,
-                    ' group ORDRE 3 and resource ORDRE 12 give 3012. This only keeps groups apart
-                    ' while resource ORDRE stays below 1000. Two selected resources with the same
-                    ' key make SortedList.Add throw, and the Catch then aborts the whole export.
-                    lstTriRessource.Add(oRessource.GROUPE_RESSOURCERow.ORDRE * 1000 + oRessource.ORDRE, oRessource.COD_RESSOURCE)
+                    ' The key is the group ORDRE and code, then the resource ORDRE and code, so the
+                    ' list is sorted by group and then by resource.
+                    lstTriRessource.Add(Tuple.Create(oRessource.GROUPE_RESSOURCERow.ORDRE, oRessource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, oRessource.ORDRE, oRessource.COD_RESSOURCE), oRessource.COD_RESSOURCE)
                 Next
                 ' The rows are fetched again by code so that oCol is filled in sorted order rather
                 ' than in tree selection order.
