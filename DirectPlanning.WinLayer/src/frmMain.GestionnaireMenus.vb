@@ -64,7 +64,7 @@ Partial Public Class frmMain
                 rbsDonness_JF.Visible = True
                 rbtCalendriers_Lots.Visible = True
                 rbtCalendriers_Sep.Visible = True
-                rpl_Donnees_Outils.Visible = True
+                rpl_Donnees_Outils.Visible = Not Planning_Consultation
             End If
 
         Else
@@ -293,12 +293,13 @@ Partial Public Class frmMain
         Dim tcdm As IEnumerator
 
         ' Click handlers are removed before the lists are cleared, so a cleared item no longer
-        ' calls the form. Ribbon buttons are also disposed. Gantt menu items are only
-        ' detached.
+        ' calls the form. Ribbon buttons are also disposed with their images. Gantt menu items
+        ' are disposed with their images after the clear.
         If p_type = eTypeChargementListe.Edition Then
             For Each cboItem In rbtEdition_Etendre_selection.DropDownItems
                 If TypeOf cboItem Is RibbonButton Then
                     RemoveHandler cboItem.Click, AddressOf rbtSelection_Click
+                    If Not DirectCast(cboItem, RibbonButton).SmallImage Is Nothing Then DirectCast(cboItem, RibbonButton).SmallImage.Dispose()
                     cboItem.Dispose()
                 End If
             Next
@@ -307,6 +308,7 @@ Partial Public Class frmMain
             For Each chbItem In rbcAccueil_Contexte.DropDownItems
                 If TypeOf chbItem Is RibbonButton Then
                     RemoveHandler chbItem.Click, AddressOf rbtContexte_Click
+                    If Not DirectCast(chbItem, RibbonButton).SmallImage Is Nothing Then DirectCast(chbItem, RibbonButton).SmallImage.Dispose()
                     chbItem.Dispose()
                 End If
             Next
@@ -319,7 +321,15 @@ Partial Public Class frmMain
                         RemoveHandler tsmItem.Click, AddressOf rbtSelection_Click
                     End If
                 Next
+                Dim tsiAnciens(_frmGantt.pop_Tache_Etendre_Selection.DropDownItems.Count - 1) As System.Windows.Forms.ToolStripItem
+                _frmGantt.pop_Tache_Etendre_Selection.DropDownItems.CopyTo(tsiAnciens, 0)
                 _frmGantt.pop_Tache_Etendre_Selection.DropDownItems.Clear()
+                For Each tsiAncien As System.Windows.Forms.ToolStripItem In tsiAnciens
+                    If Not tsiAncien.Image Is Nothing Then
+                        tsiAncien.Image.Dispose()
+                    End If
+                    tsiAncien.Dispose()
+                Next
             End If
         End If
 
@@ -346,13 +356,14 @@ Partial Public Class frmMain
                 Select Case type_critere
                     Case eTypesCriteresRapides.Liste_multiple
                         If Not type_Gestion Is Nothing Then
+                            Dim AppGestion As claAppGestionRoot = Nothing
                             Try
 
                                 ' type_Gestion needs a public constructor taking (_oBag,
                                 ' _oPlanning). If that constructor is missing or Charger
-                                ' throws, the empty Catch below drops only this criterion and
-                                ' the loop goes on.
-                                Dim AppGestion As claAppGestionRoot = DirectCast(System.Activator.CreateInstance(type_Gestion, _oBag, _oPlanning), claAppGestionRoot)
+                                ' throws, the Catch below unloads a created manager, drops only
+                                ' this criterion and the loop goes on.
+                                AppGestion = DirectCast(System.Activator.CreateInstance(type_Gestion, _oBag, _oPlanning), claAppGestionRoot)
                                 If TypeOf AppGestion Is claAppGestionRoot Then
                                     If AppGestion.Charger(int_NumeroDataSelect) Then
                                         str_Ressource_ = claEnumAcces.GetCodeLocalisation(cle_critere_rapide)
@@ -366,7 +377,13 @@ Partial Public Class frmMain
                                     AppGestion = Nothing
                                 End If
                             Catch ex As Exception
-
+                                If Not AppGestion Is Nothing Then
+                                    Try
+                                        AppGestion.Decharger()
+                                    Catch
+                                    End Try
+                                    AppGestion = Nothing
+                                End If
                             End Try
 
                         End If
