@@ -473,6 +473,7 @@ Partial Public Class frmMain
                 Me.Formulaire_Geler_Application(False)
                 If claGlobalInfo.ModeTrace Then Me._oBag.Journal.StopChrono("frmMain  : Exit  Planning_Ouvrir")
                 Me._oBag.Progression.Stop()
+                w_frmDialogue.Dispose()
                 Return False
             End If
 
@@ -636,6 +637,7 @@ Partial Public Class frmMain
 
         ' A file planning still gets an instance, but its processes are never started.
         Me._claTraitement = New claTraitement(Me._oBag, Me._oPlanning)
+        AddHandler Me._claTraitement.ActualiserPlanning, AddressOf Me._claTraitement_ActualiserPlanning
         ' Lancement des traitements
         If Not Me._oPlanning.FileInfo.Est_Fichier Then
             Me._claTraitement.StartProcessusTraitement()
