@@ -38,7 +38,7 @@ Public Class frmOptionsCopie
             Return _blnAfficheFeries
         End Get
         Set(ByVal value As Boolean)
-            _blnAfficheFeries = False
+            _blnAfficheFeries = value
         End Set
     End Property
 
@@ -106,6 +106,7 @@ Public Class frmOptionsCopie
         _sOptions.blnSemaineAnnuelle = False
 
         Me.chk_Semaine_Annuelle.Visible = _blnAfficheAnnuelle
+        Me.chk_Jour_Feries.Visible = _blnAfficheFeries
         Me.chk_Semaine_Hebdo.Visible = _blnAfficheSemaineType
 
         ' Each hidden option takes one checkbox height off the form and the group box. For
