@@ -562,9 +562,9 @@ Public Class frmOrdonnancementBPv3
 
         Catch ex As Exception
             ' Any exception from the Invoke calls ends polling, asks the algorithm to stop and
-            ' shows the internal error message.
+            ' shows the internal error message unless the form has been closed.
             v_param.arretDemande = True
-            MessageBox.Show(_tabTextLoc("_#2824"), _tabTextLoc("_#2405"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If Not _formulaireFerme Then MessageBox.Show(_tabTextLoc("_#2824"), _tabTextLoc("_#2405"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -683,7 +683,7 @@ Public Class frmOrdonnancementBPv3
         serieHisto_NbRetard = _oChart.Ajouter_Serie(uodAreaBoite, DataVisualization.Charting.SeriesChartType.Column, True)
         serieHisto_NbRetard.Color = _oChart.PaletteCustomColors(3)
 
-        serieScatter_Cmax = _oChart.Ajouter_Serie(uodAreaBoite, DataVisualization.Charting.SeriesChartType.Column, True)
+        serieScatter_Cmax = _oChart.Ajouter_Serie(uodAreaBoite, DataVisualization.Charting.SeriesChartType.Point, True)
         serieScatter_Cmax.Color = _oChart.PaletteCustomColors(0)
         ' End dates use the secondary axis with DateTime Y values.
         serieScatter_Cmax.YAxisType = DataVisualization.Charting.AxisType.Secondary
