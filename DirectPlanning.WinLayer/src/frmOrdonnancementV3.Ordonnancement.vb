@@ -352,6 +352,8 @@ Partial Public Class frmOrdonnancementV3
 
         '0-> thread principal sera reveillé par le BP
         '1-> thread principal sera reveillé par la fin du thread secondaire (par exception, reset..)
+        If _eventHandle(0) IsNot Nothing Then _eventHandle(0).Close()
+        If _eventHandle(1) IsNot Nothing Then _eventHandle(1).Close()
         _eventHandle(0) = New EventWaitHandle(False, EventResetMode.AutoReset)
         _eventHandle(1) = New EventWaitHandle(False, EventResetMode.AutoReset)
 
