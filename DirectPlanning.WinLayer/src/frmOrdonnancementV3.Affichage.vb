@@ -236,11 +236,11 @@ Partial Public Class frmOrdonnancementV3
             For i = 0 To _ordreSolution.Length - 1
                 For j = i + 1 To _ordreSolution.Length - 1
                     If tableau_eval(i) > tableau_eval(j) Then
-                        ' The swap goes through the Integer n, so the value moved to position j is
-                        ' rounded by CInt.
-                        n = CInt(tableau_eval(i))
+                        ' The swap goes through a Double temporary, so the value moved to position j
+                        ' keeps its fractional part.
+                        Dim d As Double = tableau_eval(i)
                         tableau_eval(i) = tableau_eval(j)
-                        tableau_eval(j) = n
+                        tableau_eval(j) = d
                         n = tableau_pos(i)
                         tableau_pos(i) = tableau_pos(j)
                         tableau_pos(j) = n
@@ -466,6 +466,10 @@ Partial Public Class frmOrdonnancementV3
     End Sub
 
     Private Sub Diagramme_Nouveau_Projection()
+        If Me._oChart IsNot Nothing Then
+            RemoveHandler Me._oChart.Customize, AddressOf Me.Diagramme_evt_Customize_Histogramme_Qualite
+            Me._oChart.Dispose()
+        End If
         Me._oChart = New CtlChart(Me._oBag)
         Me._oChart.Initialiser()
 
