@@ -168,6 +168,7 @@ Partial Public Class frmOrdonnancementV3
                 ' column reaches 100 on the Y axis.
                 indiceMax_Pbm = Math.Max(indiceMax_Pbm, indiceCourant)
             Next
+            If indiceMax_Pbm <= 0 Then indiceMax_Pbm = 1 'tous les totaux nuls : segments a 0
 
             'Mise en place des points du diagramme
             For iSol = 0 To n - 1
