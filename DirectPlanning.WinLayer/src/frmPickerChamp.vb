@@ -259,6 +259,10 @@ Public Class frmPickerChamp
         Dim oNode As TreeNode
         For Each oNode In Me.tvw_Liste.Nodes
             If Recursif(p_Code, oNode) Then Exit For
+            If oNode.Tag = p_Code Then
+                Me.tvw_Liste.SelectedNode = oNode
+                Exit For
+            End If
         Next
     End Sub
 
