@@ -130,6 +130,7 @@ Public Class frmPickerChampListe
                 Me.DialogResult = CType(IIf(_Liste_Modifiee, DialogResult.OK, DialogResult.Abort), DialogResult)
             Else
                 ' Nothing was saved, so the picker stays open and the user can check a field.
+                _Btn_OK_clic = False
                 e.Cancel = True
             End If
         Else
