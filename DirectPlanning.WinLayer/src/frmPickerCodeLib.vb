@@ -611,7 +611,7 @@ Public Class frmPickerCodeLib
                 For i = 0 To arrString.GetUpperBound(0)
                     s = arrString(i).Trim
                     ' si le code n'est n'est pas déjà présent dans la liste on l'ajoute
-                    If Not _TextBox.BoxText.StartsWith(s) AndAlso Not _TextBox.BoxText.Contains(";" & s) Then
+                    If Not (";" & _TextBox.BoxText & ";").Contains(";" & s & ";") Then
                         _TextBox.BoxText &= ";" & s
                     End If
                 Next
@@ -700,12 +700,10 @@ Public Class frmPickerCodeLib
         _tabFiltreOption.Add(p_intCode, oFiltre)
         pnl_Options.Controls.Add(oOption)
         oOption.Padding = New System.Windows.Forms.Padding(4, 0, 0, 0)
-        ' A checked option both becomes the current option and turns on extra filtering. If every
-        ' option is added unchecked, radio filters are not applied until a code/label filter is
-        ' added.
+        ' Any option turns on extra filtering; a checked option also becomes the current option.
+        _blnGestionFiltreSupplementaire = True
         If p_blnEtat Then
             _intOptionCourante = p_intCode
-            _blnGestionFiltreSupplementaire = True
         End If
         oOption.Checked = p_blnEtat
         AddHandler oOption.Click, AddressOf Click_Controle
@@ -768,6 +766,7 @@ Public Class frmPickerCodeLib
     End Sub
 
     Private Sub Click_Controle(ByVal sender As Object, ByVal e As System.EventArgs)
+        _intOptionCourante = CInt(CType(sender, System.Windows.Forms.Control).Tag)
         Codes_Filtrer_Liste()
     End Sub
 
