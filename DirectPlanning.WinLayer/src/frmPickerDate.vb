@@ -82,6 +82,7 @@ Public Class frmPickerDate
         End If
         'Définit la plage de dates Min et Max
         _DateQuery = _DateChoisie.AddMonths(-1)
+        If _DateQuery < MinDate Then _DateQuery = MinDate
         Dat_Saisie.MinDate = MinDate
         Dat_Saisie.MaxDate = MaxDate
         ' Selecting one month earlier first scrolls the view there, so the chosen date set next
