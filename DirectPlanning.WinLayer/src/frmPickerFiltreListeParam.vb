@@ -520,11 +520,11 @@ Public Class frmPickerFiltreListeParam
                 End While
             End If
         Else
-            ' Single selection: untick the remembered row, or every row when none is remembered,
-            ' before toggling the clicked one.
+            ' Single selection: untick the remembered row, or every row when that view index no
+            ' longer points at a ticked row, before toggling the clicked one.
             If _SelectionMultiplePermise = False Then
                 'Décocher la ligne deja cochée 
-                If _CurrentRowSelected > -1 Then
+                If _CurrentRowSelected > -1 AndAlso _CurrentRowSelected < dv_ListeCodes.Count AndAlso CBool(dv_ListeCodes.Item(_CurrentRowSelected).Row("select")) Then
                     drRow = dv_ListeCodes.Item(_CurrentRowSelected).Row
                     drRow("select") = False
                 Else
