@@ -352,7 +352,7 @@ Public Class frmPickerRessource
 
         Dim oRessoure As claAppGestionRessource
 
-        Dim tabRessourceTrier As SortedList(Of Integer, claAppGestionRessource) = New SortedList(Of Integer, claAppGestionRessource)
+        Dim tabRessourceTrier As SortedList(Of Tuple(Of Integer, Integer), claAppGestionRessource) = New SortedList(Of Tuple(Of Integer, Integer), claAppGestionRessource)
 
 
         Me.trv_List.Nodes.Clear()
@@ -383,11 +383,11 @@ Public Class frmPickerRessource
                         ' the reference until the family is written to the tree.
                         oRessoure = New claAppGestionRessource(_oBag, _oPlanning)
                         If oRessoure.Charger(rowActiviteRessource.COD_RESSOURCE) Then
-                            ' ORDRE is the key of tabRessourceTrier, so two resources of one
-                            ' family with the same ORDRE make Add throw an ArgumentException. A
+                            ' ORDRE and the arrival position form the key of tabRessourceTrier, so
+                            ' resources of one family with the same ORDRE keep their reading order. A
                             ' resource whose Charger fails is left out of the tree without any
                             ' message.
-                            tabRessourceTrier.Add(oRessoure.Enregistrement.ORDRE, oRessoure)
+                            tabRessourceTrier.Add(Tuple.Create(CInt(oRessoure.Enregistrement.ORDRE), tabRessourceTrier.Count), oRessoure)
                         End If
 
                     End If
@@ -469,11 +469,10 @@ Public Class frmPickerRessource
                 For intIndex = 0 To strTab.GetUpperBound(0)
                     strCode = strTab(intIndex).Trim()
                     'Ajouter uniquement si pas déjà présent dans la textbox !
-                    If _TextBox.BoxText.StartsWith(strCode) _
-                        OrElse _TextBox.BoxText.Contains(";" + strCode) Then
+                    If (";" + _TextBox.BoxText + ";").Contains(";" + strCode + ";") Then
                     Else
-                        ' A code counts as present when the text starts with it or contains it
-                        ' right after a semicolon. Codes are joined with ";".
+                        ' A code counts as present when it equals one of the entries of the
+                        ' text. Codes are joined with ";".
                         _TextBox.BoxText += ";" + strCode
                     End If
 
@@ -558,7 +557,7 @@ Public Class frmPickerRessource
 
     ''' <summary>
     ''' p_intCode is the key in _tabFiltreOption and the Tag of the radio button, so a repeated code
-    ''' makes Add throw. Only an option added as checked turns on _blnGestionFiltreSupplementaire.
+    ''' makes Add throw. Any added option turns on _blnGestionFiltreSupplementaire.
     ''' </summary>
     Public Function Ajoute_Option(p_intCode As Integer, p_strLabel As String, p_blnEtat As Boolean, Optional p_strFiltre As String = "", Optional p_strRelationFiltreLier As String = "", Optional p_strColonneLier As String = "", Optional p_strFiltreLier As String = "") As Boolean Implements IfrmPickerCodeLib.Ajoute_Option
         Dim newOption As Control
@@ -580,9 +579,9 @@ Public Class frmPickerRessource
         'Ajouter le contrôle au panel
         pnl_Options.Controls.Add(newOption)
         newOption.Padding = New Padding(4, 0, 0, 0)
+        _blnGestionFiltreSupplementaire = True
         If p_blnEtat Then
             _intOptionCourante = p_intCode
-            _blnGestionFiltreSupplementaire = True
         End If
         CType(newOption, System.Windows.Forms.RadioButton).Checked = p_blnEtat
         AddHandler newOption.Click, AddressOf Click_Controle
@@ -655,6 +654,7 @@ Public Class frmPickerRessource
     End Sub
 
     Private Sub Click_Controle(sender As Object, e As System.EventArgs)
+        _intOptionCourante = CInt(CType(sender, System.Windows.Forms.Control).Tag)
         Codes_Filtrer_Liste()
     End Sub
 
