@@ -102,11 +102,11 @@ Public Class frmPickerTreeView
         Dim l_ScreenDimension As Rectangle = Screen.GetWorkingArea(Me.Location)
         ' Keeps the borderless form inside the working area. StartPosition is Manual, so the
         ' caller must set Location before this call.
-        If (Me.Left + Me.Width > l_ScreenDimension.Width) Then
-            Me.Left = l_ScreenDimension.Width - Me.Width
+        If (Me.Left + Me.Width > l_ScreenDimension.Right) Then
+            Me.Left = l_ScreenDimension.Right - Me.Width
         End If
-        If (Me.Top + Me.Height > l_ScreenDimension.Height) Then
-            Me.Top = l_ScreenDimension.Height - Me.Height
+        If (Me.Top + Me.Height > l_ScreenDimension.Bottom) Then
+            Me.Top = l_ScreenDimension.Bottom - Me.Height
         End If
 
         '---
