@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 #Region "Historique des modifications"
 #End Region
 ''' <summary>
-''' Pop-up sized to its content. Height is the title, plus the button bar when visible, plus every
-''' control in pnl_Content; width is the widest measured text plus 40.
+''' Pop-up sized to its content. Client height is the title, plus the button bar when visible, plus
+''' every control in pnl_Content; width is the widest measured text plus 40.
 ''' </summary>
 Public Class frmPopUpMessage
 #Region "Attributs"
@@ -100,6 +100,7 @@ Public Class frmPopUpMessage
         Me._Style = Me._Style And (Not MsgBoxStyle.OkOnly)
         Me._Style = Me._Style And (Not MsgBoxStyle.YesNo)
         Me._Style = Me._Style And (Not MsgBoxStyle.YesNoCancel)
+        Me.f_AppliqueStyle(Me._Style)
         Me.AddButtons(p_NbButtons, p_TextButtons, p_ValueButtons)
 
         Me.f_AppliqueType()
@@ -168,7 +169,6 @@ Public Class frmPopUpMessage
     Public Sub AddButtons(ByVal p_NbButtons As Integer, ByVal p_TextButtons() As String, ByVal p_ValueButtons() As DialogResult)
         Dim i As Integer
         Dim handle As Windows.Forms.Button
-        Dim g As Graphics
         Dim LastWidth As Integer
         ' The first button's right edge sits 15 pixels inside the form width.
         LastWidth = Me.Width - 15
@@ -176,7 +176,6 @@ Public Class frmPopUpMessage
         ' error is raised.
         If Not p_TextButtons.Length = p_NbButtons Then Exit Sub
         If Not p_ValueButtons.Length = p_NbButtons Then Exit Sub
-        g = Me.CreateGraphics
 
         ' A copy is kept, so later changes to the caller's array don't change the results.
         Me._ValueButtons = p_ValueButtons.Clone
@@ -190,15 +189,15 @@ Public Class frmPopUpMessage
             handle.Tag = i ' on passe le numéro du boutton à valeur de retour 
             AddHandler handle.Click, AddressOf Click_button
             Me.pnl_Boutons.Controls.Add(handle)
-            ' Width is the measured text width alone, rounded to an integer.
-            handle.Width = g.MeasureString(p_TextButtons(i), Me.Font).Width
+            ' Width is the button's preferred width for its caption, border and padding included.
+            handle.AutoSize = True
+            handle.Width = handle.PreferredSize.Width
             handle.Left = LastWidth - handle.Width
             LastWidth = handle.Left - 15
             ' Anchored after placement so the buttons follow the right edge when the form width
             ' changes later.
             handle.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         Next i
-        g.Dispose()
     End Sub
 #End Region
 
@@ -231,16 +230,16 @@ Public Class frmPopUpMessage
         ' Titre
         h = Me.lbl_Titre.Height
         ' Boutons
-        If Me.pnl_Boutons.Visible Then
+        If Me.pnl_Boutons.Visible OrElse Me._type = eTypePopUpMessage.Message Then
             h += Me.pnl_Boutons.Height
         End If
         ' Controles rajoutés
         For Each l_ctrl In Me.pnl_Content.Controls
             ' pnl_Image is docked beside the content, so it adds no height. With a 22 title, a 34
-            ' button bar and one 23 label, Height is 79.
+            ' button bar and one 23 label, the client height is 79.
             h += l_ctrl.Height
         Next
-        Me.Height = h
+        Me.Height = h + Me.Height - Me.ClientSize.Height
     End Sub
 
     ''' <summary>
@@ -257,12 +256,15 @@ Public Class frmPopUpMessage
 
         ' Controles rajoutés
         For Each l_ctrl In Me.pnl_Content.Controls
-            ' A text wrapped in a bordered panel is measured by the panel's own Text.
-            size = g.MeasureString(l_ctrl.Text, Me.Font)
+            ' A text wrapped in a bordered panel is measured by the label it contains.
+            Dim l_text As String = l_ctrl.Text
+            If TypeOf l_ctrl Is Panel AndAlso l_ctrl.Controls.Count > 0 Then l_text = l_ctrl.Controls(0).Text
+            size = g.MeasureString(l_text, Me.Font)
             If Largeur < size.Width Then
                 Largeur = size.Width
             End If
         Next
+        g.Dispose()
         Largeur += 40
         Me.Width = Largeur
     End Sub
@@ -275,13 +277,13 @@ Public Class frmPopUpMessage
     Private Sub f_AppliqueStyle(ByVal p_Style As MsgBoxStyle)
 
         ' Each matching flag overwrites the image, so Question wins when several are set. Critical
-        ' shows the Warning icon.
-        If (p_Style And MsgBoxStyle.Critical) <> 0 Then
+        ' shows the Error icon.
+        If (p_Style And MsgBoxStyle.Exclamation) = MsgBoxStyle.Critical Then
             Me.pnl_Image.Visible = True
-            Me.pic_Image.Image = System.Drawing.SystemIcons.Warning.ToBitmap
+            Me.pic_Image.Image = System.Drawing.SystemIcons.Error.ToBitmap
         End If
 
-        If (p_Style And MsgBoxStyle.Exclamation) <> 0 Then
+        If (p_Style And MsgBoxStyle.Exclamation) = MsgBoxStyle.Exclamation Then
             Me.pnl_Image.Visible = True
             Me.pic_Image.Image = System.Drawing.SystemIcons.Exclamation.ToBitmap
         End If
@@ -291,7 +293,7 @@ Public Class frmPopUpMessage
             Me.pic_Image.Image = System.Drawing.SystemIcons.Information.ToBitmap
         End If
 
-        If (p_Style And MsgBoxStyle.Question) <> 0 Then
+        If (p_Style And MsgBoxStyle.Exclamation) = MsgBoxStyle.Question Then
             Me.pnl_Image.Visible = True
             Me.pic_Image.Image = System.Drawing.SystemIcons.Question.ToBitmap
         End If
