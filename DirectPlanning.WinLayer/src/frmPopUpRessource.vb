@@ -415,8 +415,8 @@ Public Class frmPopUpRessource
             oclaAppGestionActiviteRessource_Dest.Charger_RessourceReglage()
 
             'supprimer le filtre appliquée par la classe
-            oclaAppGestionActiviteRessource_Dest.ActiviteCadence.Supprimer()
-            oclaAppGestionActiviteRessource_Dest.ActiviteReglage.Supprimer()
+            If Me.rdo_Tout.Checked OrElse Me.rdo_Cadences.Checked Then oclaAppGestionActiviteRessource_Dest.ActiviteCadence.Supprimer()
+            If Me.rdo_Tout.Checked OrElse Me.rdo_Reglages.Checked Then oclaAppGestionActiviteRessource_Dest.ActiviteReglage.Supprimer()
 
             '-------------------------------
             '-- GESTION DES ENREGISTREMENTS --
