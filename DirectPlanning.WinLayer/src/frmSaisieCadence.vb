@@ -1262,7 +1262,7 @@ Public Class frmSaisieCadence
 
         Dim lre_Match As System.Text.RegularExpressions.Match
 
-        Dim lregex As New System.Text.RegularExpressions.Regex("^[\s]*(?:([0-9]*)[,|\.]?([0-9]*))[\s]*$")
+        Dim lregex As New System.Text.RegularExpressions.Regex("^[\s]*(?:([0-9]*)[,\.]?([0-9]*))[\s]*$")
 
         'Controle si chaine vide
         If p_strValeur Is Nothing Then
@@ -1481,6 +1481,7 @@ Public Class frmSaisieCadence
             e.Cancel = True
             ltxt_Sender.BoxBackColor = Color.LightSalmon
 
+            Exit Sub
         End If
 
         If ltxt_Sender.Text.Trim.Length = 0 OrElse CType(ltxt_Sender.Text, Integer) = 0 Then
@@ -1543,6 +1544,7 @@ Public Class frmSaisieCadence
         ' Création de la boite de dialogue
         lfrmPickerCodeLib = New frmPickerCodeLib(Me._oBag)
         If Me._ModeSaisie = eModeSaisie.Visualisation Then
+            lfrmPickerCodeLib.Dispose()
             Exit Sub
         End If
 
@@ -1633,6 +1635,7 @@ Public Class frmSaisieCadence
         ' Création de la boite de dialogue
         lfrmPickerCodeLib = New frmPickerCodeLib(Me._oBag)
         If Me._ModeSaisie = eModeSaisie.Visualisation Then
+            lfrmPickerCodeLib.Dispose()
             Exit Sub
         End If
 
