@@ -677,6 +677,8 @@ Public Class frmSaisieReglage
         ' In consultation mode, elements cannot be changed.
         If _ModeSaisie = eModeSaisie.Consultation Then
             ' On ne peut pas changer de code en mode consultation
+            _dsSource.Dispose()
+            _form.Dispose()
             Exit Sub
         End If
         For Each _oSource In _oclaRessource.Elements_Techniques_Actifs
@@ -703,10 +705,10 @@ Public Class frmSaisieReglage
             If .ShowDialog = DialogResult.OK Then
                 _strMessageElemTech = _oBag.Local.GetText(My.Resources.ID_RES, "_#1438", "La modification de l'élément technique va provoquer la réinitialisation du tableau.%/%/Etes-vous sûr de vouloir continuer ?")
                 _strLocal = _oBag.Local.GetText(My.Resources.ID_RES, "_#1411", "Confirmation")
-                ' No confirmation is asked when nothing would be lost: the grid is empty,
-                ' two-element mode has no second element yet, or the same element was picked
-                ' again.
-                If GrilleVide() OrElse (_blnGestion2Elements And _intNumElementTechnique_2 = -1) OrElse CInt(._Code_Choisi(0)) = _intNumElementTechnique_1 OrElse MessageBox.Show(Me, _strMessageElemTech, _strLocal, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then
+                ' Picking the same element again changes nothing. Otherwise no confirmation is
+                ' asked when nothing would be lost: the grid is empty, or two-element mode has no
+                ' second element yet.
+                If CInt(._Code_Choisi(0)) <> _intNumElementTechnique_1 AndAlso (GrilleVide() OrElse (_blnGestion2Elements And _intNumElementTechnique_2 = -1) OrElse MessageBox.Show(Me, _strMessageElemTech, _strLocal, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes) Then
                     ' Effacement 
                     Call f_Effacer_Tout(False)
                     ' If the new first element is the current second one, the two are swapped so
@@ -766,6 +768,8 @@ Public Class frmSaisieReglage
 
         If _ModeSaisie = eModeSaisie.Consultation Then
             ' On ne peut pas changer de code en mode consultation
+            _dsSource.Dispose()
+            _form.Dispose()
             Exit Sub
         End If
 
@@ -793,7 +797,7 @@ Public Class frmSaisieReglage
             If .ShowDialog = DialogResult.OK Then
                 _strMessageElemTech = _oBag.Local.GetText(My.Resources.ID_RES, "_#1438", "La modification de l'élément technique va provoquer la réinitialisation du tableau.%/%/Etes-vous sûr de vouloir continuer ?")
                 _strLocal = _oBag.Local.GetText(My.Resources.ID_RES, "_#1411", "Confirmation")
-                If GrilleVide() OrElse _intNumElementTechnique_2 = -1 OrElse CInt(._Code_Choisi(0)) = _intNumElementTechnique_2 OrElse MessageBox.Show(Me, _strMessageElemTech, _strLocal, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then
+                If CInt(._Code_Choisi(0)) <> _intNumElementTechnique_2 AndAlso (GrilleVide() OrElse _intNumElementTechnique_2 = -1 OrElse MessageBox.Show(Me, _strMessageElemTech, _strLocal, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes) Then
                     Call f_Effacer_Tout(False)
                     ' Effacement
                     If Integer.Parse(._Code_Choisi(0)) = _intNumElementTechnique_1 Then
@@ -1204,8 +1208,8 @@ Public Class frmSaisieReglage
     Private Sub txt_Reglage_Defaut_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Reglage_Defaut.Validated
         ' le format est vérifié par le control txt_Reglage_Defaut
         _oclaActiviteRessource.Enregistrement.DUREE_REGLAGE = f_Convertit_Minutes(txt_Reglage_Defaut.BoxText)
-        ' After this line the box shows the stored minute count, not the H:MM text.
-        txt_Reglage_Defaut.BoxText = CStr(_oclaActiviteRessource.Enregistrement.DUREE_REGLAGE)
+        ' After this line the box shows the stored minute count as H:MM text.
+        txt_Reglage_Defaut.BoxText = Convertit_Minute_Chaine(CStr(_oclaActiviteRessource.Enregistrement.DUREE_REGLAGE))
 
     End Sub
 
