@@ -12,6 +12,9 @@ Public Class frmSelectionCopieVers
     Private _blnActionEnCours As Boolean
     Private _sOptions As sOptionsCopie
     Private _strCodeRessourceCopiee As String
+    ' The window icon is made once and shared by every instance, so configuring the form again
+    ' creates no new icon handle.
+    Private Shared _oIcone As Drawing.Icon
 
 
     ''' <summary>
@@ -102,7 +105,8 @@ Public Class frmSelectionCopieVers
         Formulaire_Initialiser()
         Formulaire_Agencer()
 
-        Me.Icon = Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        If _oIcone Is Nothing Then _oIcone = Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        Me.Icon = _oIcone
     End Sub
 
     ''' <summary>
