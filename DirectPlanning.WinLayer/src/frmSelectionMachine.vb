@@ -15,6 +15,10 @@ Public Class frmSelectionMachine
     Private _blnPreselection As Boolean
     Private _Titre As String
 
+    ' The window icon is made once and shared by every instance, so configuring the form again
+    ' creates no new icon handle.
+    Private Shared _oIconeCalendrier As Icon
+
     '----------------------------------------------------------------------------------- NEW
     Public Sub New(ByRef p_oBag As claBag, ByRef p_oPlanning As ClaAppPlanning)
 
@@ -83,7 +87,8 @@ Public Class frmSelectionMachine
 
     '----------------------------------------------------------------------------- Formulaire_Configurer
     Public Sub Formulaire_Configurer()
-        Icon = Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon())
+        If _oIconeCalendrier Is Nothing Then _oIconeCalendrier = Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon())
+        Icon = _oIconeCalendrier
 
         ' A blank or unset title keeps the localized text, so Titre must be set before this call
         ' to take effect.
