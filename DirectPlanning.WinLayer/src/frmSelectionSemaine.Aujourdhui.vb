@@ -12,6 +12,9 @@ Partial Class frmSelectionSemaine
 
         _dteFin = DateTimeTools.GetFirstDayOfFirstWeek(_intAnnee + 1).AddDays(-1)
         dte_DateAu.BoxDate = _dteFin
+
+        lbl_DateDu.Text = f_Numero_Semaine(_dteDebut)
+        lbl_DateAu.Text = f_Numero_Semaine(_dteFin)
     End Sub
 
 #End Region

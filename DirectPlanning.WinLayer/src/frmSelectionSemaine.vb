@@ -9,6 +9,10 @@ Public Class frmSelectionSemaine
     Private _dteDebut As Date
     Private _dteFin As Date
     Private _blnSemainesDiff As Boolean
+    Private _blnSemainesDiffValide As Boolean
+    ' The window icon is made once and shared by every instance, so configuring the form again
+    ' creates no new icon handle.
+    Private Shared _oIcone As System.Drawing.Icon
 
 #End Region
 
@@ -131,6 +135,7 @@ Public Class frmSelectionSemaine
             ' The checkbox reflects this value only on the next Formulaire_Initialiser call, for
             ' example through Formulaire_Configurer.
             _blnSemainesDiff = value
+            _blnSemainesDiffValide = value
         End Set
         Get
             Return _blnSemainesDiff
@@ -200,7 +205,8 @@ Public Class frmSelectionSemaine
         lbl_DateAu.Text = f_Numero_Semaine(_dteFin)
 
         'Icône
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        If _oIcone Is Nothing Then _oIcone = System.Drawing.Icon.FromHandle(My.Resources.Images.cal_calendrier16.GetHicon)
+        Me.Icon = _oIcone
     End Sub
 
 
@@ -397,6 +403,9 @@ Public Class frmSelectionSemaine
 
         _dteFin = DateTimeTools.GetFirstDayOfFirstWeek(_intAnnee + 1).AddDays(-1)
         dte_DateAu.BoxDate = _dteFin
+
+        lbl_DateDu.Text = f_Numero_Semaine(_dteDebut)
+        lbl_DateAu.Text = f_Numero_Semaine(_dteFin)
     End Sub
 
 
@@ -416,6 +425,7 @@ Public Class frmSelectionSemaine
         'Annule les modifications effectuées
         dte_DateDu.BoxDate = _dteDebut
         dte_DateAu.BoxDate = _dteFin
+        chk_SemainesDiff.Checked = _blnSemainesDiffValide
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Hide()
     End Sub
@@ -432,6 +442,7 @@ Public Class frmSelectionSemaine
         ' This is the only place where dates typed in the boxes become the committed selection.
         _dteDebut = dte_DateDu.BoxDate
         _dteFin = dte_DateAu.BoxDate
+        _blnSemainesDiffValide = chk_SemainesDiff.Checked
     End Sub
 
 
@@ -529,8 +540,8 @@ Public Class frmSelectionSemaine
         ' GetFirstDayOfFirstWeek and not from the first of January.
         Dim intNumero As Integer = Application.CurrentCulture.Calendar.GetWeekOfYear(p_Date, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
 
-        ' Any week numbered 53 is displayed as "01", in every year.
-        If intNumero = 53 Then intNumero = 1
+        ' A week numbered 53 is displayed as "01" only when it is in fact the next year's week 1.
+        If intNumero = 53 AndAlso p_Date >= DateTimeTools.GetFirstDayOfFirstWeek(p_Date.Year + 1) Then intNumero = 1
 
         Return _oBag.Local.GetText(CInt(My.Resources.ID_RES), "_#2946", "Sem. %1", _
                                    New String() {intNumero.ToString("00")})
