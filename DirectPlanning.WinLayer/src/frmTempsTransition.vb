@@ -130,6 +130,9 @@ Public Class frmTempsTransition
         ' From here on the handlers react to user actions. When built through the two-argument
         ' constructor, the tree selection made while loading did not run AfterSelect.
         _batch = False
+        If _strCodeRessource <> "" AndAlso _selectedRessource Is Nothing AndAlso Me.trv_ressource.SelectedNode IsNot Nothing Then
+            trv_ressource_AfterSelect(Me.trv_ressource, New TreeViewEventArgs(Me.trv_ressource.SelectedNode))
+        End If
 
         Return True
     End Function
@@ -499,7 +502,9 @@ Public Class frmTempsTransition
                 gri_matrice.Columns(j).HeaderText = _tabElement(j).LIB_ELEMENT_TECHNIQUE
 
                 'gestion de la largeur colonne
-                tailleLabel = Me.CreateGraphics().MeasureString(_tabElement(j).LIB_ELEMENT_TECHNIQUE, Me.gri_matrice.Font)
+                Using g As Graphics = Me.CreateGraphics()
+                    tailleLabel = g.MeasureString(_tabElement(j).LIB_ELEMENT_TECHNIQUE, Me.gri_matrice.Font)
+                End Using
                 ' Column width is the label width plus 10, kept between 60 and 250. Example: a
                 ' 120-pixel label gives 130, a 40-pixel label gives 60.
                 If tailleLabel.Width > 60 Then
@@ -682,7 +687,7 @@ Public Class frmTempsTransition
 
         'modif 2473 si erreur sur saisie de donnees specifiees dans valid même message que celui de validaiton de la donnée
 
-        _oLocal.GetText(CInt(My.Resources.Resources.ID_RES), "_#2726", "La valeur saisie doit être un entier positif ou nul")
+        MessageBox.Show(Me, _oLocal.GetText(CInt(My.Resources.Resources.ID_RES), "_#2726", "La valeur saisie doit être un entier positif ou nul"), Me.Text)
 
         e.Cancel = True
     End Sub
@@ -883,9 +888,8 @@ Public Class frmTempsTransition
                 'on l'ajoute en convertissant le nobre css dgroup3( minutes )
                 If oMatch.Groups(1).Value.Trim.Length > 0 Then
                     'comparaison sur l'heure si minute supperieure 
-                    If intTmp = 60 Then
-                        ' A value of exactly 60 in the first group is handled before the minutes
-                        ' are read.
+                    If Integer.Parse(oMatch.Groups(3).Value) = 60 Then
+                        ' Minutes of exactly 60 carry one hour and are shown as ":00".
                         p_strValeur = intTmp + 1 & ":00"
                     ElseIf Integer.Parse(oMatch.Groups(3).Value) = 0 And intTmp = 0 Then
                         p_strValeur = String.Empty
@@ -1020,6 +1024,8 @@ Public Class frmTempsTransition
         Else
             e.Graphics.DrawString(e.Node.Text, trv_ressource.Font, Brushes.Black, r, sf)
         End If
+        myBrush.Dispose()
+        sf.Dispose()
     End Sub
 
     Private Sub frmTempsTransition_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
