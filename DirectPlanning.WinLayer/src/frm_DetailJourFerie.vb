@@ -19,6 +19,12 @@ Public Class frm_DetailJourFerie
     ''' </summary>
     Private _intAnneeCourante As Integer = -1
 
+    ''' <summary>
+    ''' The window icon is made once and shared by every instance, so opening the form again
+    ''' creates no new icon handle.
+    ''' </summary>
+    Private Shared _oIconeListe As System.Drawing.Icon
+
     ' ==========================================================================================
     ' Declaration auto-properties
     ' ==========================================================================================
@@ -151,7 +157,8 @@ Public Class frm_DetailJourFerie
         ' This generic title shows unless Formulaire_Configurer sets a mode-specific one.
         Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#3247", "Détail d'un jour férié")
 
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Images.calendrier_liste16.GetHicon)
+        If _oIconeListe Is Nothing Then _oIconeListe = System.Drawing.Icon.FromHandle(My.Resources.Images.calendrier_liste16.GetHicon)
+        Me.Icon = _oIconeListe
 
     End Sub
 
