@@ -93,6 +93,8 @@ Public Class frm_Visualisator
                 MessageBox.Show(p_strTextErrFile, p_strText, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+        Else
+            Exit Sub
         End If
 
         btn_Charger.Enabled = True
@@ -101,27 +103,27 @@ Public Class frm_Visualisator
 
     ''' <summary>
     ''' Prepares _oclainfo for Action_Charger_Fichier and returns True when the extension is
-    ''' accepted. A new claFileInfo replaces the old one on every call, even when it returns False.
+    ''' accepted. A new claFileInfo replaces the old one only when it returns True.
     ''' The extension match is case-sensitive, so ".DPL2" is rejected. Any exception, for example
     ''' from an invalid path in FileInfo, returns False. The folder is saved so the next dialog
     ''' starts there.
     ''' </summary>
     Private Function f_Controle_Fichier(ByVal p_strFichier As String) As Boolean
-        _oclainfo = New DirectPlanning.claFileInfo
+        Dim l_oInfo As New DirectPlanning.claFileInfo
 
         Try
 
             Select Case IO.Path.GetExtension(p_strFichier)
 
                 Case ".dpl2"
-                    _oclainfo.FilePath() = p_strFichier
-                    _oclainfo.Est_Fichier() = True
+                    l_oInfo.FilePath() = p_strFichier
+                    l_oInfo.Est_Fichier() = True
                     _strUser = ""
                     _strPwd = ""
 
                 Case ".mdpl2"
-                    _oclainfo.FilePath() = p_strFichier
-                    _oclainfo.Est_Fichier() = True
+                    l_oInfo.FilePath() = p_strFichier
+                    l_oInfo.Est_Fichier() = True
                     _strUser = "Admin"
                     _strPwd = "admin"
                 Case Else
@@ -132,6 +134,7 @@ Public Class frm_Visualisator
             Dim p_fi As System.IO.FileInfo = New System.IO.FileInfo(p_strFichier)
             _oBag.UserGlobalSettings.Set_Valeur(DirectPlanning.eUserGlobalSettings.Derniere_Recherche_Fichier_Planning, p_fi.DirectoryName)
             txt_Fichier.BoxText = p_strFichier
+            _oclainfo = l_oInfo
 
         Catch ex As Exception
             Return False
@@ -200,7 +203,7 @@ Public Class frm_Visualisator
         _oBag.Progression.Stop()
         Me.ResumeLayout(True)
 
-        btn_Enregistrer.Enabled = True
+        btn_Enregistrer.Enabled = p_bRetour
     End Sub
 
     ''' <summary>
@@ -285,7 +288,8 @@ Public Class frm_Visualisator
             Next
 
         Catch ex As Exception
-
+            ' Action_Charger_Fichier shows the error, naming the file.
+            Throw
         End Try
 
     End Sub
@@ -325,8 +329,6 @@ Public Class frm_Visualisator
         Dim p_dpFile As DirectPlanning.claFichierDP = New DirectPlanning.claFichierDP(_oPlanning)
         Dim p_strTextErrFile As String = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "L'extension du fichier sélectionné n'est pas conforme à celle attendue %1", "(*.dpl2), (*.mdpl2)")
         Dim p_strText As String = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Erreur de fichier")
-
-        _oclainfo = New DirectPlanning.claFileInfo
 
         openFileDialog1 = New SaveFileDialog()
 
