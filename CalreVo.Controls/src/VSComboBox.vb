@@ -191,6 +191,7 @@ Public Class VSComboBox
             If _LbtnImage Is Nothing Then
                 retPen = New Pen(Color.Black, 1)
                 g.DrawRectangle(retPen, _LbtnBounds)
+                retPen.Dispose()
             Else
                 If _LbtnClic Then
                     _ColorMan.DrawButtonHighlight(g, _LbtnBounds, False, VSColorManager.HighlightMode.Pushed)
@@ -206,6 +207,7 @@ Public Class VSComboBox
             If _RbtnImage Is Nothing Then
                 retPen = New Pen(Color.Black, 1)
                 g.DrawRectangle(retPen, _RbtnBounds)
+                retPen.Dispose()
             Else
                 If _RbtnClic Then
                     _ColorMan.DrawButtonHighlight(g, _RbtnBounds, False, VSColorManager.HighlightMode.Pushed)
@@ -221,17 +223,18 @@ Public Class VSComboBox
 
     ''' <summary>
     ''' Places a pop-up at the button's top-left corner in screen coordinates. It is shifted left or
-    ''' up so that its far edge does not pass the working area's width or height.
+    ''' up so that its far edge does not pass the right or bottom edge of the working area of the
+    ''' screen that holds the button.
     ''' </summary>
     Public Function f_Calculer_PopUp_Location(ByVal FormSize As Size, ByVal BtnBounds As Rectangle) As Point
-        Dim retPoint As New Point, retBounds As Rectangle = Me.RectangleToScreen(BtnBounds), screenBounds As Rectangle = SystemInformation.WorkingArea
-        If (retBounds.Left + FormSize.Width) > screenBounds.Width Then
-            retPoint.X = screenBounds.Width - FormSize.Width
+        Dim retPoint As New Point, retBounds As Rectangle = Me.RectangleToScreen(BtnBounds), screenBounds As Rectangle = Screen.FromRectangle(Me.RectangleToScreen(BtnBounds)).WorkingArea
+        If (retBounds.Left + FormSize.Width) > screenBounds.Right Then
+            retPoint.X = screenBounds.Right - FormSize.Width
         Else
             retPoint.X = retBounds.Left
         End If
-        If (retBounds.Top + FormSize.Height) > screenBounds.Height Then
-            retPoint.Y = screenBounds.Height - FormSize.Height
+        If (retBounds.Top + FormSize.Height) > screenBounds.Bottom Then
+            retPoint.Y = screenBounds.Bottom - FormSize.Height
         Else
             retPoint.Y = retBounds.Top
         End If
@@ -296,6 +299,7 @@ Public Class VSComboBox
             ' Reads the row at the combo's SelectedIndex from DataSource, which must be a
             ' DataTable whose row order matches the list. Returns Nothing when there is no data
             ' source or DisplayMember is empty.
+            If Me.ComboBox1.SelectedIndex < 0 Then Return Nothing
             Return DirectCast(Me.DataSource, DataTable).Rows(Me.ComboBox1.SelectedIndex).Item(Me.DisplayMember)
         End Get
     End Property
@@ -307,6 +311,7 @@ Public Class VSComboBox
             If Me.DataSource Is Nothing Then Return Nothing
             If Me.ValueMember.Length = 0 Then Return Nothing
             ' Same rule as SelectedDisplayMember, using the ValueMember column.
+            If Me.ComboBox1.SelectedIndex < 0 Then Return Nothing
             Return DirectCast(Me.DataSource, DataTable).Rows(Me.ComboBox1.SelectedIndex).Item(Me.ValueMember)
         End Get
     End Property
@@ -522,6 +527,7 @@ Public Class VSComboBox
         End Get
         Set(ByVal Value As Color)
             _LineColor = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -814,7 +820,7 @@ Public Class VSComboBox
         Dim retIndex As Integer = -1, i As Integer
         For i = 0 To Me.ComboBox1.Items.Count - 1
             ' Returns the first item whose string form equals Item, or -1.
-            If CType(Me.ComboBox1.Items.Item(i), String) = Item Then
+            If Me.ComboBox1.GetItemText(Me.ComboBox1.Items.Item(i)) = Item Then
                 retIndex = i : Exit For
             End If
         Next i
@@ -946,6 +952,7 @@ Public Class VSComboBox
     ''' Layout is computed in OnPaint, so a resize only needs to request a repaint.
     ''' </summary>
     Protected Overloads Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
