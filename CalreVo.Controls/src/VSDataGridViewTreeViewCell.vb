@@ -30,10 +30,10 @@ Public Class VsDataGridViewTreeViewCell
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle)
         ' Set the value of the editing control to the current cell value.
         MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-        ' The base call runs first, so this editing control is already in place. A non-string
-        ' value makes DirectCast throw.
+        ' The base call runs first, so this editing control is already in place. A null
+        ' value becomes an empty string.
         Dim ctl As VsDataGridViewTreeViewEditingControl = TryCast(Me.DataGridView.EditingControl, VsDataGridViewTreeViewEditingControl)
-        ctl.Text = DirectCast(Me.Value, String)
+        ctl.Text = Convert.ToString(Me.Value)
         ctl.TreeView.ImageList = Me.ImageList
         ' PrepareEditingControlForEdit loads the tree for this column index.
         ctl.Column = Me.OwningColumn.Index
