@@ -68,10 +68,13 @@ Public Class VsComboBoxTreeView
         If dropDown IsNot Nothing Then
             treeViewHost.Size = New Size(DropDownWidth - 2, DropDownHeight)
             dropDown.Show(Me, 0, Height)
-            Dim node As TreeNode = TrouverNoeud(SelectedText)
+            Dim node As TreeNode = TrouverNoeud(Text)
             If node IsNot Nothing Then
                 ' The matched node keeps the same image when selected.
                 node.SelectedImageIndex = node.ImageIndex
+                RemoveHandler TreeView.AfterSelect, AddressOf treeView_AfterSelect
+                TreeView.SelectedNode = node
+                AddHandler TreeView.AfterSelect, AddressOf treeView_AfterSelect
                 treeViewHost.Focus()
             End If
             If TreeView.Nodes.Count > 0 Then
