@@ -68,7 +68,7 @@ Public Class VsDataGridViewListeCell
             Dim _Index As Integer = myTextBox.Items.Add(_Item)
             ' If several entries share the code, the last match stays selected. With no match,
             ' nothing is selected.
-            If Me.Value = _Item.Code Then
+            If Convert.ToString(Me.Value) = Convert.ToString(_Item.Code) Then
                 myTextBox.SelectedIndex = _Index
             End If
         Next
@@ -88,10 +88,6 @@ Public Class VsDataGridViewListeCell
     ''' <param name="isFirstDisplayedColumn"></param>
     ''' <param name="isFirstDisplayedRow"></param>
     Public Overrides Sub PositionEditingControl(ByVal setLocation As Boolean, ByVal setSize As Boolean, ByVal cellBounds As System.Drawing.Rectangle, ByVal cellClip As System.Drawing.Rectangle, ByVal cellStyle As System.Windows.Forms.DataGridViewCellStyle, ByVal singleVerticalBorderAdded As Boolean, ByVal singleHorizontalBorderAdded As Boolean, ByVal isFirstDisplayedColumn As Boolean, ByVal isFirstDisplayedRow As Boolean)
-        cellBounds.X = 100
-        cellBounds.Width = 200
-        cellClip.X = cellBounds.X
-        cellClip.Width = cellBounds.Width
         MyBase.PositionEditingControl(setLocation, setSize, cellBounds, cellClip, cellStyle, singleVerticalBorderAdded, singleHorizontalBorderAdded, isFirstDisplayedColumn, isFirstDisplayedRow)
 
     End Sub
@@ -159,7 +155,7 @@ Public Class VsDataGridViewListeCell
             MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, "", "", errorText, cellStyle, advancedBorderStyle, paintParts)
             ' Each entry whose code matches is drawn. A code with no match leaves the cell blank.
             For Each _Item As Object In Me.OwningColumn.List
-                If _Item.Code = value Then
+                If Convert.ToString(_Item.Code) = Convert.ToString(value) Then
                     Call f_DrawText(graphics, cellBounds, cellStyle, _Left, _Item.Libelle)
 
                 End If
@@ -203,6 +199,7 @@ Public Class VsDataGridViewListeCell
         '----- Affichage de la Chaine de caractères
         graphics.DrawString(p_Text, cellStyle.Font, _Brush, _DrawingObject, _Drawing)
         _Brush.Dispose()
+        _Drawing.Dispose()
 
     End Sub
 #End Region
