@@ -50,8 +50,10 @@ Public Class VsDataGridViewTextImageCell
             control.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Append
             If Not control.SelectedValue Is Nothing Then
             Else
-                control.SelectedItem = control.Liste(0)
-                control.Text = control.SelectedValue
+                If control.Liste IsNot Nothing AndAlso control.Liste.Count > 0 Then
+                    control.SelectedItem = control.Liste(0)
+                    control.Text = control.SelectedValue
+                End If
             End If
         End If
     End Sub
@@ -162,7 +164,7 @@ Public Class VsDataGridViewTextImageCell
                         ' Without a coded list, the value itself is the key into the column's
                         ' image list.
                         If Me.OwningColumn.ListeImage.Images.ContainsKey(CStr(p_Value)) Then
-                            Return Me.f_DrawImage(graphics, cellBounds, p_Left, Me.OwningColumn.ListeImage.Images.Item(p_Value))
+                            Return Me.f_DrawImage(graphics, cellBounds, p_Left, Me.OwningColumn.ListeImage.Images.Item(CStr(p_Value)))
                         End If
                     End If
                 Case GetType(Drawing.Image)
