@@ -137,7 +137,7 @@ Public Class claCollectionBasesSQLSERVER
             ' Groups.Count is the number of groups in the pattern, not in the match. The extension
             ' must therefore contain a capturing group whose text CInt can convert to the base
             ' number.
-            If oelemBase.Groups.Count > 1 Then
+            If oelemBase.Success AndAlso oelemBase.Groups.Count > 1 Then
                 oBase = New claBaseSQLSERVER(CStr(rw.Item("Name")))
                 oBase.Numero_Base = CInt(oelemBase.Groups(1).Value)
                 Dim strKey As New claKeyBaseSQLSERVER(CStr(rw.Item("Name")))
