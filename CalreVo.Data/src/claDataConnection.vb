@@ -245,7 +245,7 @@ Public Class claOraConnection
 
       Dim flash As Object
 
-      flash = DirectCast(e, Exception).Message & "" & e.Message.Trim()
+      flash = e.Message.Trim()
 
       ' Besides building the message, this records the Oracle error code in _ErrorCode.
       _ErrorCode = e.Code
