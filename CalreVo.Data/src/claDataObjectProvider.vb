@@ -47,6 +47,8 @@ Public Class claDataObjectProvider
 
     Public Function NewDataConnection(ByVal p_DataEngine As eDataEngine, ByVal p_DriverName As String) As claDataConnection
 
+        Dim x_PreviousConnection As claDataConnection = _DataConnection
+
         ' The new connection also becomes this provider's connection, so later New* calls build
         ' objects for it.
         If (p_DataEngine = eDataEngine.SQLServer) Then
@@ -76,6 +78,11 @@ Public Class claDataObjectProvider
             ' keeps its previous value.
             Return Nothing
 
+        End If
+
+        If _DataConnection Is Nothing Then
+            _DataConnection = x_PreviousConnection
+            Return Nothing
         End If
 
         _DataConnection.DriverName = p_DriverName
@@ -330,6 +337,10 @@ Public Class claDataObjectProvider
         ElseIf TypeOf p_Value Is Boolean Then
 
             Return SQLvalue_Boolean(CType(p_Value, Boolean))
+
+        ElseIf TypeOf p_Value Is Decimal OrElse TypeOf p_Value Is Double OrElse TypeOf p_Value Is Single Then
+
+            Return Convert.ToString(p_Value, System.Globalization.CultureInfo.InvariantCulture)
 
         Else
 
