@@ -93,6 +93,10 @@ Partial Public MustInherit Class claDataScript
 
         Catch v_exception
             ' Any exception ends in False without setting _strLastError.
+            If v_oReaderEffective IsNot Nothing Then
+                v_oReaderEffective.Close()
+                v_oReaderEffective = Nothing
+            End If
             DetermineRepertoireBase = False
         End Try
 
