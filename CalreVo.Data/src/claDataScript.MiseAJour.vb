@@ -36,7 +36,7 @@ Partial Public MustInherit Class claDataScript
         l_objXmlSchema.Load(p_strFichier)
 
         ' The root is expected as the second child node of the document.
-        If (l_objXmlSchema.ChildNodes(1).Name <> "") Then
+        If (l_objXmlSchema.ChildNodes.Count < 2 OrElse l_objXmlSchema.ChildNodes(1).Name <> "") Then
             _strLastError = ""
             Return (False)
         End If

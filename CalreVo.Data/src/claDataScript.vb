@@ -209,8 +209,8 @@ Partial Public MustInherit Class claDataScript
 		' the caller.
 		xdoc.Load(p_strFichier)
 		' Index 1 is the second top-level node, so the file needs at least two. With only one,
-		' ChildNodes(1) is Nothing and reading Name throws.
-		If xdoc.ChildNodes(1).Name <> "" Then
+		' the file is refused like a wrong root.
+		If xdoc.ChildNodes.Count < 2 OrElse xdoc.ChildNodes(1).Name <> "" Then
 			_strLastError = ""
 			Return Nothing
 		End If
