@@ -113,6 +113,7 @@ Partial Public MustInherit Class claDataScript
         Me._oDataConnection.BeginTransaction()
 
         If Me.Lecture_Version_Base(VersionPrecedenteBase) = False Then
+            Me._oDataConnection.Rollback()
             Return False
         End If
         ' A revision that cannot be read or parsed counts as 0.
@@ -183,7 +184,12 @@ Partial Public MustInherit Class claDataScript
             oMethodInfo = Me.GetType.GetMethods(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             For Each MethodInfo In oMethodInfo
                 If MethodInfo.Name = strNomMethode Then
-                    MethodInfo.Invoke(Me, Nothing)
+                    Try
+                        MethodInfo.Invoke(Me, Nothing)
+                    Catch ex As Exception
+                        Me._oDataConnection.Rollback()
+                        Throw
+                    End Try
                 End If
             Next
         Next
