@@ -36,6 +36,11 @@ Partial Public MustInherit Class claDataScript
         ' definition throws InvalidCastException.
         For Each xeLink As XmlElement In xeDefinition.ChildNodes
             If xeLink.Name = "" Then
+                sName = String.Empty
+                sObjectName = String.Empty
+                sParam1 = String.Empty
+                sParam2 = String.Empty
+                sParam3 = String.Empty
                 For Each xeProperty As XmlElement In xeLink.ChildNodes
                     sTag = xeProperty.Name
                     If sTag = "" Then
@@ -51,8 +56,8 @@ Partial Public MustInherit Class claDataScript
                     End If
                 Next
 
-                ' The fields are not reset between links, so a link that omits a property
-                ' reuses the value from the previous link. Links with no object name run
+                ' The fields are reset for each link, so a link that omits a property
+                ' uses an empty value. Links with no object name run
                 ' nothing.
                 If sObjectName <> String.Empty Then
                     sScript = BuildLinkScript(sName, sObjectName, sParam1, sParam2, sParam3)
