@@ -8,7 +8,7 @@ Public Class claOraReader
 
     Public Overrides Property CommandText() As String
         Get
-            Return Mid(CmdReader.CommandText, 11)
+            Return Mid(CmdReader.CommandText, 8)
         End Get
         Set(ByVal value As String)
             ' Callers pass only what follows the keyword, e.g. "a, b From t" becomes "Select a, b
@@ -58,7 +58,11 @@ Public Class claOraReader
             While enumerator.MoveNext
                 ' Each stored parameter is bound under its key with "p" in front, e.g. key "id"
                 ' binds as "pid".
-                CmdReader.Parameters.Add("p" & enumerator.Key, enumerator.Value)
+                If CmdReader.Parameters.Contains("p" & CStr(enumerator.Key)) Then
+                    CmdReader.Parameters("p" & CStr(enumerator.Key)).Value = enumerator.Value
+                Else
+                    CmdReader.Parameters.Add("p" & CStr(enumerator.Key), enumerator.Value)
+                End If
             End While
         End If
 
@@ -80,7 +84,7 @@ Public Class claOraReader
         Dim xOraParameter As Object
         xOraParameter = New OracleParameter()
         With CType(xOraParameter, OracleParameter)
-            .ParameterName = claOraAdapter.Delimite(Name) & "p"
+            .ParameterName = "p" & claOraAdapter.Delimite(Name)
             .OracleType = claOraConnection.OracleDataType(Type)
             .SourceColumn = claOraAdapter.Delimite(Column)
             ' Picks the row's original value instead of the current one when Original is True.
