@@ -66,9 +66,11 @@ Public Class stInformationScriptComparer
                     End If
 
                 Else
-                    ' x comes first whenever its application version cannot be read, whatever
-                    ' y holds.
-                    Return -1
+                    ' x comes first when its application version cannot be read and y's can;
+                    ' two unreadable versions rank equal on this key.
+                    If Version.TryParse(y.strNumVersionApplication, claVersionApplicationY) Then
+                        Return -1
+                    End If
 
                 End If
 
@@ -105,7 +107,9 @@ Public Class stInformationScriptComparer
                     End If
 
                 Else
-                    Return -1
+                    If Version.TryParse(y.strNumVersionResultat, claVersionApplicationY) Then
+                        Return -1
+                    End If
 
                 End If
 
