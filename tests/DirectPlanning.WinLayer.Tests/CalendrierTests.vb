@@ -624,4 +624,32 @@ Public Class CalendrierTests
         Assert.NotEqual(0, l_intAnnee)
     End Sub
 
+    <Fact>
+    Public Sub J51_Supprimer_Une_Ligne_Propose_Les_Jours_Feries()
+        Dim l_blnFeriesVisible As Boolean = False
+        Dim l_blnAnnuelleVisible As Boolean = True
+
+        ' Calendrier général : la ligne du lundi 5 janvier sélectionnée par son en-tête, puis
+        ' « Supprimer ... » de son menu : le dialogue propose les jours fériés, pas la semaine
+        ' type annuelle
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Generale"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmOptionsCopie Then
+                           l_blnFeriesVisible = f_Membre(Of CheckBox)(l_oForm, "chk_Jour_Feries").Visible
+                           l_blnAnnuelleVisible = f_Membre(Of CheckBox)(l_oForm, "chk_Semaine_Annuelle").Visible
+                           f_Membre(Of Button)(l_oForm, "btn_Annuler").PerformClick()
+                           Exit Sub
+                       End If
+                       Dim l_oGrille As VSDataGridView = f_Membre(Of VSDataGridView)(l_oForm, "gri_Calendrier")
+                       f_Clic_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), -1, MouseButtons.Left)
+                       f_Menu_Cellule(l_oGrille, f_Ligne(l_oGrille, LUNDI), f_Colonne(l_oGrille, "TOUR1_SEM")).Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Supprimer ...").PerformClick()
+                       f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmOptionsCopie", _colFenetres)
+        Assert.False(l_blnAnnuelleVisible)
+        Assert.True(l_blnFeriesVisible)
+    End Sub
+
 End Class
