@@ -440,4 +440,32 @@ Public Class AccueilTests
         Assert.Empty(_colErreurs)
     End Sub
 
+    <Fact>
+    Public Sub Champs_De_La_Liste_Refuses_Puis_Fenetre_Fermee()
+        ' Tous les champs décochés, OK refusé par un message : la fenêtre des champs se ferme
+        ' ensuite par sa case de fermeture, sans nouveau message ni modification
+        Dim l_frmRecherche As frmDetailListeParametrable = f_Recherche()
+        Dim l_eResultat As DialogResult = DialogResult.None
+        _colFenetres.Clear()
+        f_Repondre(Sub() GetType(frmDetailListeParametrable).GetMethod("gri_ListeTache_ColumnHeaderRightClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_frmRecherche, New Object() {Nothing, New CalreVo.Controls.VSCellPositionEventArgs(0, -1, 10, 10)}),
+                   Sub(f)
+                       If Not TypeOf f Is frmPickerChampListe Then
+                           f_Repondre_Message(f, "OK")
+                           Return
+                       End If
+                       Dim l_oArbre As CalreVo.Controls.VSTriStateTreeview = f_Membre(Of CalreVo.Controls.VSTriStateTreeview)(f, "tvw_Champs")
+                       For Each l_oNoeud As TreeNode In l_oArbre.Nodes
+                           l_oArbre.UncheckNode(l_oNoeud)
+                       Next
+                       f_Membre(Of Button)(f, "btn_OK").PerformClick()
+                       f.Close()
+                       l_eResultat = f.DialogResult
+                       If l_eResultat = DialogResult.None Then f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Equal(DialogResult.Abort, l_eResultat)
+        Assert.Equal(1, _colFenetres.Where(Function(n) n <> "frmPickerChampListe").Count)
+    End Sub
+
 End Class
