@@ -166,4 +166,41 @@ Public Class VisualisateurTests
         Assert.Equal(3, l_oPlanning.dsTache.TACHE.Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub V1_la_boite_de_dialogue_annulee_ne_rend_pas_le_chargement_possible()
+        Dim l_oForm As DPL2_File_Viewer.frm_Visualisator = f_Visualisateur()
+
+        ' L'utilisateur ferme la boîte de dialogue sans choisir de fichier
+        Dim l_oMinuteur As New Timer
+        l_oMinuteur.Interval = 200
+        AddHandler l_oMinuteur.Tick, Sub()
+                                         For Each l_oDialogue As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             If l_oDialogue.GetType.Name = "DialogForm" Then l_oDialogue.Close()
+                                         Next
+                                     End Sub
+        l_oMinuteur.Start()
+        Try
+            f_Cliquer(l_oForm, "txt_Fichier_RightButtonClick")
+        Finally
+            l_oMinuteur.Stop()
+        End Try
+
+        Assert.False(f_Membre(Of Button)(l_oForm, "btn_Charger").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub V3_le_fichier_recharge_apres_l_enregistrement_de_la_copie_est_le_fichier_charge()
+        Dim l_oForm As DPL2_File_Viewer.frm_Visualisator = f_Visualisateur()
+        f_Choisir(l_oForm, _strFichier)
+        f_Cliquer(l_oForm, "btn_Charger_Click")
+        f_Repondre(Path.Combine(_strDossier, "atelier_corrigé.dpl2"), Sub() f_Cliquer(l_oForm, "btn_Enregistrer_Click"))
+
+        ' Charger de nouveau : le fichier affiché revient avec ses 3 tâches
+        f_Repondre(Nothing, Sub() f_Cliquer(l_oForm, "btn_Charger_Click"))
+        Dim l_oOnglets As TabControl = f_Membre(Of TabControl)(l_oForm, "ctlTabControl")
+        Assert.NotNull(l_oOnglets.TabPages("TACHE"))
+        Assert.Equal(3, f_Membre(Of ClaAppPlanning)(l_oForm, "_oPlanning").dsTache.TACHE.Rows.Count)
+        Assert.True(f_Membre(Of Button)(l_oForm, "btn_Enregistrer").Enabled)
+    End Sub
+
 End Class
