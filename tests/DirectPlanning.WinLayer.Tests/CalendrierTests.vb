@@ -652,4 +652,41 @@ Public Class CalendrierTests
         Assert.True(l_blnFeriesVisible)
     End Sub
 
+    <Fact>
+    Public Sub J51_Periodes_Annulees_Ne_Filtrent_Pas_L_Annee_Suivante()
+        Dim l_eStyle As ToolStripItemDisplayStyle = ToolStripItemDisplayStyle.None
+
+        ' Calendrier général, « Périodes » : la case des semaines différentes cochée puis Annuler ;
+        ' l'utilisateur passe ensuite à l'année suivante
+        f_Repondre(Sub() f_Cliquer("rbtCalendriers_Calendrier_Generale"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmSelectionSemaine Then
+                           f_Membre(Of CheckBox)(l_oForm, "chk_SemainesDiff").Checked = True
+                           f_Membre(Of Button)(l_oForm, "btn_Annuler").PerformClick()
+                           Exit Sub
+                       End If
+                       f_Membre(Of ToolStripItem)(l_oForm, "tsb_Selection_Periode").PerformClick()
+                       f_Membre(Of Button)(l_oForm, "btn_Annee_Suiv").PerformClick()
+                       l_eStyle = f_Membre(Of ToolStripItem)(l_oForm, "tsb_Selection_Periode").DisplayStyle
+                       f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.Contains("frmSelectionSemaine", _colFenetres)
+        ' Aucun filtre : le bouton « Périodes » n'en montre pas
+        Assert.Equal(ToolStripItemDisplayStyle.Text, l_eStyle)
+    End Sub
+
+    <Fact>
+    Public Sub J51_Periodes_De_2020_Finissent_En_Semaine_53()
+        ' 2020 a 53 semaines : de la semaine 1 (lundi 30 décembre 2019) à la semaine 53 (du 28
+        ' décembre 2020 au dimanche 3 janvier 2021)
+        Using l_oSelection As New frmSelectionSemaine(_oBag)
+            l_oSelection.Annee = 2020
+            l_oSelection.Formulaire_Configurer()
+            Assert.EndsWith("01", f_Membre(Of Label)(l_oSelection, "lbl_DateDu").Text)
+            Assert.EndsWith("53", f_Membre(Of Label)(l_oSelection, "lbl_DateAu").Text)
+        End Using
+    End Sub
+
 End Class
