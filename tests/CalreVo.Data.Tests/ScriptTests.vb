@@ -23,4 +23,21 @@ Public Class ScriptTests
         Assert.Equal(New Object() {String.Empty}, lstDescriptions.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub Un_modele_reduit_a_sa_racine_est_refuse_sans_exception()
+        Dim strNom As String = "modele_sans_declaration.xml"
+        Dim strFichier As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, strNom)
+        System.IO.File.WriteAllText(strFichier, "<Structure><Tables/></Structure>")
+        Try
+            Dim oScript As New claScriptProduit()
+            oScript.Fichier_Modele = System.IO.Path.DirectorySeparatorChar & strNom
+
+            ' Un seul noeud de premier niveau (pas de déclaration XML) : le modèle est refusé
+            Assert.False(oScript.Creation_Structure(False))
+            Assert.Null(oScript.Informations_Fichier(strFichier))
+        Finally
+            System.IO.File.Delete(strFichier)
+        End Try
+    End Sub
+
 End Class
