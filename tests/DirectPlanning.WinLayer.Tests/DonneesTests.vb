@@ -611,4 +611,51 @@ Public Class DonneesTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Un temps de transition de 60 heures et 30 minutes saisi dans la matrice est gardé tel quel :
+    ''' les minutes ne sont pas perdues, aucune heure n'est ajoutée.
+    ''' </summary>
+    <Fact>
+    Public Sub J47_Temps_De_Transition_De_60_Heures_Garde_Ses_Minutes()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmTempsTransition", Sub(f)
+                                       f_Transition(f, "TOUR1", "60:30")
+                                       f_Cliquer_Bouton(f, "btn_terminer")
+                                   End Sub}})
+
+        Assert.Equal(60 * 60 + 30, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
+    End Sub
+
+    ''' <summary>
+    ''' Le temps de réglage par défaut saisi dans la fenêtre des réglages selon un élément
+    ''' technique, zone quittée puis fenêtre fermée, est enregistré tel que saisi.
+    ''' </summary>
+    <Fact>
+    Public Sub J46_Reglage_Par_Defaut_Saisi_Garde_A_La_Fermeture()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_strOperation As String = Nothing
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           l_strOperation = CStr(CType(f_Membre(Of ListBox)(f, "lst_Operation").SelectedItem, cboItem).Valeur)
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Membre(Of CheckBox)(f, "chk_Reglage_Impose").Checked = True
+                                           f_Membre(Of RadioButton)(f, "rdo_Reglage_1_Tech").Checked = True
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub},
+            {"frmSaisieReglage", Sub(f)
+                                     With f_Membre(Of CalreVo.Controls.VSUniteTextBox)(f, "txt_Reglage_Defaut")
+                                         .BoxText = "0:30"
+                                         .Validate()
+                                     End With
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub}})
+
+        Assert.Equal(30, P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1").DUREE_REGLAGE)
+    End Sub
+
 End Class
