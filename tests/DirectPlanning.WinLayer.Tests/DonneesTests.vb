@@ -658,4 +658,36 @@ Public Class DonneesTests
         Assert.Equal(30, P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1").DUREE_REGLAGE)
     End Sub
 
+    ''' <summary>
+    ''' Les seules cadences copiées vers une autre machine compatible : les réglages selon la
+    ''' matière que cette machine avait déjà restent.
+    ''' </summary>
+    <Fact>
+    Public Sub S13_Cadences_Seules_Copiees_Reglages_De_La_Destination_Gardes()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Membre(Of CheckBox)(f, "chk_Reglage_Impose").Checked = True
+                                           f_Membre(Of RadioButton)(f, "rdo_Reglage_1_Tech").Checked = True
+                                           f_Compatible(f, "TOUR1")
+                                           f_Imposer(f, "Cadence", "120")
+                                           f_Cliquer_Bouton(f, "btn_Copier_Vers")
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub},
+            {"frmSaisieReglage", Sub(f)
+                                     f_Saisir_Element(f, "ACIER", "0:20")
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub},
+            {"frmPopUpRessource", Sub(f)
+                                      f_Membre(Of RadioButton)(f, "rdo_Cadences").Checked = True
+                                      f_Cliquer_Bouton(f, "btn_AjouterTout")
+                                      f_Cliquer_Bouton(f, "btn_copier")
+                                  End Sub}})
+
+        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+    End Sub
+
 End Class
