@@ -690,4 +690,32 @@ Public Class DonneesTests
         Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
     End Sub
 
+    ''' <summary>
+    ''' Dans la fenêtre des réglages selon la matière, la matière choisie de nouveau par son bouton
+    ''' ne change rien : le réglage déjà saisi reste.
+    ''' </summary>
+    <Fact>
+    Public Sub J46_Meme_Element_Choisi_De_Nouveau_Reglages_Gardes()
+        Dim P As ClaAppPlanning = _frmMain.Planning
+        f_Elements_Techniques()
+
+        f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
+            {"frmMachinesCompatibles", Sub(f)
+                                           f_Compatible(f, "FRAISE1")
+                                           f_Membre(Of CheckBox)(f, "chk_Reglage_Impose").Checked = True
+                                           f_Membre(Of RadioButton)(f, "rdo_Reglage_1_Tech").Checked = True
+                                           f_Cliquer_Bouton(f, "btn_terminer")
+                                       End Sub},
+            {"frmSaisieReglage", Sub(f)
+                                     f_Saisir_Element(f, "ACIER", "0:20")
+                                     GetType(CalreVo.Controls.VSBaseBox).GetMethod("OnRightButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Element_Technique_1"), New Object() {EventArgs.Empty})
+                                     f_Cliquer_Bouton(f, "btn_Fermer")
+                                 End Sub},
+            {"frmPickerCodeLib", Sub(f)
+                                     f_Cliquer_Bouton(f, "btn_OK")
+                                 End Sub}})
+
+        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+    End Sub
+
 End Class
