@@ -689,4 +689,27 @@ Public Class CalendrierTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' La légende des couleurs du calendrier de l'échelle montre ses trois lignes en entier.
+    ''' </summary>
+    <Fact>
+    Public Sub J53_Legende_Du_Calendrier_Montree_En_Entier()
+        Dim l_oContenu As Panel = Nothing
+        f_Repondre(Sub() f_Cliquer("rbtCalendrier_Echelle"),
+                   Sub(l_oForm As Form)
+                       If TypeOf l_oForm Is frmCalendrierUnique Then
+                           f_Membre(Of ToolStripButton)(l_oForm, "tsb_Legende").PerformClick()
+                           Dim l_oLegende As Form = Application.OpenForms.OfType(Of frmPopUpMessage).Single
+                           l_oContenu = f_Membre(Of Panel)(l_oLegende, "pnl_Content")
+                           Assert.Equal(3, l_oContenu.Controls.Count)
+                           Assert.All(l_oContenu.Controls.Cast(Of Control), Sub(c) Assert.True(c.Bottom <= l_oContenu.ClientSize.Height, c.Text))
+                           l_oLegende.Close()
+                           f_Membre(Of Button)(l_oForm, "btn_Fermer").PerformClick()
+                       End If
+                   End Sub)
+
+        Assert.Empty(_colErreurs)
+        Assert.NotNull(l_oContenu)
+    End Sub
+
 End Class
