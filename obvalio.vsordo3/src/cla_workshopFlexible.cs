@@ -80,14 +80,14 @@ namespace obvalio.vsordo3
             }
             else
             {
-                cla_machine[] array = new cla_machine[listeMachines.Length + 1];
+                cla_machine[] nouvellesMachines = new cla_machine[listeMachines.Length + 1];
                 for (int i = 0; i < listeMachines.Length; i++)
                 {
                     if (listeMachines[i].name == p_nom)
                         throw new cla_ordoException(cla_ordoException.ERR_MACHINE_DEJA_REFERENCE);
-                    array[i] = listeMachines[i];
+                    nouvellesMachines[i] = listeMachines[i];
                 }
-                listeMachines = array;
+                listeMachines = nouvellesMachines;
                 listeMachines[listeMachines.Length - 1] = machine;
             }
 
@@ -106,12 +106,12 @@ namespace obvalio.vsordo3
             }
             else
             {
-                cla_job[] array = new cla_job[listeJobs.Length + 1];
+                cla_job[] nouveauxJobs = new cla_job[listeJobs.Length + 1];
                 for (int i = 0; i < listeJobs.Length; i++)
                 {
-                    array[i] = listeJobs[i];
+                    nouveauxJobs[i] = listeJobs[i];
                 }
-                listeJobs = array;
+                listeJobs = nouveauxJobs;
                 listeJobs[listeJobs.Length - 1] = job;
             }
 
@@ -121,8 +121,10 @@ namespace obvalio.vsordo3
 
         public int ajouterOperation(int p_idOperation, int[] p_durees, string[] p_nomsMachines, string p_nomMachineDefaut, int p_dateDebut, bool p_testDateFin, int p_dateFin, bool p_testDeadline, int p_deadline, string[] p_nomsElement)
         {
-            int num;
-            int num2;
+            int indiceAlternative;
+            int indiceMachine;
+            int niveau;
+            int indiceElement;
 
             cla_operation operation = new cla_operation();
             operation.identifiant = p_idOperation;
@@ -136,37 +138,37 @@ namespace obvalio.vsordo3
             // Every alternative machine must already exist; a missing name throws -1. temps_operationnel builds the
             // sum of the durations and is divided below to give their mean. Example: durations 4,
             // 6 and 8 give 6.
-            for (num = 0; num < p_durees.Length; num++)
+            for (indiceAlternative = 0; indiceAlternative < p_durees.Length; indiceAlternative++)
             {
-                for (num2 = 0; num2 < listeMachines.Length; num2++)
+                for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
                 {
-                    if (listeMachines[num2].name == p_nomsMachines[num])
+                    if (listeMachines[indiceMachine].name == p_nomsMachines[indiceAlternative])
                         break;
                 }
-                if (num2 == listeMachines.Length)
+                if (indiceMachine == listeMachines.Length)
                     throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-                operation.identifiant_machine[num] = num2;
-                operation.machinesPossibles[num] = listeMachines[num2];
-                listeMachines[num2].capacity++;
-                operation.temps_operationnel += p_durees[num];
-                operation.duree = divers.max(operation.duree, p_durees[num]);
+                operation.identifiant_machine[indiceAlternative] = indiceMachine;
+                operation.machinesPossibles[indiceAlternative] = listeMachines[indiceMachine];
+                listeMachines[indiceMachine].capacity++;
+                operation.temps_operationnel += p_durees[indiceAlternative];
+                operation.duree = divers.max(operation.duree, p_durees[indiceAlternative]);
             }
 
-            for (num2 = 0; num2 < operation.identifiant_machine_string.Length; num2++)
+            for (indiceAlternative = 0; indiceAlternative < operation.identifiant_machine_string.Length; indiceAlternative++)
             {
-                if (operation.identifiant_machine_string[num2] == p_nomMachineDefaut)
+                if (operation.identifiant_machine_string[indiceAlternative] == p_nomMachineDefaut)
                     break;
             }
-            if (num2 == operation.identifiant_machine_string.Length)
+            if (indiceAlternative == operation.identifiant_machine_string.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            operation.machine_assignee = num2;
-            operation.numMachine = num2;
-            operation.affecte = operation.machinesPossibles[num2];
+            operation.machine_assignee = indiceAlternative;
+            operation.numMachine = indiceAlternative;
+            operation.affecte = operation.machinesPossibles[indiceAlternative];
             // This replaces the running maximum from the loop, so the current duration is the one
             // on the default machine.
-            operation.duree = p_durees[num2];
+            operation.duree = p_durees[indiceAlternative];
             operation.temps_operationnel /= p_durees.Length;
             operation.dateDisponibilite = p_dateDebut;
             operation.aDateEcheanceInitiale = p_testDateFin;
@@ -177,23 +179,23 @@ namespace obvalio.vsordo3
 
             // p_nomsElement must have at least 20 entries. Levels with no registered elements, or
             // with the empty marker, are stored as -1.
-            for (num = 0; num < 20; num++)
+            for (niveau = 0; niveau < 20; niveau++)
             {
-                if (nomsElements[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(3, 43818003, 14L))
+                if (nomsElements[niveau] == null || p_nomsElement[niveau] == cla_ts.Ⴗ(3, 43818003, 14L))
                 {
-                    operation.attributs[num] = -1;
+                    operation.attributs[niveau] = -1;
                     continue;
                 }
 
-                for (num2 = 0; num2 < nomsElements[num].Length; num2++)
+                for (indiceElement = 0; indiceElement < nomsElements[niveau].Length; indiceElement++)
                 {
-                    if (nomsElements[num][num2] == p_nomsElement[num])
+                    if (nomsElements[niveau][indiceElement] == p_nomsElement[niveau])
                         break;
                 }
-                if (num2 == nomsElements[num].Length)
+                if (indiceElement == nomsElements[niveau].Length)
                     throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
-                operation.attributs[num] = num2;
+                operation.attributs[niveau] = indiceElement;
             }
 
             if (operations == null)
@@ -203,12 +205,12 @@ namespace obvalio.vsordo3
             }
             else
             {
-                cla_operation[] array = new cla_operation[operations.Length + 1];
-                for (num = 0; num < operations.Length; num++)
+                cla_operation[] nouvellesOperations = new cla_operation[operations.Length + 1];
+                for (int i = 0; i < operations.Length; i++)
                 {
-                    array[num] = operations[num];
+                    nouvellesOperations[i] = operations[i];
                 }
-                operations = array;
+                operations = nouvellesOperations;
                 operations[operations.Length - 1] = operation;
             }
 
@@ -221,27 +223,29 @@ namespace obvalio.vsordo3
 
         public int ajouterSequence(int p_idOperation, string p_nomMachine, int p_ti)
         {
-            int num;
+            int indiceOperation;
+            int indiceMachine;
+            int position;
 
-            for (num = 0; num < operations.Length; num++)
+            for (indiceOperation = 0; indiceOperation < operations.Length; indiceOperation++)
             {
-                if (operations[num].identifiant == p_idOperation)
+                if (operations[indiceOperation].identifiant == p_idOperation)
                     break;
             }
-            if (num == operations.Length)
+            if (indiceOperation == operations.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
 
-            cla_operation operation = operations[num];
+            cla_operation operation = operations[indiceOperation];
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
             // ordonancement is written on the operation itself. Calling this again for another machine
             // overwrites the value used to order the first one.
             operation.ordonancement = p_ti;
@@ -253,26 +257,26 @@ namespace obvalio.vsordo3
                 return 0;
             }
 
-            cla_operation[] array = new cla_operation[machine.initialOperations.Length + 1];
-            num = 0;
+            cla_operation[] sequence = new cla_operation[machine.initialOperations.Length + 1];
+            position = 0;
             // The sequence stays sorted by ascending ordonancement. A new entry goes before the first
             // existing entry whose ordonancement is greater or equal, so equal ties land ahead of earlier
             // ones.
-            while (num < machine.initialOperations.Length && machine.initialOperations[num].ordonancement < p_ti)
+            while (position < machine.initialOperations.Length && machine.initialOperations[position].ordonancement < p_ti)
             {
-                array[num] = machine.initialOperations[num];
-                num++;
+                sequence[position] = machine.initialOperations[position];
+                position++;
             }
 
-            array[num] = operation;
-            num++;
+            sequence[position] = operation;
+            position++;
 
-            for (; num < array.Length; num++)
+            for (; position < sequence.Length; position++)
             {
-                array[num] = machine.initialOperations[num - 1];
+                sequence[position] = machine.initialOperations[position - 1];
             }
 
-            machine.initialOperations = array;
+            machine.initialOperations = sequence;
             return 0;
         }
 
@@ -299,14 +303,14 @@ namespace obvalio.vsordo3
 
         public int ajouterFenetre(string p_nomMachine, int p_debut, int p_fin)
         {
-            int num;
+            int indiceMachine;
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
             cla_fenetre fenetre = new cla_fenetre();
@@ -315,14 +319,15 @@ namespace obvalio.vsordo3
             // valeur3 holds the window length. Example: 10 to 25 gives 15.
             fenetre.valeur3 = p_fin - p_debut;
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
             machine.AddWindow(fenetre);
             return 0;
         }
 
         public int ajouterElement(string p_nomMachine, int p_niveau, string p_nomElement)
         {
-            int num;
+            int indiceElement;
+            int indiceMachine;
 
             // The test accepts 20, but nomsElements has only 20 slots (0..19), so a level of 20 throws
             // IndexOutOfRange instead of -3.
@@ -336,35 +341,35 @@ namespace obvalio.vsordo3
             }
             else
             {
-                string[] array = new string[nomsElements[p_niveau].Length + 1];
-                bool flag_present = false;
+                string[] nouveauxNoms = new string[nomsElements[p_niveau].Length + 1];
+                bool dejaPresent = false;
 
                 // If the name is already present, the loop stops early and the list is left as it
                 // was.
-                for (num = 0; num < nomsElements[p_niveau].Length && !flag_present; num++)
+                for (indiceElement = 0; indiceElement < nomsElements[p_niveau].Length && !dejaPresent; indiceElement++)
                 {
-                    if (nomsElements[p_niveau][num] == p_nomElement)
-                        flag_present = true;
+                    if (nomsElements[p_niveau][indiceElement] == p_nomElement)
+                        dejaPresent = true;
                     else
-                        array[num] = nomsElements[p_niveau][num];
+                        nouveauxNoms[indiceElement] = nomsElements[p_niveau][indiceElement];
                 }
 
-                if (!flag_present)
+                if (!dejaPresent)
                 {
-                    nomsElements[p_niveau] = array;
+                    nomsElements[p_niveau] = nouveauxNoms;
                     nomsElements[p_niveau][nomsElements[p_niveau].Length - 1] = p_nomElement;
                 }
             }
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
 
             if (machine.attributeValues[p_niveau] == null)
             {
@@ -374,13 +379,13 @@ namespace obvalio.vsordo3
             else
             {
                 string[] elements = new string[machine.attributeValues[p_niveau].Length + 1];
-                for (num = 0; num < machine.attributeValues[p_niveau].Length; num++)
+                for (indiceElement = 0; indiceElement < machine.attributeValues[p_niveau].Length; indiceElement++)
                 {
                     // A duplicate element on the same machine throws -4, even though the global
                     // list accepts it silently.
-                    if (machine.attributeValues[p_niveau][num] == p_nomElement)
+                    if (machine.attributeValues[p_niveau][indiceElement] == p_nomElement)
                         throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_DEJA_REFERENCE);
-                    elements[num] = machine.attributeValues[p_niveau][num];
+                    elements[indiceElement] = machine.attributeValues[p_niveau][indiceElement];
                 }
                 machine.attributeValues[p_niveau] = elements;
                 machine.attributeValues[p_niveau][machine.attributeValues[p_niveau].Length - 1] = p_nomElement;
@@ -391,20 +396,21 @@ namespace obvalio.vsordo3
 
         public int ajouterSetup(string p_nomMachine, int p_niveau, string p_nomElement1, string p_nomElement2, int p_duree)
         {
-            int num;
+            int indiceMachine;
+            int indiceElement;
 
             if (p_niveau < 0 || p_niveau > 20)
                 throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
 
             // The setup matrix is sized to the elements known now. Elements added later at this
             // level are outside it.
@@ -412,21 +418,21 @@ namespace obvalio.vsordo3
             {
                 int nbElements = machine.attributeValues[p_niveau].Length;
                 machine.setupMatrices[p_niveau] = new int[nbElements][];
-                for (num = 0; num < nbElements; num++)
+                for (indiceElement = 0; indiceElement < nbElements; indiceElement++)
                 {
-                    machine.setupMatrices[p_niveau][num] = new int[nbElements];
+                    machine.setupMatrices[p_niveau][indiceElement] = new int[nbElements];
                 }
             }
 
             int indice1 = -1;
             int indice2 = -1;
 
-            for (num = 0; num < machine.attributeValues[p_niveau].Length; num++)
+            for (indiceElement = 0; indiceElement < machine.attributeValues[p_niveau].Length; indiceElement++)
             {
-                if (machine.attributeValues[p_niveau][num] == p_nomElement1)
-                    indice1 = num;
-                if (machine.attributeValues[p_niveau][num] == p_nomElement2)
-                    indice2 = num;
+                if (machine.attributeValues[p_niveau][indiceElement] == p_nomElement1)
+                    indice1 = indiceElement;
+                if (machine.attributeValues[p_niveau][indiceElement] == p_nomElement2)
+                    indice2 = indiceElement;
             }
 
             if (indice1 == -1 || indice2 == -1)
@@ -438,20 +444,20 @@ namespace obvalio.vsordo3
 
         public int ajouterSetupFixe(string p_nomMachine, int p_niveau, int p_duree)
         {
-            int num;
+            int indiceMachine;
 
             if (p_niveau < 0 || p_niveau > 20)
                 throw new cla_ordoException(cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE);
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
             machine.setupTimes[p_niveau] = p_duree;
             return 0;
         }
@@ -753,38 +759,41 @@ namespace obvalio.vsordo3
 
         public int finirChargement()
         {
-            int num;
-            int num2;
-            int num3;
+            int indiceMachine;
+            int niveau;
+            int indiceElement;
+            int indiceOperation;
+            int indiceSousProbleme;
+            int facteur;
             int maxOperations = 0;
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                cla_machine machine = listeMachines[num];
+                cla_machine machine = listeMachines[indiceMachine];
                 // Tracks the largest operation count on one machine, to be used below for the
                 // factorial.
                 maxOperations = divers.max(maxOperations, machine.capacity);
 
-                for (num2 = 0; num2 < machine.attributeValues.Length; num2++)
+                for (niveau = 0; niveau < machine.attributeValues.Length; niveau++)
                 {
-                    if (machine.attributeValues[num2] == null)
+                    if (machine.attributeValues[niveau] == null)
                         break;
 
-                    if (machine.setupMatrices[num2] == null)
+                    if (machine.setupMatrices[niveau] == null)
                     {
-                        int nbElements = machine.attributeValues[num2].Length;
-                        machine.setupMatrices[num2] = new int[nbElements][];
-                        for (num3 = 0; num3 < nbElements; num3++)
+                        int nbElements = machine.attributeValues[niveau].Length;
+                        machine.setupMatrices[niveau] = new int[nbElements][];
+                        for (indiceElement = 0; indiceElement < nbElements; indiceElement++)
                         {
-                            machine.setupMatrices[num2][num3] = new int[nbElements];
+                            machine.setupMatrices[niveau][indiceElement] = new int[nbElements];
                         }
                     }
                 }
             }
 
-            for (num = 0; num < operations.Length; num++)
+            for (indiceOperation = 0; indiceOperation < operations.Length; indiceOperation++)
             {
-                cla_operation operation = operations[num];
+                cla_operation operation = operations[indiceOperation];
                 // Only operations with no job and no predecessor start a new job. Everything
                 // reachable from them through successor and predecessor links joins that same job.
                 if (operation.job == null && operation.predecesseurs == null)
@@ -802,25 +811,25 @@ namespace obvalio.vsordo3
 
             // Each machine gets a slot for every operation that may run on it. The count capacity is
             // raised once per alternative in ajouterOperation.
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                cla_machine machine = listeMachines[num];
+                cla_machine machine = listeMachines[indiceMachine];
                 machine.operations = new cla_operation[machine.capacity];
             }
 
             etat.solutionsInitiales = new cla_fjssp[nbSousProblemes];
-            for (num = 0; num < nbSousProblemes; num++)
+            for (indiceSousProbleme = 0; indiceSousProbleme < nbSousProblemes; indiceSousProbleme++)
             {
-                construireSequences(sousProblemes[num]);
-                etat.solutionsInitiales[num] = sousProblemes[num].clone();
+                construireSequences(sousProblemes[indiceSousProbleme]);
+                etat.solutionsInitiales[indiceSousProbleme] = sousProblemes[indiceSousProbleme].clone();
             }
 
             // nbCombinaisons is maxOperations!, kept as a double to avoid overflow. Example: 5
             // operations give 120.
             etat.nbCombinaisons = 1d;
-            for (num = 1; num <= maxOperations; num++)
+            for (facteur = 1; facteur <= maxOperations; facteur++)
             {
-                etat.nbCombinaisons *= num;
+                etat.nbCombinaisons *= facteur;
             }
 
             interf.nbCombinaison = etat.nbCombinaisons;
@@ -899,68 +908,69 @@ namespace obvalio.vsordo3
 
         public void setCInit(string p_nomMachine, int p_CInit)
         {
-            int num;
+            int indiceMachine;
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            listeMachines[num].dateDispoInitiale = p_CInit;
+            listeMachines[indiceMachine].dateDispoInitiale = p_CInit;
         }
 
         public void setFInit(string p_nomMachine, string[] p_nomsElement)
         {
-            int num;
-            int num2;
+            int indiceMachine;
+            int niveau;
+            int indiceElement;
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 throw new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
 
-            cla_machine machine = listeMachines[num];
+            cla_machine machine = listeMachines[indiceMachine];
 
-            for (num = 0; num < 20; num++)
+            for (niveau = 0; niveau < 20; niveau++)
             {
-                if (nomsElements[num] == null || p_nomsElement[num] == cla_ts.Ⴗ(7, 43818007, 14L))
+                if (nomsElements[niveau] == null || p_nomsElement[niveau] == cla_ts.Ⴗ(7, 43818007, 14L))
                 {
-                    machine.etatInitial[num] = -1;
+                    machine.etatInitial[niveau] = -1;
                     continue;
                 }
 
-                for (num2 = 0; num2 < nomsElements[num].Length; num2++)
+                for (indiceElement = 0; indiceElement < nomsElements[niveau].Length; indiceElement++)
                 {
-                    if (nomsElements[num][num2] == p_nomsElement[num])
+                    if (nomsElements[niveau][indiceElement] == p_nomsElement[niveau])
                         break;
                 }
-                if (num2 == nomsElements[num].Length)
+                if (indiceElement == nomsElements[niveau].Length)
                     throw new cla_ordoException(cla_ordoException.ERR_ELEMENT_INCONNU);
 
-                machine.etatInitial[num] = num2;
+                machine.etatInitial[niveau] = indiceElement;
             }
         }
 
         public int existeMachine(string p_nomMachine)
         {
-            int num;
+            int indiceMachine;
 
-            for (num = 0; num < listeMachines.Length; num++)
+            for (indiceMachine = 0; indiceMachine < listeMachines.Length; indiceMachine++)
             {
-                if (listeMachines[num].name == p_nomMachine)
+                if (listeMachines[indiceMachine].name == p_nomMachine)
                     break;
             }
 
-            if (num == listeMachines.Length)
+            if (indiceMachine == listeMachines.Length)
                 return -1;
 
-            return num;
+            return indiceMachine;
         }
 
         public bool setParetoCourant(int p_num)
@@ -971,15 +981,15 @@ namespace obvalio.vsordo3
             // operations is refilled in sub-problem order from the chosen Pareto solution. The total count
             // is assumed to equal the number of operations registered.
             operations = new cla_operation[operations.Length];
-            int num2 = 0;
+            int indiceOperation = 0;
 
-            for (int num = 0; num < nbSousProblemes; num++)
+            for (int indiceSousProbleme = 0; indiceSousProbleme < nbSousProblemes; indiceSousProbleme++)
             {
-                cla_operation[] array = etat.pareto.getListeOperations(p_num, num);
-                for (int num3 = 0; num3 < array.Length; num3++)
+                cla_operation[] operationsSousProbleme = etat.pareto.getListeOperations(p_num, indiceSousProbleme);
+                for (int i = 0; i < operationsSousProbleme.Length; i++)
                 {
-                    operations[num2] = array[num3];
-                    num2++;
+                    operations[indiceOperation] = operationsSousProbleme[i];
+                    indiceOperation++;
                 }
             }
 
@@ -1004,14 +1014,14 @@ namespace obvalio.vsordo3
 
         public int getTmax(int p_num)
         {
-            int num;
-            num = getLmax(p_num);
+            int lmax;
+            lmax = getLmax(p_num);
 
             // Tardiness is lateness clipped at zero. Example: Lmax -3 gives 0.
-            if (num <= 0)
+            if (lmax <= 0)
                 return 0;
 
-            return num;
+            return lmax;
         }
 
         public int getETi(int p_num)
@@ -1031,7 +1041,7 @@ namespace obvalio.vsordo3
 
         private int trouverIndiceOperation(int p_idOperation)
         {
-            int num;
+            int indiceOperation;
 
             if (operations == null)
             {
@@ -1045,51 +1055,51 @@ namespace obvalio.vsordo3
             if (idOperationCourante == p_idOperation)
                 return etat.indiceOperationCourante;
 
-            for (num = 0; num < operations.Length; num++)
+            for (indiceOperation = 0; indiceOperation < operations.Length; indiceOperation++)
             {
-                if (operations[num].identifiant == p_idOperation)
+                if (operations[indiceOperation].identifiant == p_idOperation)
                     break;
             }
 
-            if (num == operations.Length)
+            if (indiceOperation == operations.Length)
             {
                 idOperationCourante = -1;
                 etat.indiceOperationCourante = -1;
                 throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);
             }
 
-            etat.indiceOperationCourante = num;
+            etat.indiceOperationCourante = indiceOperation;
             return etat.indiceOperationCourante;
         }
 
         public int getDebutSSD(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             return operation.debutReglage;
         }
 
         public int getDebutOperation(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             return operation.debut;
         }
 
         public int getFinOperation(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             return operation.fin;
         }
 
         public int getDureeOccupation(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             // Occupation is the processing duration plus tempsReglage.
             return operation.duree + operation.tempsReglage;
@@ -1097,24 +1107,24 @@ namespace obvalio.vsordo3
 
         public int getDuree(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             return operation.duree;
         }
 
         public string getNomMachineAssignee(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             return operation.affecte.name;
         }
 
         public string getNomMachineDefaut(int p_indiceXGantt)
         {
-            int num = trouverIndiceOperation(p_indiceXGantt);
-            cla_operation operation = operations[num];
+            int indiceOperation = trouverIndiceOperation(p_indiceXGantt);
+            cla_operation operation = operations[indiceOperation];
 
             int machineDefaut = operation.machine_assignee;
             return operation.identifiant_machine_string[machineDefaut];
@@ -1127,33 +1137,33 @@ namespace obvalio.vsordo3
 
         public bool lancerTS(int p_indiceAlpha, bool p_premierAppel)
         {
-            int num;
-            int num2;
+            int indiceSousProbleme;
+            int resultat;
             ArrayList solutions = new ArrayList();
 
             interf.numSousPb = 0;
             interf.nbSousPb = nbSousProblemes;
 
-            for (num = 0; num < nbSousProblemes; num++)
+            for (indiceSousProbleme = 0; indiceSousProbleme < nbSousProblemes; indiceSousProbleme++)
             {
-                interf.numSousPb = num;
+                interf.numSousPb = indiceSousProbleme;
 
                 cla_fjssp probleme;
                 // The first call works directly on the decomposed sub-problems. Later calls
                 // restart from a copy of the best solution kept by the first call.
                 if (p_premierAppel)
-                    probleme = sousProblemes[num];
+                    probleme = sousProblemes[indiceSousProbleme];
                 else
-                    probleme = etat.meilleuresSolutions[num].clone();
+                    probleme = etat.meilleuresSolutions[indiceSousProbleme].clone();
 
                 if (probleme.ListeOperations == null || probleme.ListeOperations.Length <= 0)
                     continue;
 
                 etat.ts = new cla_ts(interf, probleme);
                 probleme.calculPasserelles();
-                num2 = etat.ts.initialiser(p_indiceAlpha, p_premierAppel);
+                resultat = etat.ts.initialiser(p_indiceAlpha, p_premierAppel);
 
-                if (num2 < 0)
+                if (resultat < 0)
                     return false;
 
                 etat.ts.rechercheTabou();
@@ -1164,18 +1174,18 @@ namespace obvalio.vsordo3
                 solutions.Add(etat.ts.meilleure_solution);
 
                 if (p_premierAppel)
-                    etat.meilleuresSolutions[num] = etat.ts.meilleure_solution.clone();
+                    etat.meilleuresSolutions[indiceSousProbleme] = etat.ts.meilleure_solution.clone();
 
                 etat.ts = null;
             }
 
-            cla_fjssp[] array = new cla_fjssp[solutions.Count];
-            for (num = 0; num < solutions.Count; num++)
+            cla_fjssp[] solutionsSousProblemes = new cla_fjssp[solutions.Count];
+            for (int i = 0; i < solutions.Count; i++)
             {
-                array[num] = (cla_fjssp)solutions[num];
+                solutionsSousProblemes[i] = (cla_fjssp)solutions[i];
             }
 
-            etat.pareto.updateListePareto(array);
+            etat.pareto.updateListePareto(solutionsSousProblemes);
             majInterface();
 
             interf.ts_nbIterCourant = 0;
@@ -1186,9 +1196,10 @@ namespace obvalio.vsordo3
 
         public bool lancerAG()
         {
-            int num;
-            int num2;
-            int[][][] array = null;
+            int indiceSolution;
+            int indiceMachine;
+            int resultat;
+            int[][][] sequences = null;
 
             interf.numSousPb = 0;
             interf.nbSousPb = nbSousProblemes;
@@ -1197,22 +1208,22 @@ namespace obvalio.vsordo3
             {
                 // Current Pareto solutions are passed as per-machine sequences to seed the genetic
                 // algorithm's population.
-                array = new int[etat.pareto.getNbSolutions()][][];
-                for (num = 0; num < etat.pareto.getNbSolutions(); num++)
+                sequences = new int[etat.pareto.getNbSolutions()][][];
+                for (indiceSolution = 0; indiceSolution < etat.pareto.getNbSolutions(); indiceSolution++)
                 {
-                    array[num] = new int[problemeGlobal.ListeMachines.Length][];
-                    for (num2 = 0; num2 < problemeGlobal.ListeMachines.Length; num2++)
+                    sequences[indiceSolution] = new int[problemeGlobal.ListeMachines.Length][];
+                    for (indiceMachine = 0; indiceMachine < problemeGlobal.ListeMachines.Length; indiceMachine++)
                     {
-                        array[num][num2] = etat.pareto.toSequence(num, problemeGlobal.ListeMachines[num2].name);
+                        sequences[indiceSolution][indiceMachine] = etat.pareto.toSequence(indiceSolution, problemeGlobal.ListeMachines[indiceMachine].name);
                     }
                 }
             }
 
             etat.ag = new cla_ag(interf, problemeGlobal);
             problemeGlobal.calculPasserelles();
-            num = etat.ag.initAG(array);
+            resultat = etat.ag.initAG(sequences);
 
-            if (num < 0)
+            if (resultat < 0)
                 return false;
 
             etat.ag.lancerAG();
@@ -1230,7 +1241,7 @@ namespace obvalio.vsordo3
         private void majInterface()
         {
             int count;
-            int num;
+            int indiceSolution;
 
             interf.nbSolutions = 0;
             count = etat.pareto.getNbSolutions();
@@ -1239,12 +1250,12 @@ namespace obvalio.vsordo3
             interf.ETi = new double[count];
             interf.EUi = new double[count];
 
-            for (num = 0; num < count; num++)
+            for (indiceSolution = 0; indiceSolution < count; indiceSolution++)
             {
-                interf.Cmax[num] = etat.pareto.getCmax(num);
-                interf.Lmax[num] = etat.pareto.getLmax(num);
-                interf.ETi[num] = etat.pareto.getETi(num);
-                interf.EUi[num] = etat.pareto.getEUi(num);
+                interf.Cmax[indiceSolution] = etat.pareto.getCmax(indiceSolution);
+                interf.Lmax[indiceSolution] = etat.pareto.getLmax(indiceSolution);
+                interf.ETi[indiceSolution] = etat.pareto.getETi(indiceSolution);
+                interf.EUi[indiceSolution] = etat.pareto.getEUi(indiceSolution);
             }
 
             interf.ts_CmaxSolutionCourante = 0.0;
@@ -1257,13 +1268,13 @@ namespace obvalio.vsordo3
 
         private bool respecteContraintes(int p_numSolution)
         {
-            for (int num = 0; num < nbSousProblemes; num++)
+            for (int indiceSousProbleme = 0; indiceSousProbleme < nbSousProblemes; indiceSousProbleme++)
             {
-                cla_operation[] array = etat.pareto.getListeOperations(p_numSolution, num);
+                cla_operation[] operationsSousProbleme = etat.pareto.getListeOperations(p_numSolution, indiceSousProbleme);
 
-                for (int num2 = 0; num2 < array.Length; num2++)
+                for (int indiceOperation = 0; indiceOperation < operationsSousProbleme.Length; indiceOperation++)
                 {
-                    cla_operation operation = array[num2];
+                    cla_operation operation = operationsSousProbleme[indiceOperation];
 
                     // When aDateLimiteInitiale is set, the end must equal dateLimiteInitiale
                     // exactly, not just come before it.
