@@ -244,17 +244,17 @@ namespace obvalio.vsordo3
             while (nbPrets > 0)
             {
                 k = p_hasard ? aleatoire.Next(nbPrets) : 0;
-                int num = prets[k];
+                int indiceOperation = prets[k];
                 // Sans hasard la file reste dans l'ordre d'arrivee.
                 if (p_hasard)
                     prets[k] = prets[nbPrets - 1];
                 else
                     Array.Copy(prets, 1, prets, 0, nbPrets - 1);
                 nbPrets--;
-                ordre[nbOrdre] = num;
+                ordre[nbOrdre] = indiceOperation;
                 nbOrdre++;
 
-                cla_operation ope = probleme.ListeOperations[num];
+                cla_operation ope = probleme.ListeOperations[indiceOperation];
                 for (i = 0; i < ope.getNbSuccesseur(); i++)
                 {
                     int numSucc = ope.succ[i];
@@ -265,12 +265,12 @@ namespace obvalio.vsordo3
                         nbPrets++;
                     }
                 }
-                if (p_suivant != null && p_suivant[num] != -1)
+                if (p_suivant != null && p_suivant[indiceOperation] != -1)
                 {
-                    restants[p_suivant[num]]--;
-                    if (restants[p_suivant[num]] == 0)
+                    restants[p_suivant[indiceOperation]]--;
+                    if (restants[p_suivant[indiceOperation]] == 0)
                     {
-                        prets[nbPrets] = p_suivant[num];
+                        prets[nbPrets] = p_suivant[indiceOperation];
                         nbPrets++;
                     }
                 }
@@ -319,9 +319,9 @@ namespace obvalio.vsordo3
                     iPere++;
                 while (place[p_mere.ordre[iMere]])
                     iMere++;
-                int num = aleatoire.Next(2) == 0 ? p_pere.ordre[iPere] : p_mere.ordre[iMere];
-                enfant.ordre[k] = num;
-                place[num] = true;
+                int indiceOperation = aleatoire.Next(2) == 0 ? p_pere.ordre[iPere] : p_mere.ordre[iMere];
+                enfant.ordre[k] = indiceOperation;
+                place[indiceOperation] = true;
             }
 
             for (k = 0; k < nbOperations; k++)
@@ -338,20 +338,20 @@ namespace obvalio.vsordo3
         private void f_muter(cla_individu p_individu)
         {
             int i;
-            int num = aleatoire.Next(nbOperations);
-            cla_operation ope = probleme.ListeOperations[num];
+            int indiceOperation = aleatoire.Next(nbOperations);
+            cla_operation ope = probleme.ListeOperations[indiceOperation];
 
             if (ope.machinesPossibles.Length > 1 && aleatoire.Next(2) == 0)
             {
                 int choix = aleatoire.Next(ope.machinesPossibles.Length - 1);
-                if (choix >= p_individu.machines[num])
+                if (choix >= p_individu.machines[indiceOperation])
                     choix++;
-                p_individu.machines[num] = choix;
+                p_individu.machines[indiceOperation] = choix;
                 return;
             }
 
             int[] ordre = p_individu.ordre;
-            int position = Array.IndexOf(ordre, num);
+            int position = Array.IndexOf(ordre, indiceOperation);
             Array.Copy(ordre, position + 1, ordre, position, nbOperations - 1 - position);
 
             int[] positions = new int[nbOperations];
@@ -372,7 +372,7 @@ namespace obvalio.vsordo3
 
             position = debut + aleatoire.Next(fin - debut + 1);
             Array.Copy(ordre, position, ordre, position + 1, nbOperations - 1 - position);
-            ordre[position] = num;
+            ordre[position] = indiceOperation;
         }
 
         /// <summary>
@@ -468,15 +468,15 @@ namespace obvalio.vsordo3
             f_viderMachines();
             for (int k = 0; k < nbOperations; k++)
             {
-                int num = p_individu.ordre[k];
-                cla_operation ope = probleme.ListeOperations[num];
-                f_affecter(ope, p_individu.machines[num]);
+                int indiceOperation = p_individu.ordre[k];
+                cla_operation ope = probleme.ListeOperations[indiceOperation];
+                f_affecter(ope, p_individu.machines[indiceOperation]);
 
                 cla_machine machine = ope.affecte;
                 if (machine.nbOperations > 0)
                 {
                     cla_operation precedent = machine.operations[machine.nbOperations - 1];
-                    precedent.numSuivantMachine = num;
+                    precedent.numSuivantMachine = indiceOperation;
                     precedent.suivantMachine = ope;
                     ope.numPrecedentMachine = precedent.indice;
                     ope.precedentMachine = precedent;
