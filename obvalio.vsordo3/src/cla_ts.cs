@@ -488,7 +488,7 @@ namespace obvalio.vsordo3
         }
 
         //evaluation ponderee de la solution
-        private double evaluer(cla_fjssp a)
+        private double evaluer(cla_fjssp p_solution)
         {
             double somme = 0;
             int proCmax = int.MinValue;
@@ -504,14 +504,14 @@ namespace obvalio.vsordo3
 
             // Operations are read in order on each machine, and the scan stops at the first null
             // slot, so occupied slots must be packed at the front of the array.
-            for (j = 0; j < a.ListeMachines.Length; j++)
+            for (j = 0; j < p_solution.ListeMachines.Length; j++)
             {
-                for (k = 0; k < a.ListeMachines[j].operations.Length; k++)
+                for (k = 0; k < p_solution.ListeMachines[j].operations.Length; k++)
                 {
-                    if (a.ListeMachines[j].operations[k] == null)
+                    if (p_solution.ListeMachines[j].operations[k] == null)
                         break;
-                    if (proCmax < a.ListeMachines[j].operations[k].fin)
-                        proCmax = a.ListeMachines[j].operations[k].fin;
+                    if (proCmax < p_solution.ListeMachines[j].operations[k].fin)
+                        proCmax = p_solution.ListeMachines[j].operations[k].fin;
                 }
                 somme += proCmax;
             }
@@ -521,11 +521,11 @@ namespace obvalio.vsordo3
                 // While the weights are perturbed, the random test weights replace the configured
                 // ones, but only when normalisation applies.
                 if (!normalisable)
-                    st += alpha_vals[j] * a.critereEfficacite[j];
+                    st += alpha_vals[j] * p_solution.critereEfficacite[j];
                 else if (perturbation)
-                    st += alphaTest[j] * a.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
+                    st += alphaTest[j] * p_solution.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
                 else
-                    st += alpha_vals[j] * a.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
+                    st += alpha_vals[j] * p_solution.critereEfficacite[j] / (cla_fjssp.critereMax[j] - cla_fjssp.critereMin[j]);
             }
             // The machine sum is always weighted by the first configured weight, even during a
             // perturbation.
@@ -534,7 +534,7 @@ namespace obvalio.vsordo3
         }
 
         //verifie qu'inserer l'operation entre precedent et suivant ne cree pas de cycle avec le job
-        private bool deplacementFaisable(int deb, int posmac2, int cible)
+        private bool deplacementFaisable(int p_indiceOperation, int p_prec, int p_succ)
         {
             int j;
             cla_operation ope1, ope2, ope3, ope4;
@@ -542,12 +542,12 @@ namespace obvalio.vsordo3
 
             // An insertion at either end of a machine has no neighbour on one side, so it is
             // accepted without any precedence check.
-            if (posmac2 == -1 || cible == -1)
+            if (p_prec == -1 || p_succ == -1)
                 return true;
 
-            ope1 = solOrigine.ListeOperations[deb];
-            ope2 = solOrigine.ListeOperations[posmac2];
-            ope3 = solOrigine.ListeOperations[cible];
+            ope1 = solOrigine.ListeOperations[p_indiceOperation];
+            ope2 = solOrigine.ListeOperations[p_prec];
+            ope3 = solOrigine.ListeOperations[p_succ];
 
             nb_suivants = ope1.getNbSuccesseur();
             for (j = 0; j < nb_suivants; j++)
@@ -555,7 +555,7 @@ namespace obvalio.vsordo3
                 // The new machine predecessor must not be a job successor of the moved operation,
                 // and must not start after a successor ends, or the job and machine orders would
                 // form a cycle.
-                if (posmac2 == ope1.succ[j])
+                if (p_prec == ope1.succ[j])
                     return false;
                 ope4 = ope1.successeurs[j];
                 if (ope2.starttimefixed >= ope4.starttimefixed + ope4.duree)
@@ -567,7 +567,7 @@ namespace obvalio.vsordo3
             {
                 // In the same way, the new machine successor must not be a job predecessor and
                 // must not end before one starts.
-                if (cible == ope1.arc[j])
+                if (p_succ == ope1.arc[j])
                     return false;
                 ope4 = ope1.predecesseurs[j];
                 if (ope3.starttimefixed + ope3.duree <= ope4.starttimefixed)
@@ -578,15 +578,15 @@ namespace obvalio.vsordo3
         }
 
         //recherche dichotomique de la position d'insertion sur la machine pour une date donnee
-        private int positionInsertion(int a, cla_machine b)
+        private int positionInsertion(int p_date, cla_machine p_machine)
         {
-            int nbope_ma = b.getNbOperations();
+            int nbope_ma = p_machine.getNbOperations();
             bool cherche;
             bool trouve;
             int ini, fin, mil;
             cla_operation ope_avant;
             int ffin;
-            int x;
+            int debutSuivant;
             int position = 0;
 
             // An empty machine, or a date at or before the first start, inserts at the front. A
@@ -595,14 +595,14 @@ namespace obvalio.vsordo3
             {
                 return 0;
             }
-            if (b.operations[0].starttimefixed >= a)
+            if (p_machine.operations[0].starttimefixed >= p_date)
             {
                 return 0;
             }
 
-            ope_avant = b.operations[nbope_ma - 1];                //derniere operation de la machine
-            ffin = b.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
-            if (ffin <= a)
+            ope_avant = p_machine.operations[nbope_ma - 1];                //derniere operation de la machine
+            ffin = p_machine.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
+            if (ffin <= p_date)
             {
                 return nbope_ma;
             }
@@ -616,21 +616,21 @@ namespace obvalio.vsordo3
             cherche = true;
             while (cherche)
             {
-                ope_avant = b.operations[mil];
+                ope_avant = p_machine.operations[mil];
                 if (mil < nbope_ma - 1)
-                    x = b.operations[mil + 1].starttimefixed;
+                    debutSuivant = p_machine.operations[mil + 1].starttimefixed;
                 else
-                    x = int.MaxValue;
+                    debutSuivant = int.MaxValue;
 
-                ffin = b.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
+                ffin = p_machine.GetEndTime(ope_avant.starttimefixed, ope_avant.duree);
 
                 trouve = false;
                 // A slot is accepted when the operation at mil ends by the date and the next one
                 // starts at or after it, or when the date falls inside the operation at mil; the
                 // operation then goes in just after mil.
-                if (ffin <= a && x >= a)
+                if (ffin <= p_date && debutSuivant >= p_date)
                     trouve = true;
-                else if (ope_avant.starttimefixed < a && ffin >= a)
+                else if (ope_avant.starttimefixed < p_date && ffin >= p_date)
                     trouve = true;
 
                 if (trouve)
@@ -640,7 +640,7 @@ namespace obvalio.vsordo3
                 }
                 else
                 {
-                    if (a <= ffin)      //on cherche dans la partie plus petite
+                    if (p_date <= ffin)      //on cherche dans la partie plus petite
                     {
                         fin = mil;
                         if ((fin - ini) / 2 != 0)
@@ -666,21 +666,21 @@ namespace obvalio.vsordo3
         }
 
         //essaie un deplacement et retient le meilleur voisin
-        private void essayerDeplacement(int num, int prec, int succ, int precOrigine, int succOrigine,
+        private void essayerDeplacement(int indiceOperation, int prec, int succ, int precOrigine, int succOrigine,
             ref double meilleurValStock, ref int meilleurOpe, ref int meilleurPrec, ref int meilleurSucc)
         {
             double valeur;
 
             // The tabu test runs first because it costs less than the feasibility test or a full
             // recalculation.
-            if (listeTabou.estTabou(num, prec, succ))
+            if (listeTabou.estTabou(indiceOperation, prec, succ))
                 return;
-            if (!deplacementFaisable(num, prec, succ))
+            if (!deplacementFaisable(indiceOperation, prec, succ))
                 return;
 
             // The move is applied to the shared solution and always undone further down, so every
             // neighbour is scored against the same base schedule.
-            solOrigine.insererOperation(num, prec, succ);
+            solOrigine.insererOperation(indiceOperation, prec, succ);
             // Only neighbours whose recalculation returns 0 are scored. Any other result discards
             // the move.
             if (solOrigine.calculerResultat(false) == 0)
@@ -691,12 +691,12 @@ namespace obvalio.vsordo3
                 if (valeur - meilleurValStock < -1e-05)
                 {
                     meilleurValStock = valeur;
-                    meilleurOpe = num;
+                    meilleurOpe = indiceOperation;
                     meilleurPrec = prec;
                     meilleurSucc = succ;
                 }
             }
-            solOrigine.insererOperation(num, precOrigine, succOrigine);   //on remet l'operation a sa place
+            solOrigine.insererOperation(indiceOperation, precOrigine, succOrigine);   //on remet l'operation a sa place
         }
 
         //cherche le meilleur voisin (deplacement sur la machine ou changement de machine)
@@ -704,14 +704,14 @@ namespace obvalio.vsordo3
         {
             int i, k, m;
             int nbOpeMa, nbOpeCible, pos;
-            int num, precOrigine, succOrigine, prec, succ;
+            int indiceOperation, precOrigine, succOrigine, prec, succ;
             int resultat, fin;
             bool chaine;
             double valeur;
             double meilleurValStock = double.PositiveInfinity;
             int meilleurOpe = -1, meilleurPrec = -1, meilleurSucc = -1;
             cla_operation op, opPrec, opSuiv;
-            cla_machine t, cible;
+            cla_machine machine, cible;
 
             // The planned starts are copied into starttimefixed before the scan. Both the feasibility test and
             // the binary search read starttimefixed, and it has to stay fixed while moves are tried and
@@ -724,17 +724,17 @@ namespace obvalio.vsordo3
 
             for (m = 0; m < solOrigine.ListeMachines.Length; m++)
             {
-                t = solOrigine.ListeMachines[m];
-                nbOpeMa = t.getNbOperations();
+                machine = solOrigine.ListeMachines[m];
+                nbOpeMa = machine.getNbOperations();
                 for (i = 0; i < nbOpeMa; i++)
                 {
-                    num = t.operations[i].indice;
-                    op = solOrigine.ListeOperations[num];
+                    indiceOperation = machine.operations[i].indice;
+                    op = solOrigine.ListeOperations[indiceOperation];
                     precOrigine = op.numPrecedentMachine;
                     succOrigine = op.numSuivantMachine;
                     // Outside the large neighbourhood, only critical operations are moved. This
                     // keeps each iteration cheap.
-                    if (!grandVoisinage && !solOrigine.estCritique(num))    //seules les operations critiques
+                    if (!grandVoisinage && !solOrigine.estCritique(indiceOperation))    //seules les operations critiques
                         continue;
 
                     // Operations from position 2 onward try a single left swap. Only positions 0
@@ -743,8 +743,8 @@ namespace obvalio.vsordo3
                     if (i > 1)
                     {
                         //deplacement vers la gauche en sautant les operations fixees en conflit
-                        prec = t.operations[i - 2].indice;
-                        succ = t.operations[i - 1].indice;
+                        prec = machine.operations[i - 2].indice;
+                        succ = machine.operations[i - 1].indice;
                         // A fixed operation is never chained past others. A free operation keeps
                         // stepping left while both neighbours are fixed and it would not fit
                         // between them. For example, if the previous fixed one ends at 40, the
@@ -762,24 +762,24 @@ namespace obvalio.vsordo3
                                 opSuiv = solOrigine.ListeOperations[succ];
                                 if (k > 1 && opPrec.aDateLimiteInitiale && opSuiv.aDateLimiteInitiale)
                                 {
-                                    fin = t.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
+                                    fin = machine.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
                                     if (fin > opSuiv.dateDisponibilite)
                                     {
                                         chaine = true;
-                                        prec = t.operations[k - 2].indice;
-                                        succ = t.operations[k - 1].indice;
+                                        prec = machine.operations[k - 2].indice;
+                                        succ = machine.operations[k - 1].indice;
                                     }
                                 }
                             }
                         }
-                        essayerDeplacement(num, prec, succ, precOrigine, succOrigine,
+                        essayerDeplacement(indiceOperation, prec, succ, precOrigine, succOrigine,
                             ref meilleurValStock, ref meilleurOpe, ref meilleurPrec, ref meilleurSucc);
                     }
                     else if (i < nbOpeMa - 2)
                     {
                         //deplacement vers la droite
-                        prec = t.operations[i + 1].indice;
-                        succ = t.operations[i + 2].indice;
+                        prec = machine.operations[i + 1].indice;
+                        succ = machine.operations[i + 2].indice;
                         // This mirrors the left chain. The bound k < count-2 keeps indices k+1 and
                         // k+2 inside the machine.
                         if (!op.aDateLimiteInitiale)
@@ -794,17 +794,17 @@ namespace obvalio.vsordo3
                                 opSuiv = solOrigine.ListeOperations[succ];
                                 if (k < nbOpeMa - 2 && opPrec.aDateLimiteInitiale && opSuiv.aDateLimiteInitiale)
                                 {
-                                    fin = t.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
+                                    fin = machine.GetEndTime(opPrec.dateLimiteInitiale, op.duree);
                                     if (fin > opSuiv.dateDisponibilite)
                                     {
                                         chaine = true;
-                                        prec = t.operations[k + 1].indice;
-                                        succ = t.operations[k + 2].indice;
+                                        prec = machine.operations[k + 1].indice;
+                                        succ = machine.operations[k + 2].indice;
                                     }
                                 }
                             }
                         }
-                        essayerDeplacement(num, prec, succ, precOrigine, succOrigine,
+                        essayerDeplacement(indiceOperation, prec, succ, precOrigine, succOrigine,
                             ref meilleurValStock, ref meilleurOpe, ref meilleurPrec, ref meilleurSucc);
                     }
 
@@ -813,10 +813,10 @@ namespace obvalio.vsordo3
                     {
                         cible = op.machinesPossibles[k];
                         nbOpeCible = cible.getNbOperations();
-                        if (cible == t)
+                        if (cible == machine)
                             continue;
                         // Moves to or from a machine holding at most one operation are skipped.
-                        if (nbOpeCible <= 1 || t.getNbOperations() <= 1)
+                        if (nbOpeCible <= 1 || machine.getNbOperations() <= 1)
                             continue;
 
                         // The operation is inserted on the target machine at the place matching
@@ -831,7 +831,7 @@ namespace obvalio.vsordo3
                             succ = cible.operations[pos].indice;
                         else
                             succ = -1;
-                        essayerDeplacement(num, prec, succ, precOrigine, succOrigine,
+                        essayerDeplacement(indiceOperation, prec, succ, precOrigine, succOrigine,
                             ref meilleurValStock, ref meilleurOpe, ref meilleurPrec, ref meilleurSucc);
                     }
                 }
@@ -883,20 +883,20 @@ namespace obvalio.vsordo3
             return true;
         }
 
-        internal int initialiser(int a, bool b)
+        internal int initialiser(int p_indiceAlpha, bool p_premierAppel)
         {
             int resultat = 0;
             double taille;
             int i;
             double somme;
 
-            alpha_vals = (double[])interf.ts_alphas[a].Clone();
+            alpha_vals = (double[])interf.ts_alphas[p_indiceAlpha].Clone();
             alphaTest = new double[alpha_vals.Length];
             cla_fjssp.resetBornes();
 
             // In resume mode the existing solution is kept, and it is only rebuilt when its
             // recalculation fails.
-            if (b)
+            if (p_premierAppel)
             {
                 if (!interf.ts_modeReprise)
                 {
@@ -1042,13 +1042,13 @@ namespace obvalio.vsordo3
             private int nb;
             private int taille;
 
-            internal cla_listeTabou(int a)
+            internal cla_listeTabou(int p_taille)
             {
-                ops = new int[a];
-                precs = new int[a];
-                succs = new int[a];
+                ops = new int[p_taille];
+                precs = new int[p_taille];
+                succs = new int[p_taille];
                 nb = 0;
-                taille = a;
+                taille = p_taille;
             }
 
             /// <summary>
@@ -1056,32 +1056,32 @@ namespace obvalio.vsordo3
             /// given successor is recorded right after this operation. The stored successor itself
             /// is never compared.
             /// </summary>
-            internal bool estTabou(int a, int b, int c)
+            internal bool estTabou(int p_ope, int p_prec, int p_succ)
             {
                 int i;
                 for (i = 0; i < nb; i++)
                 {
-                    if (ops[i] == a && precs[i] == b)
+                    if (ops[i] == p_ope && precs[i] == p_prec)
                         break;
-                    if (ops[i] == c && precs[i] == a)
+                    if (ops[i] == p_succ && precs[i] == p_ope)
                         break;
                 }
                 return i != nb;
             }
 
-            internal bool ajouter(int a, int b, int c)
+            internal bool ajouter(int p_ope, int p_prec, int p_succ)
             {
                 int i;
                 // A move already covered is not added twice, so the list holds distinct entries.
-                if (estTabou(a, b, c))
+                if (estTabou(p_ope, p_prec, p_succ))
                 {
                     return false;
                 }
                 if (nb < taille)
                 {
-                    ops[nb] = a;
-                    precs[nb] = b;
-                    succs[nb] = c;
+                    ops[nb] = p_ope;
+                    precs[nb] = p_prec;
+                    succs[nb] = p_succ;
                     nb++;
                     return true;
                 }
@@ -1093,9 +1093,9 @@ namespace obvalio.vsordo3
                     precs[i] = precs[i - 1];
                     succs[i] = succs[i - 1];
                 }
-                ops[0] = a;
-                precs[0] = b;
-                succs[0] = c;
+                ops[0] = p_ope;
+                precs[0] = p_prec;
+                succs[0] = p_succ;
                 return true;
             }
         }
