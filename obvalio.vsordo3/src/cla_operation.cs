@@ -206,10 +206,10 @@ namespace obvalio.vsordo3
 
         /// <summary>
         /// Appends a successor and returns its index. successeurs, succ and tempsArcsSucc stay
-        /// parallel: entry i holds the operation, its arc value and sucsetupplanning. Each call reallocates
+        /// parallel: entry i holds the operation, its arc value and p_tempsArc. Each call reallocates
         /// and copies all three, so n additions cost O(n²) copying.
         /// </summary>
-        internal int add2succ(int p_arc, cla_operation p_succ, int sucsetupplanning)
+        internal int add2succ(int p_arc, cla_operation p_succ, int p_tempsArc)
         {
             if (successeurs == null)
             {
@@ -218,7 +218,7 @@ namespace obvalio.vsordo3
                 tempsArcsSucc = new int[1];
                 successeurs[0] = p_succ;
                 succ[0] = p_arc;
-                tempsArcsSucc[0] = sucsetupplanning;
+                tempsArcsSucc[0] = p_tempsArc;
             }
             else
             {
@@ -226,30 +226,30 @@ namespace obvalio.vsordo3
                 int[] new_succ = new int[succ.Length + 1];
                 // Sized from succ rather than tempsArcsSucc, so tempsArcsSucc has to stay as long as
                 // succ. The shared arrays that clone hands over are replaced here, not changed in place.
-                int[] new_pred = new int[succ.Length + 1];
+                int[] new_tempsArcsSucc = new int[succ.Length + 1];
                 for (int i = 0; i < successeurs.Length; i++)
                 {
                     new_successeurs[i] = successeurs[i];
                     new_succ[i] = succ[i];
-                    new_pred[i] = tempsArcsSucc[i];
+                    new_tempsArcsSucc[i] = tempsArcsSucc[i];
                 }
                 successeurs = new_successeurs;
                 succ = new_succ;
-                tempsArcsSucc = new_pred;
+                tempsArcsSucc = new_tempsArcsSucc;
                 successeurs[successeurs.Length - 1] = p_succ;
                 succ[succ.Length - 1] = p_arc;
                 // Uses succ.Length as the index, which is equal to successeurs.Length after the
                 // resize.
-                tempsArcsSucc[succ.Length - 1] = sucsetupplanning;
+                tempsArcsSucc[succ.Length - 1] = p_tempsArc;
             }
             return successeurs.Length - 1;
         }
 
         /// <summary>
         /// Appends a predecessor and returns its index. predecesseurs, arc and tempsArcsPred stay
-        /// parallel: entry i holds the operation, its arc value and predsetupplanning.
+        /// parallel: entry i holds the operation, its arc value and p_tempsArc.
         /// </summary>
-        internal int add2pred(int p_arc, cla_operation p_pred, int predsetupplanning)
+        internal int add2pred(int p_arc, cla_operation p_pred, int p_tempsArc)
         {
             if (predecesseurs == null)
             {
@@ -258,26 +258,26 @@ namespace obvalio.vsordo3
                 tempsArcsPred = new int[1];
                 predecesseurs[0] = p_pred;
                 arc[0] = p_arc;
-                tempsArcsPred[0] = predsetupplanning;
+                tempsArcsPred[0] = p_tempsArc;
             }
             else
             {
                 cla_operation[] new_predecesseurs = new cla_operation[predecesseurs.Length + 1];
                 int[] new_arc = new int[arc.Length + 1];
                 // Sized from arc, so arc and tempsArcsPred must have matching lengths.
-                int[] new_position = new int[arc.Length + 1];
+                int[] new_tempsArcsPred = new int[arc.Length + 1];
                 for (int i = 0; i < predecesseurs.Length; i++)
                 {
                     new_predecesseurs[i] = predecesseurs[i];
                     new_arc[i] = arc[i];
-                    new_position[i] = tempsArcsPred[i];
+                    new_tempsArcsPred[i] = tempsArcsPred[i];
                 }
                 predecesseurs = new_predecesseurs;
                 arc = new_arc;
-                tempsArcsPred = new_position;
+                tempsArcsPred = new_tempsArcsPred;
                 predecesseurs[predecesseurs.Length - 1] = p_pred;
                 arc[arc.Length - 1] = p_arc;
-                tempsArcsPred[arc.Length - 1] = predsetupplanning;
+                tempsArcsPred[arc.Length - 1] = p_tempsArc;
             }
             return predecesseurs.Length - 1;
         }
