@@ -291,7 +291,7 @@ namespace obvalio.vsordo3
                     if (machineOccupee)
                         erreur = new cla_ordoException(cla_ordoException.ERR_INFAISABILITE_DETECTEE);
                     else
-                        erreur = new cla_ordoException(-1);
+                        erreur = new cla_ordoException(cla_ordoException.ERR_MACHINE_INCONNUE);
                     erreur.code_machine = ma.name;
                     throw erreur;
                 }
