@@ -931,7 +931,7 @@ namespace obvalio.vsordo3
                     // adds 0, and only one that can run on every machine adds 1.
                     somme += solOrigine.ListeOperations[i].machinesPossibles.Length / solOrigine.ListeMachines.Length;
                 }
-                taille = Math.Log(somme + 2.718281828459045 - 1d);
+                taille = Math.Log(somme + Math.E - 1d);
                 somme = 0d;
                 for (i = 0; i < solOrigine.ListeMachines.Length; i++)
                 {
