@@ -92,19 +92,13 @@ namespace obvalio.vsordo3
 
         internal static Int32 rand(Random ga, Int32 max)
         {
-            Int32 a;
-
             // Result lies in 0 to max - 1; a negative max throws.
-            a = ga.Next(max);
-            return a;
+            return ga.Next(max);
         }
 
         internal static double rand(Random ga)
         {
-            double result;
-
-            result = ga.NextDouble();
-            return result;
+            return ga.NextDouble();
         }
 
 
@@ -117,11 +111,7 @@ namespace obvalio.vsordo3
 
         internal static bool contains(ArrayList liste, Object element)
         {
-            bool result;
-
-            result = liste.Contains(element);
-
-            return result;
+            return liste.Contains(element);
         }
     }
 }
