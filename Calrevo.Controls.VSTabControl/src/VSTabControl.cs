@@ -172,8 +172,8 @@ namespace  Calrevo.Controls
 
 			if (this.Style != VSTabControlStyle.TabControl)
 			{
-				bool first = true;
-				bool second = true;
+				bool sideBarEmpty = true;
+				bool toolbarEmpty = true;
 				int index = 0;
 
 				/* Distribute the buttons over the top and bottom bar */
@@ -189,27 +189,27 @@ namespace  Calrevo.Controls
 					{
 						// A separator goes only between two buttons in the same bar, never before
 						// the first one in a bar.
-						if (first == false)
+						if (sideBarEmpty == false)
 						{
 							ToolStripSeparator separator = this.separators[index];
 							this.sideBar.Items.Add(separator);
 							bottomHeight += separator.Bounds.Height;
 						}
 
-						first = false;
+						sideBarEmpty = false;
 						this.sideBar.Items.Add(existingButton);
 						bottomHeight += existingButton.Bounds.Height + existingButton.Padding.Size.Height;
 					}
 					else
 					{
-						if (second == false)
+						if (toolbarEmpty == false)
 						{
 							ToolStripSeparator separator = this.separators[index];
 							this.toolbar.Items.Add(separator);
 							topHeight += separator.Bounds.Height;
 						}
 
-						second = false;
+						toolbarEmpty = false;
 						this.toolbar.Items.Add(existingButton);
 						topHeight += existingButton.Bounds.Height + existingButton.Padding.Size.Height;
 					}
@@ -246,9 +246,9 @@ namespace  Calrevo.Controls
 
 		private void tabControl_ControlAdded(object sender, ControlEventArgs e)
 		{
-			TabPage panel = e.Control as TabPage;
+			TabPage page = e.Control as TabPage;
 			
-			if (panel == null)
+			if (page == null)
 			{
 				return;
 			}
@@ -259,11 +259,11 @@ namespace  Calrevo.Controls
 			for (int i = 0; i < count; ++i)
 			{
 				// was this the page that was added?
-				if (panel != pages[i])
+				if (page != pages[i])
 				{
 					continue;
 				}
-				UpdateButton(panel, i);
+				UpdateButton(page, i);
 
 				int index = base.SelectedIndex;
 				// With no selection yet, the first page is shown.
@@ -275,9 +275,9 @@ namespace  Calrevo.Controls
 
 		private void tabControl_ControlRemoved(object sender, ControlEventArgs e)
 		{
-			TabPage panel = e.Control as TabPage;
+			TabPage page = e.Control as TabPage;
 
-			if (panel == null)
+			if (page == null)
 			{
 				return;
 			}
@@ -288,7 +288,7 @@ namespace  Calrevo.Controls
 			for (int i = 0; i < count; ++i)
 			{
 				// was this the page that was removed?
-				if (panel != pages[i])
+				if (page != pages[i])
 				{
 					continue;
 				}
@@ -341,18 +341,18 @@ namespace  Calrevo.Controls
 			if (this.Parent == this.panel)
 				return;
 
-			Control.ControlCollection c = this.Parent.Controls;
+			Control.ControlCollection parentControls = this.Parent.Controls;
 
-			for (int i = 0; i < c.Count; i++)
+			for (int i = 0; i < parentControls.Count; i++)
 			{
-				if (this != c[i])
+				if (this != parentControls[i])
 				{
 					continue;
 				}
 
-				c.Add(this.panel);
-				c.SetChildIndex(this.panel, i);
-				c.Remove(this);
+				parentControls.Add(this.panel);
+				parentControls.SetChildIndex(this.panel, i);
+				parentControls.Remove(this);
 
 				this.panel.Controls.Add(this, 0, 1);
 				break;
