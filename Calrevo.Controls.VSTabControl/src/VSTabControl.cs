@@ -420,9 +420,7 @@ namespace  Calrevo.Controls
 					{
 						if (-1 != base.SelectedIndex)
 						{
-							int index = base.SelectedIndex;
-
-							this.Update(index);
+							this.Update(base.SelectedIndex);
 						}
 						else
 						{
