@@ -843,14 +843,14 @@ namespace obvalio.vsordo3
             if (!ope.aDateEcheance)
                 return false;
 
-            int f;
+            int retard;
 
-            f = ope.fin - ope.dateEcheance;
-            if (f >= 0)
+            retard = ope.fin - ope.dateEcheance;
+            if (retard >= 0)
             {
 
 
-                if (f > Lmax * 0.8)
+                if (retard > Lmax * 0.8)
                     return true;
             }
 
