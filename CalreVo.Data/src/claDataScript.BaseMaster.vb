@@ -14,7 +14,7 @@ Partial Public MustInherit Class claDataScript
 
     ' Je charge le xml qui contient le fichier des scripts à jouer.
     '
-    Private Function LoadXMLFileBase(ByVal e As Boolean) As Boolean
+    Private Function LoadXMLFileBase(ByVal p_blnComplet As Boolean) As Boolean
 
         Dim objXMLFileBase As XmlDocument = New XmlDocument()
         ' Charger le document XML
@@ -108,11 +108,11 @@ Partial Public MustInherit Class claDataScript
                                         End Select
                                     Next
                                 ' The whole "Full" element goes to ExecuteFullScript, not its
-                                ' children one by one. When e is False the section is skipped and
-                                ' does not count as a failure.
+                                ' children one by one. When p_blnComplet is False the section is skipped
+                                ' and does not count as a failure.
                                 Case "Full"
                                     ' Si on est en mode complet
-                                    If (e) Then
+                                    If (p_blnComplet) Then
                                         If (Not ExecuteFullScript(objScriptElementXML)) Then
                                             Return False
                                         End If

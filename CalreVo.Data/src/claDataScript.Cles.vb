@@ -8,13 +8,13 @@ Partial Public MustInherit Class claDataScript
 #End Region
 
 #Region " Private / Friend "
-    Private Function ProcessFourPartElements(ByVal e As System.Xml.XmlElement) As Boolean
+    Private Function ProcessFourPartElements(ByVal p_oElement As System.Xml.XmlElement) As Boolean
         Dim secondPart As String = String.Empty
         Dim thirdPart As String = String.Empty
         Dim firstPart As String = claSQLReader.Ⴐ(22, 871968879, 5)
         Dim fourthPart As String = String.Empty
         Dim script As String = String.Empty
-        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, "Ω"c, "ϓ"c)
+        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(p_oElement, "Ω"c, "ϓ"c)
             If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 358, "Ć"c) = My.MyApplication.Ⴀ(5, 10, 987052172, "û"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "-"c, "W"c)
                     Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 666, "˺"c)
@@ -52,11 +52,11 @@ Partial Public MustInherit Class claDataScript
         Return script
     End Function
 
-    Private Function ProcessPrimaryItems(ByVal e As System.Xml.XmlElement) As Boolean
+    Private Function ProcessPrimaryItems(ByVal p_oElement As System.Xml.XmlElement) As Boolean
         Dim secondPart As String = String.Empty
         Dim firstPart As String = claSQLReader.Ⴐ(27, 871968875, 1)
         Dim script As String = String.Empty
-        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, "Ɏ"c, "ȴ"c)
+        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(p_oElement, "Ɏ"c, "ȴ"c)
             If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 413, "ǽ"c) = My.MyApplication.Ⴀ(7, 17, 987052220, "~"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, "ǣ"c, "ƙ"c)
                     Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 94, ">"c)
@@ -88,11 +88,11 @@ Partial Public MustInherit Class claDataScript
         Return script
     End Function
 
-    Private Function ProcessSecondaryItems(ByVal e As System.Xml.XmlElement) As Boolean
+    Private Function ProcessSecondaryItems(ByVal p_oElement As System.Xml.XmlElement) As Boolean
         Dim secondPart As String = String.Empty
         Dim firstPart As String = claSQLReader.Ⴐ(10, 871968876, 6)
         Dim script As String = String.Empty
-        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(e, ChrW(&H329), ChrW(&H353))
+        For Each element As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(p_oElement, ChrW(&H329), ChrW(&H353))
             If Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(element, 124, ChrW(&H1C)) = My.MyApplication.Ⴀ(4, 31, 987052215, "Q"c) Then
                 For Each child As System.Xml.XmlElement In claOraReader.f_Noeuds_Enfants(Of System.Xml.XmlNode)(element, ChrW(&H32D), ChrW(&H357))
                     Select Case Global.Proxys.ElementsXml.f_Nom(Of System.Xml.XmlElement)(child, 283, "Ż"c)

@@ -2,7 +2,7 @@ Imports System.Data, System.Data.OracleClient, System.Xml
 
 Partial Public MustInherit Class claDataScript
 
-    Private Function ParseItemScriptOracleTable(ByVal e As System.Xml.XmlElement) As Boolean
+    Private Function ParseItemScriptOracleTable(ByVal p_oElement As System.Xml.XmlElement) As Boolean
 
         Dim EsquemaNombre As String
         Dim TablaNombre As String
@@ -26,7 +26,7 @@ Partial Public MustInherit Class claDataScript
         Ejemplo = System.String.Empty
         strSentenciaFinal = System.String.Empty
 
-        For Each ScriptTabla In e.ChildNodes
+        For Each ScriptTabla In p_oElement.ChildNodes
             If ScriptTabla.Name = "Impacto" Then
 
                 'Comparar por campo o etiqueta
@@ -89,7 +89,7 @@ Partial Public MustInherit Class claDataScript
     End Function
 
 
-    Private Function ParseItemScriptOracleSentenceConsistency(ByVal e As System.Xml.XmlElement) As Boolean
+    Private Function ParseItemScriptOracleSentenceConsistency(ByVal p_oElement As System.Xml.XmlElement) As Boolean
 
         Dim ScriptTabla As System.Xml.XmlElement
         Dim ScriptCampo As System.Xml.XmlElement
@@ -112,7 +112,7 @@ Partial Public MustInherit Class claDataScript
         strResultado = System.String.Empty
 
         'Para cada tabla
-        For Each ScriptTabla In e.ChildNodes
+        For Each ScriptTabla In p_oElement.ChildNodes
             If ScriptTabla.Name = My.MyApplication.Ⴀ(2, 16, 987052403, ChrW(190)) Then
 
                 For Each ScriptCampo In ScriptTabla.ChildNodes
