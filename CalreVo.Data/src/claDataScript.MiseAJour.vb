@@ -24,7 +24,7 @@ Partial Public MustInherit Class claDataScript
         _nbWarnings = 0
         RaiseEvent RazProgression()
 
-        Dim j As Integer = 0
+        Dim l_intProgression As Integer = 0
         RaiseEvent SetDescription(New DataScriptEventArg(String.Empty))
 
         If (Not File.Exists(p_strFichier)) Then
@@ -70,38 +70,38 @@ Partial Public MustInherit Class claDataScript
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape01(l_objElement)) Then Return (False)
-                j = 5
+                l_intProgression = 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 ' The result of step 2 is not checked, so the run continues and progress advances
                 ' whatever that step reports.
                 ExecuteEtape02(l_objElement)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape03(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape04(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
         End If
 
         ' Progress is forced to fixed checkpoints between groups, so a missing group makes the bar
         ' jump, for example from 0 straight to 25.
-        j = 25
-        RaiseEvent Progression(New DataScriptEventArg(j))
+        l_intProgression = 25
+        RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
         l_objNavigatorElement = RechercheNoeud(l_objNavigator, "")
         l_objNavigatorElement = RechercheNoeud(l_objNavigatorElement, "")
@@ -109,36 +109,36 @@ Partial Public MustInherit Class claDataScript
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape05(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape06(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
         End If
 
-        j = 40
-        RaiseEvent Progression(New DataScriptEventArg(j))
+        l_intProgression = 40
+        RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
         l_objNavigatorElement = RechercheNoeud(l_objNavigator, "")
         If (l_objNavigatorElement IsNot Nothing) Then
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape07(l_objElement)) Then Return (False)
-                j += 10
+                l_intProgression += 10
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape08(l_objElement)) Then Return (False)
-                j += 10
+                l_intProgression += 10
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
         End If
 
         ' No checkpoint is set before this group, so its increments add to whatever the previous
@@ -149,35 +149,35 @@ Partial Public MustInherit Class claDataScript
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape09(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape10(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape11(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape12(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not Me.ExecuteEtape13(l_objElement)) Then Return (False)
-                j += 5
+                l_intProgression += 5
             End If
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
@@ -185,7 +185,7 @@ Partial Public MustInherit Class claDataScript
                 ' Step 14 can abort the run but does not advance progress.
                 If (Not ExecuteEtape14(l_objElement)) Then Return (False)
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
         End If
 
         l_objNavigatorElement = RechercheNoeud(l_objNavigator, "")
@@ -193,21 +193,21 @@ Partial Public MustInherit Class claDataScript
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             ' This node only advances progress by 10; no step is run for it.
             If (l_objElement IsNot Nothing) Then
-                j += 10
+                l_intProgression += 10
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
             l_objElement = RechercheNoeud(l_objNavigatorElement, "")
             If (l_objElement IsNot Nothing) Then
                 If (Not ExecuteEtape15(l_objElement)) Then Return (False)
-                j += 10
+                l_intProgression += 10
             End If
-            RaiseEvent Progression(New DataScriptEventArg(j))
+            RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
         End If
 
         ' Forced to 100 so the bar always ends full, whichever steps were present.
-        j = 100
-        RaiseEvent Progression(New DataScriptEventArg(j))
+        l_intProgression = 100
+        RaiseEvent Progression(New DataScriptEventArg(l_intProgression))
 
         ' The warning file is written only when at least one warning was counted; a write failure
         ' is swallowed so a completed run still returns True.
