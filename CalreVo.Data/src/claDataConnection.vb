@@ -117,12 +117,12 @@ Public Class claOraConnection
          _OraConnection.Open()
          Return True
 
-      Catch flash As OracleException
+      Catch ex As OracleException
 
          ' On a failed open the connection is dropped, so IsReady returns False and Close does
          ' nothing until Open succeeds.
          _OraConnection = Nothing
-         _ErrorMsg = SetErrorMsg(flash)
+         _ErrorMsg = SetErrorMsg(ex)
 
          Return False
 
@@ -243,13 +243,13 @@ Public Class claOraConnection
    ' Summary: set error msg 
    Public Function SetErrorMsg(ByVal e As OracleClient.OracleException) As String
 
-      Dim flash As Object
+      Dim oMessage As Object
 
-      flash = e.Message.Trim()
+      oMessage = e.Message.Trim()
 
       ' Besides building the message, this records the Oracle error code in _ErrorCode.
       _ErrorCode = e.Code
-      Return CStr(flash)
+      Return CStr(oMessage)
 
    End Function
 

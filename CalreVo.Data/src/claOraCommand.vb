@@ -2,9 +2,10 @@ Public Class claOraCommand : Inherits claDataCommand
 
 #Region "Protected Declaration"
     ''' <summary>
-    ''' Shadows hides the base member named m, so code in this class works on an OracleCommand.
+    ''' Shadows hides the base member named _OraCommand, so code in this class works on an
+    ''' OracleCommand.
     ''' </summary>
-    Protected Shadows m As New OracleClient.OracleCommand
+    Protected Shadows _OraCommand As New OracleClient.OracleCommand
 #End Region
 
 
@@ -16,10 +17,10 @@ Public Class claOraCommand : Inherits claDataCommand
         Set(ByVal value As String)
             ' The text is filtered by str.RemoveNonValidChar and cut to str.Len_Field characters,
             ' so reading it back may differ from what was set.
-            m.CommandText = Left(str.RemoveNonValidChar(value), str.Len_Field)
+            _OraCommand.CommandText = Left(str.RemoveNonValidChar(value), str.Len_Field)
         End Set
         Get
-            CommandText = m.CommandText
+            CommandText = _OraCommand.CommandText
         End Get
     End Property
     '--------------------------------------------------------------
@@ -31,7 +32,7 @@ Public Class claOraCommand : Inherits claDataCommand
         MyBase.New(Connection)
         ' The command runs on the Oracle connection, while the wrapper in _Connection supplies
         ' transaction state and error text.
-        m.Connection = Connection.OracleConnection
+        _OraCommand.Connection = Connection.OracleConnection
         _Connection = Connection
     End Sub
 
@@ -49,7 +50,7 @@ Public Class claOraCommand : Inherits claDataCommand
         ' Original binds the parameter to the row's original values instead of its current ones.
         p.SourceVersion = IIf(Original, DataRowVersion.Original, DataRowVersion.Current)
         CType(_Connection, claOraConnection).Set_size_Parameter(p)
-        m.Parameters.Add(p)
+        _OraCommand.Parameters.Add(p)
         ' The value slot is keyed by the trimmed, lower-cased name and holds c.cNull until a value
         ' is set.
         _ValParameters.Add(Name.Trim.ToLower, c.cNull)
@@ -63,27 +64,27 @@ Public Class claOraCommand : Inherits claDataCommand
         ' The transaction is set again on every call, so a reused command follows the connection's
         ' current transaction state.
         If Not _Connection.TransactionStarted Then
-            m.Transaction = Nothing
+            _OraCommand.Transaction = Nothing
         Else
-            m.Transaction = CType(_Connection, claOraConnection).OracleTransaction
+            _OraCommand.Transaction = CType(_Connection, claOraConnection).OracleTransaction
         End If
 
-        Dim oj As IDictionaryEnumerator
+        Dim oEnumerateur As IDictionaryEnumerator
         '*******************************************************************************************************
 
         ' Check Number of Parameter.
         If _ValParameters.Count > 0 Then
             ' Reset Data on Parameters.
-            oj = _ValParameters.GetEnumerator
+            oEnumerateur = _ValParameters.GetEnumerator
             ' Stored values are copied into the parameters before each run, so values changed
             ' between calls take effect.
-            While oj.MoveNext
-                m.Parameters(CType(oj.Key, String)).Value = oj.Value
+            While oEnumerateur.MoveNext
+                _OraCommand.Parameters(CType(oEnumerateur.Key, String)).Value = oEnumerateur.Value
             End While
         End If
 
         Try
-            _Result = m.ExecuteScalar
+            _Result = _OraCommand.ExecuteScalar
             ExecuteScalar = True
         Catch ex As OracleClient.OracleException
             _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(TryCast(ex, OracleClient.OracleException))
@@ -102,26 +103,26 @@ Public Class claOraCommand : Inherits claDataCommand
         _RowCount = -1
 
         If Not _Connection.TransactionStarted Then
-            m.Transaction = Nothing
+            _OraCommand.Transaction = Nothing
         Else
-            m.Transaction = CType(_Connection, claOraConnection).OracleTransaction
+            _OraCommand.Transaction = CType(_Connection, claOraConnection).OracleTransaction
         End If
 
-        Dim oj As IDictionaryEnumerator
+        Dim oEnumerateur As IDictionaryEnumerator
         '*******************************************************************************************************
 
         ' Check Number of Parameter.
         If _ValParameters.Count > 0 Then
             ' Reset Data on Parameters.
-            oj = _ValParameters.GetEnumerator
-            While oj.MoveNext
-                m.Parameters(CType(oj.Key, String)).Value = oj.Value
+            oEnumerateur = _ValParameters.GetEnumerator
+            While oEnumerateur.MoveNext
+                _OraCommand.Parameters(CType(oEnumerateur.Key, String)).Value = oEnumerateur.Value
             End While
         End If
 
         Try
             ' _RowCount stays -1 if the command fails.
-            _RowCount = m.ExecuteNonQuery
+            _RowCount = _OraCommand.ExecuteNonQuery
             ExecuteNonQuery = True
         Catch ex As OracleClient.OracleException
             _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(CType(ex, OracleClient.OracleException))

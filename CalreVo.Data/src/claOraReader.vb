@@ -38,7 +38,7 @@ Public Class claOraReader
 
     Public Overrides Function ExecuteReader() As Boolean
         Dim ex As System.Data.OracleClient.OracleException
-        Dim an As Exception
+        Dim oException As Exception
 
         With CmdReader
             ' The message is preset here and only replaced when execution throws, so after a
@@ -52,16 +52,16 @@ Public Class claOraReader
                 .Transaction = CType(CType(MyBase._Connection, claOraConnection).OracleTransaction(), OracleTransaction)
             End If
         End With
-        Dim enumerator As IDictionaryEnumerator
+        Dim oEnumerateur As IDictionaryEnumerator
         If MyBase._ValParameters.Count > 0 Then
-            enumerator = MyBase._ValParameters.GetEnumerator
-            While enumerator.MoveNext
+            oEnumerateur = MyBase._ValParameters.GetEnumerator
+            While oEnumerateur.MoveNext
                 ' Each stored parameter is bound under its key with "p" in front, e.g. key "id"
                 ' binds as "pid".
-                If CmdReader.Parameters.Contains("p" & CStr(enumerator.Key)) Then
-                    CmdReader.Parameters("p" & CStr(enumerator.Key)).Value = enumerator.Value
+                If CmdReader.Parameters.Contains("p" & CStr(oEnumerateur.Key)) Then
+                    CmdReader.Parameters("p" & CStr(oEnumerateur.Key)).Value = oEnumerateur.Value
                 Else
-                    CmdReader.Parameters.Add("p" & CStr(enumerator.Key), enumerator.Value)
+                    CmdReader.Parameters.Add("p" & CStr(oEnumerateur.Key), oEnumerateur.Value)
                 End If
             End While
         End If
@@ -74,8 +74,8 @@ Public Class claOraReader
         Catch ex
             MyBase._ErrorMsg = CType(MyBase._Connection, claOraConnection).SetErrorMsg(ex)
             Return False
-        Catch an
-            MyBase._ErrorMsg = an.Message
+        Catch oException
+            MyBase._ErrorMsg = oException.Message
             Return False
         End Try
     End Function
