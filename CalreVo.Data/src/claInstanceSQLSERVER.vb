@@ -4,16 +4,16 @@ Public Class claInstanceSQLSERVER
     Implements System.IComparable
 
     Private m_NomServeur As String = String.Empty
-    Private scriptDOL As New claDataScript.InfoEnvironnement()
+    Private m_InfoEnvironnement As New claDataScript.InfoEnvironnement()
     Private m_IdInstance As Integer = 0
 
     ''' <summary>
     ''' Empty strings rather than Nothing, so the getters return String.Empty until set.
     ''' </summary>
     Public Sub New()
-        scriptDOL.NomEnvironnement = String.Empty
-        scriptDOL.EstModeClusterise = False
-        scriptDOL.Version = String.Empty
+        m_InfoEnvironnement.NomEnvironnement = String.Empty
+        m_InfoEnvironnement.EstModeClusterise = False
+        m_InfoEnvironnement.Version = String.Empty
     End Sub
 
 #Region "Properites"
@@ -28,25 +28,25 @@ Public Class claInstanceSQLSERVER
     End Property
 
     ''' <summary>
-    ''' Instance name, version and cluster flag live in scriptDOL, not in fields of this class.
+    ''' Instance name, version and cluster flag live in m_InfoEnvironnement, not in fields of this class.
     ''' </summary>
     Public Property NomInstance() As String
         Get
-            Return scriptDOL.NomEnvironnement
+            Return m_InfoEnvironnement.NomEnvironnement
         End Get
         Set(ByVal value As String)
-            scriptDOL.NomEnvironnement = value
+            m_InfoEnvironnement.NomEnvironnement = value
         End Set
     End Property
 
     Public Property NumeroVersion() As String
         Get
 
-            Return scriptDOL.Version
+            Return m_InfoEnvironnement.Version
 
         End Get
         Set(ByVal value As String)
-            scriptDOL.Version = value
+            m_InfoEnvironnement.Version = value
 
         End Set
     End Property
@@ -55,11 +55,11 @@ Public Class claInstanceSQLSERVER
 
         Get
 
-            Return scriptDOL.EstModeClusterise
+            Return m_InfoEnvironnement.EstModeClusterise
 
         End Get
         Set(ByVal value As Boolean)
-            scriptDOL.EstModeClusterise = value
+            m_InfoEnvironnement.EstModeClusterise = value
         End Set
     End Property
 
@@ -70,12 +70,12 @@ Public Class claInstanceSQLSERVER
     ''' </summary>
     Public ReadOnly Property Serveur_Instance() As String
         Get
-            If scriptDOL.NomEnvironnement = String.Empty Then
+            If m_InfoEnvironnement.NomEnvironnement = String.Empty Then
 
                 Return m_NomServeur
             End If
 
-            Return String.Concat(m_NomServeur, "\", scriptDOL.NomEnvironnement)
+            Return String.Concat(m_NomServeur, "\", m_InfoEnvironnement.NomEnvironnement)
 
         End Get
     End Property
