@@ -6,26 +6,26 @@
 
 Public Class claBagParameter
     ''' <summary>
-    ''' Holds the Column value only. Name is kept in prvDataCommand, so setting Column never
+    ''' Holds the Column value only. Name is kept in prvParameterData, so setting Column never
     ''' changes Name.
     ''' </summary>
-    Dim strName As String
+    Dim strColumn As String
 
     ''' <summary>
     ''' Each instance creates its own ParameterData. Name, type and Original are read and
     ''' written there, but Column is not.
     ''' </summary>
-    Dim prvDataCommand As New claDataCommand.ParameterData
+    Dim prvParameterData As New claDataCommand.ParameterData
 
     '* Gets or sets the name of the Parameter.
     Public Property Name() As String
 
         Get
-            Return prvDataCommand.Name
+            Return prvParameterData.Name
         End Get
 
         Set(ByVal value As String)
-            prvDataCommand.Name = value
+            prvParameterData.Name = value
         End Set
 
     End Property
@@ -34,11 +34,11 @@ Public Class claBagParameter
     Public Property type() As eDataType
 
         Get
-            Return prvDataCommand.Type
+            Return prvParameterData.Type
         End Get
 
         Set(ByVal value As eDataType)
-            prvDataCommand.Type = value
+            prvParameterData.Type = value
         End Set
 
     End Property
@@ -48,26 +48,26 @@ Public Class claBagParameter
     Public Property Column() As String
 
         Get
-            Return strName
+            Return strColumn
         End Get
 
         Set(ByVal Value As String)
-            strName = Value
+            strColumn = Value
         End Set
 
     End Property
 
     ''' <summary>
-    ''' Kept in prvDataCommand.Version, not in a field of this class.
+    ''' Kept in prvParameterData.Version, not in a field of this class.
     ''' </summary>
     Public Property Original() As Boolean
 
         Get
-            Return prvDataCommand.Version
+            Return prvParameterData.Version
         End Get
 
         Set(ByVal Value As Boolean)
-            prvDataCommand.Version = Value
+            prvParameterData.Version = Value
         End Set
 
     End Property
