@@ -177,11 +177,11 @@ Public Class claOraConnection
 
          Catch ex As OracleException
 
-            _ErrorMsg = SetErrorMsg(TryCast(ex, OracleException))
+            _ErrorMsg = SetErrorMsg(ex)
             Return False
          Catch ex As Exception
 
-            _ErrorMsg = DirectCast(ex, Exception).Message
+            _ErrorMsg = ex.Message
             Return False
          End Try
       Else
@@ -215,7 +215,7 @@ Public Class claOraConnection
             Return False
          Catch ex As Exception
 
-            _ErrorMsg = DirectCast(ex, Exception).Message
+            _ErrorMsg = ex.Message
 
             _OraTransaction.Rollback()
             _TransactionStarted = False

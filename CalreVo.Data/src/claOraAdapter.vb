@@ -339,7 +339,7 @@ Public Class claOraAdapter
                 _parameter.SourceVersion = IIf(_Actual.Original, DataRowVersion.Original, DataRowVersion.Current)
                 cmdDelete.Parameters.Add(_parameter)
             End While
-            DeleteText = FlamePurple + CStr(da.TableMappings.Item(0).DataSetTable) + _SbDelete.ToString + _SbWhere.ToString
+            DeleteText = FlamePurple + da.TableMappings.Item(0).DataSetTable + _SbDelete.ToString + _SbWhere.ToString
         End If
     End Sub
 #End Region

@@ -87,7 +87,7 @@ Public Class claOraCommand : Inherits claDataCommand
             _Result = _OraCommand.ExecuteScalar
             ExecuteScalar = True
         Catch ex As OracleClient.OracleException
-            _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(TryCast(ex, OracleClient.OracleException))
+            _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(ex)
             ExecuteScalar = False
         Catch ex As Exception
             _ErrorMsg = ex.Message
@@ -125,7 +125,7 @@ Public Class claOraCommand : Inherits claDataCommand
             _RowCount = _OraCommand.ExecuteNonQuery
             ExecuteNonQuery = True
         Catch ex As OracleClient.OracleException
-            _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(CType(ex, OracleClient.OracleException))
+            _ErrorMsg = CType(_Connection, claOraConnection).SetErrorMsg(ex)
             ExecuteNonQuery = False
         Catch ex As Exception
             _ErrorMsg = ex.Message

@@ -49,7 +49,7 @@ Public Class claOraReader
             If Not MyBase._Connection.TransactionStarted Then
                 .Transaction = Nothing
             Else
-                .Transaction = CType(CType(MyBase._Connection, claOraConnection).OracleTransaction(), OracleTransaction)
+                .Transaction = CType(MyBase._Connection, claOraConnection).OracleTransaction()
             End If
         End With
         Dim oEnumerateur As IDictionaryEnumerator
@@ -69,7 +69,7 @@ Public Class claOraReader
         ' Failures are not thrown. Callers must check the False result and read the error message,
         ' which the connection formats for Oracle errors.
         Try
-            OraDataReader = CType(Me.CmdReader.ExecuteReader(), System.Data.OracleClient.OracleDataReader)
+            OraDataReader = Me.CmdReader.ExecuteReader()
             Return True
         Catch ex
             MyBase._ErrorMsg = CType(MyBase._Connection, claOraConnection).SetErrorMsg(ex)
