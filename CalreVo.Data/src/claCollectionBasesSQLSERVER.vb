@@ -18,7 +18,7 @@ Public Class claCollectionBasesSQLSERVER
     Public Sub New(ByVal p_instanceServeur As claInstanceSQLSERVER, ByVal p_strExtension As String)
         ' Initialise la liste interne
         Me.m_strExtension = p_strExtension
-        Me.m_instanceServeur = TryCast(p_instanceServeur, claInstanceSQLSERVER)
+        Me.m_instanceServeur = p_instanceServeur
         Me.m_objConnexion = Nothing
         Me.dctListeBases = New SortedList(Of claKeyBaseSQLSERVER, claBaseSQLSERVER)
         ' Peuple la liste interne 
@@ -28,7 +28,7 @@ Public Class claCollectionBasesSQLSERVER
             Remplir()
             Me.m_objConnexion.Close()
         Catch dbEx As SqlException
-            Dim ex As SqlException = TryCast(dbEx, SqlException)
+            Dim ex As SqlException = dbEx
             If ex.ErrorCode = 1002 Then
 
             End If
@@ -55,7 +55,7 @@ Public Class claCollectionBasesSQLSERVER
             Remplir()
             Me.m_objConnexion.Close()
         Catch dbEx As SqlException
-            Dim ex As SqlException = TryCast(dbEx, SqlException)
+            Dim ex As SqlException = dbEx
             If ex.ErrorCode = 1002 Then
 
             End If
@@ -66,11 +66,11 @@ Public Class claCollectionBasesSQLSERVER
 
     Public Sub New(ByVal p_SQLConnection As claSQLConnection, ByVal p_strExtension As String)
         ' Initialise la liste interne
-        Me.m_strExtension = TryCast(p_strExtension, String)
+        Me.m_strExtension = p_strExtension
         Me.m_instanceServeur = Nothing
         ' GetSchema needs an open connection; this constructor neither opens nor closes it, so the
         ' caller owns its state. If it is closed, the list stays empty.
-        Me.m_objConnexion = TryCast(p_SQLConnection.SQLConnection, SqlConnection)
+        Me.m_objConnexion = p_SQLConnection.SQLConnection
 
         Me.dctListeBases = New SortedList(Of claKeyBaseSQLSERVER, claBaseSQLSERVER)
         ' Peuple la liste interne 
@@ -85,7 +85,7 @@ Public Class claCollectionBasesSQLSERVER
             ' internal collection.
             Dim oBases As New Generic.List(Of claBaseSQLSERVER)
             For Each b As claBaseSQLSERVER In dctListeBases.Values
-                oBases.Add(TryCast(b, claBaseSQLSERVER))
+                oBases.Add(b)
             Next
             Return oBases
         End Get
@@ -103,7 +103,7 @@ Public Class claCollectionBasesSQLSERVER
             Me.RemplirTableau(tabBases)
 
         Catch dbEx As SqlException
-            Dim ex As SqlException = TryCast(dbEx, SqlException)
+            Dim ex As SqlException = dbEx
             If ex.ErrorCode = 1002 Then
 
             End If
@@ -146,7 +146,7 @@ Public Class claCollectionBasesSQLSERVER
                 oBase.Id = Me.dctListeBases.Count
                 ' SortedList.Add throws if an equal key is already present. Remplir then swallows
                 ' the error and keeps the entries added so far.
-                dctListeBases.Add(strKey, TryCast(oBase, claBaseSQLSERVER))
+                dctListeBases.Add(strKey, oBase)
             End If
         Next
     End Sub

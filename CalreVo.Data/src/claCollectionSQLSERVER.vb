@@ -12,7 +12,7 @@ Public Class claCollectionSQLSERVER
             ' getInstance overloads search this filtered list.
             For Each i As claInstanceSQLSERVER In colInstance.Values
                 If i.NomInstance = cstComputerName Then
-                    lsttmp.Add(CType(i, claInstanceSQLSERVER))
+                    lsttmp.Add(i)
                 End If
             Next
 

@@ -436,7 +436,7 @@ Public Class claDataObjectProvider
 
         End If
 
-        Return CType(x_StringBuilder, String)
+        Return x_StringBuilder
 
     End Function
 

@@ -45,10 +45,10 @@ Public Class claDataReader
     ''' </summary>
     Default Public Overridable Property Parameters(ByVal Key As Object) As Object
         Get
-            Parameters = _ValParameters(CType(Key, Object))
+            Parameters = _ValParameters(Key)
         End Get
         Set(ByVal Value As Object)
-            _ValParameters(CType(Key, Object)) = Value
+            _ValParameters(Key) = Value
         End Set
     End Property
 

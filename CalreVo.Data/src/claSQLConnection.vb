@@ -210,7 +210,7 @@ Public Class claSQLConnection
 			_ErrorCode = e.Errors(n).Number
 		Next n
 
-		SetErrorMsg = DirectCast(msg, String)
+		SetErrorMsg = msg
 	End Function
 
 #End Region
@@ -284,7 +284,7 @@ Public Class claSQLConnection
 		Dim obj_DataReader As claDataReader = x_Rea1
 
 
-		With DirectCast(obj_DataReader, claDataReader)
+		With obj_DataReader
 			' Doubling quotes keeps a name like O'Brien inside the literal as 'O''Brien'.
 			.CommandText = "exec sp_spaceused '" & Replace(r.name, "'", "''") & "'"
 

@@ -69,9 +69,9 @@ Public Class claSQLReader
     End Function
     Public Overrides Sub AddParameter(ByVal Name As String, ByVal Column As String, ByVal Type As eDataType, Optional ByVal Original As Boolean = False)
         Dim parameter As ICloneable = New System.Data.SqlClient.SqlParameter
-        DirectCast(parameter, System.Data.SqlClient.SqlParameter).ParameterName = DirectCast("@" & Name, String)
-        DirectCast(parameter, System.Data.SqlClient.SqlParameter).SqlDbType = DirectCast(claSQLConnection.SQLDataType(Type), System.Data.SqlDbType)
-        DirectCast(parameter, System.Data.SqlClient.SqlParameter).SourceColumn = DirectCast(Column, String)
+        DirectCast(parameter, System.Data.SqlClient.SqlParameter).ParameterName = "@" & Name
+        DirectCast(parameter, System.Data.SqlClient.SqlParameter).SqlDbType = claSQLConnection.SQLDataType(Type)
+        DirectCast(parameter, System.Data.SqlClient.SqlParameter).SourceColumn = Column
         DirectCast(parameter, System.Data.SqlClient.SqlParameter).SourceVersion = If(Original, System.Data.DataRowVersion.Original, System.Data.DataRowVersion.Current)
         Me.Command.Parameters.Add(TryCast(parameter, System.Data.SqlClient.SqlParameter))
         ' The empty string is only a placeholder until the caller assigns a value under this
