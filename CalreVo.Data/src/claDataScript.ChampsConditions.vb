@@ -39,7 +39,7 @@ Partial Public MustInherit Class claDataScript
         ' value instead of blanking it.
         value5 = claSQLReader.Ⴐ(5, 871968874, 0)
 
-        nodeEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H348), ChrW(&H332)), 815, 880), IEnumerator)
+        nodeEnumerator = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H348), ChrW(&H332)), 815, 880)
         Try
             Do While nodeEnumerator.MoveNext()
 
@@ -51,7 +51,7 @@ Partial Public MustInherit Class claDataScript
                 ' script.
                 If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(node, 184, ChrW(&HD8)), My.MyApplication.Ⴀ(1, 5, 987052100, "r"c), False, 290, ChrW(&H114)) = 0 Then
 
-                    childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, "J"c, "0"c), 111, 48), IEnumerator)
+                    childEnumerator = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, "J"c, "0"c), 111, 48)
                     Try
                         Do While childEnumerator.MoveNext()
 
@@ -174,7 +174,7 @@ Partial Public MustInherit Class claDataScript
         value3 = String.Empty
         value4 = String.Empty
 
-        nodeEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H256), ChrW(&H22C)), 387, 476), IEnumerator)
+        nodeEnumerator = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(element, ChrW(&H256), ChrW(&H22C)), 387, 476)
         Try
             Do While nodeEnumerator.MoveNext()
 
@@ -182,7 +182,7 @@ Partial Public MustInherit Class claDataScript
 
                 If Global.Proxys.Textes.f_Comparer(Of String, String)(Global.Proxys.ElementsXml.f_Nom(Of XmlElement)(node, 758, ChrW(&H296)), My.MyApplication.Ⴀ(3, 1, 987052183, ChrW(&HE1)), False, 783, ChrW(&H339)) = 0 Then
 
-                    childEnumerator = DirectCast(claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, ChrW(&H3F1), ChrW(&H38B)), 531, 588), IEnumerator)
+                    childEnumerator = claOraAdapter.f_Enumerateur(Of XmlNodeList)(claOraReader.f_Noeuds_Enfants(Of XmlNode)(node, ChrW(&H3F1), ChrW(&H38B)), 531, 588)
                     Try
                         Do While childEnumerator.MoveNext()
 
