@@ -40,8 +40,6 @@ Public Class claSQLConnection
 
 	Public Overrides Function Open() As Boolean
 		Dim Cmd As Common.DbCommand
-		Dim x_Error As Common.DbException
-		Dim x_ISerializable As System.Runtime.Serialization.ISerializable
 
 		' A connection left open by an earlier call is closed before being replaced, so calling
 		' Open again does not leave the previous one open.
@@ -74,15 +72,13 @@ Public Class claSQLConnection
 			Open = True
 
 		Catch x_Exception_Sql As SqlClient.SqlException
-			x_Error = x_Exception_Sql
 			' Setting the connection to Nothing on failure makes IsReady return False.
 			m_Connection = Nothing
-			_ErrorMsg = SetErrorMsg(x_Error)
+			_ErrorMsg = SetErrorMsg(x_Exception_Sql)
 			Open = False
 		Catch x_Exception As Exception
-			x_ISerializable = x_Exception
 			m_Connection = Nothing
-			_ErrorMsg = DirectCast(x_ISerializable, Exception).Message
+			_ErrorMsg = x_Exception.Message
 			Open = False
 		End Try
 	End Function
@@ -119,15 +115,11 @@ Public Class claSQLConnection
 			BeginTransaction = True
 
 		Catch x_Exception_Sql As SqlClient.SqlException
-			Dim x_Error As SqlClient.SqlException
-			x_Error = x_Exception_Sql
-			_ErrorMsg = SetErrorMsg(x_Error)
+			_ErrorMsg = SetErrorMsg(x_Exception_Sql)
 			BeginTransaction = False
 
 		Catch x_Exception As Exception
-			Dim x_ISerializable As System.Runtime.Serialization.ISerializable
-			x_ISerializable = x_Exception
-			_ErrorMsg = DirectCast(x_ISerializable, Exception).Message
+			_ErrorMsg = x_Exception.Message
 			BeginTransaction = False
 		End Try
 	End Function
@@ -147,17 +139,13 @@ Public Class claSQLConnection
 			Commit = True
 
 		Catch x_Exception_Sql As SqlClient.SqlException
-			Dim x_Error As SqlClient.SqlException
-			x_Error = x_Exception_Sql
-			_ErrorMsg = SetErrorMsg(x_Error)
+			_ErrorMsg = SetErrorMsg(x_Exception_Sql)
 			' After a failed commit, a rollback is attempted. The Finally clears the flag even if
 			' the rollback fails, so a later BeginTransaction is accepted.
 			Try
 				m_SQLTransaction.Rollback()
 			Catch x_Exception As Exception
-				Dim x_ISerializable As System.Runtime.Serialization.ISerializable
-				x_ISerializable = x_Exception
-				_ErrorMsg = _ErrorMsg & Environment.NewLine & "Impossible de Rollback la transaction" & Environment.NewLine & DirectCast(x_ISerializable, Exception).Message
+				_ErrorMsg = _ErrorMsg & Environment.NewLine & "Impossible de Rollback la transaction" & Environment.NewLine & x_Exception.Message
 			Finally
 				_TransactionStarted = False
 			End Try
@@ -165,15 +153,11 @@ Public Class claSQLConnection
 			Commit = False
 
 		Catch x_Exception As Exception
-			Dim x_ISerializable As System.Runtime.Serialization.ISerializable
-			x_ISerializable = x_Exception
-			_ErrorMsg = DirectCast(x_ISerializable, Exception).Message
+			_ErrorMsg = x_Exception.Message
 			Try
 				m_SQLTransaction.Rollback()
 			Catch x_ex As Exception
-				Dim xISerializable As System.Runtime.Serialization.ISerializable
-				xISerializable = x_ex
-				_ErrorMsg = _ErrorMsg & Environment.NewLine & "Impossible de Rollback la transaction" & Environment.NewLine & DirectCast(xISerializable, Exception).Message
+				_ErrorMsg = _ErrorMsg & Environment.NewLine & "Impossible de Rollback la transaction" & Environment.NewLine & x_ex.Message
 			Finally
 				_TransactionStarted = False
 			End Try
@@ -222,11 +206,9 @@ Public Class claSQLConnection
 	''' shown in a message box.
 	''' </summary>
 	Public Overrides Function FillBaseList(ByRef al As ArrayList) As Boolean
-		Dim x_Rea = New claSQLReader(Me)
-		Dim obj_DataReader As claDataReader
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 		al = New ArrayList
 
-		obj_DataReader = x_Rea
 		obj_DataReader.CommandText = "SELECT Name FROM Master.dbo.SysDatabases ORDER BY Name"
 
 		If Not obj_DataReader.ExecuteReader() Then
@@ -246,9 +228,8 @@ Public Class claSQLConnection
 	End Function
 
 	Public Overrides Function FillTableList(ByRef ds As System.Data.DataSet) As Boolean
-		Dim x_Rea = New claSQLReader(Me)
 		Dim row As dsDataInfo0.datainfoRow
-		Dim reader As claDataReader = x_Rea
+		Dim reader As claDataReader = New claSQLReader(Me)
 
 		' ds must be a dsDataInfo0, otherwise the DirectCast below throws.
 		ds.Clear()
@@ -280,8 +261,7 @@ Public Class claSQLConnection
 	End Function
 
 	Private Function FillTableSpace(ByRef r As dsDataInfo0.datainfoRow) As Boolean
-		Dim x_Rea1 = New claSQLReader(Me)
-		Dim obj_DataReader As claDataReader = x_Rea1
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 
 
 		With obj_DataReader
@@ -312,8 +292,6 @@ Public Class claSQLConnection
 	End Function
 
 	Public Overrides Function FillInfosBase(ByRef ds As System.Data.DataSet) As Boolean
-		Dim x_Rea As claDataReader
-		Dim x_Rea1 = New claSQLReader(Me)
 		Dim obj_DataReader As claDataReader
 		ds.Clear()
 		' A single row describes the current database.
@@ -323,8 +301,7 @@ Public Class claSQLConnection
 		DirectCast(ds, dsDataInfo0).datainfo.AdddatainfoRow(row)
 
 
-		x_Rea = New claSQLReader(Me)
-		obj_DataReader = x_Rea
+		obj_DataReader = New claSQLReader(Me)
 		With obj_DataReader
 			.CommandText = "exec sp_spaceused"
 
@@ -360,9 +337,8 @@ Public Class claSQLConnection
 	End Function
 
 	Public Overrides Function FillFileList(ByRef ds As System.Data.DataSet) As Boolean
-		Dim x_Rea = New claSQLReader(Me)
 		Dim row As dsDataInfo0.datainfoRow = Nothing
-		Dim obj_DataReader As claDataReader = x_Rea
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 
 		ds.Clear()
 
@@ -402,8 +378,7 @@ Public Class claSQLConnection
 
 
 	Public Overrides Function FillColumnList(ByVal p_TableName As String, ByRef al As System.Collections.ArrayList) As Boolean
-		Dim x_Rea = New claSQLReader(Me)
-		Dim obj_DataReader As claDataReader = x_Rea
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 
 		al = New ArrayList
 
@@ -430,11 +405,9 @@ Public Class claSQLConnection
 	End Function
 
 	Public Overrides Function GetDataBaseSizeKo(ByRef p_Size As Long) As Boolean
-		Dim x_Rea = New claSQLReader(Me)
-		Dim obj_DataReader As claDataReader
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 
 		p_Size = 0
-		obj_DataReader = x_Rea
 
 		With obj_DataReader
 			' Files with groupid 0 are log files and are excluded. The size is converted to bigint
@@ -460,8 +433,7 @@ Public Class claSQLConnection
 
 	Public Function ExisteDataBase(ByVal p_NomBase As String) As Boolean
 		Dim ret_val As Boolean = False
-		Dim x_Rea = New claSQLReader(Me)
-		Dim obj_DataReader As claDataReader = x_Rea
+		Dim obj_DataReader As claDataReader = New claSQLReader(Me)
 
 		obj_DataReader.CommandText = "SELECT count(*) FROM Master.dbo.SysDatabases WHERE Name='" & Replace(p_NomBase, "'", "''") & "'"
 
