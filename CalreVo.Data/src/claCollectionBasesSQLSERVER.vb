@@ -28,8 +28,7 @@ Public Class claCollectionBasesSQLSERVER
             Remplir()
             Me.m_objConnexion.Close()
         Catch dbEx As SqlException
-            Dim ex As SqlException = dbEx
-            If ex.ErrorCode = 1002 Then
+            If dbEx.ErrorCode = 1002 Then
 
             End If
         Catch ex As Exception
@@ -55,8 +54,7 @@ Public Class claCollectionBasesSQLSERVER
             Remplir()
             Me.m_objConnexion.Close()
         Catch dbEx As SqlException
-            Dim ex As SqlException = dbEx
-            If ex.ErrorCode = 1002 Then
+            If dbEx.ErrorCode = 1002 Then
 
             End If
         Catch ex As Exception
@@ -103,8 +101,7 @@ Public Class claCollectionBasesSQLSERVER
             Me.RemplirTableau(tabBases)
 
         Catch dbEx As SqlException
-            Dim ex As SqlException = dbEx
-            If ex.ErrorCode = 1002 Then
+            If dbEx.ErrorCode = 1002 Then
 
             End If
         Catch ex As Exception
