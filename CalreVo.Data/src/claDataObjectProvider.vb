@@ -404,14 +404,12 @@ Public Class claDataObjectProvider
     Public Function SQLvalue_Boolean(ByVal p_Boolean As Boolean) As String
 
         Dim x_Integer As Integer
-        Dim x_String
 
         x_Integer = -CInt(p_Boolean)
-        x_String = x_Integer.ToString()
         'True = - (-1) = 1
         'False = 0
 
-        Return TryCast(x_String, String)
+        Return x_Integer.ToString()
 
     End Function
 
