@@ -76,7 +76,7 @@ Public Class claSQLAdapter
 	Public Overloads Overrides Sub SetTraceOn(ByVal p_ErrorOnly As Boolean)
 		
 		' Remplissage des stacktraces dans _sbStackTrace
-		If _TraceLevel > 0 Then
+		If _TraceLevel > eTraceLevel.TraceNone Then
 			' Detaching first keeps the handler from being attached twice, which would write every
 			' trace line twice.
 			SetTraceOff()
