@@ -356,7 +356,7 @@ Public Class claSQLConnection
 					row.name = .GetString(2)
 					row.size_base = Val(.GetString(4))
 					' Val of "Unlimited" is 0. Values above Int32.MaxValue are also stored as 0.
-					If Val(.GetString(5)) <= 2147483647 Then
+					If Val(.GetString(5)) <= Integer.MaxValue Then
 						row.size_max = Val(.GetString(5))
 					Else
 						row.size_max = 0
