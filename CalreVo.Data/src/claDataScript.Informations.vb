@@ -96,49 +96,49 @@ Partial Public MustInherit Class claDataScript
     End Sub
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function NewRowOf(Of T0 As DataTable)(ByVal e As T0, ByVal i As Char, ByVal x As Short) As DataRow
-        Return e.NewRow()
+    Friend Shared Function NewRowOf(Of T0 As DataTable)(ByVal p_oTable As T0, ByVal i As Char, ByVal x As Short) As DataRow
+        Return p_oTable.NewRow()
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function ToStringOf(ByVal e As Integer, ByVal i As Short, ByVal x As Integer) As String
-        Return CStr(e)
+    Friend Shared Function ToStringOf(ByVal p_intValeur As Integer, ByVal i As Short, ByVal x As Integer) As String
+        Return CStr(p_intValeur)
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function ConcatenateOf(Of T0, T1)(ByVal e As T1, ByVal i As T0, ByVal x As Char, ByVal y As Integer) As Object
+    Friend Shared Function ConcatenateOf(Of T0, T1)(ByVal p_oA As T1, ByVal p_oB As T0, ByVal x As Char, ByVal y As Integer) As Object
         ' The & operator on Object operands concatenates as strings. A Nothing operand contributes
         ' an empty string.
-        Return CObj(e) & CObj(i)
+        Return CObj(p_oA) & CObj(p_oB)
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function RowItemOf(Of T0 As DataRow, T1 As Class)(ByVal e As T0, ByVal i As T1, ByVal x As Integer, ByVal y As Integer) As Object
+    Friend Shared Function RowItemOf(Of T0 As DataRow, T1 As Class)(ByVal p_oLigne As T0, ByVal p_oColonne As T1, ByVal x As Integer, ByVal y As Integer) As Object
         ' The key must be a String at run time, or DirectCast throws InvalidCastException.
-        Return DirectCast(e, DataRow).Item(DirectCast(CObj(i), String))
+        Return DirectCast(p_oLigne, DataRow).Item(DirectCast(CObj(p_oColonne), String))
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function DirOf(Of T0 As Class)(ByVal e As T0, ByVal i As FileAttribute, ByVal x As Char, ByVal y As Char) As String
+    Friend Shared Function DirOf(Of T0 As Class)(ByVal p_oChemin As T0, ByVal p_eAttributs As FileAttribute, ByVal x As Char, ByVal y As Char) As String
         ' Dir returns an empty string when nothing matches. It also keeps the pattern for later
         ' calls to Dir without arguments.
-        Return Dir(DirectCast(CObj(e), String), i)
+        Return Dir(DirectCast(CObj(p_oChemin), String), p_eAttributs)
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function GetMethodsOf(Of T0 As Type)(ByVal e As T0, ByVal i As BindingFlags, ByVal x As Char, ByVal y As Integer) As MethodInfo()
-        Return e.GetMethods(i)
+    Friend Shared Function GetMethodsOf(Of T0 As Type)(ByVal p_oType As T0, ByVal p_eOptions As BindingFlags, ByVal x As Char, ByVal y As Integer) As MethodInfo()
+        Return p_oType.GetMethods(p_eOptions)
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function MemberNameOf(Of T0 As MemberInfo)(ByVal e As T0, ByVal i As Integer, ByVal x As Integer) As String
-        Return e.Name
+    Friend Shared Function MemberNameOf(Of T0 As MemberInfo)(ByVal p_oMembre As T0, ByVal i As Integer, ByVal x As Integer) As String
+        Return p_oMembre.Name
     End Function
 
     <System.Security.SecuritySafeCritical>
-    Friend Shared Function FormatOf(Of T0 As Class)(ByVal e As T0, ByVal i As Object(), ByVal x As Short, ByVal y As Short) As String
+    Friend Shared Function FormatOf(Of T0 As Class)(ByVal p_oFormat As T0, ByVal p_tabArguments As Object(), ByVal x As Short, ByVal y As Short) As String
         ' String.Format throws FormatException if the format refers to an index beyond the end of
         ' the array.
-        Return String.Format(DirectCast(CObj(e), String), i)
+        Return String.Format(DirectCast(CObj(p_oFormat), String), p_tabArguments)
     End Function
 End Class
