@@ -162,8 +162,7 @@ Public Class VSUniteTextBox
 
     Private Sub _chkCase_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _chkCase.CheckedChanged
         Me.f_Appliquer_Lecture_Seule()
-        Dim w_oSender As Object = Me
-        RaiseEvent CheckChange(w_oSender, e)
+        RaiseEvent CheckChange(Me, e)
     End Sub
 
 #End Region

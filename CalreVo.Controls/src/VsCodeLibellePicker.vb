@@ -643,8 +643,7 @@ Public Class VsCodeLibellePicker
         _txtCode.Text = p_strCode
         SetLibelle(p_strLibelle)
         f_Couleur_Ligne(If(p_oLigne, f_Ligne(p_strCode, True)))
-        Dim oArguments As EventArgs = EventArgs.Empty
-        RaiseEvent Changement_Code(Me, oArguments)
+        RaiseEvent Changement_Code(Me, EventArgs.Empty)
     End Sub
 
     ''' <summary>

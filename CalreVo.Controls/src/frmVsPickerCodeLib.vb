@@ -357,8 +357,7 @@ Friend Class frmVsPickerCodeLib
     End Sub
 
     Private Sub _btnNouveau_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _btnNouveau.Click
-        Dim oArguments As EventArgs = EventArgs.Empty
-        RaiseEvent Ajoute_Element(Me, oArguments)
+        RaiseEvent Ajoute_Element(Me, EventArgs.Empty)
     End Sub
 
     Private Sub _btnDupliquer_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _btnDupliquer.Click
