@@ -345,12 +345,12 @@ Public Class frm_Visualisator
 
         If openFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The type comes from the loaded file's extension, compared without regard to case,
-            ' not from the name chosen in the dialog. ".dpl2" gives "2" and anything else gives
-            ' "1".
+            ' not from the name chosen in the dialog. ".dpl2" gives Export ("2") and anything else
+            ' gives Modele ("1").
             If IO.Path.GetExtension(_oPlanning.FileInfo.FileName).ToUpper = ".DPL2" Then
-                p_dpFile.Type_Fichier = (2).ToString
+                p_dpFile.Type_Fichier = CInt(DirectPlanning.eTypeFichier.Export).ToString
             Else
-                p_dpFile.Type_Fichier = (1).ToString
+                p_dpFile.Type_Fichier = CInt(DirectPlanning.eTypeFichier.Modele).ToString
             End If
             p_dpFile.Titre_Document = _oPlanning.SysRegistre.Get_Valeur_Registre(DirectPlanning.SysRegistre.eChapitreSysRegistre.Information, DirectPlanning.SysRegistre.eSousChapitreSysRegistre_Information.Base, DirectPlanning.SysRegistre.eCleSysRegistre_Information_Base.Titre).ToString
             p_dpFile.Base_Origine = _oPlanning.FileInfo.DataBaseName
