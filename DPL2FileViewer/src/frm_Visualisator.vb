@@ -325,25 +325,25 @@ Public Class frm_Visualisator
     ''' the extension, so "plan.mdpl2" becomes "plan_corrigé.mdpl2".
     ''' </summary>
     Private Sub Action_Enregistrer_Fichier()
-        Dim openFileDialog1 As FileDialog
+        Dim saveFileDialog1 As FileDialog
         Dim p_dpFile As DirectPlanning.claFichierDP = New DirectPlanning.claFichierDP(_oPlanning)
         Dim p_strTextErrFile As String = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "L'extension du fichier sélectionné n'est pas conforme à celle attendue %1", "(*.dpl2), (*.mdpl2)")
         Dim p_strText As String = _oBag.Local.GetText(My.Resources.ID_RES, "_#0000", "Erreur de fichier")
 
-        openFileDialog1 = New SaveFileDialog()
+        saveFileDialog1 = New SaveFileDialog()
 
         If Not String.IsNullOrEmpty(_oBag.UserGlobalSettings.Get_Valeur(DirectPlanning.eUserGlobalSettings.Derniere_Recherche_Fichier_Planning).ToString) Then
-            openFileDialog1.InitialDirectory = _oBag.UserGlobalSettings.Get_Valeur(DirectPlanning.eUserGlobalSettings.Derniere_Recherche_Fichier_Planning).ToString
+            saveFileDialog1.InitialDirectory = _oBag.UserGlobalSettings.Get_Valeur(DirectPlanning.eUserGlobalSettings.Derniere_Recherche_Fichier_Planning).ToString
         Else
-            openFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            saveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         End If
 
-        openFileDialog1.Filter = "Fichiers DirectPlanning 2 (*.dpl2;*.mdpl2)|*.dpl2;*.mdpl2|Fichiers DPL2 (*.dpl2)|*.dpl2|Modèles MDPL2 (*.mdpl2)|*.mdpl2"
-        openFileDialog1.RestoreDirectory = True
+        saveFileDialog1.Filter = "Fichiers DirectPlanning 2 (*.dpl2;*.mdpl2)|*.dpl2;*.mdpl2|Fichiers DPL2 (*.dpl2)|*.dpl2|Modèles MDPL2 (*.mdpl2)|*.mdpl2"
+        saveFileDialog1.RestoreDirectory = True
 
-        openFileDialog1.FileName = IO.Path.GetFileNameWithoutExtension(_oPlanning.FileInfo.FileName) & "_corrigé" & IO.Path.GetExtension(_oPlanning.FileInfo.FileName)
+        saveFileDialog1.FileName = IO.Path.GetFileNameWithoutExtension(_oPlanning.FileInfo.FileName) & "_corrigé" & IO.Path.GetExtension(_oPlanning.FileInfo.FileName)
 
-        If openFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If saveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The type comes from the loaded file's extension, compared without regard to case,
             ' not from the name chosen in the dialog. ".dpl2" gives Export ("2") and anything else
             ' gives Modele ("1").
@@ -360,7 +360,7 @@ Public Class frm_Visualisator
             p_dpFile.Description = _oPlanning.FileInfo.Nom_Courant
             ' Day-first, 24-hour format to the minute.
             p_dpFile.Date_Creation_Fichier = Now.ToString("dd/MM/yyyy HH:mm")
-            p_dpFile.Sauvegarde(openFileDialog1.FileName)
+            p_dpFile.Sauvegarde(saveFileDialog1.FileName)
 
         End If
     End Sub
