@@ -98,14 +98,14 @@ Public Class VsComboBoxTreeView
     ''' Depth-first search in node order that returns the first node whose label equals the given
     ''' text, or Nothing.
     ''' </summary>
-    Private Function TrouverNoeud(ByVal p_strCode As String, Optional ByRef p_Node As TreeNode = Nothing) As TreeNode
+    Private Function TrouverNoeud(ByVal p_strLibelle As String, Optional ByRef p_Node As TreeNode = Nothing) As TreeNode
         If p_Node Is Nothing Then
             For Each l_Node As TreeNode In TreeView.Nodes
-                If l_Node.Text = p_strCode Then
+                If l_Node.Text = p_strLibelle Then
                     Return l_Node
                 Else
                     If l_Node.Nodes.Count > 0 Then
-                        Dim objNode As TreeNode = TrouverNoeud(p_strCode, l_Node)
+                        Dim objNode As TreeNode = TrouverNoeud(p_strLibelle, l_Node)
                         If Not objNode Is Nothing Then
                             Return objNode
                         End If
@@ -114,11 +114,11 @@ Public Class VsComboBoxTreeView
             Next
         Else
             For Each l_Node As TreeNode In p_Node.Nodes
-                If l_Node.Text = p_strCode Then
+                If l_Node.Text = p_strLibelle Then
                     Return l_Node
                 Else
                     If l_Node.Nodes.Count > 0 Then
-                        Dim objNode As TreeNode = TrouverNoeud(p_strCode, l_Node)
+                        Dim objNode As TreeNode = TrouverNoeud(p_strLibelle, l_Node)
                         If Not objNode Is Nothing Then
                             Return objNode
                         End If
