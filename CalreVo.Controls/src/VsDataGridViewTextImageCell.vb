@@ -175,7 +175,7 @@ Public Class VsDataGridViewTextImageCell
     End Function
 
     Private Function f_DrawImage(ByVal graphics As System.Drawing.Graphics, ByVal cellBounds As Rectangle, ByVal p_Left As Integer, ByVal p_Image As Drawing.Image) As Integer
-        Dim nImageWidht As Integer
+        Dim nImageLeft As Integer
         ' A missing image fills the whole cell, not just from p_Left, with the cell style's back
         ' colour.
         If p_Image Is Nothing Then
@@ -188,13 +188,13 @@ Public Class VsDataGridViewTextImageCell
         ' The image is centred vertically. For example, height 24 and image 16 give (24-16)/2 = 4.
         ' For 25 and 16 the result is 4.5, which CInt rounds to even, giving 4. An image taller
         ' than the cell is clamped to the top.
-        Dim nImageHt As Integer = CInt((cellBounds.Height - p_Image.Height) / 2)
-        If nImageHt < 0 Then nImageHt = 0
-        nImageWidht = p_Left
-        If nImageWidht < 0 Then nImageWidht = 0
-        nImageWidht = nImageWidht + cellBounds.Left
-        nImageHt = nImageHt + cellBounds.Top
-        graphics.DrawImage(p_Image, New Point(nImageWidht, nImageHt))
+        Dim nImageTop As Integer = CInt((cellBounds.Height - p_Image.Height) / 2)
+        If nImageTop < 0 Then nImageTop = 0
+        nImageLeft = p_Left
+        If nImageLeft < 0 Then nImageLeft = 0
+        nImageLeft = nImageLeft + cellBounds.Left
+        nImageTop = nImageTop + cellBounds.Top
+        graphics.DrawImage(p_Image, New Point(nImageLeft, nImageTop))
         Return p_Image.Width
     End Function
 
