@@ -868,7 +868,7 @@ Namespace DirectPlanning.AppLayer
                 ElseIf Not l_oMarqueur.IsNUM_ALERTE_MARQUEURNull AndAlso l_oMarqueur.NUM_ALERTE_MARQUEUR > 0 Then
                     l_tabResultat(l_intIndex, 0) = f_Entier(l_oConfig, "COULEUR_ALERTE")
                     l_tabResultat(l_intIndex, 1) = "0"
-                ElseIf Not l_oConfig.IsTYPE_MARQUEURNull AndAlso l_oConfig.TYPE_MARQUEUR = 1 Then
+                ElseIf Not l_oConfig.IsTYPE_MARQUEURNull AndAlso l_oConfig.TYPE_MARQUEUR = claAppGestionTacheMarqueur.TYPE_SIMPLE Then
                     l_tabResultat(l_intIndex, 0) = f_Entier(l_oConfig, "COULEUR_SIMPLE")
                     l_tabResultat(l_intIndex, 1) = f_Entier(l_oConfig, "MOTIF_SIMPLE")
                 ElseIf (Not l_oMarqueur.IsNUM_ETATNull AndAlso l_oMarqueur.NUM_ETAT > 0) OrElse (Not l_oMarqueur.IsRECEPTION_ELEMENTNull AndAlso l_oMarqueur.RECEPTION_ELEMENT) Then
