@@ -18,7 +18,7 @@ Namespace DirectPlanning.AppLayer
         ' Niveaux d'éléments techniques de l'ordonnanceur
         Private Const NB_NIVEAUX As Integer = 20
         ' Marge ajoutée à l'horizon des fenêtres, en minutes (une semaine)
-        Private Const MARGE_HORIZON As Integer = 7 * 1440
+        Private Const MARGE_HORIZON As Integer = 7 * MINUTES_24H00
 
         Private _oPlanning As ClaAppPlanning
         Private _oAtelier As cla_workshopFlexible
