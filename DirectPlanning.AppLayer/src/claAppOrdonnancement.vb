@@ -219,8 +219,7 @@ Namespace DirectPlanning.AppLayer
                 Dim l_strCalendrier As String = f_Calendrier(l_strMachine)
                 Dim l_dteHorizon As Date = l_oChrono.Calendrier_AddDuration(ClaAppPlanning.f_Max(l_dteFinTaches, _dteOrigine), l_intTotal, l_strCalendrier).AddMinutes(MARGE_HORIZON)
                 Dim l_colPeriodes As List(Of Date()) = l_oChrono.f_Periodes_Non_Travaillees(l_strCalendrier, _dteOrigine, l_dteHorizon)
-                Dim l_strCode As String = l_strMachine
-                For Each l_oFixe As dsTache.TACHERow In l_colPlacees.Where(Function(t) t.COD_RESSOURCE = l_strCode AndAlso f_Fixe(t))
+                For Each l_oFixe As dsTache.TACHERow In l_colPlacees.Where(Function(t) t.COD_RESSOURCE = l_strMachine AndAlso f_Fixe(t))
                     l_colPeriodes.Add(New Date() {ClaAppPlanning.f_Max(ClaAppPlanning.f_Debut(l_oFixe), _dteOrigine), ClaAppPlanning.f_Fin(l_oFixe)})
                 Next
                 For Each l_tabFenetre As Integer() In f_Fusionner(l_colPeriodes)
