@@ -86,9 +86,9 @@ Namespace DirectPlanning.AppLayer
         ''' si la tâche n'a pas d'élément coloré.
         ''' </summary>
         Public Function GetCouleur_ByCleDonnee(ByVal p_oTache As dsTache.TACHERow, ByVal p_strCle As String) As String
-            If p_oTache Is Nothing OrElse String.IsNullOrEmpty(p_strCle) Then Return "-99999999"
+            If p_oTache Is Nothing OrElse String.IsNullOrEmpty(p_strCle) Then Return CInt(eCouleurs.aucune).ToString(CultureInfo.InvariantCulture)
             Dim l_oElement As DataRow = f_Element(p_oTache, New claZoneDonnee(p_strCle))
-            If l_oElement Is Nothing OrElse Not l_oElement.Table.Columns.Contains("COULEUR") OrElse IsDBNull(l_oElement("COULEUR")) Then Return "-99999999"
+            If l_oElement Is Nothing OrElse Not l_oElement.Table.Columns.Contains("COULEUR") OrElse IsDBNull(l_oElement("COULEUR")) Then Return CInt(eCouleurs.aucune).ToString(CultureInfo.InvariantCulture)
             Return CInt(l_oElement("COULEUR")).ToString(CultureInfo.InvariantCulture)
         End Function
 
