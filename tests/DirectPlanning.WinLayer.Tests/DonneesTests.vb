@@ -130,11 +130,11 @@ Public Class DonneesTests
     ' Le planning configuré avec l'élément technique n° 1 (la matière : acier, aluminium), comme
     ' par sa configuration (J62), et les temps de transition
     Private Sub f_Elements_Techniques()
-        Dim P As ClaAppPlanning = _frmMain.Planning
-        P.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(1, "Matière", "Code matière", "Libellé matière", True)
-        P.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ACIER", "Acier", Color.Gray.ToArgb, 1)
-        P.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ALU", "Aluminium", Color.Silver.ToArgb, 2)
-        P.SysRegistre.Mode_Temps_Transition = True
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
+        l_oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(1, "Matière", "Code matière", "Libellé matière", True)
+        l_oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ACIER", "Acier", Color.Gray.ToArgb, 1)
+        l_oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE.AddELEMENT_TECHNIQUERow(1, "ALU", "Aluminium", Color.Silver.ToArgb, 2)
+        l_oPlanning.SysRegistre.Mode_Temps_Transition = True
         _frmMain.Configuration_Menu()
         _frmMain.Configuration_Menu_Charger()
     End Sub
@@ -184,15 +184,15 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J42_Machine_Creee_Puis_Supprimee_Celle_D_Une_Tache_Refusee()
-        Dim P As ClaAppPlanning = _frmMain.Planning
-        Dim l_strSection As String = P.dsGroupeRessource.GROUPE_RESSOURCE(0).COD_GROUPE_RESSOURCE
-        Dim l_strUtilisee As String = P.dsTache.TACHE(0).COD_RESSOURCE
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
+        Dim l_strSection As String = l_oPlanning.dsGroupeRessource.GROUPE_RESSOURCE(0).COD_GROUPE_RESSOURCE
+        Dim l_strUtilisee As String = l_oPlanning.dsTache.TACHE(0).COD_RESSOURCE
         Dim l_strCreee As String = Nothing
 
         f_Conduire("rbtDonnees_Ressources", New Dictionary(Of String, Action(Of Form)) From {
             {"frmListeRessources", Sub(f)
                                        f_Cliquer_Bouton(f, "ts_btn_Liste_Nouveau")
-                                       With P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST")
+                                       With l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST")
                                            l_strCreee = .LIB_RESSOURCE & "/" & .COD_GROUPE_RESSOURCE
                                        End With
                                        f_Selectionner_Ligne(f, "COD_RESSOURCE", l_strUtilisee)
@@ -210,14 +210,14 @@ Public Class DonneesTests
             {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}})
 
         Assert.Equal("Machine d'essai/" & l_strSection, l_strCreee)
-        Assert.Null(P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST"))
-        Assert.NotNull(P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee))
+        Assert.Null(l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE("M_TEST"))
+        Assert.NotNull(l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee))
         Assert.Equal(2, _colMessages.Count)
         Assert.Contains(l_strUtilisee, _colMessages(0))
 
         ' La fiche d'une machine renommée puis quittée par Echap (Annuler) : fermée sans question,
         ' rien n'est gardé
-        Dim l_strLibelle As String = P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE
+        Dim l_strLibelle As String = l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE
         _colMessages.Clear()
         f_Conduire("rbtDonnees_Ressources", New Dictionary(Of String, Action(Of Form)) From {
             {"frmListeRessources", Sub(f)
@@ -231,7 +231,7 @@ Public Class DonneesTests
                                        GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {Keys.Escape})
                                    End Sub}})
         Assert.Empty(_colMessages)
-        Assert.Equal(l_strLibelle, P.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE)
+        Assert.Equal(l_strLibelle, l_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_strUtilisee).LIB_RESSOURCE)
     End Sub
 
     ''' <summary>
@@ -240,15 +240,15 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J43_Section_Creee_Et_Renommee_Reprise_Par_Les_Machines()
-        Dim P As ClaAppPlanning = _frmMain.Planning
-        Dim l_strSection As String = P.dsRessource.RESSOURCE(0).COD_GROUPE_RESSOURCE
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
+        Dim l_strSection As String = l_oPlanning.dsRessource.RESSOURCE(0).COD_GROUPE_RESSOURCE
 
         f_Creer_Renommer_Supprimer("rbtDonnees_GroupeRessource", "frmListeGroupes_Ressources", "frmDetailGroupe_Ressource", "COD_GROUPE_RESSOURCE", _
                                    {"S_TEST", "Section d'essai"}, {l_strSection, "Section renommée"}, l_strSection)
 
-        Assert.Equal("Section d'essai", P.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE("S_TEST").LIB_GROUPE_RESSOURCE)
-        Assert.Equal("Section renommée", P.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection).LIB_GROUPE_RESSOURCE)
-        Assert.NotNull(P.dsGroupeRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection))
+        Assert.Equal("Section d'essai", l_oPlanning.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE("S_TEST").LIB_GROUPE_RESSOURCE)
+        Assert.Equal("Section renommée", l_oPlanning.dsRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection).LIB_GROUPE_RESSOURCE)
+        Assert.NotNull(l_oPlanning.dsGroupeRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_strSection))
         Assert.Single(_colMessages)
     End Sub
 
@@ -258,15 +258,15 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J44_Unite_Oeuvre_Creee_Et_Renommee_Recopiee_Aux_Operations()
-        Dim P As ClaAppPlanning = _frmMain.Planning
-        Dim l_strUnite As String = P.dsActivite.ACTIVITE(0).COD_UNITE_OEUVRE
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
+        Dim l_strUnite As String = l_oPlanning.dsActivite.ACTIVITE(0).COD_UNITE_OEUVRE
 
         f_Creer_Renommer_Supprimer("rbtDonnees_UniteOeuvres", "frmListeUnites_Oeuvre", "frmDetailUnite_Oeuvre", "COD_UNITE_OEUVRE", _
                                    {"PCE", "Pièce"}, {l_strUnite, "Heure machine"}, l_strUnite)
 
-        Assert.Equal("Pièce", P.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE("PCE").LIB_UNITE_OEUVRE)
-        Assert.Equal("Heure machine", P.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite).LIB_UNITE_OEUVRE)
-        Assert.NotNull(P.dsUniteOeuvre.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite))
+        Assert.Equal("Pièce", l_oPlanning.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE("PCE").LIB_UNITE_OEUVRE)
+        Assert.Equal("Heure machine", l_oPlanning.dsActivite.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite).LIB_UNITE_OEUVRE)
+        Assert.NotNull(l_oPlanning.dsUniteOeuvre.UNITE_OEUVRE.FindByCOD_UNITE_OEUVRE(l_strUnite))
         Assert.Single(_colMessages)
     End Sub
 
@@ -276,16 +276,16 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J45_Operation_Creee_Et_Renommee_Planning_Actualise()
-        Dim P As ClaAppPlanning = _frmMain.Planning
-        Dim l_strOperation As String = P.dsTache.TACHE(0).COD_ACTIVITE
-        Dim l_strUnite As String = P.dsUniteOeuvre.UNITE_OEUVRE(0).COD_UNITE_OEUVRE
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
+        Dim l_strOperation As String = l_oPlanning.dsTache.TACHE(0).COD_ACTIVITE
+        Dim l_strUnite As String = l_oPlanning.dsUniteOeuvre.UNITE_OEUVRE(0).COD_UNITE_OEUVRE
 
         f_Creer_Renommer_Supprimer("rbtDonnees_Operations", "frmListeOperations", "frmDetailOperation", "COD_ACTIVITE", _
                                    {"PERCAGE", "Perçage"}, {l_strOperation, "Opération renommée"}, l_strOperation, _
                                    p_oSaisieNouveau:=Sub(f) f_Saisir(f, "txt_Cod_Unite", l_strUnite))
 
-        Assert.Equal(l_strUnite, P.dsActivite.ACTIVITE.FindByCOD_ACTIVITE("PERCAGE").COD_UNITE_OEUVRE)
-        Assert.Equal("Opération renommée", P.dsRessource.ACTIVITE.FindByCOD_ACTIVITE(l_strOperation).LIB_ACTIVITE)
+        Assert.Equal(l_strUnite, l_oPlanning.dsActivite.ACTIVITE.FindByCOD_ACTIVITE("PERCAGE").COD_UNITE_OEUVRE)
+        Assert.Equal("Opération renommée", l_oPlanning.dsRessource.ACTIVITE.FindByCOD_ACTIVITE(l_strOperation).LIB_ACTIVITE)
         Assert.Single(_colMessages)
         Assert.Contains(f_Membre(Of RibbonComboBox)(_frmMain, "rcbAffichage_Couleur").DropDownItems.Cast(Of RibbonItem), Function(i) i.Value = "OPERATION")
     End Sub
@@ -298,7 +298,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J46_Machine_Compatible_Avec_Cadence_Et_Reglage_Imposes()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_strOperation As String = Nothing
         f_Elements_Techniques()
 
@@ -330,12 +330,12 @@ Public Class DonneesTests
                                      f_Cliquer_Bouton(f, "btn_Fermer")
                                  End Sub}})
 
-        Dim l_oLien As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1")
+        Dim l_oLien As dsActiviteRessource.ACTIVITE_RESSOURCERow = l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1")
         Assert.Equal({1, 120, 1, 30}, {l_oLien.TYPE_IMPOSITION_CADENCE, l_oLien.CADENCE, l_oLien.TYPE_IMPOSITION_DUREE_REGLAGE, l_oLien.DUREE_REGLAGE})
-        Assert.NotNull(P.dsActivite.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1"))
-        Dim l_oFraise As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
+        Assert.NotNull(l_oPlanning.dsActivite.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "TOUR1"))
+        Dim l_oFraise As dsActiviteRessource.ACTIVITE_RESSOURCERow = l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
         Assert.Equal({2, 100, 50, 80, 2}, {l_oFraise.TYPE_IMPOSITION_CADENCE, l_oFraise.CADENCE, l_oFraise.QUANTITE_2, l_oFraise.CADENCE_2, l_oFraise.TYPE_IMPOSITION_DUREE_REGLAGE})
-        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+        Assert.Equal(20, l_oPlanning.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
 
         ' POSTE1, la cadence par élément technique : ses cadences fermées après la cadence par
         ' défaut saisie, puis rouvertes et fermées sans changement, sans aucun message
@@ -360,7 +360,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub S13_Cadence_Et_Reglage_Copies_Vers_Une_Autre_Machine()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_strOperation As String = Nothing
 
         f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
@@ -379,7 +379,7 @@ Public Class DonneesTests
                                       f_Cliquer_Bouton(f, "btn_copier")
                                   End Sub}})
 
-        Dim l_oCopie As dsActiviteRessource.ACTIVITE_RESSOURCERow = P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
+        Dim l_oCopie As dsActiviteRessource.ACTIVITE_RESSOURCERow = l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1")
         Assert.Equal({1, 120, 1, 30}, {l_oCopie.TYPE_IMPOSITION_CADENCE, l_oCopie.CADENCE, l_oCopie.TYPE_IMPOSITION_DUREE_REGLAGE, l_oCopie.DUREE_REGLAGE})
     End Sub
 
@@ -389,7 +389,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J47_Temps_De_Transition_Saisi_Dans_La_Matrice()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
@@ -398,8 +398,8 @@ Public Class DonneesTests
                                        f_Cliquer_Bouton(f, "btn_terminer")
                                    End Sub}})
 
-        Assert.Equal(45, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
-        Assert.True(P.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE("TOUR1", 1).FLAG_ACTIVE_MATRICE_TRANSITION)
+        Assert.Equal(45, l_oPlanning.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
+        Assert.True(l_oPlanning.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE("TOUR1", 1).FLAG_ACTIVE_MATRICE_TRANSITION)
     End Sub
 
     ''' <summary>
@@ -409,13 +409,13 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J48_Valeurs_D_Un_Element_Technique()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Creer_Renommer_Supprimer("rbtDonnees_Technique", "frmListeElementTechniques", "frmDetailElementTech", "COD_ELEMENT_TECHNIQUE", _
                                    {"INOX", "Inox"}, {"ACIER", "Acier doux"}, "ALU", 1)
 
-        With P.dsElementTechnique.ELEMENT_TECHNIQUE
+        With l_oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE
             Assert.Equal("Inox", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "INOX").LIB_ELEMENT_TECHNIQUE)
             Assert.Equal("Acier doux", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ACIER").LIB_ELEMENT_TECHNIQUE)
             Assert.Null(.FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(1, "ALU"))
@@ -423,7 +423,7 @@ Public Class DonneesTests
 
         ' La couleur, élément n° 2 sans valeur : dans sa liste vide à l'ouverture, trois valeurs
         ' créées, la deuxième renommée, la troisième supprimée
-        P.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(2, "Couleur", "Code couleur", "Libellé couleur", True)
+        l_oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.AddCONFIG_ELEMENT_TECHNIQUERow(2, "Couleur", "Code couleur", "Libellé couleur", True)
         _frmMain.Configuration_Menu_Charger()
         f_Conduire("rbtDonnees_Technique", New Dictionary(Of String, Action(Of Form)) From {
             {"frmListeElementTechniques", Sub(f)
@@ -440,7 +440,7 @@ Public Class DonneesTests
                                          If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
                                              f_Saisir(f, "txt_Lib", "Rouge")
                                          Else
-                                             Dim l_strCode As String = "V" & (P.dsElementTechnique.ELEMENT_TECHNIQUE.Select("NUM_ELEMENT_TECHNIQUE = 2").Length + 1).ToString
+                                             Dim l_strCode As String = "V" & (l_oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE.Select("NUM_ELEMENT_TECHNIQUE = 2").Length + 1).ToString
                                              f_Saisir(f, "txt_Cod", l_strCode)
                                              f_Saisir(f, "txt_Lib", l_strCode)
                                          End If
@@ -448,7 +448,7 @@ Public Class DonneesTests
                                      End Sub},
             {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, 2)
 
-        With P.dsElementTechnique.ELEMENT_TECHNIQUE
+        With l_oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE
             Assert.Equal("V1", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V1").LIB_ELEMENT_TECHNIQUE)
             Assert.Equal("Rouge", .FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V2").LIB_ELEMENT_TECHNIQUE)
             Assert.Null(.FindByNUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE(2, "V3"))
@@ -461,7 +461,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J49_Valeurs_D_Une_Entite()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_blnBoutonsAPortee As Boolean = True
         f_Entite_Client()
 
@@ -482,7 +482,7 @@ Public Class DonneesTests
                                     If f_Membre(Of CalreVo.Controls.VSTextBox)(f, "txt_Cod").ReadOnly Then
                                         f_Saisir(f, "txt_Lib", "Client renommé")
                                     Else
-                                        Dim l_strCode As String = "C" & (P.dsEntite.ENTITE.Rows.Count + 1).ToString
+                                        Dim l_strCode As String = "C" & (l_oPlanning.dsEntite.ENTITE.Rows.Count + 1).ToString
                                         f_Saisir(f, "txt_Cod", l_strCode)
                                         f_Saisir(f, "txt_Lib", "Client " & l_strCode)
                                     End If
@@ -490,7 +490,7 @@ Public Class DonneesTests
                                 End Sub},
             {"MessageBoxForm", Sub(f) f_Repondre_Message(f, "Yes")}}, 1)
 
-        With P.dsEntite.ENTITE
+        With l_oPlanning.dsEntite.ENTITE
             Assert.Equal(2, .Rows.Count)
             Assert.Equal("Client C1", .FindByNUM_ENTITECOD_ENTITE(1, "C1").LIB_ENTITE)
             Assert.Equal("Client renommé", .FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
@@ -513,8 +513,8 @@ Public Class DonneesTests
                                     f_Saisir(f, "txt_Lib", "Client C2 renommé")
                                     f_Cliquer_Bouton(f, "btn_OK")
                                 End Sub}})
-        Assert.Equal("C2", P.dsTache.TACHE.FindByID_TACHE(1).COD_ENTITE(1))
-        Assert.Equal("Client C2 renommé", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
+        Assert.Equal("C2", l_oPlanning.dsTache.TACHE.FindByID_TACHE(1).COD_ENTITE(1))
+        Assert.Equal("Client C2 renommé", l_oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C2").LIB_ENTITE)
     End Sub
 
     ''' <summary>
@@ -523,10 +523,10 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J50_Epuration_Des_Taches_Calendriers_Et_Entites()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_oGantt As NETRONIC.XGantt.VcGantt = f_Gantt().Gantt
         f_Entite_Client()
-        Dim l_oClient As New claAppGestionEntite(_oBag, P)
+        Dim l_oClient As New claAppGestionEntite(_oBag, l_oPlanning)
         l_oClient.Ajouter(1, "C9")
         l_oClient.Enregistrement("LIB_ENTITE") = "Client inutilisé"
         Assert.True(l_oClient.Valider() AndAlso l_oClient.Enregistrer())
@@ -542,11 +542,11 @@ Public Class DonneesTests
                                   End Sub}})
 
         ' Seule la tâche 1 finit avant le 6 ; les millésimes 2025 sont avant la première tâche
-        Assert.Null(P.dsTache.TACHE.FindByID_TACHE(1))
-        Assert.Equal(4, f_Nb_Taches(P))
-        Assert.Empty(P.dsCalendrier.CALENDRIER_ANNEE.Select("ANNEE = 2025", "", DataViewRowState.CurrentRows))
-        Assert.Equal(12, P.dsCalendrier.CALENDRIER_ANNEE.Select("", "", DataViewRowState.CurrentRows).Length)
-        Assert.Null(P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C9"))
+        Assert.Null(l_oPlanning.dsTache.TACHE.FindByID_TACHE(1))
+        Assert.Equal(4, f_Nb_Taches(l_oPlanning))
+        Assert.Empty(l_oPlanning.dsCalendrier.CALENDRIER_ANNEE.Select("ANNEE = 2025", "", DataViewRowState.CurrentRows))
+        Assert.Equal(12, l_oPlanning.dsCalendrier.CALENDRIER_ANNEE.Select("", "", DataViewRowState.CurrentRows).Length)
+        Assert.Null(l_oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C9"))
         l_oGantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAll)
         Assert.Equal(4, l_oGantt.NodeCollection.Count)
     End Sub
@@ -557,7 +557,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub S12_Client_Cree_Depuis_La_Fiche_D_Une_Commande()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_intFiche As Integer = 0
         f_Entite_Client()
         f_Entite_Commande()
@@ -581,8 +581,8 @@ Public Class DonneesTests
                                 End Sub},
             {"frmPickerCodeLib", Sub(f) f_Cliquer_Bouton(f, "btn_Ajouter_Nouveau")}}, 2)
 
-        Assert.Equal("Nouveau client", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C5").LIB_ENTITE)
-        Assert.Equal("C5", P.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(2, "CMD1").COD_ENTITE_LIEE_1)
+        Assert.Equal("Nouveau client", l_oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "C5").LIB_ENTITE)
+        Assert.Equal("C5", l_oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(2, "CMD1").COD_ENTITE_LIEE_1)
     End Sub
 
     ''' <summary>
@@ -591,7 +591,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub S13_Matrice_De_Transition_Copiee_Vers_Les_Autres_Machines()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
@@ -606,8 +606,8 @@ Public Class DonneesTests
                                   End Sub}})
 
         For Each l_strMachine As String In {"FRAISE1", "POSTE1"}
-            Assert.Equal(45, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV(l_strMachine, 1, "ACIER", "ALU").DUREE_TRANSITION)
-            Assert.True(P.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE(l_strMachine, 1).FLAG_ACTIVE_MATRICE_TRANSITION)
+            Assert.Equal(45, l_oPlanning.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV(l_strMachine, 1, "ACIER", "ALU").DUREE_TRANSITION)
+            Assert.True(l_oPlanning.dsRessource.RESSOURCE_ELEMENT_TECHNIQUE.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUE(l_strMachine, 1).FLAG_ACTIVE_MATRICE_TRANSITION)
         Next
     End Sub
 
@@ -617,7 +617,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J47_Temps_De_Transition_De_60_Heures_Garde_Ses_Minutes()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Transition", New Dictionary(Of String, Action(Of Form)) From {
@@ -626,7 +626,7 @@ Public Class DonneesTests
                                        f_Cliquer_Bouton(f, "btn_terminer")
                                    End Sub}})
 
-        Assert.Equal(60 * 60 + 30, P.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
+        Assert.Equal(60 * 60 + 30, l_oPlanning.dsMatriceTransition.MATRICE_TRANSITION.FindByCOD_RESSOURCENUM_ELEMENT_TECHNIQUECOD_ELEMENT_TECHNIQUE_PRECCOD_ELEMENT_TECHNIQUE_SUIV("TOUR1", 1, "ACIER", "ALU").DUREE_TRANSITION)
     End Sub
 
     ''' <summary>
@@ -635,7 +635,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J46_Reglage_Par_Defaut_Saisi_Garde_A_La_Fermeture()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         Dim l_strOperation As String = Nothing
         f_Elements_Techniques()
 
@@ -655,7 +655,7 @@ Public Class DonneesTests
                                      f_Cliquer_Bouton(f, "btn_Fermer")
                                  End Sub}})
 
-        Assert.Equal(30, P.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1").DUREE_REGLAGE)
+        Assert.Equal(30, l_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(l_strOperation, "FRAISE1").DUREE_REGLAGE)
     End Sub
 
     ''' <summary>
@@ -664,7 +664,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub S13_Cadences_Seules_Copiees_Reglages_De_La_Destination_Gardes()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
@@ -687,7 +687,7 @@ Public Class DonneesTests
                                       f_Cliquer_Bouton(f, "btn_copier")
                                   End Sub}})
 
-        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+        Assert.Equal(20, l_oPlanning.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
     End Sub
 
     ''' <summary>
@@ -696,7 +696,7 @@ Public Class DonneesTests
     ''' </summary>
     <Fact>
     Public Sub J46_Meme_Element_Choisi_De_Nouveau_Reglages_Gardes()
-        Dim P As ClaAppPlanning = _frmMain.Planning
+        Dim l_oPlanning As ClaAppPlanning = _frmMain.Planning
         f_Elements_Techniques()
 
         f_Conduire("rbtDonnees_Compatible", New Dictionary(Of String, Action(Of Form)) From {
@@ -715,7 +715,7 @@ Public Class DonneesTests
                                      f_Cliquer_Bouton(f, "btn_OK")
                                  End Sub}})
 
-        Assert.Equal(20, P.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
+        Assert.Equal(20, l_oPlanning.dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGE.Select("COD_RESSOURCE = 'FRAISE1' AND COD_ELEMENT_TECHNIQUE_1 = 'ACIER'").Cast(Of dsActiviteRessourceReglage.ACTIVITE_RESSOURCE_REGLAGERow).Single.DUREE_REGLAGE)
     End Sub
 
 End Class
