@@ -41,9 +41,9 @@ Public Class AccueilTests
     Private Function f_Taches_Visibles() As List(Of Integer)
         Dim l_oNoeuds As VcNodeCollection = f_Gantt().Gantt.NodeCollection
         l_oNoeuds.SelectNodes(VcSelectionType.vcAllVisible)
-        Dim l_col As List(Of Integer) = l_oNoeuds.Cast(Of VcNode).Select(Function(n) CInt(n.ID)).OrderBy(Function(i) i).ToList
+        Dim l_colIds As List(Of Integer) = l_oNoeuds.Cast(Of VcNode).Select(Function(n) CInt(n.ID)).OrderBy(Function(i) i).ToList
         l_oNoeuds.SelectNodes(VcSelectionType.vcMarked)
-        Return l_col
+        Return l_colIds
     End Function
 
     Private Function f_Noeud(ByVal p_intIdTache As Integer) As VcNode
