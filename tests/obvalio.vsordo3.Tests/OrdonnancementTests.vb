@@ -131,13 +131,13 @@ Public Class OrdonnancementTests
 
             For Each oOpe As claOpe In _lstOperations
                 Dim strMachine As String = p_oAtelier.getNomMachineAssignee(oOpe.Id)
-                Dim k As Integer = Array.IndexOf(oOpe.Machines, strMachine)
+                Dim intIndiceMachine As Integer = Array.IndexOf(oOpe.Machines, strMachine)
                 Dim intDebut As Integer = p_oAtelier.getDebutOperation(oOpe.Id)
-                Assert.True(k >= 0, oOpe.Id & " sur " & strMachine)
-                Assert.Equal(oOpe.Durees(k), p_oAtelier.getDuree(oOpe.Id))
+                Assert.True(intIndiceMachine >= 0, oOpe.Id & " sur " & strMachine)
+                Assert.Equal(oOpe.Durees(intIndiceMachine), p_oAtelier.getDuree(oOpe.Id))
                 Assert.True(intDebut >= oOpe.Disponible)
                 If strMachine = "M2" Then Assert.False(intDebut >= FENETRE_DEBUT AndAlso intDebut < FENETRE_FIN)
-                Assert.Equal(f_fin(strMachine, intDebut, oOpe.Durees(k)), p_oAtelier.getFinOperation(oOpe.Id))
+                Assert.Equal(f_fin(strMachine, intDebut, oOpe.Durees(intIndiceMachine)), p_oAtelier.getFinOperation(oOpe.Id))
                 dicDebut(oOpe.Indice) = intDebut
                 dicFin(oOpe.Indice) = p_oAtelier.getFinOperation(oOpe.Id)
                 dicMachine(oOpe.Indice) = strMachine
