@@ -206,11 +206,11 @@ Public Class CalendrierTests
         Assert.Empty(_colErreurs)
         Assert.Equal({"frmListeJoursTypeV2", "frmDetailJourTypeV2"}, _colFenetres.Take(2))
         Dim l_oJour As dsCalendrier.JOUR_TYPERow = l_oJours.Select("LIB_JOUR_TYPE = 'Matin seul'").Cast(Of dsCalendrier.JOUR_TYPERow).Single
-        Assert.Equal(CInt(eJourType.Standard), CInt(l_oJour.CATEGORIE_JOUR_TYPE))
+        Assert.Equal(CInt(eJourType.Standard), l_oJour.CATEGORIE_JOUR_TYPE)
         Assert.True(l_oJour.FLAG_FACTION_MATIN_ACTIVE)
         Assert.False(l_oJour.FLAG_FACTION_JOUR_ACTIVE)
         Dim l_oMatin As dsCalendrier.JOUR_TYPE_DETAILRow = _frmMain.Planning.dsCalendrier.JOUR_TYPE_DETAIL.Select("COD_JOUR_TYPE = '" & l_oJour.COD_JOUR_TYPE & "'").Cast(Of dsCalendrier.JOUR_TYPE_DETAILRow).Single
-        Assert.Equal(CInt(eFaction.Matin), CInt(l_oMatin.FACTION))
+        Assert.Equal(CInt(eFaction.Matin), l_oMatin.FACTION)
         Assert.True(l_oMatin.FIN_FACTION > l_oMatin.DEBUT_FACTION)
     End Sub
 

@@ -208,7 +208,7 @@ Public Class ConfigurationTests
         Assert.NotNull(l_oMarqueur)
         Assert.True(l_oMarqueur.FLAG_ACTIF)
         Assert.Equal("Contrôle", l_oMarqueur.LABEL_MARQUEUR)
-        Assert.Equal(2, CInt(l_oMarqueur.TYPE_MARQUEUR))
+        Assert.Equal(2, l_oMarqueur.TYPE_MARQUEUR)
         Assert.Equal({"A faire", "Fait", ""}, {l_oMarqueur.LABEL_ETAT(1), l_oMarqueur.LABEL_ETAT(2), l_oMarqueur.LABEL_ETAT(3)})
         ' OK a fermé la configuration ; le marqueur 2, annulé, n'est pas créé
         Assert.Contains("frmConfigGenerale:OK", _colFenetres)

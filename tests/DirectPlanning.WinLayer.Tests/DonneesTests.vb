@@ -39,7 +39,7 @@ Public Class DonneesTests
                            f_Cliquer(p_strBouton)
                        Else
                            ' L'entrée de valeur p_oValeur du menu du bouton
-                           Dim l_oEntree As RibbonItem = f_Membre(Of RibbonButton)(_frmMain, p_strBouton).DropDownItems.Cast(Of RibbonItem).First(Function(i) CStr(i.Value) = CStr(p_oValeur))
+                           Dim l_oEntree As RibbonItem = f_Membre(Of RibbonButton)(_frmMain, p_strBouton).DropDownItems.Cast(Of RibbonItem).First(Function(i) i.Value = CStr(p_oValeur))
                            GetType(RibbonItem).GetMethod("f_Cliquer", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oEntree, New Object() {Nothing})
                        End If
                    End Sub,
