@@ -327,7 +327,7 @@ Public Class AccueilTests
         For Each l_oTache As dsTache.TACHERow In _frmMain.Planning.dsTache.TACHE
             Dim l_intAttendue As Integer = _frmMain.Planning.dsGroupeRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(l_oTache.COD_GROUPE_RESSOURCE).COULEUR
             If l_oTache.DEGRE_AVANCEMENT = 100 Then l_intAttendue = Color.White.ToArgb
-            Assert.Equal(l_intAttendue, CInt(f_Noeud(l_oTache.ID_TACHE).DataField(16)))
+            Assert.Equal(l_intAttendue, CInt(f_Noeud(l_oTache.ID_TACHE).DataField(eColonneIdNode.CouleurLayer0)))
         Next
         Assert.Empty(_colErreurs)
     End Sub

@@ -60,7 +60,7 @@ Public Class DemarrageTests
         ' Le clic droit au début de la barre de la première tâche visible
         l_oGantt.NodeCollection.SelectNodes(NETRONIC.XGantt.VcSelectionType.vcAllVisible)
         l_oNoeud = l_oGantt.NodeCollection.FirstNode
-        l_frmGantt.Action_Aller_UneDate(CDate(l_oNoeud.DataField(1)))
+        l_frmGantt.Action_Aller_UneDate(CDate(l_oNoeud.DataField(eVCHierarchyCol.StartTime)))
         Application.DoEvents()
         l_rectNoeud = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Rectangle_Noeud", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oGantt, New Object() {l_oNoeud}), Rectangle)
         l_oClic = New Point(l_rectNoeud.Left + Math.Min(5, l_rectNoeud.Width \ 2), l_rectNoeud.Top + l_rectNoeud.Height \ 2)
