@@ -25,7 +25,7 @@ Public Class PlanningTests
             l_oTache.ID_TACHE = 2 : l_oTache.LIB_TACHE = "Pliage"
             .AddTACHERow(l_oTache)
         End With
-        l_oPlanning.dsLien.LIEN.AddLIENRow(1, 2, 1, 30)
+        l_oPlanning.dsLien.LIEN.AddLIENRow(1, 2, eTypeLien.FIN_DEBUT, 30)
         Return l_oPlanning
     End Function
 
@@ -75,7 +75,7 @@ Public Class PlanningTests
         Dim l_oTache As dsTache.TACHERow = l_oRelu.dsTache.TACHE.FindByID_TACHE(1)
         Assert.Equal("Découpe", l_oTache.LIB_TACHE)
         Assert.Equal(#3/2/2026 8:00:00 AM#, l_oTache.DATE_DEBUT_TACHE)
-        Assert.Equal(30, l_oRelu.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, 1).DUREE_LIEN)
+        Assert.Equal(30, l_oRelu.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, eTypeLien.FIN_DEBUT).DUREE_LIEN)
         ' L'administrateur du planning vierge est l'utilisateur courant du fichier ouvert sans connexion
         Assert.Equal(0, l_oRelu.Utilisateur_Courant.Identifiant)
     End Sub
@@ -149,7 +149,7 @@ Public Class PlanningTests
         Dim l_oPlanning As ClaAppPlanning = f_Planning()
         l_oPlanning.Initialisation_Memoire()
         Dim l_oTache As dsTache.TACHERow = l_oPlanning.dsTache.TACHE.FindByID_TACHE(1)
-        Dim l_oLien As dsLien.LIENRow = l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, 1)
+        Dim l_oLien As dsLien.LIENRow = l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, eTypeLien.FIN_DEBUT)
 
         ' Un groupe : la tâche 1 renommée, la tâche 2 et son lien supprimés
         l_oPlanning.Historique.Ajouter_Groupe("Modification", eTypeGroupeHistorique.Standard, eTypeActionGroupeHistorique.Aucune, #3/1/2026#, New List(Of Integer)({1}))
@@ -173,7 +173,7 @@ Public Class PlanningTests
 
         Assert.Equal("Découpe", l_oPlanning.dsTache.TACHE.FindByID_TACHE(1).LIB_TACHE)
         Assert.Equal("Pliage", l_oPlanning.dsTache.TACHE.FindByID_TACHE(2).LIB_TACHE)
-        Assert.Equal(30, l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, 1).DUREE_LIEN)
+        Assert.Equal(30, l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, eTypeLien.FIN_DEBUT).DUREE_LIEN)
         Assert.Equal(#3/1/2026#, l_oPlanning.Historique.DateDebutGauche)
         Assert.Equal(New List(Of Integer)({1}), l_oPlanning.Historique.TacheSelectionnee)
         Assert.Equal(2, l_oPlanning.Historique.Groupe_Courant.TacheModifiees.Count)
@@ -183,7 +183,7 @@ Public Class PlanningTests
 
         Assert.Equal("Découpe laser", l_oPlanning.dsTache.TACHE.FindByID_TACHE(1).LIB_TACHE)
         Assert.Null(l_oPlanning.dsTache.TACHE.FindByID_TACHE(2))
-        Assert.Null(l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, 1))
+        Assert.Null(l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(1, 2, eTypeLien.FIN_DEBUT))
         Assert.Equal(#3/9/2026#, l_oPlanning.Historique.DateDebutGauche)
         Assert.False(l_oPlanning.Historique.Refaire_Possible)
     End Sub

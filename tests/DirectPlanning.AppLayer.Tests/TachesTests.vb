@@ -107,7 +107,7 @@ Public Class TachesTests
         Dim l_intA As Integer = f_Creer(l_oPlanning, "M1", _dteLundi.AddHours(8))
         Dim l_intB As Integer = f_Creer(l_oPlanning, "M1", _dteLundi.AddHours(14))
         Dim l_oLien As New claAppGestionLien(_oBag, l_oPlanning)
-        Assert.True(l_oLien.Ajouter(l_intA, l_intB, 1))
+        Assert.True(l_oLien.Ajouter(l_intA, l_intB, eTypeLien.FIN_DEBUT))
         l_oLien.Enregistrement.DUREE_LIEN = 30
         Assert.True(l_oLien.Valider() AndAlso l_oLien.Enregistrer())
         ' Marqueur simple posé comme le Gantt le bascule
@@ -138,7 +138,7 @@ Public Class TachesTests
 
         l_oPlanning.Historique.Defaire(_oBag)
         Assert.NotNull(l_oPlanning.dsTache.TACHE.FindByID_TACHE(l_intB))
-        Assert.Equal(30, l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(l_intA, l_intB, 1).DUREE_LIEN)
+        Assert.Equal(30, l_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(l_intA, l_intB, eTypeLien.FIN_DEBUT).DUREE_LIEN)
         Assert.True(l_oPlanning.dsTacheMarqueur.TACHE_MARQUEUR.IsActif(l_intB, 1))
     End Sub
 
@@ -203,11 +203,11 @@ Public Class TachesTests
         ' Un lien ne boucle pas et n'existe qu'une fois.
         Dim l_oLien As New claAppGestionLien(_oBag, l_oPlanning)
         l_oLien.Active_Evenement_Message = False
-        Assert.False(l_oLien.Ajouter(l_intA, l_intA, 1))
-        Assert.True(l_oLien.Ajouter(l_intA, l_intB, 1))
+        Assert.False(l_oLien.Ajouter(l_intA, l_intA, eTypeLien.FIN_DEBUT))
+        Assert.True(l_oLien.Ajouter(l_intA, l_intB, eTypeLien.FIN_DEBUT))
         Assert.True(l_oLien.Valider() AndAlso l_oLien.Enregistrer())
-        Assert.False(l_oLien.Ajouter(l_intA, l_intB, 1))
-        Assert.False(l_oLien.Ajouter(l_intB, l_intA, 1))
+        Assert.False(l_oLien.Ajouter(l_intA, l_intB, eTypeLien.FIN_DEBUT))
+        Assert.False(l_oLien.Ajouter(l_intB, l_intA, eTypeLien.FIN_DEBUT))
         Assert.Contains("cycle", l_oLien.Dernier_Message)
     End Sub
 

@@ -569,7 +569,7 @@ Public Class EditionTests
         Assert.Empty(_colErreurs)
         Assert.Contains("frmDetailLien2:OK", _colFenetres)
         Assert.Equal({"1>2", "3>4", "4>5"}, f_Liens())
-        Dim l_oLien As dsLien.LIENRow = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(4, 5, 1)
+        Dim l_oLien As dsLien.LIENRow = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(4, 5, eTypeLien.FIN_DEBUT)
         Assert.Equal(120, l_oLien.DUREE_LIEN)
         ' Replanifiée sans aide à la planification, la tâche 5 reste et passe en alerte "trop tôt"
         Assert.Equal(1, f_Tache(5).NUM_ALERTE_TACHE)
