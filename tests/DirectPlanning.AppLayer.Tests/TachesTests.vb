@@ -102,7 +102,7 @@ Public Class TachesTests
         Dim l_oPlanning As ClaAppPlanning = f_Planning()
         l_oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.AddCONFIG_MARQUEURRow(l_oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.InitNewRow(1))
         With l_oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.FindByNUM_MARQUEUR(1)
-            .LABEL_MARQUEUR = "Matière" : .TYPE_MARQUEUR = 1 : .FLAG_ACTIF = True
+            .LABEL_MARQUEUR = "Matière" : .TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple : .FLAG_ACTIF = True
         End With
         Dim l_intA As Integer = f_Creer(l_oPlanning, "M1", _dteLundi.AddHours(8))
         Dim l_intB As Integer = f_Creer(l_oPlanning, "M1", _dteLundi.AddHours(14))
