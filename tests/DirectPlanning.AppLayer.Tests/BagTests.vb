@@ -28,7 +28,7 @@ Public Class BagTests
         l_oUser.NIVEAU_ACCES_PLANNING = eNiveauAccesUtilisateur.Modification_Restreinte
         l_oUser.PRIVILEGES = ePrivilegesUtilisateur.Calendriers Or ePrivilegesUtilisateur.Personnalisations
         l_oPlanning.dsSysUser.SYS_USER.AddSYS_USERRow(l_oUser)
-        l_oPlanning.dsSysUser.SYS_USER_MODE_AFFICHAGE_INTERDIT.AddSYS_USER_MODE_AFFICHAGE_INTERDITRow(l_oUser, 1)
+        l_oPlanning.dsSysUser.SYS_USER_MODE_AFFICHAGE_INTERDIT.AddSYS_USER_MODE_AFFICHAGE_INTERDITRow(l_oUser, eTypeDefaultModeAffichage.eAffichageDefaut)
 
         ' Connexion sans identifiant : l'administrateur
         l_oPlanning.Initialisation_Memoire()

@@ -243,7 +243,7 @@ Public Class DonneesDeBaseTests
         Assert.False(l_oModes.SupprimerModeAffichage(eTypeDefaultModeAffichage.eAffichageDefaut))
         _oPlanning.dsSysUser.SYS_USER(0).ID_MODE_AFFICHAGE_DEFAUT = 2
         Assert.False(l_oModes.SupprimerModeAffichage(2))
-        _oPlanning.dsSysUser.SYS_USER(0).ID_MODE_AFFICHAGE_DEFAUT = 1
+        _oPlanning.dsSysUser.SYS_USER(0).ID_MODE_AFFICHAGE_DEFAUT = eTypeDefaultModeAffichage.eAffichageDefaut
         Assert.True(l_oModes.SupprimerModeAffichage(2))
         Assert.Null(_oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(2))
     End Sub

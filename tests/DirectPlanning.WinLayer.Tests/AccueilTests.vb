@@ -302,7 +302,7 @@ Public Class AccueilTests
         ' Un second mode : le mode standard à l'échelle des mois
         Dim l_oModes As dsModeAffichage.MODE_AFFICHAGEDataTable = _frmMain.Planning.dsModeAffichage.MODE_AFFICHAGE
         Dim l_oMois As DataRow = l_oModes.NewRow
-        l_oMois.ItemArray = l_oModes.FindByID_MODE_AFFICHAGE(1).ItemArray
+        l_oMois.ItemArray = l_oModes.FindByID_MODE_AFFICHAGE(eTypeDefaultModeAffichage.eAffichageDefaut).ItemArray
         l_oMois("ID_MODE_AFFICHAGE") = 2
         l_oMois("LIB_MODE_AFFICHAGE") = "Mensuel"
         l_oMois("ORDRE") = 2

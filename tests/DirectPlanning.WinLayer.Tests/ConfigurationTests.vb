@@ -312,7 +312,7 @@ Public Class ConfigurationTests
         Assert.Equal(5, l_intTailles)
         Assert.Equal(l_intModes + 1, l_oModes.Rows.Count)
         Dim l_oCopie As dsModeAffichage.MODE_AFFICHAGERow = l_oModes.Select("LIB_MODE_AFFICHAGE = 'Vue atelier'").Cast(Of dsModeAffichage.MODE_AFFICHAGERow).Single
-        Dim l_oStandard As dsModeAffichage.MODE_AFFICHAGERow = l_oModes.FindByID_MODE_AFFICHAGE(1)
+        Dim l_oStandard As dsModeAffichage.MODE_AFFICHAGERow = l_oModes.FindByID_MODE_AFFICHAGE(eTypeDefaultModeAffichage.eAffichageDefaut)
         Assert.NotEqual(1, l_oCopie.ID_MODE_AFFICHAGE)
         Assert.Equal(l_oStandard.NB_LIGNE_PAR_TACHE, l_oCopie.NB_LIGNE_PAR_TACHE)
         Assert.Equal(l_oStandard.ZONE_GROUPEMENT, l_oCopie.ZONE_GROUPEMENT)
