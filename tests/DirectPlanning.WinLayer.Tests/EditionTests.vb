@@ -572,7 +572,7 @@ Public Class EditionTests
         Dim l_oLien As dsLien.LIENRow = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(4, 5, eTypeLien.FIN_DEBUT)
         Assert.Equal(120, l_oLien.DUREE_LIEN)
         ' Replanifiée sans aide à la planification, la tâche 5 reste et passe en alerte "trop tôt"
-        Assert.Equal(1, f_Tache(5).NUM_ALERTE_TACHE)
+        Assert.Equal(CInt(eAlerteTache.TropTot), f_Tache(5).NUM_ALERTE_TACHE)
 
         ' Double clic sur le lien : sa fiche, le décalage ramené à 30 min
         Dim l_tabTrace() As PointF = CType(GetType(NETRONIC.XGantt.VcGantt).GetMethod("Trace_Lien", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(_frmGantt.Gantt, New Object() {_frmGantt.Gantt.GetLinkByID("4-5")}), PointF())
