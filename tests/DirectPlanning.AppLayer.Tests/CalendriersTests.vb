@@ -351,7 +351,7 @@ Public Class CalendriersTests
         For l_intJour As Integer = 1 To 6
             l_oProfil.SetJour(l_intJour, l_oChome)
         Next
-        l_oProfil.SetJour(7, l_oNuit)
+        l_oProfil.SetJour(eJOUR.DIMANCHE_id, l_oNuit)
         Assert.True(l_oProfil.FlagFactionNuitJ7)
 
         Dim l_oSuivante As claAppSemaineCalendrier = l_oProfil.Copy
@@ -359,12 +359,12 @@ Public Class CalendriersTests
         l_oSuivante.CodeSemainePrecedente = CStr(l_oProfil.Hash)
         l_oSuivante.Calcul(False)
         Assert.NotEqual(l_oProfil.Hash, l_oSuivante.Hash)
-        Dim l_tabLundi = l_oSuivante.GetJour(1).IntervalesCalcules.Values
-        Assert.Equal(String.Empty, l_oSuivante.GetJour(1).Code)
+        Dim l_tabLundi = l_oSuivante.GetJour(eJOUR.LUNDI_id).IntervalesCalcules.Values
+        Assert.Equal(String.Empty, l_oSuivante.GetJour(eJOUR.LUNDI_id).Code)
         Assert.True(l_tabLundi(0).Travailler)
         Assert.Equal(360, l_tabLundi(0).Fin)
         Assert.False(l_tabLundi(1).Travailler)
-        Dim l_tabDimanche = l_oSuivante.GetJour(7).IntervalesCalcules.Values
+        Dim l_tabDimanche = l_oSuivante.GetJour(eJOUR.DIMANCHE_id).IntervalesCalcules.Values
         Assert.Equal(1320, l_tabDimanche(1).Debut)
         Assert.True(l_tabDimanche(1).Travailler)
     End Sub

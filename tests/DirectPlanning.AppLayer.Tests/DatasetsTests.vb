@@ -14,7 +14,7 @@ Public Class DatasetsTests
         l_ds.JOUR_TYPE.AddJOUR_TYPERow("JT_NT", "Non travaillé", 0, 0, False, False, False, False, False, 2)
         Dim l_oSemaine As dsCalendrier.SEMAINE_TYPERow = l_ds.SEMAINE_TYPE.NewSEMAINE_TYPERow
         l_oSemaine.COD_SEMAINE_TYPE = "ST_5J"
-        For i As Integer = 1 To 7
+        For i As Integer = eJOUR.LUNDI_id To eJOUR.DIMANCHE_id
             l_oSemaine("J" & i & "_COD_JOUR_TYPE") = If(i <= 5, "JT_TRAV", "JT_NT")
         Next
         l_ds.SEMAINE_TYPE.AddSEMAINE_TYPERow(l_oSemaine)

@@ -446,7 +446,7 @@ Public Class CalendrierTests
             l_oSemaine.ItemArray = .FindByCOD_SEMAINE_TYPE("STANDARD").ItemArray
             l_oSemaine.COD_SEMAINE_TYPE = "FERMEE"
             l_oSemaine.LIB_SEMAINE_TYPE = "Semaine fermée"
-            For l_intJour As Integer = 1 To 7
+            For l_intJour As Integer = eJOUR.LUNDI_id To eJOUR.DIMANCHE_id
                 l_oSemaine("J" & l_intJour & "_COD_JOUR_TYPE") = "CHOME"
             Next
             .AddSEMAINE_TYPERow(l_oSemaine)
