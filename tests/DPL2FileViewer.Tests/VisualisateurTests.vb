@@ -15,7 +15,7 @@ Imports DirectPlanning.SysRegistre
 Public Class VisualisateurTests
     Implements IDisposable
 
-    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "core2-viewer-" & Guid.NewGuid.ToString("N"))
+    Private _strDossier As String = Path.Combine(Path.GetTempPath(), "viewer-" & Guid.NewGuid.ToString("N"))
     Private _strFichier As String
     Private _colMessages As New List(Of String)
 
