@@ -587,13 +587,13 @@ Public Class claTraitement : Implements IDisposable
                 Select Case Notification.Type_Notification
                     ' Type 1 is reported only in Planification mode. Type 2 is reported in every
                     ' mode.
-                    Case 1 'claLigneNotification.TypeNotification_Access
+                    Case claLigneNotification.TypeNotification_Access
                         If _oPlanning.ModeSaisie = eModeSaisie.Planification Then
                             _delNotification.Invoke(Notification.Date_Notification, ID_NOTIFICATION_TRY_ACCESS, oUser.Nom, oUser.Prenom)
                             _delStatut.Invoke(eTabEtat.EnAttente)
                             _blnNotifie = True
                         End If
-                    Case 2 'claLigneNotification.TypeNotification_Deconnexion
+                    Case claLigneNotification.TypeNotification_Deconnexion
                         _delNotification.Invoke(_oPlanning.Lock.Date_Serveur, ID_STATUS_DISPO, String.Empty, String.Empty)
                         _delStatut.Invoke(eTabEtat.AlerteModification)
                         _blnNotifie = True
