@@ -467,14 +467,14 @@ Public Class ctlDetailTacheIndustrie
                     If drActiviteRessource.COD_RESSOURCE = Me.ctl_Ressource.GetCode Then
                         ' recherche des modes de cadencement / réglage
                         Select Case drActiviteRessource.TYPE_IMPOSITION_CADENCE
-                            Case 3 : frm.Code_Element_Technique_Passage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_PASSAGE_1)
-                            Case 4 : frm.Code_Element_Technique_Passage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_PASSAGE_1)
+                            Case claAppGestionActiviteRessource.cntTypeImpositionCadence_Element_Technique_1 : frm.Code_Element_Technique_Passage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_PASSAGE_1)
+                            Case claAppGestionActiviteRessource.cntTypeImpositionCadence_Element_Technique_2 : frm.Code_Element_Technique_Passage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_PASSAGE_1)
                                 frm.Code_Element_Technique_Passage_2 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_PASSAGE_2)
                         End Select
 
                         Select Case drActiviteRessource.TYPE_IMPOSITION_DUREE_REGLAGE
-                            Case 2 : frm.Code_Element_Technique_Reglage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_REGLAGE_1)
-                            Case 3 : frm.Code_Element_Technique_Reglage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_REGLAGE_1)
+                            Case claAppGestionActiviteRessource.cntTypeImpositionReglage_Elemennt_Technique_1 : frm.Code_Element_Technique_Reglage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_REGLAGE_1)
+                            Case claAppGestionActiviteRessource.cntTypeImpositionReglage_Elemennt_Technique_2 : frm.Code_Element_Technique_Reglage_1 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_REGLAGE_1)
                                 frm.Code_Element_Technique_Reglage_2 = _oClasseGestion.Code_Element_Technique(drActiviteRessource.NUM_ELEMENT_TECHNIQUE_REGLAGE_2)
                         End Select
 
@@ -1045,11 +1045,11 @@ Public Class ctlDetailTacheIndustrie
             ' the operation table has current rows; mode 3 shows it in red as incompatible; mode 4
             ' shows it normally. Any other value leaves visibility as it was.
             Select Case Me._oClasseGestion.Mode
-                Case 0, 1
+                Case eTachePassageMode.Passage_Unique, eTachePassageMode.Passages_Multiple
                     Me.txt_Quantite.Visible = False
                     Me.ctl_Activite.Visible = False
                     Me.ctl_Activite.ForeColor = SystemColors.ControlText
-                Case 2
+                Case eTachePassageMode.Unite_Oeuvre
                     Me.txt_Quantite.Visible = True
                     Me.ctl_Activite.Label_Texte = _obag.Local.GetText(My.Resources.ID_RES, "_#1328", "Opération", New String() {})
                     Me.ctl_Activite.ForeColor = SystemColors.ControlText
@@ -1059,13 +1059,13 @@ Public Class ctlDetailTacheIndustrie
                         Me.ctl_Activite.Visible = True
                     End If
 
-                Case 3
+                Case eTachePassageMode.Unite_Oeuvre_Quantite_Variable
                     Me.txt_Quantite.Visible = True
                     Me.ctl_Activite.Visible = True
                     Me.ctl_Activite.Label_Texte = _obag.Local.GetText(My.Resources.ID_RES, "_#1336", "Opération incompatible", New String() {})
                     Me.ctl_Activite.ForeColor = Color.Red
 
-                Case 4
+                Case eTachePassageMode.Unite_Oeuvre_Set
                     Me.txt_Quantite.Visible = True
                     Me.ctl_Activite.Visible = True
                     Me.ctl_Activite.Label_Texte = _obag.Local.GetText(My.Resources.ID_RES, "_#1328", "Opération", New String() {})
@@ -1250,7 +1250,7 @@ Public Class ctlDetailTacheIndustrie
         If Not Me._blnActionEnCours Then
             If Not Me._oClasseGestion.ChangeCodeActivite(Me.ctl_Activite.GetCode) Then
                 'Actualise la valeur du controle si l'action de changer l'activite a échouée
-                Me.Actualise_Affichage(CType(-1, eTypeActualisation))
+                Me.Actualise_Affichage(eTypeActualisation.All)
             Else
                 Me.Control_Agencer()
             End If
