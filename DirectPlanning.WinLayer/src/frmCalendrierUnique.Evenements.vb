@@ -371,7 +371,7 @@ Partial Public Class frmCalendrierUnique
         ' Item 0 is relabelled as the user's spreadsheet export.
         oItem = Me.btn_ts_Actions_Export.DropDownItems(0)
         Select Case iTableur
-            Case 1
+            Case eTypeTableurExport.OpenOffice
                 oItem.Text = Me._oBag.Local.GetText( _
                     My.Resources.ID_RES, _
                     "_#1648", _
