@@ -122,9 +122,8 @@ Public Class frmCasEmploiCalendrier
 #Region "Evènements"
 
     Private Sub frmCasEmploiCalendrier_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' KeyValue 27 is Escape; KeyPreview is on, so the form gets the key even while the tree
-        ' has focus.
-        If e.KeyValue = 27 Then Me.Close()
+        ' KeyPreview is on, so the form gets Escape even while the tree has focus.
+        If e.KeyValue = Keys.Escape Then Me.Close()
     End Sub
 
 #End Region
@@ -169,7 +168,7 @@ Public Class frmCasEmploiCalendrier
                 ' Category 1 weeks use the day directly and open as a week form; category 2 weeks
                 ' carry a calendar and year in their code and open as that calendar year. Other
                 ' categories are ignored.
-                Case 1
+                Case eSemaineType.Hebdo
                     'Directement associée
                     oNoeudBranche = rowParent.Nodes.Add(rowSemaine.COD_SEMAINE_TYPE, rowSemaine.LIB_SEMAINE_TYPE)
                     '
@@ -179,7 +178,7 @@ Public Class frmCasEmploiCalendrier
                     strTag.blnFeuille = True
                     '
                     oNoeudBranche.Tag = strTag
-                Case 2
+                Case eSemaineType.Exceptionnelle
                     'Associée par un calendrier'
 
                     '1) Recherche ou création du noeud CALENDRIER
