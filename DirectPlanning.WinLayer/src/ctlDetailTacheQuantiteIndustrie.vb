@@ -125,7 +125,7 @@ Public Class ctlDetailTacheQuantiteIndustrie
         End If
         Me.tps_Calc_Restant.Valeur = p_oDetail.Calcul_Temps_Restant()
         ' 1 selects the observed rate. Any other value selects the planned rate.
-        If p_oDetail.Methode_Calcul_Duree_Restante = 1 Then
+        If p_oDetail.Methode_Calcul_Duree_Restante = eMeth_Calcul_Restant.DureeRealiseePourcent Then
             Me.rdo_Planifier_1.Checked = True
         Else
             Me.rdo_Planifier_2.Checked = True
@@ -492,7 +492,7 @@ Public Class ctlDetailTacheQuantiteIndustrie
         ' CheckedChanged fires on both buttons when the selection moves, and only the newly
         ' checked one writes. 1 is the observed rate excluding stops.
         If Me.rdo_Planifier_1.Checked Then
-            Me._oClasseGestion.Methode_Calcul_Duree_Restante = 1
+            Me._oClasseGestion.Methode_Calcul_Duree_Restante = eMeth_Calcul_Restant.DureeRealiseePourcent
         End If
     End Sub
 
@@ -500,7 +500,7 @@ Public Class ctlDetailTacheQuantiteIndustrie
         If Me._blnActionEnCours OrElse Me._oClasseGestion Is Nothing Then Exit Sub
         ' 2 is the planned theoretical rate.
         If Me.rdo_Planifier_2.Checked Then
-            Me._oClasseGestion.Methode_Calcul_Duree_Restante = 2
+            Me._oClasseGestion.Methode_Calcul_Duree_Restante = eMeth_Calcul_Restant.DureePrevueDifference
         End If
     End Sub
 

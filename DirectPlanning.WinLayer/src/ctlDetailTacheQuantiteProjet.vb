@@ -97,7 +97,7 @@ Public Class ctlDetailTacheQuantiteProjet
         tps_Calc_Restant.Valeur = _oClasseGestion.Calcul_Temps_Restant
 
         ' Only 1 selects the first button. Any other value selects the second.
-        If p_oDetail.Methode_Calcul_Duree_Restante = 1 Then
+        If p_oDetail.Methode_Calcul_Duree_Restante = eMeth_Calcul_Restant.DureeRealiseePourcent Then
             rdo_Planifier_1.Checked = True
         Else
             rdo_Planifier_2.Checked = True
