@@ -148,7 +148,7 @@ Public Class ctlDetailTacheMarqueur
 
         ' Type 1 is a simple marker with one fixed colour. Higher types have states, and their
         ' link and information are shown only while the marker is active.
-        If (_RowConfig.TYPE_MARQUEUR > 1) AndAlso p_EtatMarqueur.Actif Then
+        If (_RowConfig.TYPE_MARQUEUR > eTypeMarqueur.Simple) AndAlso p_EtatMarqueur.Actif Then
             lnk_Marqueur.Visible = True
             lbl_Information.Visible = True
             lnk_Marqueur.Text = _RowConfig.LABEL_ETAT(CInt(_shtEtat))
@@ -307,7 +307,7 @@ Public Class ctlDetailTacheMarqueur
         Else
 
 
-            If _RowConfig.TYPE_MARQUEUR = 1 Then
+            If _RowConfig.TYPE_MARQUEUR = eTypeMarqueur.Simple Then
                 objCouleur = New CalreVo.Kernel.claCouleur(_RowConfig.COULEUR_SIMPLE)
                 br = objCouleur.GetBrush(_RowConfig.MOTIF_SIMPLE)
             Else
