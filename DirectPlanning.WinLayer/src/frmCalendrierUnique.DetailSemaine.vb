@@ -274,7 +274,7 @@ Partial Public Class frmCalendrierUnique
                     If _sDetailSemaineCourante.claJour IsNot Nothing AndAlso _sDetailSemaineCourante.claJour.EstCharger Then
                         ' For kind "F", a day type of category 2 is shown with the same background
                         ' as "IH".
-                        If _sDetailSemaineCourante.claJour.Enregistrement.CATEGORIE_JOUR_TYPE = 2 Then
+                        If _sDetailSemaineCourante.claJour.Enregistrement.CATEGORIE_JOUR_TYPE = eJourType.Individuel Then
                             txt_JourType.BoxRoBackColor = Color.MistyRose
                         End If
                     End If
@@ -284,7 +284,7 @@ Partial Public Class frmCalendrierUnique
                 Case "FH"
                     txt_JourType.BoxRoBackColor = Color.MistyRose
                     If _sDetailSemaineCourante.claJour IsNot Nothing AndAlso _sDetailSemaineCourante.claJour.EstCharger Then
-                        If _sDetailSemaineCourante.claJour.Enregistrement.CATEGORIE_JOUR_TYPE = 2 Then
+                        If _sDetailSemaineCourante.claJour.Enregistrement.CATEGORIE_JOUR_TYPE = eJourType.Individuel Then
                             txt_JourType.BoxRoBackColor = Color.MistyRose
                         End If
                     End If
