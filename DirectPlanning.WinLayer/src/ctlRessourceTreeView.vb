@@ -365,7 +365,7 @@ Public Class ctlRessourceTreeView
         For i = 0 To drAr.Length - 1
             dr = drAr(i)
             ' Type 1 rows go to the group filter; every other value goes to the resource filter.
-            If dr.TYPE_GROUPE_OU_RESSOURCE = 1 Then
+            If dr.TYPE_GROUPE_OU_RESSOURCE = ePorteeRessource.Groupe Then
                 strFiltreRG = strFiltreRG & PrepareString(dr.COD_GROUPE_OU_RESSOURCE) & ","
             Else
                 strFiltreR = strFiltreR & PrepareString(dr.COD_GROUPE_OU_RESSOURCE) & ","
