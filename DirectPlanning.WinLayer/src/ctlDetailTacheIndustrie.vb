@@ -534,7 +534,7 @@ Public Class ctlDetailTacheIndustrie
     ''' Tells the host the to-plan state when the box loads.
     ''' </summary>
     Private Sub chk_APlanifier_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_APlanifier.Load
-        RaiseEvent Change_Planifier(Me, CBool(Me.chk_APlanifier.Checked))
+        RaiseEvent Change_Planifier(Me, Me.chk_APlanifier.Checked)
     End Sub
 
     Private Sub prg_Entete_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles prg_Entete.MouseUp

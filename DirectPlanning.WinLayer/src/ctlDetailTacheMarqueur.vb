@@ -156,7 +156,7 @@ Public Class ctlDetailTacheMarqueur
             ' Alert is checked first, so a marker that is both in alert and late shows the alert
             ' colour and not red text.
             If p_EtatMarqueur.EnAlerte Then
-                lbl_Information.BackColor = Color.FromArgb(CType(_RowConfig.COULEUR_ALERTE, Integer))
+                lbl_Information.BackColor = Color.FromArgb(_RowConfig.COULEUR_ALERTE)
                 lbl_Information.ForeColor = Drawing.Color.Black
             ElseIf p_EtatMarqueur.EnRetard Then
                 lbl_Information.BackColor = Me.BackColor

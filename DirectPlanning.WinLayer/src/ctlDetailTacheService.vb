@@ -90,7 +90,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
         If Not _blnActionEncours Then
             ' After the class takes the new resource, Control_Agencer reloads the group and
             ' resource pickers from it.
-            _oClasseDetail.ChangeCodeRessource(CStr(ctl_Ressource.GetCode), True, DialogResult.No)
+            _oClasseDetail.ChangeCodeRessource(ctl_Ressource.GetCode, True, DialogResult.No)
             Me.Control_Agencer()
         End If
 
@@ -206,7 +206,7 @@ Public Class ctlDetailTacheService : Implements IDetailTacheBase
                 p_oDetail.Ressource.Enregistrement.LIB_RESSOURCE)
         End If
 
-        txt_NomTache.BoxText = CType(p_oDetail, claAppGestionTache).Enregistrement.LIB_TACHE
+        txt_NomTache.BoxText = p_oDetail.Enregistrement.LIB_TACHE
 
         ctl_GroupeRessource.Label_Texte = CStr(p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Table, eCleSysRegistre_Ressource.GrouperRessource))
         ctl_Ressource.Label_Texte = CStr(p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Table, eCleSysRegistre_Ressource.DisplayName))

@@ -520,7 +520,7 @@ Partial Public Class frmAdvListeRoot
         If Not _dv_Liste.Table.Columns.Contains(_NomColonneCode) Then Exit Sub
 
         For l_intIdx As Integer = 0 To _dv_Liste.Count - 1
-            If CStr(_dv_Liste(l_intIdx)(_NomColonneCode).ToString) = p_strCode Then
+            If _dv_Liste(l_intIdx)(_NomColonneCode).ToString = p_strCode Then
                 f_Selectionner_Ligne(_dv_Liste(l_intIdx).Row)
                 Grille_Selection_Change()
                 Exit Sub

@@ -323,7 +323,7 @@ Public Class frmCalendrier
             ' Only week types of this category are offered in the drop-down list.
             If p_oSemaine.CATEGORIE_SEMAINE_TYPE = eCategorieSemaine.Ouvee Then
 
-                Image = f_Creation_Couleur_Semaine(p_oSemaine.COD_SEMAINE_TYPE, CInt(p_oSemaine.COULEUR))
+                Image = f_Creation_Couleur_Semaine(p_oSemaine.COD_SEMAINE_TYPE, p_oSemaine.COULEUR)
                 p_List.Add(New VSDataGridViewItemDataSource(p_oSemaine.COD_SEMAINE_TYPE, p_oSemaine.COD_SEMAINE_TYPE & " : " & p_oSemaine.LIB_SEMAINE_TYPE, Image, "", -1))
 
             End If

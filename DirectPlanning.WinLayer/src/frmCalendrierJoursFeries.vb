@@ -1701,9 +1701,9 @@ Public Class frmCalendrierJoursFeries
                 ' Skips an index that no longer exists in the grid.
                 If Me.gri_Liste.RowCount > v_IndexLigne Then
 
-                    If Not CType(Me.gri_Liste.Rows(v_IndexLigne), DataGridViewRow).DataBoundItem Is Nothing Then
+                    If Not Me.gri_Liste.Rows(v_IndexLigne).DataBoundItem Is Nothing Then
 
-                        v_IdLigne = CType(CType(Me.gri_Liste.Rows(v_IndexLigne), DataGridViewRow).DataBoundItem, DataRowView)("id")
+                        v_IdLigne = CType(Me.gri_Liste.Rows(v_IndexLigne).DataBoundItem, DataRowView)("id")
 
                         ' The lookup is by Id among current rows only, so a row already deleted is
                         ' not matched again. A row is deleted only when exactly one row has that
@@ -1758,7 +1758,7 @@ Public Class frmCalendrierJoursFeries
 
                 ' The new row's position depends on the date sort, so it is found by date and
                 ' label. If several rows match, the last one stays selected.
-                If CType(v_Ligne.Cells(2), DataGridViewCell).Value = v_Row("Date") AndAlso CType(v_Ligne.Cells(3), DataGridViewCell).Value = v_Row("Libelle") Then
+                If v_Ligne.Cells(2).Value = v_Row("Date") AndAlso v_Ligne.Cells(3).Value = v_Row("Libelle") Then
 
                     Me.gri_Liste.RowSelectionChange(v_Ligne.Index)
 

@@ -420,7 +420,7 @@ Partial Public Class frmCalendrierRessouces
                     Dim oSemType As dsCalendrier.SEMAINE_TYPERow = _oPlanning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(strSemType) 'Prend la semaine selectionnée
                     ' A week type code not found in the table leaves the default colour.
                     If (oSemType Is Nothing) = False Then
-                        e.CellStyle.BackColor = Drawing.Color.FromArgb(CInt(oSemType.COULEUR))
+                        e.CellStyle.BackColor = Drawing.Color.FromArgb(oSemType.COULEUR)
                         ' COULEUR is read as a 32-bit ARGB value. A colour saved without an alpha
                         ' byte, such as 16711680 (&H00FF0000), would be fully transparent, so alpha is
                         ' forced to 255 to get opaque red.
@@ -431,7 +431,7 @@ Partial Public Class frmCalendrierRessouces
 
                     Dim oSemType As dsCalendrier.SEMAINE_TYPERow = _oPlanning.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(tagCol.strCodeSem) 'Prend la semaine selectionnée
                     If (oSemType Is Nothing) = False Then
-                        e.CellStyle.BackColor = Drawing.Color.FromArgb(CInt(oSemType.COULEUR))
+                        e.CellStyle.BackColor = Drawing.Color.FromArgb(oSemType.COULEUR)
                         If e.CellStyle.BackColor.A = 0 Then e.CellStyle.BackColor = Drawing.Color.FromArgb(255, e.CellStyle.BackColor)
                     End If
 

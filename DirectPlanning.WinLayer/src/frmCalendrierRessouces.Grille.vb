@@ -21,7 +21,7 @@ Partial Public Class frmCalendrierRessouces
         Dim l_oListeItemsSource As New List(Of VSDataGridViewItemDataSource)
 
         For Each oRowSemaineType In _oCtrlCalendriers.getListeSemaineType()
-            l_oListeItemsSource.Add(New VSDataGridViewItemDataSource(oRowSemaineType.COD_SEMAINE_TYPE, oRowSemaineType.LIB_SEMAINE_TYPE, _oCtrlCalendriers.f_Create_Image(CInt(oRowSemaineType.COULEUR))))
+            l_oListeItemsSource.Add(New VSDataGridViewItemDataSource(oRowSemaineType.COD_SEMAINE_TYPE, oRowSemaineType.LIB_SEMAINE_TYPE, _oCtrlCalendriers.f_Create_Image(oRowSemaineType.COULEUR)))
         Next
 
         gri_Calendrier.Columns.Clear()

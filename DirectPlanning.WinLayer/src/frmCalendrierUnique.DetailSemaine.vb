@@ -451,7 +451,7 @@ Partial Public Class frmCalendrierUnique
             ' The picker opens 15 pixels to the right of the cursor, with its bottom edge at the
             ' cursor height.
             _frm.Left = Windows.Forms.Control.MousePosition.X + 15
-            _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
+            _frm.Top = Windows.Forms.Control.MousePosition.Y - _frm.Height
 
             If _frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 ' p_strCode is changed only on OK, so a cancel leaves the caller's code untouched.
@@ -517,7 +517,7 @@ Partial Public Class frmCalendrierUnique
 
             _frm.StartPosition = FormStartPosition.Manual
             _frm.Left = Windows.Forms.Control.MousePosition.X + 15
-            _frm.Top = System.Convert.ToInt32(Windows.Forms.Control.MousePosition.Y - _frm.Height)
+            _frm.Top = Windows.Forms.Control.MousePosition.Y - _frm.Height
 
             ' The category is set again after Formulaire_Configurer, so the dialog always edits an
             ' individual day type whatever configuration did.

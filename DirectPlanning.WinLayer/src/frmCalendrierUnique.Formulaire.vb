@@ -388,7 +388,7 @@ Partial Public Class frmCalendrierUnique
             ' JT_FERIE is left out of the drop-down list, so users cannot pick it.
             If poDataTable.COD_JOUR_TYPE <> "JT_FERIE" Then
                 poDataSource.Add(New CalreVo.Controls.VSDataGridViewItemDataSource(poDataTable.COD_JOUR_TYPE, poDataTable.LIB_JOUR_TYPE, _
-                                                                                    _oCtrlCalendriers.f_Create_Image(CInt(poDataTable.COULEUR)), "", -1))
+                                                                                    _oCtrlCalendriers.f_Create_Image(poDataTable.COULEUR), "", -1))
             End If
         Next
 

@@ -298,7 +298,7 @@ Partial Public Class frmCalendrierUnique
         Dim tabSemaineType() As dsCalendrier.SEMAINE_TYPERow = Me._oCtrlCalendriers.getListeSemaineType : Dim oItem As ToolStripItem
         For Each oSemaineType As dsCalendrier.SEMAINE_TYPERow In tabSemaineType
             ' The menu handler reads the week type code from Tag.
-            oItem = p.DropDownItems.Add(oSemaineType.LIB_SEMAINE_TYPE, Me._oCtrlCalendriers.f_Create_Image(CInt(oSemaineType.COULEUR)), e) : oItem.Tag = oSemaineType.COD_SEMAINE_TYPE
+            oItem = p.DropDownItems.Add(oSemaineType.LIB_SEMAINE_TYPE, Me._oCtrlCalendriers.f_Create_Image(oSemaineType.COULEUR), e) : oItem.Tag = oSemaineType.COD_SEMAINE_TYPE
         Next
         ' The separator and the "none" item both carry an empty Tag.
         oItem = p.DropDownItems.Add("-") : oItem.Tag = String.Empty
@@ -309,7 +309,7 @@ Partial Public Class frmCalendrierUnique
         For Each oJourType As dsCalendrier.JOUR_TYPERow In tabJourType
             ' The public holiday day type is never offered as an imposed day.
             If oJourType.COD_JOUR_TYPE <> "JT_FERIE" Then
-                oItem = p.DropDownItems.Add(oJourType.LIB_JOUR_TYPE, Me._oCtrlCalendriers.f_Create_Image(CInt(oJourType.COULEUR)), e) : oItem.Tag = oJourType.COD_JOUR_TYPE
+                oItem = p.DropDownItems.Add(oJourType.LIB_JOUR_TYPE, Me._oCtrlCalendriers.f_Create_Image(oJourType.COULEUR), e) : oItem.Tag = oJourType.COD_JOUR_TYPE
             End If
         Next
         oItem = p.DropDownItems.Add("-") : oItem.Tag = String.Empty
