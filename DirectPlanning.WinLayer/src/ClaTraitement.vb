@@ -434,7 +434,7 @@ Public Class claTraitement : Implements IDisposable
             ' Le dossier de la sauvegarde automatique manque sur un profil neuf
             Directory.CreateDirectory(Path.GetDirectoryName(strReponse))
             sender = New claFichierDP(_oPlanning)
-            sender.Type_Fichier = CStr(2)
+            sender.Type_Fichier = CStr(eTypeFichier.Export)
             sender.Titre_Document = CStr(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information, eSousChapitreSysRegistre_Information.Base, eCleSysRegistre_Information_Base.Libelle))
             sender.Base_Origine = _oPlanning.FileInfo.DataBaseName
             sender.Machine_Origine = _oPlanning.FileInfo.HostName
