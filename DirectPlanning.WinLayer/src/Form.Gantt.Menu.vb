@@ -319,8 +319,8 @@ Partial Public Class frmGanttIndus
                 End If
                 'Test pour l'activation des options de caler gammes
                 If booLockTache = False Then
-                    If noeud.DataField(1) >= _oPlanning.SysRegistre.Date_Debut_Ordonnancement _
-                        AndAlso noeud.DataField(5) <= _oPlanning.SysRegistre.Date_Fin_Ordonnancement Then
+                    If noeud.DataField(eVCHierarchyCol.StartTime) >= _oPlanning.SysRegistre.Date_Debut_Ordonnancement _
+                        AndAlso noeud.DataField(eVCHierarchyCol.EndTime) <= _oPlanning.SysRegistre.Date_Fin_Ordonnancement Then
                         booLockTache = True
                     End If
                 End If
