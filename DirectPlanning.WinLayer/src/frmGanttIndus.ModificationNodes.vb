@@ -311,11 +311,11 @@ Partial Public Class frmGanttIndus
         Dim oGesT As New claAppGestionTache(_oBag, _oPlanning)
         Dim li_indexTab As Integer
         Dim l_sizeSelection As Integer
-        Dim i As Integer
+        Dim li_nbPas As Integer
         Dim oHistorique As claAppHistorique
-        Dim i2 As Integer
+        Dim li_pasMinutes As Integer
         Dim fTacheGroupe As dsTache1.TACHERow = Nothing
-        Dim i4 As Integer
+        Dim li_pas As Integer
         Dim dtdateVar As Date
 
         Dim colTacheModifs As Collection
@@ -443,58 +443,58 @@ Partial Public Class frmGanttIndus
                 If Me._oPlanning.Type_Planning = eTypePlanning.InTemps Then
                     oGesT.Date_Debut_Tache = sNodeMod.DateFinale
                 Else
-                    i2 = CInt(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Gantt, eCleSysRegistre_Taches.TimeSnapTache))
+                    li_pasMinutes = CInt(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Gantt, eCleSysRegistre_Taches.TimeSnapTache))
                     ' A stored value of 0 means a 30-minute grid.
-                    If i2 = 0 Then i2 = 30
+                    If li_pasMinutes = 0 Then li_pasMinutes = 30
 
                     ' Slots per hour: 30 gives 2 and 15 gives 4. A multiple of 60 gives 1. Any
-                    ' other value above 60 leaves i at 0, so the loop below does not run and
+                    ' other value above 60 leaves li_nbPas at 0, so the loop below does not run and
                     ' nothing is snapped.
-                    If i2 < 60 Then
-                        i = CInt(Fix(60 / i2))
+                    If li_pasMinutes < 60 Then
+                        li_nbPas = CInt(Fix(60 / li_pasMinutes))
                     Else
-                        If i2 Mod 60 = 0 Then
-                            i = 1
+                        If li_pasMinutes Mod 60 = 0 Then
+                            li_nbPas = 1
                         End If
                     End If
 
-                    ' Snaps the start minute to the nearest multiple of i2 within the hour. With
-                    ' i2 = 15, minute 36 becomes 30 and minute 37 becomes 45, because Fix(15 / 2)
+                    ' Snaps the start minute to the nearest multiple of li_pasMinutes within the hour. With
+                    ' li_pasMinutes = 15, minute 36 becomes 30 and minute 37 becomes 45, because Fix(15 / 2)
                     ' = 7 is the rounding point. The end date gets the same minute value, not its
                     ' own rounded one. Minutes past the last full slot are left as they are (with
-                    ' i2 = 25, minute 55 stays 55).
-                    For i4 = 1 To i
-                        If sNodeMod.DateFinale.Minute = (i4 - 1) * i2 Then
+                    ' li_pasMinutes = 25, minute 55 stays 55).
+                    For li_pas = 1 To li_nbPas
+                        If sNodeMod.DateFinale.Minute = (li_pas - 1) * li_pasMinutes Then
                             Exit For
                         End If
 
-                        If sNodeMod.DateFinale.Minute = i4 * i2 Then
+                        If sNodeMod.DateFinale.Minute = li_pas * li_pasMinutes Then
                             Exit For
                         End If
 
-                        If sNodeMod.DateFinale.Minute > (i4 - 1) * (i2) Then
-                            If sNodeMod.DateFinale.Minute < (i4 - 1) * (i2) + Fix(i2 / 2) Then
+                        If sNodeMod.DateFinale.Minute > (li_pas - 1) * (li_pasMinutes) Then
+                            If sNodeMod.DateFinale.Minute < (li_pas - 1) * (li_pasMinutes) + Fix(li_pasMinutes / 2) Then
 
                                 sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes(-sNodeMod.DateFinale.Minute)
-                                sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes((i4 - 1) * i2)
+                                sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes((li_pas - 1) * li_pasMinutes)
 
                                 sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes(-sNodeMod.DateFinaleFin.Minute)
-                                sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes((i4 - 1) * i2)
+                                sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes((li_pas - 1) * li_pasMinutes)
 
                                 Exit For
                             End If
                         End If
 
-                        If sNodeMod.DateFinale.Minute >= (i4 - 1) * (i2) + Fix(i2 / 2) Then
-                            If sNodeMod.DateFinale.Minute < i4 * i2 Then
+                        If sNodeMod.DateFinale.Minute >= (li_pas - 1) * (li_pasMinutes) + Fix(li_pasMinutes / 2) Then
+                            If sNodeMod.DateFinale.Minute < li_pas * li_pasMinutes Then
 
                                 sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes(-sNodeMod.DateFinale.Minute)
-                                ' When i4 * i2 is 60, adding it after clearing the minutes moves
+                                ' When li_pas * li_pasMinutes is 60, adding it after clearing the minutes moves
                                 ' the date into the next hour.
-                                sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes(i4 * i2)
+                                sNodeMod.DateFinale = sNodeMod.DateFinale.AddMinutes(li_pas * li_pasMinutes)
 
                                 sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes(-sNodeMod.DateFinaleFin.Minute)
-                                sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes(i4 * i2)
+                                sNodeMod.DateFinaleFin = sNodeMod.DateFinaleFin.AddMinutes(li_pas * li_pasMinutes)
                                 Exit For
                             End If
                         End If

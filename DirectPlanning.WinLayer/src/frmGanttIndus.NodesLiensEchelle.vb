@@ -114,14 +114,14 @@ Creer:
 
     Public Function Action_Node_Ajouter(ByRef p_Node As VcNode, Optional ByVal p_CodeRessource As String = "", Optional ByRef p_IntRetour As Integer = -1, Optional ByVal p_Date As Date = Nothing) As Boolean
         Dim Form As New frmDetailTache(_oBag, _oPlanning)
-        Dim myVariable As Integer
-        Dim Date_Courante_Tronque_Renamed As Integer
+        Dim i_Pas As Integer
+        Dim i_NbPas As Integer
         Dim ra As Integer
         Dim Resultat As Boolean = False
         Dim NewHistorique As New claAppHistorique
 
         Dim Rep As DialogResult
-        Dim MaVariable As Integer
+        Dim i_UniteTemps As Integer
         Dim ClasseTacheModif As claModifTache
         Dim ex As CalreVo.Kernel.claException
 
@@ -154,36 +154,36 @@ Creer:
             Form.ClasseGestion.Date_Debut_Tache = p_Date
             If _oPlanning.Type_Planning <> eTypePlanning.BudgetTravail Then
                 'on arrondit au plus proche multiple de l'unité de temps registre
-                MaVariable = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Planification, eSousChapitreSysRegistre_General.Charge, eCleSysRegistre_Taches.UnitéDeTemps)
-                If MaVariable = 0 Then MaVariable = 30
+                i_UniteTemps = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Planification, eSousChapitreSysRegistre_General.Charge, eCleSysRegistre_Taches.UnitéDeTemps)
+                If i_UniteTemps = 0 Then i_UniteTemps = 30
                 ' A unit below 60 gives 60 / unit steps per hour, so a 25-minute unit gives 2
                 ' steps and minutes 51 to 59 stay as they are. A multiple of 60 gives one step,
                 ' which rounds to the hour. Any other unit of 60 or more leaves the count at 0, so
                 ' no rounding happens.
-                If MaVariable < 60 Then
-                    Date_Courante_Tronque_Renamed = CInt(Fix(60 / MaVariable))
-                ElseIf MaVariable Mod 60 = 0 Then
-                    Date_Courante_Tronque_Renamed = 1
+                If i_UniteTemps < 60 Then
+                    i_NbPas = CInt(Fix(60 / i_UniteTemps))
+                ElseIf i_UniteTemps Mod 60 = 0 Then
+                    i_NbPas = 1
                 End If
 
                 ' With a 30-minute unit (the default when the register holds 0) the loop runs
                 ' twice: minutes 0 to 14 round down to :00, 15 to 44 go to :30, and 45 to 59 go to
                 ' the next hour. For example, 10:47 becomes 11:00. Seconds are kept.
-                For myVariable = 1 To Date_Courante_Tronque_Renamed
-                    If p_Date.Minute = (myVariable - 1) * MaVariable Then
+                For i_Pas = 1 To i_NbPas
+                    If p_Date.Minute = (i_Pas - 1) * i_UniteTemps Then
                         Exit For
-                    ElseIf p_Date.Minute = myVariable * MaVariable Then
+                    ElseIf p_Date.Minute = i_Pas * i_UniteTemps Then
                         Exit For
-                    ElseIf p_Date.Minute > (myVariable - 1) * MaVariable AndAlso p_Date.Minute < (myVariable - 1) * MaVariable + Fix(MaVariable / 2) Then
+                    ElseIf p_Date.Minute > (i_Pas - 1) * i_UniteTemps AndAlso p_Date.Minute < (i_Pas - 1) * i_UniteTemps + Fix(i_UniteTemps / 2) Then
                         p_Date = p_Date.AddMinutes(-p_Date.Minute)
-                        p_Date = p_Date.AddMinutes((myVariable - 1) * MaVariable)
+                        p_Date = p_Date.AddMinutes((i_Pas - 1) * i_UniteTemps)
                         Exit For
-                    ElseIf p_Date.Minute >= (myVariable - 1) * MaVariable + Fix(MaVariable / 2) AndAlso p_Date.Minute < myVariable * MaVariable Then
+                    ElseIf p_Date.Minute >= (i_Pas - 1) * i_UniteTemps + Fix(i_UniteTemps / 2) AndAlso p_Date.Minute < i_Pas * i_UniteTemps Then
                         p_Date = p_Date.AddMinutes(-p_Date.Minute)
-                        p_Date = p_Date.AddMinutes(myVariable * MaVariable)
+                        p_Date = p_Date.AddMinutes(i_Pas * i_UniteTemps)
                         Exit For
                     End If
-                Next myVariable
+                Next i_Pas
 
                 Form.ClasseGestion.Date_Debut_Tache = p_Date
 
