@@ -188,9 +188,9 @@ Partial Public Class frmGantt
         ' When calendar years are defined, the base calendar runs to the first week of the
         ' year after the latest one. Example: a latest year of 2026 gives the first week start
         ' of 2027. With no years it ends at dteMax.
-        Dim obj As Object = _oPlanning.dsCalendrier.CALENDRIER_ANNEE.Compute("MAX(" & _oPlanning.dsCalendrier.CALENDRIER_ANNEE.ANNEEColumn.ColumnName & ")", "")
-        If Not IsDBNull(obj) Then
-            dteBDDMax = GetFirstDayOfFirstWeek(CType(obj + 1, Short))
+        Dim objAnneeMax As Object = _oPlanning.dsCalendrier.CALENDRIER_ANNEE.Compute("MAX(" & _oPlanning.dsCalendrier.CALENDRIER_ANNEE.ANNEEColumn.ColumnName & ")", "")
+        If Not IsDBNull(objAnneeMax) Then
+            dteBDDMax = GetFirstDayOfFirstWeek(CType(objAnneeMax + 1, Short))
         End If
 
 
@@ -230,8 +230,8 @@ Partial Public Class frmGantt
             'Récupération de la taille du planning BD
             dteBDDMax = dteMax
             ' The end rule is the same as for the base calendar, applied to each resource.
-            obj = _oPlanning.dsCalendrier.CALENDRIER_ANNEE.Compute("MAX(" & _oPlanning.dsCalendrier.CALENDRIER_ANNEE.ANNEEColumn.ColumnName & ")", "")
-            If Not IsDBNull(obj) Then dteBDDMax = GetFirstDayOfFirstWeek(CType(obj + 1, Short))
+            objAnneeMax = _oPlanning.dsCalendrier.CALENDRIER_ANNEE.Compute("MAX(" & _oPlanning.dsCalendrier.CALENDRIER_ANNEE.ANNEEColumn.ColumnName & ")", "")
+            If Not IsDBNull(objAnneeMax) Then dteBDDMax = GetFirstDayOfFirstWeek(CType(objAnneeMax + 1, Short))
 
             'Vérification du calendrier
             calBase = _CalendarCollection.CalendarByName(tacheRes.COD_CALENDRIER)

@@ -310,7 +310,7 @@ Partial Public Class frmHistogrammeCharge
     ''' 08:00-12:00 and 13:00-17:00 gives p_capacite 480.
     ''' </summary>
     Private Function calculerChargeJour(ByVal p_date As Date, ByRef p_ressource As dsRessource0.RESSOURCERow, ByVal p_numRessource As Integer, ByRef p_capacite As Integer, Optional ByVal p_aPlanifier As Boolean = False) As Integer
-        Dim date2 As Date = Date.MinValue
+        Dim dateFinOuvree As Date = Date.MinValue
         Dim i As Integer
         Dim chargeJour As Integer = 0
         Dim encore As Boolean
@@ -342,21 +342,21 @@ Partial Public Class frmHistogrammeCharge
             i = 0
 
             While encore = True AndAlso dateDebutOuvree <= p_date.AddDays(1)
-                date2 = Me._chrono.Calendrier_GetNextIntervalBorder(dateDebutOuvree, cod_calendrier)
+                dateFinOuvree = Me._chrono.Calendrier_GetNextIntervalBorder(dateDebutOuvree, cod_calendrier)
                 ' A border past the day's end, or equal to p_date, ends the walk, and the interval
                 ' is clipped at the next midnight.
-                If (date2 >= p_date.AddDays(1) OrElse date2 = p_date) Then
-                    date2 = p_date.AddDays(1)
+                If (dateFinOuvree >= p_date.AddDays(1) OrElse dateFinOuvree = p_date) Then
+                    dateFinOuvree = p_date.AddDays(1)
                     ' TotalMinutes is a Double converted to Integer here, so part minutes are
                     ' rounded.
-                    p_capacite += date2.Subtract(dateDebutOuvree).TotalMinutes
-                    chargeJour += Calcul_charge(p_numRessource, dateDebutOuvree, date2, p_aPlanifier)
+                    p_capacite += dateFinOuvree.Subtract(dateDebutOuvree).TotalMinutes
+                    chargeJour += Calcul_charge(p_numRessource, dateDebutOuvree, dateFinOuvree, p_aPlanifier)
                     encore = False
                 Else
-                    p_capacite += date2.Subtract(dateDebutOuvree).TotalMinutes
-                    chargeJour += Calcul_charge(p_numRessource, dateDebutOuvree, date2, p_aPlanifier)
+                    p_capacite += dateFinOuvree.Subtract(dateDebutOuvree).TotalMinutes
+                    chargeJour += Calcul_charge(p_numRessource, dateDebutOuvree, dateFinOuvree, p_aPlanifier)
                     ' Jumps over the non-working gap to the start of the next interval.
-                    dateDebutOuvree = Me._chrono.Calendrier_GetStartOfNextWorktime(date2, cod_calendrier)
+                    dateDebutOuvree = Me._chrono.Calendrier_GetStartOfNextWorktime(dateFinOuvree, cod_calendrier)
                     If dateDebutOuvree >= p_date.AddDays(1) Then encore = False
                 End If
                 i = i + 1

@@ -661,8 +661,8 @@ FermerPlanning_Suite:
     End Sub
 
     Public Overloads Sub MDI_Raffraichir_Donnees(ByVal p_CleDonnee As String)
-        Dim obj As New claModifTache(0)
-        obj.ModifLignes = True
+        Dim objModifTache As New claModifTache(0)
+        objModifTache.ModifLignes = True
 
         If _frmGantt IsNot Nothing Then
 
@@ -674,12 +674,12 @@ FermerPlanning_Suite:
             End If
 
             ' Otherwise the tasks are redrawn only if the display shows this data. The line
-            ' modifications flagged in obj are applied to all tasks.
+            ' modifications flagged in objModifTache are applied to all tasks.
             If _frmGantt.FormStatus.Existe_Donnee_Affichage(p_CleDonnee) Then
                 _oBag.Progression.Titre = _oBag.Local.GetText(My.Resources.ID_RES, "_#2146", "Actualisation des tâches")
                 _oBag.Progression.Start()
 
-                _frmGantt.Formulaire_Mettre_A_jour_Ensemble_Taches(obj)
+                _frmGantt.Formulaire_Mettre_A_jour_Ensemble_Taches(objModifTache)
 
                 _oBag.Progression.Stop()
             End If
