@@ -227,7 +227,7 @@ Partial Public Class frmGantt
 		_obj_Gantt.GetCurrentViewDates(ldat_DateDepart, ltemp_DateFin)
 
 		' Returns without change when the view start is on or before 1 January 1970.
-		If CType(ldat_DateDepart, DateTime) <= #12/31/1899# OrElse CType(ldat_DateDepart, DateTime) <= #1/1/1970# Then
+		If ldat_DateDepart <= #12/31/1899# OrElse ldat_DateDepart <= #1/1/1970# Then
 			Return
 		End If
 

@@ -236,7 +236,7 @@ Public Class frmGestionFichierJoursFerie
             If Not (s.StartsWith("x_")) Then
                 s = "x_" & s
             End If
-            Call f_Add_Jour(_xmlDoc, xmlNodeElemDecl, CStr(s), Convert.ToString(dr("Libelle")), CDate(dr("date")))
+            Call f_Add_Jour(_xmlDoc, xmlNodeElemDecl, s, Convert.ToString(dr("Libelle")), CDate(dr("date")))
         Next
 
         Directory.CreateDirectory(Path.GetDirectoryName(strFichier))
