@@ -120,23 +120,23 @@ Partial Public Class frmOrdonnancementV3
 
         ' Each known code picks its own localized message by resource id. Any other code keeps the
         ' default text, and the task and resource details below are still appended to it.
-        If p_ex.code = -3 Then
+        If p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_DEPASSEMENT_DE_CAPACITE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0581", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -2 (dépassement de capacité), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -5 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_MACHINE_DEJA_REFERENCE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0582", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -3 (ressource déjà référencée), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -1 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_MACHINE_INCONNUE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0583", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -4 (ressource non référencée), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -2 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_OPERATION_INCONNUE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0585", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -6 (opération non référencée), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -8 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_CYCLE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0586", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -7 (gestion des cycles impossible), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -6 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_ELEMENT_INCONNU Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#2470", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -9 (élément technique non référencé), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -4 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_ELEMENT_DEJA_REFERENCE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#2471", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, code erreur -9 (élément technique déjà référencé), veuillez contacter votre administrateur.")
-        ElseIf p_ex.code = -7 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_INFAISABILITE_DETECTEE Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#0588", "La présence d'opérations verrouillées a rendu impossible la génération d'un ordonnancement.")
-        ElseIf p_ex.code = -9 Then
+        ElseIf p_ex.code = obvalio.vsordo3.cla_ordoException.ERR_CRITIQUE_COHERENCE_ALGO Then
             msg = _oLocal.GetText(My.Resources.ID_RES, "_#2472", "La procédure d'ordonnancement n'a pas pu s'exécuter correctement, erreur critique, veuillez contacter votre administrateur.")
         End If
 
