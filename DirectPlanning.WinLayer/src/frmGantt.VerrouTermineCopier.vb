@@ -388,14 +388,14 @@ Partial Public Class frmGantt
         ' the detail form.
         If objTacheMarqueur.ConfigMarqueur.Enregistrement.TYPE_MARQUEUR = enuTypeMarqueur.MARQUEUR_SIMPLE Then
             'Ouverture en lecture seule pour Standard
-            If _oPlanning.ModeSaisie = eModeSaisie.STANDARD And Not (_oPlanning.Utilisateur_Courant.Niveau_Acces = 2) Then
+            If _oPlanning.ModeSaisie = eModeSaisie.STANDARD And Not (_oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Modification_Restreinte) Then
                 _oPlanning.Historique.Annuler_Groupe()
                 Exit Sub
             End If
             objTacheMarqueur.Basculer_Activation_Marqueur_Simple()
         Else
             'Ouverture en lecture seule pour Standard
-            If _oPlanning.ModeSaisie = eModeSaisie.STANDARD And Not (_oPlanning.Utilisateur_Courant.Niveau_Acces = 2) Then
+            If _oPlanning.ModeSaisie = eModeSaisie.STANDARD And Not (_oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Modification_Restreinte) Then
                 ' In Standard mode, a user whose access level is not 2 can open the detail
                 ' only for an active marker.
                 If Not objTacheMarqueur.GetEtatMarqueur().Actif Then

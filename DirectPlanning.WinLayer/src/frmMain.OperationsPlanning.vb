@@ -524,7 +524,7 @@ Partial Public Class frmMain
         End If
 
         ' Vérifier les modifications en cours selon le niveau d'accès
-        If Me._oPlanning.Utilisateur_Courant.Niveau_Acces = 2 Then
+        If Me._oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Modification_Restreinte Then
             ' Level 2 checks only tasks and task markers, and answering Yes signals the changes
             ' instead of saving them. Levels 3 and 4 check the whole planning and save. Any other
             ' level is never prompted.
@@ -532,12 +532,12 @@ Partial Public Class frmMain
                 w_strMessage = Me._oBag.Local.GetText(My.Resources.ID_RES, "_#2127", "Voulez-vous signaler les modifications avant d'effectuer l'actualisation ?%/%/Toute modification non signalée sera perdue.")
                 w_blnSauvegardeNeccessaire = True
             End If
-        ElseIf Me._oPlanning.Utilisateur_Courant.Niveau_Acces = 3 Then
+        ElseIf Me._oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Modification Then
             If Me._oPlanning.HasChanges Then
                 w_strMessage = Me._oBag.Local.GetText(My.Resources.ID_RES, "_#2128", "Voulez-vous enregistrer les modifications avant d'effectuer l'actualisation ?%/%/Toute modification non enregistrée sera perdue.")
                 w_blnSauvegardeNeccessaire = True
             End If
-        ElseIf Me._oPlanning.Utilisateur_Courant.Niveau_Acces = 4 Then
+        ElseIf Me._oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Super_Utilisateur Then
             If Me._oPlanning.HasChanges Then
                 w_strMessage = Me._oBag.Local.GetText(My.Resources.ID_RES, "_#2128", "Voulez-vous enregistrer les modifications avant d'effectuer l'actualisation ?%/%/Toute modification non enregistrée sera perdue.")
                 w_blnSauvegardeNeccessaire = True
@@ -550,7 +550,7 @@ Partial Public Class frmMain
             Select Case MessageBox.Show(w_strMessage, "DirectPlanning 2", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 ' Answering No falls through and refreshes, so pending changes are lost.
                 Case DialogResult.Yes
-                    If Me._oPlanning.Utilisateur_Courant.Niveau_Acces = 2 Then
+                    If Me._oPlanning.Utilisateur_Courant.Niveau_Acces = eNiveauAccesUtilisateur.Modification_Restreinte Then
                         Me.Action_Signaler_Modification()
                     Else
                         Me.Planning_Enregistrer(False)
