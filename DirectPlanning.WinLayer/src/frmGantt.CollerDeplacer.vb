@@ -183,7 +183,7 @@ Partial Public Class frmGantt
 
                 ' Créer les associations
                 For Each _oElementTechniqueRowSource In _oTacheActuelle.GetTACHE_ELEMENT_TECHNIQUERows
-                    _oElementTechniqueRow = _oPlanning.dsTache.TACHE_ELEMENT_TECHNIQUE.InitNewRow(CInt(_oElementTechniqueRowSource.NUM_ELEMENT_TECHNIQUE), _intNewId)
+                    _oElementTechniqueRow = _oPlanning.dsTache.TACHE_ELEMENT_TECHNIQUE.InitNewRow(_oElementTechniqueRowSource.NUM_ELEMENT_TECHNIQUE, _intNewId)
                     _oElementTechniqueRow.COD_ELEMENT_TECHNIQUE = _oElementTechniqueRowSource.COD_ELEMENT_TECHNIQUE
                     _oElementTechniqueRowSource.ID_TACHE = _intNewId
 

@@ -630,7 +630,7 @@ Partial Public Class frmGantt
                 ' With an empty selection, the current task decides. A Nothing collection returns
                 ' False.
                 If Not IsNothing(_TacheCurr) Then
-                    If CBool(_TacheCurr.FLAG_TACHE_VERROUILLEE) Then
+                    If _TacheCurr.FLAG_TACHE_VERROUILLEE Then
                         Return True
                     End If
                 End If

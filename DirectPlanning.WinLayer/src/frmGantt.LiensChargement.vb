@@ -705,7 +705,7 @@ Partial Public Class frmGantt
         Donnees(0) = p_rowLien.ID_TACHE_SOURCE & "-" & p_rowLien.ID_TACHE_DESTINATION
         Donnees(1) = p_rowLien.ID_TACHE_SOURCE
         Donnees(2) = p_rowLien.ID_TACHE_DESTINATION
-        Donnees(3) = CType(p_rowLien.TYPE_LIEN, Integer)
+        Donnees(3) = p_rowLien.TYPE_LIEN
         Donnees(5) = 0
         Donnees(4) = p_rowLien.DUREE_LIEN
 

@@ -132,7 +132,7 @@ Partial Public Class frmHistogrammeCharge
                     t_RowRessource = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(t_code_ressource)
                     ' The key is the group ORDRE and code, then the resource ORDRE and code, so the
                     ' list is sorted by group and then by resource.
-                    t_sortedList.Add(Tuple.Create(CInt(t_RowRessource.GROUPE_RESSOURCERow.ORDRE), t_RowRessource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, CInt(t_RowRessource.ORDRE), t_RowRessource.COD_RESSOURCE), t_RowRessource.COD_RESSOURCE)
+                    t_sortedList.Add(Tuple.Create(t_RowRessource.GROUPE_RESSOURCERow.ORDRE, t_RowRessource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, t_RowRessource.ORDRE, t_RowRessource.COD_RESSOURCE), t_RowRessource.COD_RESSOURCE)
                 Next
 
                 'ajout des ressources dans la collection

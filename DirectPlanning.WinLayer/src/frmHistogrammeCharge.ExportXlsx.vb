@@ -156,7 +156,7 @@ Partial Public Class frmHistogrammeCharge
                     l_Ressource = _oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(l_codressource)
                     ' The key is the group ORDRE and code, then the resource ORDRE and code, so the
                     ' list is sorted by group and then by resource.
-                    l_oSLressourceselectionnee.Add(Tuple.Create(CInt(l_Ressource.GROUPE_RESSOURCERow.ORDRE), l_Ressource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, CInt(l_Ressource.ORDRE), l_Ressource.COD_RESSOURCE), l_Ressource.COD_RESSOURCE)
+                    l_oSLressourceselectionnee.Add(Tuple.Create(l_Ressource.GROUPE_RESSOURCERow.ORDRE, l_Ressource.GROUPE_RESSOURCERow.COD_GROUPE_RESSOURCE, l_Ressource.ORDRE, l_Ressource.COD_RESSOURCE), l_Ressource.COD_RESSOURCE)
 
                 Next
 

@@ -387,7 +387,7 @@ Public Class frmPickerRessource
                             ' resources of one family with the same ORDRE keep their reading order. A
                             ' resource whose Charger fails is left out of the tree without any
                             ' message.
-                            tabRessourceTrier.Add(Tuple.Create(CInt(oRessoure.Enregistrement.ORDRE), tabRessourceTrier.Count), oRessoure)
+                            tabRessourceTrier.Add(Tuple.Create(oRessoure.Enregistrement.ORDRE, tabRessourceTrier.Count), oRessoure)
                         End If
 
                     End If
