@@ -24,7 +24,7 @@ Partial Public Class frmMain
     ''' starts from an empty list.
     ''' </summary>
     Public Sub MDI_Finir_Chargement_Planning()
-        DirectCast(_frmGantt, frmGanttIndus).Formulaire_Finir_Chargement()
+        _frmGantt.Formulaire_Finir_Chargement()
         DirectCast(_frmGantt, frmGantt).Formulaire_Mettre_A_Jour_Taches_Modifiees()
         _oPlanning.ClearColModifTache()
     End Sub 'MDI_Finir_Chargement_Planning
@@ -91,7 +91,7 @@ Partial Public Class frmMain
         ' ===== Configuration du menu Déplacer vers Machine =====
         If Not _frmGantt Is Nothing Then
             ' False marks a single selection. The multiple-selection handler passes True.
-            DirectCast(_frmGantt, frmGanttIndus).MenusRibbonsDeplacerVers_Configurer(rbtEdition_Deplacer_Vers_Machine, False, 0)
+            _frmGantt.MenusRibbonsDeplacerVers_Configurer(rbtEdition_Deplacer_Vers_Machine, False, 0)
         End If
 
         ' ===== Configuration des menus Parcourir =====
@@ -167,7 +167,7 @@ Partial Public Class frmMain
 
         ' ===== Configuration du menu Déplacer vers Machine =====
         If Not _frmGantt Is Nothing Then
-            DirectCast(_frmGantt, frmGanttIndus).MenusRibbonsDeplacerVers_Configurer(rbtEdition_Deplacer_Vers_Machine, True, 0)
+            _frmGantt.MenusRibbonsDeplacerVers_Configurer(rbtEdition_Deplacer_Vers_Machine, True, 0)
         End If
 
         ' ===== Configuration des menus Parcourir =====
@@ -666,7 +666,7 @@ Partial Public Class frmMain
                 ' cancelled when no node was created.
                 _oPlanning.Historique.Ajouter_Groupe(_oBag.Local.GetText(My.Resources.ID_RES, "_#2150", "Ajout d'une tache"), eTypeGroupeHistorique.Manuel, eTypeActionGroupeHistorique.Ajout, DirectCast(_frmGantt, frmGantt).GetDateGauche, DirectCast(_frmGantt, frmGantt).GetListeTacheSelectionnee())
 
-                DirectCast(_frmGantt, frmGanttIndus).Action_Node_Ajouter(Nothing, "", intIdNode, DateTime.MinValue)
+                _frmGantt.Action_Node_Ajouter(Nothing, "", intIdNode, DateTime.MinValue)
                 MDI_Mettre_A_Jour_Taches_Modifiees()
 
             If intIdNode <> -1 Then
