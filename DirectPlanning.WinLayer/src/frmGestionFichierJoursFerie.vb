@@ -208,11 +208,11 @@ Public Class frmGestionFichierJoursFerie
                     xmlAttribute.InnerText = CStr(CType(cbo_Pays.SelectedItem, cboItem).Valeur)
                 End If
                 If xmlAttribute.Name = "Year" Then
-                    xmlAttribute.InnerText = CStr(txt_Annee.BoxText)
+                    xmlAttribute.InnerText = txt_Annee.BoxText
                 End If
             End If
             If xmlAttribute.Name = "Designation" Then
-                xmlAttribute.InnerText = CStr(txt_Designation.BoxText)
+                xmlAttribute.InnerText = txt_Designation.BoxText
             End If
         Next
 
