@@ -139,7 +139,7 @@ Public Class frmListeJoursTypeV2
         'colonne ordre
         Colonne = _tabListeColonnes.Find(_oPlanning.dsCalendrier.JOUR_TYPE.ORDREColumn.ColumnName)
         Colonne.strTitre = _oBag.Local.GetText(My.Resources.ID_RES, "_#2845", "#")
-        Colonne.ZeroValue = 1
+        Colonne.ZeroValue = CalreVo.Controls.eTextBoxZero.ZeroEmpty
         Colonne.typType = GetType(Int32)
         Colonne.blnVisible = True
         Colonne.blnModifiable = False
@@ -170,7 +170,7 @@ Public Class frmListeJoursTypeV2
             Colonne.blnModifiable = False
             Colonne.blnFiltreVisible = True
             Colonne.typType = GetType(Boolean)
-            Colonne.ZeroValue = 1
+            Colonne.ZeroValue = CalreVo.Controls.eTextBoxZero.ZeroEmpty
             Colonne.blnAutoSize = False
             _tabListeColonnes.Set_Ordre_Colonne(Colonne, 4)
 
@@ -181,7 +181,7 @@ Public Class frmListeJoursTypeV2
             Colonne.blnModifiable = False
             Colonne.blnFiltreVisible = True
             Colonne.typType = GetType(Boolean)
-            Colonne.ZeroValue = 1
+            Colonne.ZeroValue = CalreVo.Controls.eTextBoxZero.ZeroEmpty
             Colonne.blnAutoSize = False
             _tabListeColonnes.Set_Ordre_Colonne(Colonne, 5)
 
@@ -192,7 +192,7 @@ Public Class frmListeJoursTypeV2
             Colonne.blnModifiable = False
             Colonne.blnFiltreVisible = True
             Colonne.typType = GetType(Boolean)
-            Colonne.ZeroValue = 1
+            Colonne.ZeroValue = CalreVo.Controls.eTextBoxZero.ZeroEmpty
             Colonne.blnAutoSize = False
             _tabListeColonnes.Set_Ordre_Colonne(Colonne, 6)
 
@@ -203,7 +203,7 @@ Public Class frmListeJoursTypeV2
             Colonne.blnModifiable = False
             Colonne.blnFiltreVisible = True
             Colonne.typType = GetType(Boolean)
-            Colonne.ZeroValue = 1
+            Colonne.ZeroValue = CalreVo.Controls.eTextBoxZero.ZeroEmpty
             Colonne.blnAutoSize = False
             _tabListeColonnes.Set_Ordre_Colonne(Colonne, 7)
 
