@@ -123,7 +123,7 @@ Partial Public Class frmOrdonnancementV3
         If chk_limiterSolutions.Checked Then
             ' Math.Min caps the limit at the number of solutions, so the loop below never reads
             ' past _ordreSolution.
-            nombre_solutions = CInt(Math.Min(CDec(Me.upd_nombreSolutions.Value), _ordreSolution.Length))
+            nombre_solutions = CInt(Math.Min(Me.upd_nombreSolutions.Value, _ordreSolution.Length))
         Else
             nombre_solutions = _ordreSolution.Length
         End If
@@ -205,7 +205,7 @@ Partial Public Class frmOrdonnancementV3
 
         ' Déterminer le nombre de solutions à afficher.
         If chk_limiterSolutions.Checked Then
-            nombre_solutions = CInt(Math.Min(CDec(Me.upd_nombreSolutions.Value), _ordreSolution.Length))
+            nombre_solutions = CInt(Math.Min(Me.upd_nombreSolutions.Value, _ordreSolution.Length))
         Else
             nombre_solutions = _ordreSolution.Length
         End If
