@@ -67,7 +67,7 @@ Partial Public Class frmHistogrammeCharge
                     .Image = My.Resources.Images.fichier_Excel16
                 End With
         End Select
-        Call Action_Exporter(0, oItem)
+        Call Action_Exporter(eTypeExportFichier.Tableur, oItem)
     End Sub
 
     Private Sub frmHistogrammeCharge_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
