@@ -412,7 +412,7 @@ Partial Public Class frmGantt
         p_tab_Node(eVCHierarchyCol.IsPlannedEnabled) = INACTIF
         For IdxColCouleur = 0 To 4
             '-- initialiser les couleurs des barres de gantt a INACTIF
-            If p_tab_Node(17 + IdxColCouleur) <> CType(-99999999, eCouleurs) Then
+            If p_tab_Node(17 + IdxColCouleur) <> eCouleurs.aucune Then
                 p_tab_Node(17 + IdxColCouleur) = INACTIF
             End If
         Next

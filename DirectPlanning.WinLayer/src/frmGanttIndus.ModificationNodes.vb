@@ -180,7 +180,7 @@ Partial Public Class frmGanttIndus
         If Me._NodeModifying_cptNode1 = 0 Then
             ' Types 2 and 4 are checked only on the first node, so the resize flag and the
             ' invalidation happen once per group.
-            If e.ModificationType = CType(2, VcModificationTypes) OrElse e.ModificationType = CType(4, VcModificationTypes) Then
+            If e.ModificationType = VcModificationTypes.vcStartModified OrElse e.ModificationType = VcModificationTypes.vcEndModified Then
                 Me._NodeModifying_Resize_Effectue = True
 
                 _frmMain.Planning_rendreInvalideOrdonnancement()
@@ -199,7 +199,7 @@ Partial Public Class frmGanttIndus
 
 
         'Gestion de la date de fin pour le calage
-        If e.ModificationType <> CType(8, VcModificationTypes) AndAlso Me._blnDeplacementInterdit = False Then
+        If e.ModificationType <> VcModificationTypes.vcMoved AndAlso Me._blnDeplacementInterdit = False Then
 
             z_zone = _oFormStatus.AffichageActif.ZoneProjection
             sNodeMod.CodeRessourceFinale = _oAppDonnee.GetCode_ByZone(z_zone, CStr(e.Node.DataField(9)))

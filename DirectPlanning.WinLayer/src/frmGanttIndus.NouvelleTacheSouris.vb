@@ -253,7 +253,7 @@ Partial Public Class frmGanttIndus
 
 #Region "Erreurs xgantt"
     Private Sub obj_gantt_VcErrorOccuring(ByVal sender As Object, ByVal e As NETRONIC.XGantt.VcErrorOccuringEventArgs) Handles obj_gantt.VcErrorOccuring
-        e.ReturnStatus = CType(0, VcReturnStatus)
+        e.ReturnStatus = VcReturnStatus.vcReturnStatusFailure
     End Sub
 #End Region
 
