@@ -136,7 +136,7 @@ Public Class frmPickerChamp
 
     Private Sub Codes_ChargerTreeView()
         Dim nDNode As TreeNode
-        Dim bool_1 As Boolean = True
+        Dim blnPremiereRubrique As Boolean = True
         Dim rows As dsListeChamp0.LISTECHAMPRow()
 
         tvw_Liste.BeginUpdate()
@@ -157,9 +157,9 @@ Public Class frmPickerChamp
                 nDNode.Tag = oRow.FieldName
                 ' Only the first selectable root becomes the initial selection. Child levels never
                 ' set it.
-                If bool_1 Then
+                If blnPremiereRubrique Then
                     tvw_Liste.SelectedNode = nDNode
-                    bool_1 = False
+                    blnPremiereRubrique = False
                 End If
             End If
             Codes_Charger_Node(nDNode, oRow.FieldName)
