@@ -1581,10 +1581,10 @@ Public Class frmDetailEntite
 
 		' Same rule as the code boxes: the last character of the name is the slot number, so only
 		' slots 1 to 9 parse correctly.
-		Dim str As String = vst.Name.Substring(vst.Name.Length - 1, 1)
-		Dim num As Integer = Integer.Parse(str)
+		Dim strNumLiaison As String = vst.Name.Substring(vst.Name.Length - 1, 1)
+		Dim intNumLiaison As Integer = Integer.Parse(strNumLiaison)
 
-		Action_Ouvrir_Picker_Liaison(num)
+		Action_Ouvrir_Picker_Liaison(intNumLiaison)
 
 	End Sub
 
@@ -1615,11 +1615,11 @@ Public Class frmDetailEntite
 
 
 		Dim vst As VSTextBox = CType(sender, VSTextBox)
-		Dim num As Integer
+		Dim intNumLiaison As Integer
 		' Val of the last name character gives the slot number, 1 to 9.
-		num = Val(vst.Name.Substring(vst.Name.Length - 1, 1))
+		intNumLiaison = Val(vst.Name.Substring(vst.Name.Length - 1, 1))
 
-		Action_Valider_Liaison(num, False)
+		Action_Valider_Liaison(intNumLiaison, False)
 
 
 	End Sub
@@ -1654,10 +1654,10 @@ Public Class frmDetailEntite
 			Return
 		End If
 		Dim vst As VSTextBox = CType(sender, VSTextBox)
-		Dim num As Integer
-		num = Val(vst.Name.Substring(vst.Name.Length - 1, 1))
+		Dim intNumLiaison As Integer
+		intNumLiaison = Val(vst.Name.Substring(vst.Name.Length - 1, 1))
 
-		If Not Action_Valider_Liaison(num, False) Then
+		If Not Action_Valider_Liaison(intNumLiaison, False) Then
 			e.Cancel = True
 		End If
 
