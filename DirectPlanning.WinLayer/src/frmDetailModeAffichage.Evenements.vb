@@ -55,21 +55,21 @@ Partial Public Class frmDetailModeAffichage
         ' lookup throw. The stored value is the size taken from _tab_Taille_Texte, not the index.
         If .TAILLE_TEXTE <> _tab_Taille_Texte(cbo_Taille_Texte.SelectedIndex) Then Return True
         Dim i As Integer
-        Dim num As Integer
+        Dim l_intNumLigne As Integer
         For i = 0 To 4
-          num = i + 1
+          l_intNumLigne = i + 1
           ' Only lines up to the current count are compared, so edits left in hidden lines do not
           ' count as a change. Row columns are 1-based where the arrays are 0-based: line i + 1,
           ' zone j + 1.
-          If num <= upd_Nb_Ligne_Par_Tache.Value Then
-            If .ZONE_LAYER(num, 1) <> _tab_key_zone_Layer(i, 0) Then Return True
-            If .ZONE_LAYER(num, 2) <> _tab_key_zone_Layer(i, 1) Then Return True
-            If .ZONE_LAYER(num, 3) <> _tab_key_zone_Layer(i, 2) Then Return True
-            If .IMPOSE_COULEUR_LAYER(num) <> _tab_chk_Couleur_Layer(i).Checked Then Return True
+          If l_intNumLigne <= upd_Nb_Ligne_Par_Tache.Value Then
+            If .ZONE_LAYER(l_intNumLigne, 1) <> _tab_key_zone_Layer(i, 0) Then Return True
+            If .ZONE_LAYER(l_intNumLigne, 2) <> _tab_key_zone_Layer(i, 1) Then Return True
+            If .ZONE_LAYER(l_intNumLigne, 3) <> _tab_key_zone_Layer(i, 2) Then Return True
+            If .IMPOSE_COULEUR_LAYER(l_intNumLigne) <> _tab_chk_Couleur_Layer(i).Checked Then Return True
             ' The colour zone is compared only when the colour is imposed. A change in an unticked
             ' combo is ignored.
             If _tab_chk_Couleur_Layer(i).Checked Then
-              If .ZONE_COULEUR_LAYER(num) <> _tab_cbo_Couleur_Layer(i).SelectedValue Then Return True
+              If .ZONE_COULEUR_LAYER(l_intNumLigne) <> _tab_cbo_Couleur_Layer(i).SelectedValue Then Return True
             End If
           End If
         Next
