@@ -211,7 +211,7 @@ Partial Public Class frmDetailModeAffichage
             .FLAG_TRI_ASC_PROJECTION = CBool(IIf(cbo_Zone_Projection_Asc.SelectedIndex = 0, False, True))
 
             ' The stored scale number is 1-based, e.g. index 0 saves 1.
-            .NUM_ECHELLE_TEMPS = CInt(cbo_Echelle_Temps.SelectedIndex) + 1
+            .NUM_ECHELLE_TEMPS = cbo_Echelle_Temps.SelectedIndex + 1
             .FLAG_AFFICHE_GRILLE = chk_Affiche_Grille.Checked
             .FLAG_ECHELLE_TEMPS_CONDENSEE = chk_Echelle_Temps_Condensee.Checked
             .NB_LIGNE_PAR_TACHE = upd_Nb_Ligne_Par_Tache.Value
@@ -330,7 +330,7 @@ Partial Public Class frmDetailModeAffichage
 
             'Configuration des echelles
             '===========================
-            _RowModif.COEFF_ECHELLE_1 = CInt(trk_Zoom_1.Value)
+            _RowModif.COEFF_ECHELLE_1 = trk_Zoom_1.Value
             ' Only scale 1 takes its coefficient from a track bar; scales 2 to 5 take it from
             ' _tabCoeff at indexes 2 to 5 and their zoom ratio from the track bars.
             _RowModif.COEFF_ECHELLE_2 = CInt(_tabCoeff(2))
@@ -338,10 +338,10 @@ Partial Public Class frmDetailModeAffichage
             _RowModif.COEFF_ECHELLE_4 = CInt(_tabCoeff(4))
             _RowModif.COEFF_ECHELLE_5 = CInt(_tabCoeff(5))
 
-            _RowModif.RAPPORT_ZOOM_ECHELLE_2 = CInt(trk_Zoom_2.Value)
-            _RowModif.RAPPORT_ZOOM_ECHELLE_3 = CInt(trk_Zoom_3.Value)
-            _RowModif.RAPPORT_ZOOM_ECHELLE_4 = CInt(trk_Zoom_4.Value)
-            _RowModif.RAPPORT_ZOOM_ECHELLE_5 = CInt(trk_Zoom_5.Value)
+            _RowModif.RAPPORT_ZOOM_ECHELLE_2 = trk_Zoom_2.Value
+            _RowModif.RAPPORT_ZOOM_ECHELLE_3 = trk_Zoom_3.Value
+            _RowModif.RAPPORT_ZOOM_ECHELLE_4 = trk_Zoom_4.Value
+            _RowModif.RAPPORT_ZOOM_ECHELLE_5 = trk_Zoom_5.Value
 
             'Configuration de la couleur d'Inactivites
             '===========================================
