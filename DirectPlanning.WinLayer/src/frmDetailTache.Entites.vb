@@ -187,12 +187,12 @@ Partial Public Class frmDetailTache
     Else
       strEntite = ClasseGestion.get_Code_Entite(_intSelectionCourante)
       If oGestionEntite.Charger(_intSelectionCourante, strEntite) Then
-        If oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) <> CStr(objParam.ToString) Then
+        If oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) <> objParam.ToString Then
           ' The refresh flag is raised as soon as the stored value differs, before validation. It
           ' is raised again if the record reports a change after validation.
           _blnActualiseAffichage = True
         End If
-        oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) = CStr(objParam.ToString)
+        oGestionEntite.Enregistrement.DONNEE_PARAM(objParam.Numero_Zone) = objParam.ToString
         If oGestionEntite.Valider(-1) Then
           If oGestionEntite.EstModifie Then
             _blnActualiseAffichage = True

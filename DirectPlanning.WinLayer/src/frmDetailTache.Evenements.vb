@@ -192,7 +192,7 @@ Partial Public Class frmDetailTache
             If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex) IsNot Nothing Then
                 If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex - 1).Name <> "tab_Technique" Then
                     If Me.ctl_Onglets.TabPages(Me.tab_Technique.OriginalIndex).Name <> "tab_Technique" Then
-                        If CType(Me.ClasseGestion.Ressource, claAppGestionRessource).EstCharger Then
+                        If Me.ClasseGestion.Ressource.EstCharger Then
                             If Me.ClasseGestion.Ressource.Elements_Techniques_Actifs.Count > 0 Then
                                 CType(Me.tab_Technique, System.Windows.Forms.TabPage).Visible = True
                                 intNumIndex = Me.tab_Technique.OriginalIndex
@@ -288,7 +288,7 @@ Partial Public Class frmDetailTache
                 Exit Sub
             Else
                 '' ici traiter le planning original
-                If Me.ClasseGestion IsNot Nothing AndAlso CType((Me.ClasseGestion), claAppGestionTache).EstCharger Then
+                If Me.ClasseGestion IsNot Nothing AndAlso Me.ClasseGestion.EstCharger Then
                     'Declencher l'événement qui permettra au client de synchroniser la vue principale
                     RaiseEvent Deplacement_Tache_Modifiee(Me, New DeplacementEventArgs(e._eType, e._eDestination, Me.ClasseGestion.Identifiant, False))
                 End If
