@@ -797,7 +797,7 @@ next_item:
                     Me.ClasseGestion.Semaines.Definit_Jour(n_et_Jour, True, "")
 
                 End If
-                Me.f_Change_Code_Jour_Type(n_et_Jour, CStr(str_Code_Jour_Type), True)
+                Me.f_Change_Code_Jour_Type(n_et_Jour, str_Code_Jour_Type, True)
 
                 Me.f_Actualise_Liste(Me.f_getSelectedItem(), Me.ClasseGestion.Semaines.Enregistrement)
 

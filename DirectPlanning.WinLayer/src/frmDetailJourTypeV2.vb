@@ -728,8 +728,8 @@ Public Class frmDetailJourTypeV2
         _blnActionEnCours = True
 
         Me.txt_Designation.BoxText = ClasseGestion.Enregistrement.LIB_JOUR_TYPE
-        _Couleur_Initiale = Color.FromArgb(CType(ClasseGestion.Enregistrement.COULEUR, Integer))
-        Me.txt_Couleur.BoxRoBackColor = Color.FromArgb(CType(ClasseGestion.Enregistrement.COULEUR, Integer))
+        _Couleur_Initiale = Color.FromArgb(ClasseGestion.Enregistrement.COULEUR)
+        Me.txt_Couleur.BoxRoBackColor = Color.FromArgb(ClasseGestion.Enregistrement.COULEUR)
 
         If ClasseGestion IsNot Nothing AndAlso CType(ClasseGestion, claAppGestionRoot).EstCharger Then
             If Me.ClasseGestion.FLAG_FACTION_JOUR_ACTIVE Then

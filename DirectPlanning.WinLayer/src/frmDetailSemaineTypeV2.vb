@@ -252,7 +252,7 @@ Public Class frmDetailSemaineTypeV2
         Me.txt_Libelle.Text = Me.ClasseGestion.Enregistrement.LIB_SEMAINE_TYPE
 
         '--- Aff couleur 
-        Me.txt_Couleur.BoxRoBackColor = Color.FromArgb(CInt(Me.ClasseGestion.Enregistrement.COULEUR))
+        Me.txt_Couleur.BoxRoBackColor = Color.FromArgb(Me.ClasseGestion.Enregistrement.COULEUR)
 
         '--- Ajout des jours de la semaine 
         Me.f_Charger_Semaine_Courante()
@@ -265,7 +265,7 @@ Public Class frmDetailSemaineTypeV2
     Protected Overrides Function f_Controle_Modification() As Boolean
         '--- Supp des espaces
         If (Me.txt_Libelle.Text <> Me.ClasseGestion.Enregistrement.LIB_SEMAINE_TYPE) Then Return True
-        If (Me.txt_Couleur.BoxRoBackColor <> Color.FromArgb(CInt(Me.ClasseGestion.Enregistrement.COULEUR))) Then Return True
+        If (Me.txt_Couleur.BoxRoBackColor <> Color.FromArgb(Me.ClasseGestion.Enregistrement.COULEUR)) Then Return True
 
         If (Me.ClasseGestion.EstModifie) Then Return True
 
@@ -353,7 +353,7 @@ Public Class frmDetailSemaineTypeV2
             '--- Jour normal
             If (blnJourNormal = True) Then
                 If (AGJ.Charger(strCodeJour) = True) Then
-                    f_Placer_Couleur_Jour(p_intJour, CInt(AGJ.Enregistrement.COULEUR))
+                    f_Placer_Couleur_Jour(p_intJour, AGJ.Enregistrement.COULEUR)
                 Else
                     f_Placer_Couleur_Jour(p_intJour, -1)
                 End If
@@ -821,7 +821,7 @@ Public Class frmDetailSemaineTypeV2
         sFrm.StartPosition = FormStartPosition.CenterScreen
         sFrm.ShowInTaskbar = False
 
-        Dim coul As Color = CType(Me.txt_Couleur.BoxRoBackColor, Color)
+        Dim coul As Color = Me.txt_Couleur.BoxRoBackColor
 
         sFrm.Formulaire_Configurer(Me._oPalette, coul)
 
