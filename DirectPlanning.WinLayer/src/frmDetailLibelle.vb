@@ -52,7 +52,7 @@ Public Class frmDetailLibelle
         Formulaire_Configurer(p_Mode)
 
         _TableLibelles = p_TableLibelles
-        _IdModif = CInt(p_Id)
+        _IdModif = p_Id
 
         Select Case _TableLibelles
             Case eTableLibelles.UniteOeuvre

@@ -1131,7 +1131,7 @@ Public Class frmDetailMarqueur
         Dim oCoul As claCouleur
         Dim intNumEtat As Integer
         ' The Tag holds the state number set in f_Formulaire_Ajouter_rad_Etat.
-        intNumEtat = Val(CType(sender, Object).tag)
+        intNumEtat = Val(sender.tag)
         oCoul = New claCouleur _
             (Me._oclaConfigMarqueur.Enregistrement.COULEUR_ETAT(intNumEtat))
         br_champ = oCoul.GetBrush(Me._oclaConfigMarqueur.Enregistrement.MOTIF_ETAT(intNumEtat))
@@ -1161,7 +1161,7 @@ Public Class frmDetailMarqueur
         End If
 
         ' The Tag is the state number, so subtracting 1 gives the array slot.
-        intIndex = Val(CType(sender, Object).tag) - 1
+        intIndex = Val(sender.tag) - 1
         Me._tab_rad_Etat(intIndex).Checked = True
         Me.Action_Changer_Etat()
     End Sub

@@ -485,7 +485,7 @@ Public Class frmDetailOperation
                     ' A Salmon background means the error was already reported for this value.
                     ' Leaving focus again repeats no message box.
                     If Not txt_Cod_Unite.BoxBackColor = Drawing.Color.Salmon Then
-                        Dim strMessage As String = _oLocal.GetText(My.Resources.ID_RES, "_#1771", "L'unité d'œuvre '%1' n'existe pas.", CStr(Me.txt_Cod_Unite.BoxText))
+                        Dim strMessage As String = _oLocal.GetText(My.Resources.ID_RES, "_#1771", "L'unité d'œuvre '%1' n'existe pas.", Me.txt_Cod_Unite.BoxText)
                         MessageBox.Show(Me, strMessage, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
 

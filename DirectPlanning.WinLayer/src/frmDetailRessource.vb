@@ -658,7 +658,7 @@ Public Class frmDetailRessource
         txt_Couleur.BoxRoBackColor = Color.FromArgb(CInt(_oClassGestion.Enregistrement("COULEUR")))
         ' Here the reference colour is the new record's own colour, so the second colour button
         ' brings it back.
-        _Couleur_Initiale = Color.FromArgb(CInt(ClasseGestion.Enregistrement.COULEUR))
+        _Couleur_Initiale = Color.FromArgb(ClasseGestion.Enregistrement.COULEUR)
 
         txt_Lib_Unite_Oeuvre.BoxText = String.Empty
 
@@ -843,8 +843,8 @@ Public Class frmDetailRessource
                                 claAppGestTache.Imposer_Duree_Reglage_Prevue = True
                                 claAppGestTache.Imposer_Duree_Passage_Prevue = True
                                 claAppGestTache.Enregistrement.SUP_A_CONTROLER = 1
-                                If Not (listeTachesImaginaire.Contains(CInt(claAppGestTache.Identifiant))) Then
-                                    listeTachesImaginaire.Add(CInt(claAppGestTache.Identifiant))
+                                If Not (listeTachesImaginaire.Contains(claAppGestTache.Identifiant)) Then
+                                    listeTachesImaginaire.Add(claAppGestTache.Identifiant)
                                 End If
 
                             End If
