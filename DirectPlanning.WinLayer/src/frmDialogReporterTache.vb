@@ -74,7 +74,7 @@ Public Class frmDialogReporterTache
     ''' <param name="p_TypeReport">Un type de report.</param>
     Public Sub Formulaire_Configurer(ByVal p_TypeReport As eTypeReport)
         ' Affecte une valeur par défaut à la zone de report.
-        txt_Report.Value = CType(0, Integer)
+        txt_Report.Value = 0
         ' Sélection de l'item contenant le type de Report.
         cboChoixUnite.SelectedValue = CInt(p_TypeReport)
         '

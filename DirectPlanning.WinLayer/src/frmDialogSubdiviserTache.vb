@@ -143,9 +143,9 @@ Public Class frmDialogSubdiviserTache
     ''' the block after the Select hides them whatever the mode, so it must stay after it.
     ''' </summary>
     Private Sub Formulaire_Agencer()
-        Me.ctl_Tache_Originale.BackColor = Color.FromArgb(CType(&HFFADD8E6, Integer))
-        Me.ctl_Tache_Initiale.BackColor = Color.FromArgb(CType(&HFFADD8E6, Integer))
-        Me.ctl_Tache_Finale.BackColor = Color.FromArgb(CType(&HFFADD8E6, Integer))
+        Me.ctl_Tache_Originale.BackColor = Color.FromArgb(&HFFADD8E6)
+        Me.ctl_Tache_Initiale.BackColor = Color.FromArgb(&HFFADD8E6)
+        Me.ctl_Tache_Finale.BackColor = Color.FromArgb(&HFFADD8E6)
 
         Me.ctl_Tache_Originale.ReadOnly = True
 
