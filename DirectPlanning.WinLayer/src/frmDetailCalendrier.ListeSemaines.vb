@@ -209,7 +209,7 @@ Partial Public Class frmDetailCalendrier
         Me._blnSplitter_Droite = Not Me._blnSplitter_Droite
         If Me._blnSplitter_Droite = True Then
             'splitter place sur la droite 
-            Me.Splitter1.SplitPosition = CInt(Me.Width - Me.Splitter1.MinExtra)
+            Me.Splitter1.SplitPosition = Me.Width - Me.Splitter1.MinExtra
             'On met a jour le bouton du ribbon 
             Me.btn_ModeListe.Enabled = False
             Me.btn_ModeSaisie.Enabled = True

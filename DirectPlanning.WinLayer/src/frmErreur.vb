@@ -172,8 +172,8 @@ Public Class frmErreur
         ' Buttons are right-aligned: btn_Abort sits 30 px from the right edge and btn_OK 15 px to
         ' its left. With a width of 436 and buttons of 160, the lefts are 246 and 71, and both
         ' tops are 170 - 40 - 24 = 106.
-        Me.btn_Abort.Left = CInt(Me.Width - 30 - btn_Abort.Width)
-        Me.btn_OK.Left = CInt(Me.btn_Abort.Left - 15 - btn_OK.Width)
+        Me.btn_Abort.Left = Me.Width - 30 - btn_Abort.Width
+        Me.btn_OK.Left = Me.btn_Abort.Left - 15 - btn_OK.Width
 
         Me.btn_Abort.Top = Me.Height - 40 - btn_Abort.Height
         Me.btn_OK.Top = Me.Height - 40 - btn_OK.Height
