@@ -58,8 +58,8 @@ Partial Public Class frmDetailListeParametrable
                             Flag_Sep = True
                         End If
                         '--- Titre du menu
-                        If reader.TYPE_MARQUEUR = 1 Then
-                            ' Type 1 markers keep their label as it is; every other type gets an
+                        If reader.TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple Then
+                            ' Simple markers keep their label as it is; every other type gets an
                             ' ellipsis appended.
                             _tab_pop_Tache_Marqueur(i).Text = reader.LABEL_MARQUEUR
                         Else

@@ -513,7 +513,7 @@ Public Class frmDetailMarqueur
         Dim intNumEtat As Integer
         Dim intRetard As Integer
 
-        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = 1 Then
+        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple Then
             Exit Sub
         End If
 
@@ -823,7 +823,7 @@ Public Class frmDetailMarqueur
 
 
         'Gestion de l'affichage du libellé si un état est présent
-        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = 1 Then
+        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple Then
             Me.lin_Etat.Visible = False
         Else
             Me.lin_Etat.Visible = True
@@ -904,7 +904,7 @@ Public Class frmDetailMarqueur
         Dim intNumEtat As Integer
 
         ' Si un seul état alors retourne le NumEtat du seul état
-        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = 1 Then
+        If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple Then
             Return 1
         End If
 
@@ -1190,7 +1190,7 @@ Public Class frmDetailMarqueur
         Else
             Dim oCoul As claCouleur
 
-            If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = 1 Then
+            If Me._oclaConfigMarqueur.Enregistrement.TYPE_MARQUEUR = eTypeMarqueur.marqueur_simple Then
                 oCoul = New claCouleur _
                     (Me._oclaConfigMarqueur.Enregistrement.COULEUR_SIMPLE)
                 brSurface = oCoul.GetBrush(Me._oclaConfigMarqueur.Enregistrement.MOTIF_SIMPLE)
