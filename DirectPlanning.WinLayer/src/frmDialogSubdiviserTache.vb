@@ -391,7 +391,7 @@ Public Class frmDialogSubdiviserTache
 
         Dim oHistorique As claAppHistorique
         ' Series split: every outgoing link of the original moves to sub-task 2, keeping its
-        ' destination, type and duration, and a type 1 link chains the original to sub-task 2.
+        ' destination, type and duration, and a FIN_DEBUT link chains the original to sub-task 2.
         ' Each move is recorded as a deletion plus a creation, both in the history and in
         ' ColModifLiens.
         If rdo_Machine_Identique.Checked Then
@@ -446,7 +446,7 @@ Public Class frmDialogSubdiviserTache
             _oClasseGestion.LiensSortants(True)
 
             Dim oLienSerie As New claAppGestionLien(_oBag, _oPlanning)
-            If oLienSerie.Ajouter(_oClasseGestion.Identifiant, _oClasseGestionFinale.Identifiant, 1) Then
+            If oLienSerie.Ajouter(_oClasseGestion.Identifiant, _oClasseGestionFinale.Identifiant, eTypeLien.FIN_DEBUT) Then
                 oHistorique = New claAppHistorique
                 oHistorique.Initialiser(eTypeActionModification.Creation, eTypeElementModification.Lien, oLienSerie.Enregistrement)
                 _oPlanning.Historique.Ajouter_Element(oHistorique)
