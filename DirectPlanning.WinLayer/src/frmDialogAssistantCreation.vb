@@ -200,10 +200,10 @@ Public Class frmDialogAssistantCreation
     End Function
     Private Sub f_Affiche_Panel_Etape(ByVal p_intEtape As Integer)
 
-        If _intEtapeCourante > 0 And _intEtapeCourante <= 5 Then
+        If _intEtapeCourante > 0 And _intEtapeCourante <= _ctEtapeMaximum Then
             _tabPanelEtape(_intEtapeCourante - 1).Visible = False
         End If
-        If p_intEtape > 0 And p_intEtape <= 5 Then
+        If p_intEtape > 0 And p_intEtape <= _ctEtapeMaximum Then
             _tabPanelEtape(p_intEtape - 1).Visible = True
         End If
 
@@ -255,7 +255,7 @@ Public Class frmDialogAssistantCreation
         Else
             btnPrecedent.Visible = True
         End If
-        If p_intEtape = 5 Then
+        If p_intEtape = _ctEtapeMaximum Then
             btnSuivant.Visible = False
             btnAnnuler.Focus()
             btnAnnuler.Text = _obag.Local.GetText(My.Resources.ID_RES, "_#1058", "Terminer")

@@ -346,7 +346,7 @@ Public Class frmDialogAssistantOuvrir
             btnPrecedent.Visible = True
         End If
         'Modification du texte si l'on est à l'étape 7
-        If p_intEtape = 7 Then
+        If p_intEtape = _ctEtapeMaximum Then
             ' At step 7 only Annuler remains, renamed Terminer; btnAnnuler_Click returns OK at
             ' this step.
             btnSuivant.Visible = False
