@@ -156,7 +156,7 @@ Partial Public Class frmDetailListeParametrable
         ' An empty field name counts as success and touches no slot.
         If String.IsNullOrEmpty(p_FieldName) Then Return True
         '---- rechercher si le champ est déjà positionné sur un slot de filtre
-        For I As Integer = 0 To 9
+        For I As Integer = 0 To _ctMaxFiltres
             ' Only the value is replaced, so the slot keeps its label and column type. The
             ' previous value goes back through p_Old_Filter.
             If Not String.IsNullOrEmpty(_tab_txt_Filtre(I).Tag) AndAlso _tab_txt_Filtre(I).Tag = p_FieldName Then
@@ -169,7 +169,7 @@ Partial Public Class frmDetailListeParametrable
 
         If flag_do_filterautomaticallysetting = False Then '---- Si l'attribut n'est pas déjà affecté à un filtre, tenter une affectation automatique
             '---- rechercher un slot libre pour affecter le champ dans ce filtre
-            For I As Integer = 0 To 9
+            For I As Integer = 0 To _ctMaxFiltres
                 If String.IsNullOrEmpty(_tab_txt_Filtre(I).Tag) Then
                     Filtres_Remplir_TextBox(I, p_FieldName, p_New_Filter)
                     flag_do_filterautomaticallysetting = True
@@ -397,7 +397,7 @@ Partial Public Class frmDetailListeParametrable
         Dim dr_champ As dsListeConfig.dtListeChampRow
         Dim ret As Boolean = True
 
-        For I As Integer = 0 To 9
+        For I As Integer = 0 To _ctMaxFiltres
             ' A slot with a field but no value adds no criterion.
             If Not String.IsNullOrEmpty(_tab_txt_Filtre(I).Tag) AndAlso Not String.IsNullOrEmpty(_tab_txt_Filtre(I).BoxText) Then
                 dr_champ = _dt_ChampRef.FindByFieldName(_tab_txt_Filtre(I).Tag.ToString)

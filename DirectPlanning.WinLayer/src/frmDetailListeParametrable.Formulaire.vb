@@ -23,7 +23,7 @@ Partial Public Class frmDetailListeParametrable
     Private _tab_txt_Sort(2) As CalreVo.Controls.VSTextBox
     Private _tab_rad_SortAsc(2) As System.Windows.Forms.RadioButton
     Private _tab_rad_SortDesc(2) As System.Windows.Forms.RadioButton
-    Private _tab_txt_Filtre(9) As CalreVo.Controls.VSFilterTextBox
+    Private _tab_txt_Filtre(_ctMaxFiltres) As CalreVo.Controls.VSFilterTextBox
 
     Private _tab_pop_Tache_Marqueur(9) As System.Windows.Forms.ToolStripMenuItem
 

@@ -295,7 +295,7 @@ Partial Public Class frmDetailListeParametrable
         Dim oFiltre As claXMLListeParamFiltre
         ' There are ten filter slots. A slot is saved only when its Tag holds a field name,
         ' even if its text is empty.
-        For i As Integer = 0 To 9
+        For i As Integer = 0 To _ctMaxFiltres
             If Not String.IsNullOrEmpty(CStr(Me._tab_txt_Filtre(i).Tag)) Then
                 oFiltre = New claXMLListeParamFiltre
                 oFiltre.FieldName = CStr(Me._tab_txt_Filtre(i).Tag)
@@ -593,7 +593,7 @@ Partial Public Class frmDetailListeParametrable
     ''' </summary>
     Private Sub Selection_Positionner_Filtres(ByRef p_Tableau_Filtres As List(Of claXMLListeParamFiltre))
         ' Effacer les zones de filtre
-        For i As Integer = 0 To 9
+        For i As Integer = 0 To _ctMaxFiltres
             ' An empty Tag marks the slot as free, which is what the save tests before writing
             ' a filter.
             Me._tab_txt_Filtre(i).Tag = ""
