@@ -367,7 +367,7 @@ Partial Public Class frmDetailModeAffichage
         Lignes_Ajouter_1_Noeud("", cod_parent, _oLocal.GetText(CInt(My.Resources.ID_RES), "_#1542", "Marqueurs"))
         Dim index_marqueur As Short
         ' Marker slots 1 to 10 are loaded one at a time into the same configuration object.
-        For index_marqueur = 1 To 10
+        For index_marqueur = 1 To cst_PAGE_MARQUEUR_NB_MARQUEUR_MAX
             ' Reset for each slot, so one marker's parameters never decide whether the next one is
             ' listed.
             Dim existe As Boolean = False
