@@ -283,7 +283,7 @@ Partial Public Class frmDetailModeAffichage
 
         _ModeSaisie = eModeSaisie.Duplication
 
-        If p_IdAffichage = 1 Then
+        If p_IdAffichage = eTypeDefaultModeAffichage.eAffichageDefaut Then
             txt_Couleur_Inactivite.BoxRoBackColor = Color.FromArgb(170, 170, 255)
         End If
 

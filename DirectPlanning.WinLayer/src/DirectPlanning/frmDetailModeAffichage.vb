@@ -150,10 +150,10 @@ Namespace Global.DirectPlanning
                 ' below.
                 _AppModeAffichage = New claAppModeAffichage(_oBag, _oPlanning)
 
-                ' A new display mode starts as a copy of the mode with identifier 1, then has its
+                ' A new display mode starts as a copy of the standard mode, then has its
                 ' name cleared so the user must enter one.
                 If p_Mode = eModeSaisie.eModeAjout Then
-                    Formulaire_Saisie_Dupliquer(1)
+                    Formulaire_Saisie_Dupliquer(eTypeDefaultModeAffichage.eAffichageDefaut)
                     txt_Lib.BoxText = String.Empty
                     Me.Text = _oBag.Local.GetText(My.Resources.ID_RES, "_#0160", "Création : %1 ", _
                                                      _oBag.Local.GetText(My.Resources.ID_RES, "_#1727", "Mode d'affichage"))
