@@ -670,7 +670,7 @@ Public Class frmDialogAssistantCreation
         pSysUser.PRIVILEGES = 31
         pSysUser.NIVEAU_ACCES_PLANNING = 4
         pSysUser.EMAIL = ""
-        pSysUser.ID_MODE_AFFICHAGE_DEFAUT = 1
+        pSysUser.ID_MODE_AFFICHAGE_DEFAUT = eTypeDefaultModeAffichage.eAffichageDefaut
 
         If oClaCryptage.EncrypteChaine(txt_Definir_Pwd.BoxText) Then
             pSysUser.PASSWORD = oClaCryptage.ChaineEncryptee

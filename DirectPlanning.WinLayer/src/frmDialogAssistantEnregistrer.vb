@@ -1029,11 +1029,11 @@ Public Class frmDialogAssistantEnregistrer
         Return True
     End Function
     Private Function f_Creer_Mode_Affichage_Defaut() As Boolean
-        Dim dtMod As dsModeAffichage0.MODE_AFFICHAGERow = _oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(1)
+        Dim dtMod As dsModeAffichage0.MODE_AFFICHAGERow = _oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(eTypeDefaultModeAffichage.eAffichageDefaut)
         If Not dtMod Is Nothing Then Return True
         dtMod = _oPlanning.dsModeAffichage.MODE_AFFICHAGE.InitNewRow
         With dtMod
-            .ID_MODE_AFFICHAGE = 1
+            .ID_MODE_AFFICHAGE = eTypeDefaultModeAffichage.eAffichageDefaut
             .LIB_MODE_AFFICHAGE = _obag.Local.GetText(My.Resources.ID_RES, "_#1950",  "Défaut") 
             .NB_LIGNE_PAR_TACHE = 3
             .NUM_ECHELLE_TEMPS = 1

@@ -89,7 +89,7 @@ Public Class frmDialogAssitantSelectionModeAfficheDefaut
             cbo_Item = New cboItem(oModeAffichage.LIB_MODE_AFFICHAGE, oModeAffichage.ID_MODE_AFFICHAGE)
             i = cbo_Affichages.Items.Add(cbo_Item)
             'On séléctionne le mode d'affichage par defaut
-            If oModeAffichage.ID_MODE_AFFICHAGE = 1 Then
+            If oModeAffichage.ID_MODE_AFFICHAGE = eTypeDefaultModeAffichage.eAffichageDefaut Then
                 cbo_Affichages.SelectedIndex = i
             End If
         Next
