@@ -668,7 +668,7 @@ Public Class frmDialogAssistantCreation
         ' typed at either end are part of the stored password.
         pSysUser.PASSWORD = txt_Definir_Pwd.BoxText.Trim
         pSysUser.PRIVILEGES = 31
-        pSysUser.NIVEAU_ACCES_PLANNING = 4
+        pSysUser.NIVEAU_ACCES_PLANNING = eNiveauAccesUtilisateur.AdministrateurSysteme
         pSysUser.EMAIL = ""
         pSysUser.ID_MODE_AFFICHAGE_DEFAUT = eTypeDefaultModeAffichage.eAffichageDefaut
 
