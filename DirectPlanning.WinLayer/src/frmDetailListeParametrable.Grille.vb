@@ -333,11 +333,11 @@ Partial Public Class frmDetailListeParametrable
             .ColumnType = Convert_IdStyle_to_ColumnType(p_Row.id_Style)
 
             Select Case p_Row.id_Style
-                Case 1
+                Case eSchemaStyleChampListe.SmallDateTime
                     .Format = "dd/MM/yyyy"
                     .MinDate = #12/31/1899#
                     .ExportFormat = _Format_Date_Tableur
-                Case 2
+                Case eSchemaStyleChampListe.Seconde
                     .Format = "dd/MM/yyyy HH:mm"
                     .MinDate = #12/31/1899#
                     .ExportFormat = _Format_Date_Tableur & " HH:mm"
