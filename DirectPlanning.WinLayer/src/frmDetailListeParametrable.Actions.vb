@@ -669,8 +669,8 @@ Partial Public Class frmDetailListeParametrable
         'MODIFS : 	
         '	Date :    Auteur :  Raison : 
         '------------------------------------------------------------------
-        If _Id_Tableur = 1 Then
-            ' _Id_Tableur 1 exports in OpenOffice format; any other value uses Excel.
+        If _Id_Tableur = eTypeTableurExport.OpenOffice Then
+            ' The OpenOffice setting exports in OpenOffice format; any other value uses Excel.
             _oBag.Progression.Titre = _oLocal.GetText(My.Resources.ID_RES, "_#1673", _
                         "Export %1 de la liste", "OpenOffice")
         Else
@@ -701,7 +701,7 @@ Partial Public Class frmDetailListeParametrable
 
         ' The list name is set as the grid caption before the export call.
         Me.gri_Liste.CaptionText = Me.txt_Nom_liste.BoxText     '--- Assigner un label a la grille
-        If _Id_Tableur = 1 Then
+        If _Id_Tableur = eTypeTableurExport.OpenOffice Then
             gri_Liste.ExportOpenOffice()
         Else
             gri_Liste.ExportExcel()

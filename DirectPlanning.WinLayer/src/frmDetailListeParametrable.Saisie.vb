@@ -201,7 +201,7 @@ Partial Public Class frmDetailListeParametrable
         ' and the date format is read to match.
         oExportItem = btn_ts_Actions_Export.DropDownItems(0)
         Select Case _Id_Tableur
-            Case 1
+            Case eTypeTableurExport.OpenOffice
                 _Format_Date_Tableur = CType(_oBag.UserGlobalSettings.Get_Valeur(eUserGlobalSettings.Export_Format_Date_Oo), String)
                 oExportItem.Text = _oLocal.GetText(My.Resources.ID_RES, "_#1648", "Export %1", "OpenOffice")
                 oExportItem.ToolTipText = _oBag.Local.GetText(My.Resources.ID_RES, "_#1648", "Export %1", "OpenOffice")
