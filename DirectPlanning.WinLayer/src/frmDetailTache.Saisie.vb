@@ -115,8 +115,7 @@ Partial Public Class frmDetailTache
             ClasseGestion.Methode_Calcul_Duree_Restante = 1
         End If
 
-        ' 1 is MsgBoxResult.Ok.
-        Return 1
+        Return Microsoft.VisualBasic.MsgBoxResult.Ok
     End Function
 
     Protected Overrides Function Formulaire_Saisie_Valider(ByRef p_strMessage As String) As Boolean
