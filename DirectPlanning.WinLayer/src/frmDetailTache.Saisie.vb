@@ -112,7 +112,7 @@ Partial Public Class frmDetailTache
         ClasseGestion.Num_Alerte_Cycle = 0
 
         If _oPlanning.Type_Planning = eTypePlanning.PlanningJalon Then
-            ClasseGestion.Methode_Calcul_Duree_Restante = 1
+            ClasseGestion.Methode_Calcul_Duree_Restante = eMeth_Calcul_Restant.DureeRealiseePourcent
         End If
 
         Return Microsoft.VisualBasic.MsgBoxResult.Ok
