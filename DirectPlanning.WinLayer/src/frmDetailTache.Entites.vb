@@ -484,8 +484,8 @@ Partial Public Class frmDetailTache
         ' Only pickers with a lower entity number can filter this one. Tag 0 is the task picker
         ' and is skipped.
         If objPicker.Tag < CType(sender, VsCodeLibellePicker).Tag AndAlso objPicker.Tag <> 0 Then
-          If oClassGestionConfigEntite.Charger(CType(objPicker, VsCodeLibellePicker).Tag) AndAlso _
-            oClasseGestionConfigLiaison.get_Liaison_Active(CType(objPicker, VsCodeLibellePicker).Tag) Then
+          If oClassGestionConfigEntite.Charger(objPicker.Tag) AndAlso _
+            oClasseGestionConfigLiaison.get_Liaison_Active(objPicker.Tag) Then
             ' Filters on the COD_ENTITE_LIEE_n and SUP_LIB_ENTITE_n columns for linked entity n,
             ' using the code and label currently shown in that picker.
             objPickerFils.Ajoute_Filtre_Code_Libelle(objPicker.Tag, objPicker.Label_Texte, _
