@@ -280,7 +280,7 @@ Creer:
     ''' This handler fires once per created node, and only the last one does the batch cleanup.
     ''' </summary>
     Private Sub obj_gantt_VcNodeCreated(ByVal sender As Object, ByVal e As NETRONIC.XGantt.VcNodeCreatedEventArgs) Handles obj_gantt.VcNodeCreated
-        Dim MaVariable As Integer
+        Dim i_IdTache As Integer
         _NodeCreating_cptNode2 += 1
         If e.IsLast Then
             _NodeCurr = Nothing
@@ -291,9 +291,9 @@ Creer:
 
             ' The added tasks are re-marked after everything has been deselected, so the selection
             ' ends up being exactly the new tasks.
-            For Each MaVariable In _tabTacheAjoutee
-                obj_gantt.GetNodeByID(MaVariable).Marked = True
-            Next MaVariable
+            For Each i_IdTache In _tabTacheAjoutee
+                obj_gantt.GetNodeByID(i_IdTache).Marked = True
+            Next i_IdTache
 
             'Patch: correction mantis #98 : 
             If _tabTacheAjoutee.Count > 0 Then
