@@ -52,27 +52,27 @@ Public Class VsDataGridViewListeCell
         '------
         '------ Positionnement de la cellule en cours de positionnement
         '------
-        Dim myTextBox As VsDataGridViewListeEditingControl = TryCast(Me.DataGridView.EditingControl, VsDataGridViewListeEditingControl)
+        Dim ctlListe As VsDataGridViewListeEditingControl = TryCast(Me.DataGridView.EditingControl, VsDataGridViewListeEditingControl)
 
         '----- Mise à Jour de la liste
-        myTextBox.Initialise = True
+        ctlListe.Initialise = True
 
         '----- Gestion de sélection 
-        myTextBox.ValueMember = "Code"
+        ctlListe.ValueMember = "Code"
         ' These names must match the property names of the list entries.
-        myTextBox.DisplayMember = "Libelle"
+        ctlListe.DisplayMember = "Libelle"
         ' The list is rebuilt at every edit start, so changes to OwningColumn.List show at the
         ' next edit. Clearing first keeps entries from being added twice.
-        myTextBox.Items.Clear()
+        ctlListe.Items.Clear()
         For Each _Item As Object In Me.OwningColumn.List
-            Dim _Index As Integer = myTextBox.Items.Add(_Item)
+            Dim _Index As Integer = ctlListe.Items.Add(_Item)
             ' If several entries share the code, the last match stays selected. With no match,
             ' nothing is selected.
             If Convert.ToString(Me.Value) = Convert.ToString(_Item.Code) Then
-                myTextBox.SelectedIndex = _Index
+                ctlListe.SelectedIndex = _Index
             End If
         Next
-        myTextBox.Initialise = False
+        ctlListe.Initialise = False
     End Sub
 
     ''' <summary>
@@ -105,10 +105,10 @@ Public Class VsDataGridViewListeCell
     ''' <remarks>Utiliser l'objet renvoyé par le contrôle afin de connaitre la valeur.</remarks>
     Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
 
-        Dim myTextBox As VsDataGridViewListeEditingControl = TryCast(Me.DataGridView.EditingControl, VsDataGridViewListeEditingControl)
+        Dim ctlListe As VsDataGridViewListeEditingControl = TryCast(Me.DataGridView.EditingControl, VsDataGridViewListeEditingControl)
         ' The saved value comes from the editing control's selection. formattedValue is not read.
-        If Not myTextBox.SelectedItem Is Nothing Then
-            Return myTextBox.SelectedItem.Code
+        If Not ctlListe.SelectedItem Is Nothing Then
+            Return ctlListe.SelectedItem.Code
 
         End If
         ' With no selection, an Int32 or Int64 column gets -1 and every other type gets an empty
