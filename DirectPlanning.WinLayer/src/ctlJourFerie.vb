@@ -62,9 +62,9 @@ Public Class ctlJourFerie
             Return False
         End If
 
-        ' The picker's lower bound counts as no date entered. Once Annee is set, that bound is 1
-        ' January of that year.
-        If dte_Jour.BoxDate = dte_Jour.MinDate Then
+        ' An empty picker means no date entered. 1 January of Annee, the picker's lower bound, is a
+        ' date like any other.
+        If dte_Jour.IsNullDate Then
             Return False
         End If
 

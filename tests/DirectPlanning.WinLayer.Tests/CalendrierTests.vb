@@ -306,6 +306,19 @@ Public Class CalendrierTests
     End Sub
 
     <Fact>
+    Public Sub J57_Jour_Ferie_Du_1er_Janvier_Valable()
+        ' Un jour férié de 2026 nommé : refusé sans date, accepté le 1er janvier
+        Using l_oJour As New ctlJourFerie
+            l_oJour.Annee = 2026
+            f_Membre(Of VSTextBox)(l_oJour, "txt_Libelle").BoxText = "Jour de l'an"
+            Assert.False(l_oJour.Validate())
+            f_Saisir_Date(f_Membre(Of VSDateTimeBox)(l_oJour, "dte_Jour"), New Date(2026, 1, 1))
+            Assert.True(l_oJour.Validate())
+            Assert.Equal(New Date(2026, 1, 1), l_oJour.Date)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J58_Vue_Annuelle_Des_Semaines_Types_Par_Machine()
         Dim l_tabLignes As Object()() = Nothing
 
