@@ -237,7 +237,10 @@ Public Class ctlDetailTacheNavigation
 
         ' Si l'identifant est correct - Génération de l'événement déplacement
         If lngIdTache <> -1 Then
-            RaiseEvent Deplacement(Me, New DeplacementEventArgs(p_Type, p_Destination, lngIdTache, blnCancel))
+            Dim l_oArgs As New DeplacementEventArgs(p_Type, p_Destination, lngIdTache, blnCancel)
+            RaiseEvent Deplacement(Me, l_oArgs)
+            ' Un gestionnaire peut annuler le déplacement par l'argument
+            blnCancel = l_oArgs._eCancel
         Else
             blnCancel = True
         End If

@@ -249,6 +249,31 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J25_Detail_Tache_Suivante_Apres_Annulation()
+        ' Fiche de la tâche 1 modifiée, vers la tâche suivante de la gamme : l'enregistrement
+        ' annulé garde la tâche 1, puis refusé mène à la tâche 2
+        Dim l_colReponses As New Queue(Of String)({"Cancel", "No"})
+        Dim l_colAffichees As New List(Of Integer)
+        f_Selectionner(1)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Detail_Tache"),
+                   Sub(f)
+                       If TypeOf f Is frmDetailTache Then
+                           f_Saisir(f_Membre(Of Control)(f_Membre(Of Object)(f, "_ctlDetailTache"), "txt_NomTache"), "Arbre A12 - reprise")
+                           For l_intClic As Integer = 1 To 2
+                               f_Membre(Of Button)(f_Membre(Of Object)(f, "CtlDetailTacheNavigation1"), "btn_Gam_Suivant").PerformClick()
+                               l_colAffichees.Add(CType(f, frmDetailTache).ClasseGestion.Identifiant)
+                           Next
+                           f_Membre(Of Button)(f, "btn_Annuler").PerformClick()
+                       Else
+                           f_Repondre_Message(f, l_colReponses.Dequeue())
+                       End If
+                   End Sub)
+        Assert.Empty(_colErreurs)
+        Assert.Equal({1, 2}, l_colAffichees)
+        Assert.NotEqual("Arbre A12 - reprise", f_Tache(1).LIB_TACHE)
+    End Sub
+
+    <Fact>
     Public Sub J26_Copier_Couper_Coller()
         ' Tout copié et collé : une copie de chaque tâche, et les liens entre les copies
         _frmGantt.Action_SelectionnerTout(True)
