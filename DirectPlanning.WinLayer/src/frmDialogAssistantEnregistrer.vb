@@ -867,6 +867,7 @@ Public Class frmDialogAssistantEnregistrer
             If Not _oScript.Creation_Structure(False) Then
                 MessageBox.Show(Me, _obag.Local.GetText(My.Resources.ID_RES, "_#1944",  "Erreur lors de la création de la structure de la base")  & System.Environment.NewLine & _
                     _oScript.LastError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                oBaseMaster.Close()
                 Return False
 
             End If
@@ -886,6 +887,7 @@ Public Class frmDialogAssistantEnregistrer
             End If
             Me.prg_Database.Value = 3
             System.Threading.Thread.Sleep(500)
+            oBaseMaster.Close()
 
             Return True
 
