@@ -213,6 +213,7 @@ Partial Public Class frmDetailCalendrier
                                         If Not l_ClasseJour.GetPlageHoraire(eFaction.Tous) = String.Empty Then
                                             l_lblJourType = DirectCast(Panel_Droite.Controls("lbl_Plage" & i - 1 & "_" & eFaction.Tous), Label)
                                             l_lblJourType.Text = l_ClasseJour.GetPlageHoraire(eFaction.Tous)
+                                            l_lblJourType.Visible = True
                                             If l_blnProvenance_Semaine_Spec Then l_lblJourType.BackColor = Color.FromArgb(255, 230, 230)
                                             DirectCast(Panel_Droite.Controls("lbl_Plage" & i - 1 & "_" & eFaction.Changement1), Label).Visible = False
                                             DirectCast(Panel_Droite.Controls("lbl_Plage" & i - 1 & "_" & eFaction.Changement2), Label).Visible = False

@@ -162,6 +162,40 @@ Public Class CalendrierTests
     End Sub
 
     <Fact>
+    Public Sub J52_Horaire_Exceptionnel_Montre_Sa_Plage()
+        ' Le lundi 5 janvier de TOUR1 en horaire exceptionnel sur le jour type TRAVAIL (de 8 h à
+        ' 17 h), vu dans le détail de son calendrier
+        With Planning.dsCalendrier
+            Dim l_oExcept As dsCalendrier.SEMAINE_TYPERow = .SEMAINE_TYPE.NewSEMAINE_TYPERow
+            l_oExcept.ItemArray = .SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE("STANDARD").ItemArray
+            l_oExcept.COD_SEMAINE_TYPE = "EXCEPT"
+            l_oExcept.J1_COD_JOUR_TYPE = "TRAVAIL"
+            l_oExcept.FLAG_J1_JOUR_TYPE_ACTIF = False
+            l_oExcept.FLAG_J1_HORAIRE_EXCEPTIONNEL_ACTIF = True
+            .SEMAINE_TYPE.AddSEMAINE_TYPERow(l_oExcept)
+            Dim l_oSemaine As dsCalendrier.CALENDRIER_SEMAINERow = .CALENDRIER_SEMAINE.FindByCOD_CALENDRIERDATE_DEBUT_SEMAINE("TOUR1", LUNDI)
+            If l_oSemaine Is Nothing Then
+                l_oSemaine = .CALENDRIER_SEMAINE.NewCALENDRIER_SEMAINERow
+                l_oSemaine.COD_CALENDRIER = "TOUR1"
+                l_oSemaine.DATE_DEBUT_SEMAINE = LUNDI
+                l_oSemaine.FLAG_SEMAINE_TYPE_HEBDO_ACTIVE = False
+                .CALENDRIER_SEMAINE.AddCALENDRIER_SEMAINERow(l_oSemaine)
+            End If
+            l_oSemaine.COD_SEMAINE_EXCEPTIONNELLE = "EXCEPT"
+            l_oSemaine.FLAG_SEMAINE_EXCEPTIONNELLE_ACTIVE = True
+        End With
+        Using l_oForm As New frmDetailCalendrier(_oBag, Planning, Nothing)
+            Assert.True(l_oForm.Formulaire_Configurer(eModeSaisie.Consultation, "TOUR1", LUNDI.AddHours(10)))
+            l_oForm.Show()
+            Application.DoEvents()
+            Dim l_oPanneau As Control = f_Membre(Of Control)(l_oForm, "Panel_Droite")
+            ' La plage de journée du lundi est montrée
+            Assert.Equal("08:00-17:00", l_oPanneau.Controls("lbl_Plage0_0").Text)
+            Assert.True(l_oPanneau.Controls("lbl_Plage0_0").Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J53_Calendrier_De_L_Echelle_Condensee()
         Dim l_dteSamedi As Date = LUNDI.AddDays(5).AddHours(10)
         Assert.True(f_Travaille(claAppChronoDP.CALENDRIER_BASE, l_dteSamedi))
