@@ -46,13 +46,13 @@ namespace obvalio.vsordo3
             {
                 critereMax = new double[p_nbCriteres];
                 critereMin = new double[p_nbCriteres];
-            }
-            // Every new instance resets the shared bounds, so cloning a solution also discards the
-            // bounds accumulated so far.
-            for (int i = 0; i < p_nbCriteres; i++)
-            {
-                critereMax[i] = double.NegativeInfinity;
-                critereMin[i] = double.PositiveInfinity;
+                // The bounds start empty here; later instances, clones among them, keep the bounds
+                // accumulated so far, which each search run resets (resetBornes).
+                for (int i = 0; i < p_nbCriteres; i++)
+                {
+                    critereMax[i] = double.NegativeInfinity;
+                    critereMin[i] = double.PositiveInfinity;
+                }
             }
         }
 

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Xunit
 Imports obvalio.vsordo3
 
@@ -106,6 +107,16 @@ Public Class OrdonnancementTests
             intFin += FENETRE_FIN - FENETRE_DEBUT
         End If
         Return intFin
+    End Function
+
+    ''' <summary>The sub-problems as loaded; the workshop keeps them to itself.</summary>
+    Private Function f_sousProblemes(ByVal p_oAtelier As cla_workshopFlexible) As cla_fjssp()
+        Return CType(GetType(cla_workshopFlexible).GetField("sousProblemes", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(p_oAtelier), cla_fjssp())
+    End Function
+
+    ''' <summary>A bound shared by every solution: critereMax or critereMin.</summary>
+    Private Function f_borne(ByVal p_strNom As String) As Double()
+        Return CType(GetType(cla_fjssp).GetField(p_strNom, BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), Double())
     End Function
 
 #End Region
@@ -238,6 +249,18 @@ Public Class OrdonnancementTests
         oAtelier.finaliserOrdonnancement()
         f_verifierSolutions(oAtelier, False)
         Assert.Equal(1, Enumerable.Range(0, oAtelier.getNbPareto()).Count(Function(n) oAtelier.isSolutionInitiale(n)))
+    End Sub
+
+    <Fact>
+    Public Sub cloner_une_solution_garde_les_bornes_des_criteres()
+        Dim oSolution As cla_fjssp = f_sousProblemes(f_chargerAtelier())(0)
+        cla_fjssp.resetBornes()
+        Assert.Equal(0, oSolution.calculerResultat(True))
+
+        ' The search clones solutions all along; the bounds still hold the one solution evaluated.
+        oSolution.clone()
+        Assert.Equal(CDbl(oSolution.getCmax()), f_borne("critereMax")(0))
+        Assert.Equal(CDbl(oSolution.getCmax()), f_borne("critereMin")(0))
     End Sub
 
     <Fact>
