@@ -904,14 +904,18 @@ namespace obvalio.vsordo3
             ope = ListeOperations[p_numOpe];
             for (int i = 0; i < ope.getNbSuccesseur(); i++)
             {
+                if (opeVisite[ope.succ[i]])
+                    continue;
                 toutesOpeSucc[k] = ope.succ[i];
                 k++;
+                opeVisite[ope.succ[i]] = true;
             }
 
-            if (ope.numSuivantMachine != -1)
+            if (ope.numSuivantMachine != -1 && !opeVisite[ope.numSuivantMachine])
             {
                 toutesOpeSucc[k] = ope.numSuivantMachine;
                 k++;
+                opeVisite[ope.numSuivantMachine] = true;
             }
 
             while (k > 0)

@@ -264,6 +264,29 @@ Public Class OrdonnancementTests
     End Sub
 
     <Fact>
+    Public Sub estDansCycle_parcourt_un_graphe_dense_sans_deborder()
+        ' Six operations, each alone on its machine: 0 precedes 1 to 4, and 4 precedes 1, 2, 3
+        ' and 5; no cycle.
+        Dim oAtelier As New cla_workshopFlexible()
+        For i As Integer = 0 To 5
+            oAtelier.ajouterMachine("M" & i)
+        Next
+        For i As Integer = 0 To 5
+            oAtelier.ajouterOperation(i, {2}, {"M" & i}, "M" & i, 0, False, 0, False, 0, New String(19) {})
+            oAtelier.ajouterSequence(i, "M" & i, 0)
+        Next
+        For Each i As Integer In {1, 2, 3, 4}
+            oAtelier.ajouterLien(0, i, 0)
+        Next
+        For Each i As Integer In {1, 2, 3, 5}
+            oAtelier.ajouterLien(4, i, 0)
+        Next
+        oAtelier.finirChargement()
+
+        Assert.False(f_sousProblemes(oAtelier)(0).estDansCycle(0))
+    End Sub
+
+    <Fact>
     Public Sub un_nom_de_machine_inconnu_leve_cla_ordoException_machine_inconnue()
         Dim oAtelier As New cla_workshopFlexible()
         oAtelier.ajouterMachine("M1")
