@@ -92,6 +92,15 @@ namespace obvalio.vsordo3
             }
 
             machine.id = listeMachines.Length - 1;
+            // A link matrix already built by an operation gets a row and a column for the new
+            // machine.
+            if (liensMachines != null)
+            {
+                Array.Resize(ref liensMachines, listeMachines.Length);
+                for (int i = 0; i < listeMachines.Length; i++)
+                    Array.Resize(ref liensMachines[i], listeMachines.Length);
+                liensMachines[machine.id][machine.id] = true;
+            }
             return listeMachines.Length - 1;
         }
 
@@ -497,8 +506,8 @@ namespace obvalio.vsordo3
             int i;
             int j;
 
-            // The matrix is sized to the machines known at the first link. Machines added
-            // afterwards have no row in it.
+            // The matrix is sized to the machines known at the first link; ajouterMachine grows it
+            // for machines added afterwards.
             if (liensMachines == null)
             {
                 liensMachines = new bool[listeMachines.Length][];

@@ -287,6 +287,25 @@ Public Class OrdonnancementTests
     End Sub
 
     <Fact>
+    Public Sub une_machine_ajoutee_apres_les_premieres_operations_se_lie_et_se_decompose()
+        Dim oAtelier As New cla_workshopFlexible()
+        oAtelier.ajouterMachine("M1")
+        Dim intA As Integer = oAtelier.ajouterOperation(1, {3}, {"M1"}, "M1", 0, False, 0, False, 0, New String(19) {})
+        oAtelier.ajouterMachine("M2")
+        oAtelier.ajouterMachine("M3")
+        Dim intB As Integer = oAtelier.ajouterOperation(2, {2}, {"M2"}, "M2", 0, False, 0, False, 0, New String(19) {})
+        oAtelier.ajouterOperation(3, {4}, {"M3"}, "M3", 0, False, 0, False, 0, New String(19) {})
+        oAtelier.ajouterLien(intA, intB, 0)
+        For i As Integer = 1 To 3
+            oAtelier.ajouterSequence(i, "M" & i, 0)
+        Next
+
+        ' M1 and M2 share a job, M3 stands alone: two sub-problems.
+        Assert.Equal(0, oAtelier.finirChargement())
+        Assert.Equal(2, f_sousProblemes(oAtelier).Length)
+    End Sub
+
+    <Fact>
     Public Sub un_nom_de_machine_inconnu_leve_cla_ordoException_machine_inconnue()
         Dim oAtelier As New cla_workshopFlexible()
         oAtelier.ajouterMachine("M1")
