@@ -33,7 +33,13 @@ Public Class claKeyBaseSQLSERVER
 
                 Return ret
             Else
-                Return 1
+                ' A name without a final number is compared whole, before the numbered names it
+                ' prefixes.
+                Dim ret As Integer = Left(_strNomBase, If(M1.Success, M1.Index, _strNomBase.Length)) _
+                    .CompareTo(Left(p_Key1._strNomBase, If(M2.Success, M2.Index, p_Key1._strNomBase.Length)))
+                If ret = 0 Then Return M1.Success.CompareTo(M2.Success)
+
+                Return ret
             End If
         End If
         Throw New ArgumentException("L'objet ne peut etre trie")

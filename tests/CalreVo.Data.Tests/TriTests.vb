@@ -16,6 +16,16 @@ Public Class TriTests
     End Sub
 
     <Fact>
+    Public Sub claKeyBaseSQLSERVER_nom_sans_numero_egal_a_lui_meme_et_avant_les_numerotes()
+        Dim oCle As New claKeyBaseSQLSERVER("directplanning")
+
+        Assert.Equal(0, oCle.CompareTo(oCle))
+        Assert.Equal(0, oCle.CompareTo(New claKeyBaseSQLSERVER("directplanning")))
+        Assert.True(oCle.CompareTo(New claKeyBaseSQLSERVER("directplanning1")) < 0)
+        Assert.True(New claKeyBaseSQLSERVER("directplanning1").CompareTo(oCle) > 0)
+    End Sub
+
+    <Fact>
     Public Sub stInformationScriptComparer_trie_par_version_puis_revision()
         Dim oIllisible As stInformationScript = f_Script("x", 0, "1.0", 0)
         Dim o19 As stInformationScript = f_Script("1.9", 5, "1.9", 6)
