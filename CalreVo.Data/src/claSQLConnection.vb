@@ -383,7 +383,9 @@ Public Class claSQLConnection
 		al = New ArrayList
 
 		With obj_DataReader
-			.CommandText = "SELECT Name FROM SYSCOLUMNS WHERE ID = N'" & Replace(p_TableName, "'", "''") & "' ORDER BY colorder"
+			.CommandText = "SELECT Name FROM SYSCOLUMNS WHERE ID = OBJECT_ID(@TableName) ORDER BY colorder"
+			.AddParameter("TableName", "", eDataType.String)
+			.Parameters("@TableName") = p_TableName
 
 			If Not .ExecuteReader() Then
 				MsgBox(.ErrorMsg)
