@@ -1582,6 +1582,8 @@ Public Class frmDialogAssistantEnregistrer
                     End If
                 End If
             End If
+            requete.Close()
+            oDatabase.Close()
 
         End If
 
