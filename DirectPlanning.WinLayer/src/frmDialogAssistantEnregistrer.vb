@@ -1243,6 +1243,9 @@ Public Class frmDialogAssistantEnregistrer
         Dim cInfo As New claFileInfo
         'fichier a l'extension mdpl2
 
+        ' Le modèle porte l'administrateur par défaut ; le planning ouvert reprend le sien une fois le fichier écrit
+        Dim rowUserAdmin As dsSysUser.SYS_USERRow = _oPlanning.dsSysUser.SYS_USER.FindByID_USER(0)
+        Dim tabValeursAdmin As Object() = If(rowUserAdmin Is Nothing, Nothing, rowUserAdmin.ItemArray)
         txt_Definir_Pwd.BoxText = "admin"
         f_Creer_Utilisateur()
 
@@ -1255,7 +1258,13 @@ Public Class frmDialogAssistantEnregistrer
         _oclaExport.Description = String.Empty
         _oclaExport.Date_Creation_Fichier = Now.ToString("dd/MM/yyyy HH:mm")
 
-        If Not _oclaExport.Sauvegarde(Me.txt_Fichier_Export_Etape_3.BoxText) Then
+        Dim blnSauvegarde As Boolean = _oclaExport.Sauvegarde(Me.txt_Fichier_Export_Etape_3.BoxText)
+        If tabValeursAdmin Is Nothing Then
+            _oPlanning.dsSysUser.SYS_USER.FindByID_USER(0).Delete()
+        Else
+            rowUserAdmin.ItemArray = tabValeursAdmin
+        End If
+        If Not blnSauvegarde Then
             'Affichage du message d'erreur
             MessageBox.Show(Me, _obag.Local.GetText(My.Resources.ID_RES, "_#2939", "La sauvegarde a échouée : %1", _oclaExport.Message_Erreur), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False

@@ -360,6 +360,33 @@ Public Class FichiersTests
         Assert.False(_frmMain.Planning_Ouvert)
     End Sub
 
+    <Fact>
+    Public Sub Exporter_Un_Modele_Laisse_Le_Mot_De_Passe_Administrateur_Du_Planning()
+        Dim l_strModele As String = Path.Combine(_strDossier, "modele.mdpl2")
+        Dim l_strMotDePasse As String = Planning.dsSysUser.SYS_USER.FindByID_USER(0).PASSWORD
+
+        f_Avec_Dossier_Programme("DataInitServer", Sub() f_Repondre(Sub()
+                       Dim l_frm As New frmDialogAssistantEnregistrer(_oBag, Planning)
+                       l_frm.Show()
+                       f_Cocher(l_frm, "rdo_Option_Export_MDPL")
+                       f_Membre(Of Object)(l_frm, "txt_Fichier_Export_Etape_3").BoxText = l_strModele
+                       f_Cliquer_Bouton(l_frm, "btnSuivant")
+                       f_Cliquer_Bouton(l_frm, "btnSuivant")
+                       f_Cliquer_Bouton(l_frm, "btnAnnuler")
+                   End Sub))
+        Assert.Empty(_colErreurs)
+
+        ' Le modèle porte le mot de passe par défaut, le planning ouvert garde le sien
+        Dim l_oModele As New ClaAppPlanning(_oBag)
+        Dim l_oInfo As New claFileInfo
+        l_oInfo.Est_Fichier = True
+        l_oInfo.FilePath = l_strModele
+        Assert.True(l_oModele.Ouvrir(l_oInfo))
+        Assert.NotEqual(l_strMotDePasse, l_oModele.dsSysUser.SYS_USER.FindByID_USER(0).PASSWORD)
+        Assert.Equal(l_strMotDePasse, Planning.dsSysUser.SYS_USER.FindByID_USER(0).PASSWORD)
+        Assert.Equal(l_strMotDePasse, Planning.Collection_Utilisateur.Find(0).Password)
+    End Sub
+
 #End Region
 
 #Region "J15 Impression"
