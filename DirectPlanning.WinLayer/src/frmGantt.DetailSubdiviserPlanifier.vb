@@ -558,8 +558,8 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
         'afficher les modifications
         _oBag.Progression.ModifierProgression1(0, _oBag.Local.GetText(ResMe.ID_RES, "_#2169", "Lissage du planning"))
 
-        ' Replanning, history group validation and menu refresh happen only when at least one
-        ' task was saved and the display update was requested.
+        ' Replanning and menu refresh happen only when at least one task was saved and the
+        ' display update was requested; the history group is validated in every case.
         If l_ColRetour.Count > 0 And p_Actualise_Affichage = True Then
             Try
 
@@ -587,6 +587,8 @@ Partial Public Class frmGantt ' Conversion du formulaire Gantt 1.1
             _frmMain.Configuration_Menu_Fichier()
             _frmMain.Configuration_Menu_Planification()
 
+        Else
+            _oPlanning.Historique.Valider_Groupe(GetDateGauche, GetListeTacheSelectionnee())
         End If
     End Sub
 

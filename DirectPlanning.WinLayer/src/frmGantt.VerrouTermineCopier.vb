@@ -109,8 +109,8 @@ Partial Public Class frmGantt
 
         'Déterminer les modifications sur les autres tâches
         _oBag.Progression.ModifierProgression1(20, "Lissage du planning")
-        ' The history group opened above is validated only when at least one task changed.
-        ' Scheduling and menu refresh are also skipped otherwise.
+        ' Scheduling and menu refresh happen only when at least one task changed; otherwise the
+        ' history group opened above is closed empty.
         If objCol_Modif.Count > 0 Then
 
             Try
@@ -159,6 +159,8 @@ Partial Public Class frmGantt
             _frmMain.Configuration_Menu_Rapide()
             _frmMain.Configuration_Menu_Fichier()
 
+        Else
+            _oPlanning.Historique.Valider_Groupe(GetDateGauche(), GetListeTacheSelectionnee)
         End If
         ' Progress is stopped whether or not anything changed.
         _oBag.Progression.Stop()
@@ -293,7 +295,8 @@ Partial Public Class frmGantt
                 objTache.Decharger()
             Next
 
-            ' History is validated and menus are refreshed only if at least one task changed.
+            ' Menus are refreshed only if at least one task changed; otherwise the history group
+            ' is closed empty.
             If blnModifier Then
                 'Le 21/03/2013 remplacement des codes
                 With _oPlanning.Historique
@@ -308,6 +311,8 @@ Partial Public Class frmGantt
                 _frmMain.Configuration_Menu_Rapide()
                 _frmMain.Configuration_Menu_Fichier()
                 _frmMain.Configuration_Menu_Planification() '28/03/2012
+            Else
+                _oPlanning.Historique.Valider_Groupe(GetDateGauche, GetListeTacheSelectionnee)
             End If
         End With
     End Sub

@@ -334,6 +334,20 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J28_Etat_Inchange_Puis_Annulation()
+        ' Tâche 4 déjà planifiée, non verrouillée, non commencée : une bascule qui ne change rien
+        ' laisse l'annulation défaire l'action suivante
+        f_Selectionner(4)
+        For Each l_strBouton As String In {"rbtEdition_Planifier", "rbtEdition_Non_Verrouiller", "rbtEdition_Non_Commencer"}
+            f_Repondre(Sub() f_Cliquer(l_strBouton))
+            f_Repondre(Sub() f_Cliquer("rbtEdition_Terminer"))
+            f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
+            Assert.Equal(0, f_Tache(4).DEGRE_AVANCEMENT)
+        Next
+        Assert.Empty(_colErreurs)
+    End Sub
+
+    <Fact>
     Public Sub J29_Marqueur_D_Une_Tache()
         ' Un marqueur à états configuré et montré par l'affichage courant
         Dim l_oConfig As New claAppgestionConfigMarqueur(_oBag, _oPlanning)
