@@ -275,8 +275,8 @@ Partial Public Class frmGantt
                         objTache.Etat_Avancement = CShort(int_Pct_Avancement)
                     End If
 
-                    ' If Valider returns False, the task still goes on to the modification
-                    ' list and history below. Only a failed Enregistrer skips it.
+                    ' A failed Valider or Enregistrer skips the task: it goes neither to the
+                    ' modification list nor to the history below.
                     If objTache.Valider Then
                         If Not objTache.Enregistrer Then
                             ' Unload here because Continue For skips the Decharger at the end
@@ -284,6 +284,9 @@ Partial Public Class frmGantt
                             objTache.Decharger()
                             Continue For
                         End If
+                    Else
+                        objTache.Decharger()
+                        Continue For
                     End If
 
                     objModif = New claModifTache(objTache.Identifiant)

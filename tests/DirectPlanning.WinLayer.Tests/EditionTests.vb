@@ -348,6 +348,20 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J28_Terminer_Une_Tache_Refusee()
+        ' Tâche 4 aux contraintes croisées : la terminer est refusé, elle reste non commencée et
+        ' rien ne s'ajoute à défaire
+        f_Tache(4).DATE_DEBUT_PLUS_TOT_SAISIE = f_Tache(4).DATE_FIN_TACHE.AddDays(3)
+        f_Tache(4).DATE_FIN_PLUS_TARD_SAISIE = f_Tache(4).DATE_FIN_TACHE
+        f_Selectionner(4)
+        Dim l_strDefaire As String = _oPlanning.Historique.Designation_Defaire
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Terminer"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(0, f_Tache(4).DEGRE_AVANCEMENT)
+        Assert.Equal(l_strDefaire, _oPlanning.Historique.Designation_Defaire)
+    End Sub
+
+    <Fact>
     Public Sub J29_Marqueur_D_Une_Tache()
         ' Un marqueur à états configuré et montré par l'affichage courant
         Dim l_oConfig As New claAppgestionConfigMarqueur(_oBag, _oPlanning)
