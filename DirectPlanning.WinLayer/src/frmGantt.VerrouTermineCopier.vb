@@ -549,10 +549,10 @@ Partial Public Class frmGantt
             If objNode.OutgoingLinks.Count > 0 Then
                 For Each objLink In objNode.OutgoingLinks
                     ' Only links whose successor is also marked are copied, so the copy holds
-                    ' only links inside the selection. The lookup uses the FIN_DEBUT link
-                    ' type.
+                    ' only links inside the selection. The lookup uses the link's own type
+                    ' (field 3).
                     If objLink.SuccessorNode.Marked Then
-                        objLien = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(intNumTache, objLink.SuccessorNode.DataField(0), enuTypeLien.FIN_DEBUT)
+                        objLien = _oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(intNumTache, objLink.SuccessorNode.DataField(0), objLink.DataField(3))
                         _oPlanning.dsCopieLien.LIEN.ImportRow(objLien)
                     End If
                 Next

@@ -301,6 +301,19 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J26_Copier_Des_Copies_Liees()
+        ' Tout dupliqué 24 h plus tard (les copies liées entre elles), puis tout copié : la copie
+        ' garde les quatre liens
+        _frmGantt.Action_SelectionnerTout(True)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_24h00"))
+        Assert.Equal(4, f_Liens().Length)
+        _frmGantt.Action_SelectionnerTout(True)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Copier"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(4, _oPlanning.dsCopieLien.LIEN.Count)
+    End Sub
+
+    <Fact>
     Public Sub J27_Supprimer_Une_Tache()
         ' La tâche 2 suit la tâche 1 : son lien part avec elle, après confirmation
         f_Selectionner(2)
