@@ -435,6 +435,9 @@ Partial Public Class frmGantt
                 End If
 
                 _oColGantt.Add(_oAppgestionTache.Enregistrement)
+            Else
+                ' A task that cannot be loaded is skipped: nothing to validate or save.
+                Continue For
             End If
 
             If _oAppgestionTache.Valider Then

@@ -254,7 +254,7 @@ Partial Public Class frmGantt
                     GetListeTacheSelectionnee)
             End With
             For Each intNumTache In p_List
-                objTache.Charger(intNumTache)
+                If Not objTache.Charger(intNumTache) Then Continue For
 
                 ' The history snapshot is taken before Terminer or Non_Terminer changes the
                 ' record.

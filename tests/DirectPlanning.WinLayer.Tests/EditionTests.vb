@@ -571,6 +571,27 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J33_Deplacer_Une_Tache_Introuvable()
+        ' Tâches 4 et 5 choisies, la 5 retirée du planning : la 4 va sur le tour, puis est
+        ' terminée, sans erreur
+        f_Selectionner(4)
+        _frmGantt.Gantt.GetNodeByID(5).Marked = True
+        f_Tache(5).Delete()
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
+                   Sub(f)
+                       If TypeOf f Is frmPickerRessource Then
+                           f_Choisir_Machine(f, "TOUR1")
+                       Else
+                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
+                       End If
+                   End Sub)
+        Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Terminer"))
+        Assert.Empty(_colErreurs)
+        Assert.Equal(100, f_Tache(4).DEGRE_AVANCEMENT)
+    End Sub
+
+    <Fact>
     Public Sub J34_Etendre_La_Selection()
         ' Depuis la tâche 1 : toutes les tâches de sa machine (le tour)
         f_Selectionner(1)
