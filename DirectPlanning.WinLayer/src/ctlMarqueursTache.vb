@@ -245,13 +245,12 @@ Public Class ctlMarqueursTache
     '**************************************************************************
     Private Sub f_Paint_Marqueur(ByVal g As Graphics, _
             ByVal p_Idx_Marqueur As Integer)
-        ' An inactive marker, or one with no brush, has its brush replaced by the inactive brush.
-        ' Reactivating it later shows that inactive brush until MarqueurBrush is set again. Its
-        ' BackColor is also cleared so the designer's red does not show through.
+        ' An inactive marker, or one with no brush, is painted with the inactive brush; its own
+        ' brush is kept for when it is active again. Its BackColor is also cleared so the
+        ' designer's red does not show through.
         If Not _MarqueurActif(p_Idx_Marqueur) OrElse _MarqueurBrush(p_Idx_Marqueur) Is Nothing Then
             get_Marqueur(p_Idx_Marqueur).BackColor = Color.Transparent
-            _MarqueurBrush(p_Idx_Marqueur) = _InactiveBrush
-            g.FillRectangle(_MarqueurBrush(p_Idx_Marqueur), _
+            g.FillRectangle(_InactiveBrush, _
             get_Marqueur(p_Idx_Marqueur).ClientRectangle)
         ElseIf Not _MarqueurInactifVisible(p_Idx_Marqueur) Then
             Dim rc As Rectangle = get_Marqueur(p_Idx_Marqueur).ClientRectangle

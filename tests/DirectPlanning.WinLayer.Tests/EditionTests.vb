@@ -412,6 +412,23 @@ Public Class EditionTests
     End Sub
 
     <Fact>
+    Public Sub J29_Marqueur_Reactive_Garde_Sa_Couleur()
+        ' Le marqueur 1 de la bande, coloré, peint inactif puis réactivé : il reprend sa couleur
+        Dim l_oBande As New ctlMarqueursTache
+        Dim l_oMarqueur As PictureBox = f_Membre(Of PictureBox)(l_oBande, "pic_Marqueur_1")
+        l_oBande.MarqueurBrush(1) = Brushes.Red
+        l_oBande.MarqueurInactifVisible(1) = True
+        Using l_oImage As New Bitmap(l_oMarqueur.Width, l_oMarqueur.Height), l_oGraphique As Graphics = Graphics.FromImage(l_oImage)
+            For Each l_blnActif As Boolean In {False, True}
+                l_oBande(1) = l_blnActif
+                GetType(Control).GetMethod("OnPaint", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(l_oMarqueur, New Object() {New PaintEventArgs(l_oGraphique, l_oMarqueur.ClientRectangle)})
+            Next
+            Assert.Same(Brushes.Red, l_oBande.MarqueurBrush(1))
+            Assert.Equal(Color.Red.ToArgb, l_oImage.GetPixel(l_oMarqueur.Width \ 2, l_oMarqueur.Height \ 2).ToArgb)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J30_Subdiviser_Une_Tache()
         ' Tâche 3 (suivie de la tâche 4) coupée en série sur sa machine
         f_Selectionner(3)
