@@ -794,6 +794,7 @@ Partial Public Class frmMain
                         Else
                             MessageBox.Show(_oBag.Local.GetText(My.Resources.ID_RES, "_#2154", "Vous ne pouvez pas reporter une tâche dans plus de 365 jours"), _oBag.Local.GetText(My.Resources.ID_RES, "_#2155", "Impossible de reporter la tâche"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
+                        frmDialog.Dispose()
                         _oPlanning.Historique.Annuler_Groupe()
                         Exit Sub
                     End If

@@ -492,11 +492,14 @@ Public Class EditionTests
         Assert.Equal(f_Tache(5).LIB_TACHE, f_Tache(6).LIB_TACHE)
         Assert.Equal(l_dteDebut.AddHours(24), f_Tache(6).DATE_DEBUT_TACHE)
 
-        ' Une copie à plus d'un an, refusée : l'annulation défait encore la première copie
+        ' Une copie à plus d'un an, refusée : la boîte de report est libérée, l'annulation défait
+        ' encore la première copie
+        Dim l_frmReport As Form = Nothing
         f_Selectionner(5)
         f_Repondre(Sub() f_Cliquer("rbtEdition_Dupliquer_Une_Date"),
                    Sub(f)
                        If TypeOf f Is frmDialogReporterTache Then
+                           l_frmReport = f
                            f_Membre(Of Object)(f, "dte_Date_Report").BoxDate = Today.AddYears(2)
                            f_Membre(Of Button)(f, "btn_OK").PerformClick()
                        Else
@@ -504,6 +507,7 @@ Public Class EditionTests
                        End If
                    End Sub)
         Assert.Contains("MessageBoxForm:OK", _colFenetres)
+        Assert.True(l_frmReport.IsDisposed)
         Assert.Equal(6, f_Nb_Taches(_oPlanning))
         f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
         Assert.Empty(_colErreurs)
