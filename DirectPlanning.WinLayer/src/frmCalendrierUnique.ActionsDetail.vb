@@ -413,7 +413,7 @@ Partial Public Class frmCalendrierUnique
     Private Sub txt_Jour_LeftButtonClick(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim intJour As Integer = sender.tag
 
-        If _sDetailSemaineCourante.intNumJour >= 1 AndAlso _sDetailSemaineCourante.intNumJour <= 7 Then f_Action_Detail_Visu_Jour_Type(CStr(intJour))
+        If _sDetailSemaineCourante.intNumJour >= 1 AndAlso _sDetailSemaineCourante.intNumJour <= 7 Then f_Action_Detail_Visu_Jour_Type(_sDetailSemaineCourante.strCodeJour)
     End Sub
     Private Sub txt_JourType_RightButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_JourType.RightButtonClick
         Me.f_Action_Detail_Ajout_Modif_Jour_Type(_sDetailSemaineCourante.intNumJour)
