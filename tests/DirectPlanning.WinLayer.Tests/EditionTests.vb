@@ -99,6 +99,18 @@ Public Class EditionTests
         f_Membre(Of Button)(p_oForm, "btn_OK").PerformClick()
     End Sub
 
+    ''' <summary>Les tâches choisies déplacées vers le tour, l'avertissement éventuel répondu par ce bouton.</summary>
+    Private Sub f_Deplacer_Vers_Le_Tour(ByVal p_strBouton As String)
+        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
+                   Sub(f)
+                       If TypeOf f Is frmPickerRessource Then
+                           f_Choisir_Machine(f, "TOUR1")
+                       Else
+                           f_Membre(Of Button)(f, p_strBouton).PerformClick()
+                       End If
+                   End Sub)
+    End Sub
+
     ''' <summary>La fiche activée, comme à son affichage par le gestionnaire de fenêtres (Xvfb n'en a pas).</summary>
     Private Shared Sub f_Activer(ByVal p_oForm As Form)
         GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(p_oForm, New Object() {EventArgs.Empty})
@@ -539,14 +551,7 @@ Public Class EditionTests
         ' Tâche 4 de la fraiseuse vers le tour, choisi dans la liste des machines, l'avertissement
         ' (opération non prévue sur le tour) accepté
         f_Selectionner(4)
-        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
-                   Sub(f)
-                       If TypeOf f Is frmPickerRessource Then
-                           f_Choisir_Machine(f, "TOUR1")
-                       Else
-                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
-                       End If
-                   End Sub)
+        f_Deplacer_Vers_Le_Tour("btn_Oui")
         Assert.Empty(_colErreurs)
         Assert.Contains("frmAvertissementTache", _colFenetres)
         Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
@@ -561,14 +566,7 @@ Public Class EditionTests
         ' La tâche 3 vers le tour, l'avertissement annulé : elle reste, et l'annulation défait
         ' encore le déplacement de la tâche 4
         f_Selectionner(3)
-        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
-                   Sub(f)
-                       If TypeOf f Is frmPickerRessource Then
-                           f_Choisir_Machine(f, "TOUR1")
-                       Else
-                           f_Membre(Of Button)(f, "btn_Non").PerformClick()
-                       End If
-                   End Sub)
+        f_Deplacer_Vers_Le_Tour("btn_Non")
         Assert.Equal("FRAISE1", f_Tache(3).COD_RESSOURCE)
         f_Repondre(Sub() f_Cliquer("rbtQuick_Annuler"))
         Assert.Equal("FRAISE1", f_Tache(4).COD_RESSOURCE)
@@ -598,14 +596,7 @@ Public Class EditionTests
         f_Selectionner(4)
         _frmGantt.Gantt.GetNodeByID(5).Marked = True
         f_Tache(5).Delete()
-        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
-                   Sub(f)
-                       If TypeOf f Is frmPickerRessource Then
-                           f_Choisir_Machine(f, "TOUR1")
-                       Else
-                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
-                       End If
-                   End Sub)
+        f_Deplacer_Vers_Le_Tour("btn_Oui")
         Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
         f_Repondre(Sub() f_Cliquer("rbtEdition_Terminer"))
         Assert.Empty(_colErreurs)
@@ -701,14 +692,7 @@ Public Class EditionTests
         ' avertissements suivants quand un déplacement qui ne la propose pas est confirmé
         _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Tache, eSousChapitreSysRegistre_General.Standard, eCleSysRegistre_Taches.DefautAvertissement, 2)
         f_Selectionner(4)
-        f_Repondre(Sub() f_Cliquer("rbtEdition_Deplacer_Vers_Machine"),
-                   Sub(f)
-                       If TypeOf f Is frmPickerRessource Then
-                           f_Choisir_Machine(f, "TOUR1")
-                       Else
-                           f_Membre(Of Button)(f, "btn_Oui").PerformClick()
-                       End If
-                   End Sub)
+        f_Deplacer_Vers_Le_Tour("btn_Oui")
         Assert.Empty(_colErreurs)
         Assert.Contains("frmAvertissementTache", _colFenetres)
         Assert.Equal("TOUR1", f_Tache(4).COD_RESSOURCE)
